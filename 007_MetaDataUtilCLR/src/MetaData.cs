@@ -1,0 +1,8 @@
+namespace MetaDataUtilCLR
+{
+    //---------------------------------------------------------------------+
+
+    public class MetaData
+    {
+    } // MetaData
+} // MetaDataUtilCLR

@@ -1,0 +1,18 @@
+using System.Windows;
+using System.Windows.Controls;
+using Microsoft.VisualStudio.PlatformUI;
+
+
+namespace MultiLanguageMarkup
+{
+/// <summary>
+/// Hide choices: node hides one item, tree its branch, none nothing.
+/// </summary>
+internal enum HideOption
+{
+  node,
+  tree,
+  none,
+}
+
+}
