@@ -1,4 +1,6 @@
 using System;
+using System.Reflection.Metadata;
+using System.Reflection.Metadata.Ecma335;
 using System.Runtime.ExceptionServices;
 using System.Runtime.InteropServices;
 
@@ -9,8 +11,8 @@ namespace MetaDataUtilCLR
     public class PropertyDef : IDisposable
     {
         /// <summary>
-        /// The name and the element type are the only values any member reads; the token, return
-        /// type, collection and import pointer are held but not used by the shown members.
+        /// The name, the element type and the return type, read through the import pointer, are
+        /// the values the members read; the token and the collection are held but not used.
         /// </summary>
         private string m_Name;
         private uint m_Token;
@@ -55,6 +57,29 @@ namespace MetaDataUtilCLR
                 return (m_ReturnElementType == (uint)CorElementType.ELEMENT_TYPE_OBJECT);
             } // get
         } // IsObject
+
+        //------------------------------------------+
+
+        public unsafe bool IsInlineCollection
+        {
+            [return: MarshalAs(UnmanagedType.U1)]
+            get
+            {
+                // The return type is matched by its name alone, so WPF's and Windows Store's
+                // InlineCollection both count.
+                if (m_ReturnType == 0)
+                    return (false);
+
+                MetadataReader Reader = m_pImport->Reader;
+                EntityHandle hType = MetadataTokens.EntityHandle((int)m_ReturnType);
+                if (hType.Kind == HandleKind.TypeDefinition)
+                    return (Reader.StringComparer.Equals(Reader.GetTypeDefinition((TypeDefinitionHandle)hType).Name, "InlineCollection"));
+                if (hType.Kind == HandleKind.TypeReference)
+                    return (Reader.StringComparer.Equals(Reader.GetTypeReference((TypeReferenceHandle)hType).Name, "InlineCollection"));
+
+                return (false);
+            } // get
+        } // IsInlineCollection
 
         //------------------------------------------+
 

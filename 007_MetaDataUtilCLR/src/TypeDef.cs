@@ -91,8 +91,12 @@ namespace MetaDataUtilCLR
 
         public TypeDef Parent
         {
-            // Write-only; the parent is set after construction, once the type it extends may have
-            // been added to the collection.
+            // The parent is set after construction, once the type it extends may have been added
+            // to the collection.
+            get
+            {
+                return (m_Parent);
+            } // get
             set
             {
                 m_Parent = value;
