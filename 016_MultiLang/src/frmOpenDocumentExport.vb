@@ -9,7 +9,6 @@ Imports MultiLangProjectDatabase
 Imports MultiLangServices
 Imports MultiLangUI
 Imports MultiLangUtil
-Imports AODL = AODL.Document
 Imports Window = System.Windows.Window
 
 Class frmOpenDocumentExport
@@ -163,7 +162,7 @@ Class frmOpenDocumentExport
                 mDoc = New AODL.SpreadsheetDocuments.SpreadsheetDocument()
                 ' Every style that TextInCell uses is created here and then added to mDoc.Styles
                 ' below. A new status style needs both a creation line and an Add line.
-                mDoc.New()
+                mDoc.[New]()
                 HeaderStyle = New CellStyle(mDoc, "HeaderCell")
                 IdStyle = New CellStyle(mDoc, "IdCell")
                 TransStyle = New CellStyle(mDoc, "TranslationCell")
