@@ -1,342 +1,357 @@
+using System;
+using System.Linq;
+using System.Text;
+
 namespace MultiLangCommon
 {
-    using System;
-    using System.Text;
-
     /// <summary>
-    /// Converts text between its plain form and the escaped form used inside string literals of
-    /// each supported language. Languages without a case here pass through unchanged in both
-    /// directions.
+    /// Converts text to and from the literal syntax of each target language. Escape and UnEscape
+    /// choose the routine through the same switch, so a new language needs a case in both.
     /// </summary>
     public static class EscapeUtil
     {
+        /// <summary>
+        /// Escape Input string so that it is compatible with the input programming language
+        /// </summary>
+        /// <param name="InputString"></param>
+        /// <param name="ProgLang"></param>
+        /// <param name="IsVerbatim"></param>
+        /// <returns></returns>
         public static string Escape(string InputString, enumProgrammingLanguage ProgLang, bool IsVerbatim = false)
         {
-            // Null and empty come back unchanged, so the per-language escapers never see null.
-            // IsVerbatim only matters for C#.
-            if (string.IsNullOrEmpty(InputString)) return InputString;
+            // Null and empty input come back unchanged, so the private escapers can assume a
+            // non-empty string.
+            if (string.IsNullOrEmpty(InputString))
+            {
+                return InputString;
+            }
 
             switch (ProgLang)
             {
+                // VB strings have no backslash escapes. Only quotes are doubled.
                 case enumProgrammingLanguage.clVisualBasic:
                     return EscapeVB(InputString);
                 case enumProgrammingLanguage.clCSharp:
-                    return IsVerbatim ? EscapeCSVerbatim(InputString) : EscapeCS(InputString);
+                    if (IsVerbatim)
+                    {
+                        return EscapeCSVerbatim(InputString);
+                    }
+                    else
+                    {
+                        return EscapeCS(InputString);
+                    }
                 case enumProgrammingLanguage.clCpp:
                     return EscapeCPP(InputString);
                 case enumProgrammingLanguage.clRCFile:
                     return EscapeRc(InputString);
+                // Excel export text goes through its own escaper but is read back with the C++
+                // unescaper, so both must accept the same escape forms.
                 case enumProgrammingLanguage.clExcelExport:
                     return EscapeExcelExport(InputString);
                 default:
+                    // Any language without a case here passes text through untouched.
                     return InputString;
             }
         }
 
+
+        /// <summary>
+        /// Evaluate input string which is escaped based on programming language
+        /// </summary>
+        /// <param name="InputString"></param>
+        /// <param name="ProgLang"></param>
+        /// <param name="IsVerbatim"></param>
+        /// <returns></returns>
         public static string UnEscape(string InputString, enumProgrammingLanguage ProgLang, bool IsVerbatim = false)
         {
-            // Only null returns early. An empty string still reaches the decoders, which return it
+            // Only null is handled here. An empty string goes to the unescaper and comes back
             // empty.
             if (InputString == null)
+            {
                 return null;
+            }
+
             switch (ProgLang)
             {
                 case enumProgrammingLanguage.clVisualBasic:
                     return UnEscapeVB(InputString);
                 case enumProgrammingLanguage.clCSharp:
-                    return IsVerbatim ? UnEscapeCSVerbatim(InputString) : UnEscapeCS(InputString);
+                    if (IsVerbatim)
+                    {
+                        return UnEscapeCSVerbatim(InputString);
+                    }
+                    else
+                    {
+                        return UnEscapeCS(InputString);
+                    }
                 case enumProgrammingLanguage.clCpp:
                     return UnEscapeCPP(InputString);
                 case enumProgrammingLanguage.clRCFile:
                     return UnEscapeRC(InputString);
                 case enumProgrammingLanguage.clExcelExport:
-                    // Excel export text is decoded with the C++ rules, which cover the backslash
-                    // sequences EscapeExcelExport writes.
                     return UnEscapeCPP(InputString);
                 default:
                     return InputString;
             }
         }
 
+        #region Unescape
+
         /// <summary>
-        /// VB has no backslash escapes: a quote inside a literal is written twice, and everything
-        /// else is literal.
+        /// Reverses EscapeVB. For example, the text He said ""Hi"" becomes He said "Hi".
         /// </summary>
         private static string UnEscapeVB(string InputString)
         {
-            // Replace works left to right without overlap, so four quotes in a row become two.
-            return InputString.Replace("\"\"", "\"");
+            // Replace "" with "
+            InputString = InputString.Replace("\"\"", "\"");
+            return InputString;
         }
 
         private static string UnEscapeCSVerbatim(string InputString)
         {
-            return InputString.Replace("\"\"", "\"");
+            // Replace "" with "
+            InputString = InputString.Replace("\"\"", "\"");
+            return InputString;
         }
 
         /// <summary>
-        /// Reads the text once, left to right. Each backslash plus the following letter is replaced
-        /// by the character it stands for. An escape letter with no case here is dropped together
-        /// with its backslash.
+        /// Reads C# escape sequences one at a time. A backslash as the very last character is
+        /// dropped because no escaped character follows it.
         /// </summary>
         private static string UnEscapeCS(string InputString)
         {
             StringBuilder sb = new StringBuilder();
 
-            var index = 0;
+            // Turn Escape characters into Actual characters
+            int index = 0;
             while (index < InputString.Length)
             {
-                var ch = InputString[index];
+                var c = InputString[index];
                 index++;
-
-                if (ch != '\\')
+                if (c == '\\')
                 {
-                    // This does not seem to include embedded single or double quotes themselves.
-                    // These are/should have been resolved by the parser, resulting in their actual
-                    // characters, which do not themselves have to get unescaped again (I think).
-                    sb.Append(ch);
-                    continue;
+                    // Second char is Escape character
+
+                    if (index < InputString.Length)
+                    {
+                        // Get the Escaped character
+                        c = InputString[index];
+                        index++;
+
+                        switch (c)
+                        {
+                            case '\'':
+                                sb.Append(c);
+                                break;
+                            case '\"':
+                                sb.Append(c);
+                                break;
+                            case '\\':
+                                sb.Append(c);
+                                break;
+                            case 'a':
+                                sb.Append((char)7);
+                                break;
+                            case 'b':
+                                sb.Append((char)8);
+                                break;
+                            case 'f':
+                                sb.Append((char)0xC);
+                                break;
+                            case 'n':
+                                sb.Append('\n');
+                                break;
+                            case 'r':
+                                sb.Append('\r');
+                                break;
+                            case 't':
+                                sb.Append('\t');
+                                break;
+                            case 'v':
+                                sb.Append((char)0xB);
+                                break;
+                            case '0':
+                                sb.Append((char)0);
+                                break;
+                            // Reads hex digits in groups of up to four, and each group becomes one
+                            // character. For example, \x41 gives 'A'.
+                            case 'x':
+                                {
+                                    while (index < InputString.Length && Uri.IsHexDigit(InputString[index]))
+                                    {
+                                        // Convert up to 4 Hex characters into a character
+                                        int cnt = 1;
+                                        while (cnt < 4 && index + cnt < InputString.Length && Uri.IsHexDigit(InputString[index + cnt])) { cnt++; }
+                                        string hexstr = InputString.Substring(index, cnt);
+                                        index += cnt;
+
+                                        sb.Append((char)Convert.ToInt32(hexstr, 16));
+                                    }
+                                }
+                                break;
+                            case 'u':
+                                if (index + 3 < InputString.Length)
+                                {
+                                    // Convert 4 Hex characters into a Unicode character
+                                    bool ok = true;
+                                    for (int i = 0; i <= 3; i++)
+                                    {
+                                        if (!Uri.IsHexDigit(InputString[index + i]))
+                                        {
+                                            ok = false;
+                                        }
+                                    }
+                                    if (ok)
+                                    {
+                                        string hexstr = InputString.Substring(index, 4);
+                                        index += 4;
+
+                                        sb.Append((char)Convert.ToInt32(hexstr, 16));
+                                    }
+                                    else
+                                    {
+                                        // Invalid \u, treat as normal slash u
+                                        sb.Append("\\u");
+                                    }
+                                }
+                                break;
+                            case 'U':
+                                if (index + 7 < InputString.Length)
+                                {
+                                    // To represent a unicode character just 16 bits are used. To cover the full
+                                    // range of unicode characters ( using surrogate pairs ), you need to escape
+                                    // the value with \U, which takes 8 hex values rather than 4.
+
+                                    // Convert 8 Hex characters into 2 Unicode characters
+                                    bool ok = true;
+                                    for (int i = 0; i <= 7; i++)
+                                    {
+                                        if (!Uri.IsHexDigit(InputString[index + i]))
+                                        {
+                                            ok = false;
+                                        }
+                                    }
+                                    if (ok)
+                                    {
+                                        string hexstr = InputString.Substring(index, 4);
+                                        index += 4;
+                                        sb.Append((char)Convert.ToInt32(hexstr, 16));
+
+                                        hexstr = InputString.Substring(index, 4);
+                                        index += 4;
+                                        sb.Append((char)Convert.ToInt32(hexstr, 16));
+                                    }
+                                    else
+                                    {
+                                        // Invalid \U, treat as normal slash u
+                                        sb.Append("\\U");
+                                    }
+                                }
+                                break;
+                        }
+                    }
                 }
-
-                // Beginnen van een ontsnapping o.i.v. backslash
-                if (index >= InputString.Length)
-                    continue;
-
-                // A backslash that ends the input never gets here and is simply dropped. From here
-                // on, index points past the escape letter.
-                ch = InputString[index];
-                index++;
-                switch (ch)
+                else
                 {
-                    // MANAGE SINGLE-CHARACTER ESCAPES
-                    case '\'':
-                        sb.Append(ch);
-                        break;
-                    case '"':
-                        sb.Append(ch);
-                        break;
-                    case '\\':
-                        sb.Append(ch);
-                        break;
-                    case 'a':
-                        sb.Append('\x0007');
-                        break;
-                    case 'b':
-                        sb.Append('\x0008');
-                        break;
-                    case 'f':
-                        sb.Append('\x000C');
-                        break;
-                    case 'n':
-                        sb.Append('\n');
-                        break;
-                    case 'r':
-                        sb.Append('\r');
-                        break;
-                    case 't':
-                        sb.Append('\t');
-                        break;
-                    case 'v':
-                        sb.Append('\x000B');
-                        break;
-                    // Only a lone \0 is decoded. Digits after it are copied as ordinary
-                    // characters.
-                    case '0':
-                        sb.Append('\0');
-                        break;
-
-                    // HANDLE HexCharacterEscape   \xXXXX...
-                    case 'x':
-                    {
-                        // Takes hex digits in groups of up to four, one character per group, and
-                        // repeats while hex digits follow. For example, \x41424 gives 0x4142 and
-                        // then 0x4. With no hex digit after it, the \x is dropped.
-                        while (index < InputString.Length && Uri.IsHexDigit(InputString[index]))
-                        {
-                            var y = 1;
-                            while (y < 4 && index + y < InputString.Length && Uri.IsHexDigit(InputString[index + y]))
-                                y++;
-                            var s = InputString.Substring(index, y);
-                            index += y;
-                            sb.Append((char) Convert.ToInt32(s, 16));
-                        }
-
-                        break;
-                    }
-
-                    // HANDLE UnicodeEscapeSequence
-                    case 'u':
-                    {
-                        if (index + 3 >= InputString.Length)
-                            continue;
-
-                        // check and see if it is a valid \uXXXX format
-                        var valid = true;
-                        for (var y = 0; y <= 3; y++)
-                        {
-                            if (!Uri.IsHexDigit(InputString[index + y]))
-                                valid = false;
-                        }
-
-                        if (valid)
-                        {
-                            var s = InputString.Substring(index, 4);
-                            index += 4;
-                            sb.Append((char) Convert.ToInt32(s, 16));
-                        }
-                        else
-                            sb.Append(@"\u");
-                        break;
-                    }
-
-                    case 'U':
-                    {
-                        if (index + 7 >= InputString.Length)
-                            continue;
-                        // check and see if it is a valid \UXXXXXXXX format
-                        var valid = true;
-                        for (var y = 0; y <= 7; y++)
-                        {
-                            if (!Uri.IsHexDigit(InputString[index + y]))
-                                valid = false;
-                        }
-
-                        if (valid)
-                        {
-                            // The eight digits are emitted as two characters of four hex digits
-                            // each. For example, \U0001F600 gives 0x0001 and then 0xF600.
-                            var s = InputString.Substring(index, 4);
-                            index += 4;
-                            sb.Append((char) Convert.ToInt32(s, 16));
-
-                            s = InputString.Substring(index, 4);
-                            index += 4;
-                            sb.Append((char) Convert.ToInt32(s, 16));
-                        }
-                        else
-                            sb.Append(@"\U");
-                        break;
-                    }
+                    // Normal character
+                    sb.Append(c);
                 }
             }
-
             return sb.ToString();
         }
 
         private static string UnEscapeCPP(string InputString)
         {
-            var sb = new StringBuilder();
-
-            var index = 0;
+            // Turn Escape characters into Actual characters
+            StringBuilder sb = new StringBuilder();
+            int index = 0;
             while (index < InputString.Length)
             {
-                var ch = InputString[index];
+                var c = InputString[index];
                 index++;
-
-                if (ch != '\\')
+                if (c == '\\')
                 {
-                    // This does not seem to include embedded single or double quotes themselves.
-                    // These are/should have been resolved by the parser, resulting in their actual
-                    // characters, which do not themselves have to get unescaped again (I think).
-                    sb.Append(ch);
-                    continue;
+                    // Second char is Escape character
+
+                    if (index < InputString.Length)
+                    {
+                        // Get the Escaped character
+                        c = InputString[index];
+                        index++;
+
+                        switch (c)
+                        {
+                            case '\'':
+                                sb.Append(c);
+                                break;
+                            case '\"':
+                                sb.Append(c);
+                                break;
+                            case '\\':
+                                sb.Append(c);
+                                break;
+                            case 'a':
+                                sb.Append((char)7);
+                                break;
+                            case 'b':
+                                sb.Append((char)8);
+                                break;
+                            case 'f':
+                                sb.Append((char)0xC);
+                                break;
+                            case 'n':
+                                sb.Append('\n');
+                                break;
+                            case 'r':
+                                sb.Append('\r');
+                                break;
+                            case 't':
+                                sb.Append('\t');
+                                break;
+                            case 'v':
+                                sb.Append((char)0xB);
+                                break;
+                            case '0':
+                            case '1':
+                            case '2':
+                            case '3':
+                                // Steps back so the first digit is read as part of the octal
+                                // number.
+                                index--; // Extract escaped number starting from 0
+                                while (index < InputString.Length && "01234567".IndexOf(InputString[index]) != -1)
+                                {
+                                    // Convert up to 3 octal digits into a character
+                                    int cnt = 1;
+                                    // Reads up to three octal digits per character. For example,
+                                    // \101 gives 'A' and \0 gives the null character.
+                                    while (cnt < 3 && index + cnt < InputString.Length && "01234567".IndexOf(InputString[index + cnt]) != -1) { cnt++; }
+                                    string hexstr = InputString.Substring(index, cnt);
+                                    index += cnt;
+
+                                    sb.Append((char)Convert.ToInt32(hexstr, 8));
+                                }
+                                break;
+                            case 'X':
+                            case 'x':
+                                while (index < InputString.Length && Uri.IsHexDigit(InputString[index]))
+                                {
+                                    // Convert up to 4 Hex characters into a character
+                                    int cnt = 1;
+                                    while (cnt < 4 && index + cnt < InputString.Length && Uri.IsHexDigit(InputString[index + cnt])) { cnt++; }
+                                    string hexstr = InputString.Substring(index, cnt);
+                                    index += cnt;
+
+                                    sb.Append((char)Convert.ToInt32(hexstr, 16));
+                                }
+
+                                break;
+                        }
+                    }
                 }
-
-                // Beginnen van een ontsnapping o.i.v. backslash
-                if (index >= InputString.Length)
-                    continue;
-
-                ch = InputString[index];
-                index++;
-                switch (ch)
+                else
                 {
-                    // MANAGE SINGLE-CHARACTER ESCAPES
-                    case '\'':
-                        sb.Append(ch);
-                        break;
-                    case '"':
-                        sb.Append(ch);
-                        break;
-                    case '\\':
-                        sb.Append(ch);
-                        break;
-                    case 'a':
-                        sb.Append('\x0007');
-                        break;
-                    case 'b':
-                        sb.Append('\x0008');
-                        break;
-                    case 'f':
-                        sb.Append('\x000C');
-                        break;
-                    case 'n':
-                        sb.Append('\n');
-                        break;
-                    case 'r':
-                        sb.Append('\r');
-                        break;
-                    case 't':
-                        sb.Append('\t');
-                        break;
-                    case 'v':
-                        sb.Append('\x000B');
-                        break;
-                    // octale ontsnappingen: beginnend (0,1,2,3), per teken hoogstens 3 octale cijfers
-                    case '0':
-                    case '1':
-                    case '2':
-                    case '3':
-                    {
-                        // Step back so the leading digit is part of the first octal group.
-                        index--;
-                        while (true)
-                        {
-                            var y = 1;
-                            // Groups of up to three octal digits each become one character, and
-                            // groups repeat while octal digits follow. For example, \1010 gives
-                            // 0x41 and then 0.
-                            while (y < 3 && index + y < InputString.Length && "01234567".IndexOf(InputString[index + y]) != -1)
-                                    y++;
-                            var s = InputString.Substring(index, y);
-                            index += y;
-                            sb.Append((char) Convert.ToInt32(s, 8));
-                            if (index >= InputString.Length)
-                                break;
-                            if ("01234567".IndexOf(InputString[index]) == -1)
-                                break;
-                        }
-
-                        break;
-                    }
-                    // hex ontsnappingen: X of x gevolgd door hex-cijfers, per teken tot 4
-                    case 'X':
-                    {
-                        // Upper-case X is treated exactly like lower-case x below.
-                        while (index < InputString.Length && Uri.IsHexDigit(InputString[index]))
-                        {
-                            var y = 1;
-                            while (y < 4 && index + y < InputString.Length && Uri.IsHexDigit(InputString[index + y]))
-                                y++;
-                            var s = InputString.Substring(index, y);
-                            index += y;
-                            sb.Append((char) Convert.ToInt32(s, 16));
-                        }
-
-                        break;
-                    }
-                    case 'x':
-                    {
-                        while (index < InputString.Length && Uri.IsHexDigit(InputString[index]))
-                        {
-                            var y = 1;
-                            while (y < 4 && index + y < InputString.Length && Uri.IsHexDigit(InputString[index + y]))
-                                y++;
-                            var s = InputString.Substring(index, y);
-                            index += y;
-                            sb.Append((char) Convert.ToInt32(s, 16));
-                        }
-
-                        break;
-                    }
+                    // Normal character
+                    sb.Append(c);
                 }
             }
 
@@ -344,80 +359,86 @@ namespace MultiLangCommon
         }
 
         /// <summary>
-        /// Doubled quotes are collapsed first, then backslash sequences are decoded with the C++
-        /// rules.
+        /// The doubled quotes must be collapsed before the backslash escapes are decoded. This
+        /// reverses EscapeRc, which doubles quotes rather than escaping them with a backslash.
         /// </summary>
         private static string UnEscapeRC(string InputString)
         {
-            // It seems dubious but the .Net VB implementation of escaping resources seems to escape pretty
-            // much all punctuation marks.
-            // As they are not actually escaped in the original (somehow VB still handles them like that
-            // somewhere), we can't really do the same thing to unescape the string.
-            // Since the only think VB actually uses as escape characters are quotes, we'll do those.
-            // Handling odd-quoted strings in source files are the task of the file parser, not the escaping.
-            return UnEscapeCPP(InputString.Replace("\"\"", "\""));
+            // Replace "" with "
+            string sTemp = InputString.Replace("\"\"", "\"");
+
+            return UnEscapeCPP(sTemp);
         }
 
-        /// <summary>
-        /// Only the quote is escaped, by doubling it, so a"b becomes a""b.
-        /// </summary>
+        #endregion Unescape
+
+        #region Escape
+
         private static string EscapeVB(string InputString)
         {
+            // Double any dbl quotes
             return InputString.Replace("\"", "\"\"");
         }
 
         private static string EscapeCSVerbatim(string InputString)
-            // for  verbatim strings: the only escape sequence that is recognized is "" for "...
         {
+            // Double any dbl quotes
             return InputString.Replace("\"", "\"\"");
         }
 
         /// <summary>
-        /// Writes the backslash form of each character that UnEscapeCS decodes from a single
-        /// letter. Every other character, including single quotes and non-ASCII, is copied
-        /// unchanged.
+        /// Writes control characters and quote or backslash as backslash escapes. Every other
+        /// character, including 0x01 to 0x06, is copied unchanged. For example, a"b followed by a
+        /// newline becomes a\"b\n.
         /// </summary>
         private static string EscapeCS(string InputString)
         {
-            var sb = new StringBuilder();
-
-            for (var i = 0; i <= InputString.Length - 1; i++)
+            // Escape special C# characters
+            StringBuilder sb = new StringBuilder();
+            for (int i = 0; i <= InputString.Length - 1; i++)
             {
-                var ch = InputString[i];
-                switch (ch)
+                switch (InputString[i])
                 {
-                    case '"':
+                    case '\"':
                         sb.Append("\\\"");
                         break;
                     case '\\':
-                        sb.Append(@"\\");
+                        sb.Append("\\\\");
                         break;
-                    case '\x0007':
-                        sb.Append(@"\a");
+                    case '\a':  // Alert
+                        sb.Append("\\a");
                         break;
-                    case '\x0008':
-                        sb.Append(@"\b");
+                    case '\b': // backspace
+                        sb.Append("\\b");
                         break;
-                    case '\x000C':
-                        sb.Append(@"\f");
+                    case '\f':  // form feed
+                        sb.Append("\\f");
                         break;
-                    case '\n':
-                        sb.Append(@"\n");
+                    case '\n':  // New line
+                        sb.Append("\\n");
                         break;
-                    case '\r':
-                        sb.Append(@"\r");
+                    case '\r':  // carriage return
+                        sb.Append("\\r");
                         break;
-                    case '\t':
-                        sb.Append(@"\t");
+                    case '\t':  // horizontal tab
+                        sb.Append("\\t");
                         break;
-                    case '\x000B':
-                        sb.Append(@"\v");
+                    case '\v': // vertical tab
+                        sb.Append("\\v");
                         break;
-                    case '\0':
-                        sb.Append(@"\0");
+                    case '\0': // Null char
+                        sb.Append("\\0");
+                        break;
+                    case '\x0001':
+                    case '\x0002':
+                    case '\x0003':
+                    case '\x0004':
+                    case '\x0005':
+                    case '\x0006':
+                        sb.Append(InputString[i]);
                         break;
                     default:
-                        sb.Append(ch);
+                        sb.Append(InputString[i]);
                         break;
                 }
             }
@@ -425,59 +446,73 @@ namespace MultiLangCommon
             return sb.ToString();
         }
 
+        /// <summary>
+        /// C++ string literals accept the same escapes that EscapeCS writes, so the C# routine is
+        /// reused.
+        /// </summary>
         private static string EscapeCPP(string InputString)
         {
-            // this may be incorrect, but works for the moment
             return EscapeCS(InputString);
         }
 
         /// <summary>
-        /// Same table as EscapeCS, but public and null-safe. Quotes are written as backslash-quote,
-        /// not doubled.
+        /// Public and null-tolerant because RC text may be escaped directly, without going through
+        /// Escape.
         /// </summary>
         public static string EscapeRc(string InputString)
         {
             if (InputString == null)
-                return null;
-            var sb = new StringBuilder();
-
-            for (var i = 0; i <= InputString.Length - 1; i++)
             {
-                var ch = InputString[i];
-                switch (ch)
+                return null;
+            }
+
+            // Escape special Rc characters. Slightly different from C++ escaping.
+            StringBuilder sb = new StringBuilder();
+            for (int i = 0; i <= InputString.Length - 1; i++)
+            {
+                switch (InputString[i])
                 {
-                    case '"':
-                        sb.Append("\\\"");
+                    // RC strings double a quote instead of writing \" for it.
+                    case '\"':
+                        sb.Append("\"\"");
                         break;
                     case '\\':
-                        sb.Append(@"\\");
+                        sb.Append("\\\\");
                         break;
-                    case '\x0007':
-                        sb.Append(@"\a");
+                    case '\a':  // Alert
+                        sb.Append("\\a");
                         break;
-                    case '\x0008':
-                        sb.Append(@"\b");
+                    case '\b': // backspace
+                        sb.Append("\\b");
                         break;
-                    case '\x000C':
-                        sb.Append(@"\f");
+                    case '\f':  // form feed
+                        sb.Append("\\f");
                         break;
-                    case '\n':
-                        sb.Append(@"\n");
+                    case '\n':  // New line
+                        sb.Append("\\n");
                         break;
-                    case '\r':
-                        sb.Append(@"\r");
+                    case '\r':  // carriage return
+                        sb.Append("\\r");
                         break;
-                    case '\t':
-                        sb.Append(@"\t");
+                    case '\t':  // horizontal tab
+                        sb.Append("\\t");
                         break;
-                    case '\x000B':
-                        sb.Append(@"\v");
+                    case '\v': // vertical tab
+                        sb.Append("\\v");
                         break;
-                    case '\0':
-                        sb.Append(@"\0");
+                    case '\0': // Null char
+                        sb.Append("\\0");
+                        break;
+                    case '\x0001':
+                    case '\x0002':
+                    case '\x0003':
+                    case '\x0004':
+                    case '\x0005':
+                    case '\x0006':
+                        sb.Append(InputString[i]);
                         break;
                     default:
-                        sb.Append(ch);
+                        sb.Append(InputString[i]);
                         break;
                 }
             }
@@ -486,52 +521,61 @@ namespace MultiLangCommon
         }
 
         /// <summary>
-        /// Like EscapeCS, but double quotes are left as they are. Line breaks and tabs become \n,
-        /// \r and \t, so the output contains none of them raw.
+        /// Unlike EscapeCS, quotes are left as they are. Only the backslash and control characters
+        /// are escaped.
         /// </summary>
         private static string EscapeExcelExport(string InputString)
         {
-            var sb = new StringBuilder();
+            // Escape special Excel Export characters
+            StringBuilder sb = new StringBuilder();
 
-            for (var i = 0; i <= InputString.Length - 1; i++)
+            for (int i = 0; i <= InputString.Length - 1; i++)
             {
-                var ch = InputString[i];
-                switch (ch)
+                switch (InputString[i])
                 {
                     case '\\':
-                        sb.Append(@"\\");
+                        sb.Append("\\\\");
                         break;
-                    case '\x0007':
-                        sb.Append(@"\a");
+                    case '\a':  // Alert
+                        sb.Append("\\a");
                         break;
-                    case '\x0008':
-                        sb.Append(@"\b");
+                    case '\b': // backspace
+                        sb.Append("\\b");
                         break;
-                    case '\x000C':
-                        sb.Append(@"\f");
+                    case '\f':  // form feed
+                        sb.Append("\\f");
                         break;
-                    case '\n':
-                        sb.Append(@"\n");
+                    case '\n':  // New line
+                        sb.Append("\\n");
                         break;
-                    case '\r':
-                        sb.Append(@"\r");
+                    case '\r':  // carriage return
+                        sb.Append("\\r");
                         break;
-                    case '\t':
-                        sb.Append(@"\t");
+                    case '\t':  // horizontal tab
+                        sb.Append("\\t");
                         break;
-                    case '\x000B':
-                        sb.Append(@"\v");
+                    case '\v': // vertical tab
+                        sb.Append("\\v");
                         break;
-                    case '\0':
-                        sb.Append(@"\0");
+                    case '\0': // Null char
+                        sb.Append("\\0");
+                        break;
+                    case '\x0001':
+                    case '\x0002':
+                    case '\x0003':
+                    case '\x0004':
+                    case '\x0005':
+                    case '\x0006':
+                        sb.Append(InputString[i]);
                         break;
                     default:
-                        sb.Append(ch);
+                        sb.Append(InputString[i]);
                         break;
                 }
             }
 
             return sb.ToString();
         }
+        #endregion Escape
     }
 }

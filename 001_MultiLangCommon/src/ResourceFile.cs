@@ -1,64 +1,83 @@
+using System;
+
 namespace MultiLangCommon
 {
-    using System;
-
     /// <summary>
-    /// Identifies a resource file by file name and namespace. Two instances with the same values
-    /// are equal under == and Equals.
+    /// Managed Resource File Class
     /// </summary>
     public class ResourceFile
     {
+        /// <summary>
+        /// Two instances with the same file name and namespace compare equal under == and Equals.
+        /// </summary>
         public ResourceFile(string fileName, string nmspace)
         {
-            Filename = fileName;
-            _NameSpace = nmspace;
+            this.Filename = fileName;
+            this._NameSpace = nmspace;
         }
 
-        public string Filename { get; private set; }
-        public string _NameSpace { get; private set; }
+        public string Filename
+        {
+            get; private set;
+        }
 
-        /// <summary>
-        /// A null lhs with a non-null rhs gives false. The reverse case reaches Equals, which
-        /// returns false for null.
-        /// </summary>
+        public string _NameSpace
+        {
+            get; private set;
+        }
+
         public static bool operator ==(ResourceFile lhs, ResourceFile rhs)
         {
-            if (ReferenceEquals(lhs, rhs))
+            // If both are null, or both are same instance, return true.
+            if (System.Object.ReferenceEquals(lhs, rhs))
             {
                 return true;
             }
 
-            if (lhs is null)
+            // If one is null, but not both, return false.
+            if (((object)lhs) == null)
             {
                 return false;
             }
 
-
+            // Return true if the fields match:
             return lhs.Equals(rhs);
         }
 
         public static bool operator !=(ResourceFile lhs, ResourceFile rhs)
         {
-            if (ReferenceEquals(lhs, rhs))
+            // If both are null, or both are same instance, return true.
+            if (System.Object.ReferenceEquals(lhs, rhs))
             {
                 return false;
             }
 
-            if (lhs is null)
+            // If one is null, but not both, return false.
+            if (((object)lhs) == null)
             {
                 return true;
             }
 
-
+            // Return true if the fields match:
             return !lhs.Equals(rhs);
         }
 
-        public override bool Equals(object obj)
-            => this.Equals(obj as ResourceFile);
+        public override bool Equals(Object obj)
+        {
+            return this.Equals(obj as ResourceFile);
+        }
 
         public bool Equals(ResourceFile obj)
-            => !ReferenceEquals(obj, null) && Filename == obj.Filename
-            && _NameSpace == obj._NameSpace;
+        {
+            // If parameter is null, return false.
+            if (Object.ReferenceEquals(obj, null))
+            {
+                return false;
+            }
+
+            // Return true if the fields match:
+            return (this.Filename == obj.Filename) && (this._NameSpace == obj._NameSpace);
+        }
 
         public override int GetHashCode()
         {

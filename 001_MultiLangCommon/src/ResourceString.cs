@@ -1,67 +1,115 @@
+using System;
+using System.Collections.Generic;
+
 namespace MultiLangCommon
 {
-    using System;
-
     /// <summary>
-    /// A named text inside a resource file. Two instances are equal when the file, name and text
-    /// all match.
+    /// Managed .Net Framework Resource Case record
     /// </summary>
     public class ResourceString
     {
+        /// <summary>
+        /// Constructor of resource
+        /// </summary>
+        /// <param name="resFile"></param>
+        /// <param name="resName"></param>
+        /// <param name="txt"></param>
         public ResourceString(ResourceFile resFile, string resName, string txt)
         {
-            ResourceFile = resFile;
-            ResourceName = resName;
-            Text = txt;
+            this.ResourceFile = resFile;
+            this.ResourceName = resName;
+            this.Text = txt;
+            this.Translations = new Dictionary<string, string>();
         }
 
-        public ResourceFile ResourceFile { get; private set; }
-        public string ResourceName { get; private set; }
-        public string Text { get; private set; }
+        /// <summary>
+        /// The .resx file which this resource is in
+        /// </summary>
+        public ResourceFile ResourceFile
+        {
+            get; private set;
+        }
+
+        /// <summary>
+        /// Resource Name
+        /// </summary>
+        public string ResourceName
+        {
+            get; private set;
+        }
+
+        /// <summary>
+        /// Default English text
+        /// </summary>
+        public string Text
+        {
+            get; private set;
+        }
+
+        /// <summary>
+        /// Other translations indexed by the IETF Tag, or just Spanish Spain assuming no regional languages defined
+        /// </summary>
+        public Dictionary<string, string> Translations
+        {
+            get; private set;
+        }
 
         public static bool operator ==(ResourceString lhs, ResourceString rhs)
         {
-            if (ReferenceEquals(lhs, rhs))
+            // If both are null, or both are same instance, return true.
+            if (System.Object.ReferenceEquals(lhs, rhs))
             {
                 return true;
             }
 
-            if (lhs is null)
+            // If one is null, but not both, return false.
+            if (((object)lhs) == null)
             {
                 return false;
             }
 
-
+            // Return true if the fields match:
             return lhs.Equals(rhs);
         }
 
         public static bool operator !=(ResourceString lhs, ResourceString rhs)
         {
-            if (ReferenceEquals(lhs, rhs))
+            // If both are null, or both are same instance, return true.
+            if (System.Object.ReferenceEquals(lhs, rhs))
             {
                 return false;
             }
 
-            if (lhs is null)
+            // If one is null, but not both, return false.
+            if (((object)lhs) == null)
             {
                 return true;
             }
 
-
+            // Return true if the fields match:
             return !lhs.Equals(rhs);
         }
 
-        public override bool Equals(object obj)
-            => this.Equals(obj as ResourceString);
+        public override bool Equals(Object obj)
+        {
+            return this.Equals(obj as ResourceString);
+        }
 
-        /// <summary>
-        /// The ResourceFile comparison uses its == operator, so files are compared by name and
-        /// namespace, not by reference.
-        /// </summary>
         public bool Equals(ResourceString obj)
-            => !ReferenceEquals(obj, null)
-               && ResourceFile == obj.ResourceFile && (ResourceName == obj.ResourceName) && (Text == obj.Text);
+        {
+            // If parameter is null, return false.
+            if (Object.ReferenceEquals(obj, null))
+            {
+                return false;
+            }
 
-        public override int GetHashCode() => base.GetHashCode();
+            // Return true if the fields match:
+            return (this.ResourceFile == obj.ResourceFile) && (this.ResourceName == obj.ResourceName) && (this.Text == obj.Text);
+        }
+
+        public override int GetHashCode()
+        {
+            return base.GetHashCode();
+        }
     }
 }

@@ -1,32 +1,37 @@
+using Microsoft.CodeAnalysis;
+using System;
+using System.Collections.Generic;
+using System.Linq;
+
 namespace MultiLangCommon
 {
-    using System.Collections.Generic;
-    using System.Linq;
-    using Microsoft.CodeAnalysis;
-
     /// <summary>
-    /// Finds a syntax node again through the child indexes leading to it from the tree root, stored
-    /// root first.
+    /// Records a node's location as a list of child indexes from the tree root, plus the node's
+    /// RawKind, so the same node can be found again in a reparsed tree.
     /// </summary>
     public class RoslynPath
     {
         private List<RoslynPathItem> _path;
+        private int _NodeRawKind;
 
         /// <summary>
-        /// Walks from the node up to the root, inserting each step at the front. A root node gives
-        /// an empty path, which NodeFromPath resolves to the root.
+        /// Walks upward from the node to the root, so each step is inserted at the front and the
+        /// list ends up ordered root first.
         /// </summary>
         public static RoslynPath PathFromNode(SyntaxNode node)
         {
-            var path = new RoslynPath();
-            var current = node;
-            while (current.Parent != null)
+            RoslynPath path = new RoslynPath();
+            SyntaxNode CurrentNode = node;
+            SyntaxNode Parent;
+            while (CurrentNode.Parent != null)
             {
-                var child = current;
-                current = current.Parent;
-                path.AddStep(current, child);
+                Parent = CurrentNode.Parent;
+                path.AddStep(Parent, CurrentNode);
+                CurrentNode = Parent;
             }
-
+            // The kind is stored so that NodeFromPath can reject a node reached by the right
+            // indexes but of a different kind.
+            path._NodeRawKind = node.RawKind;
             return path;
         }
 
@@ -36,39 +41,129 @@ namespace MultiLangCommon
         }
 
         /// <summary>
-        /// Only ChildNodes are counted, so tokens and trivia never shift the indexes.
+        /// Returns null if any index is out of range or if the node reached has a different RawKind
+        /// than the one recorded.
         /// </summary>
         public SyntaxNode NodeFromPath(SyntaxTree tree)
         {
-            var node = tree.GetRoot();
-            foreach (var item in _path)
+            SyntaxNode node = tree.GetRoot();
+            foreach (RoslynPathItem item in _path)
             {
                 node = GetChild(node, item);
+                if (node == null)
+                {
+                    break;
+                }
             }
-
+            if (node != null)
+            {
+                if (node.RawKind != _NodeRawKind)
+                {
+                    node = null;
+                }
+            }
             return node;
         }
 
         /// <summary>
-        /// Extends this path from branch down to Leaf, so this path should already lead to branch.
-        /// If Leaf is not found below branch, nothing is appended.
+        /// Extends this path from branch down to Leaf and makes Leaf's kind the expected kind; the
+        /// new steps assume this path already leads to branch.
         /// </summary>
         public void AppendPathInSubtree(SyntaxNode branch, SyntaxNode Leaf)
         {
-            var path = new RoslynPath();
-            path.BuildPathByExploration(branch, Leaf);
-            _path.AddRange(path._path);
+            // The branch should have been found by following this path
+            RoslynPath internalPath = new RoslynPath();
+            internalPath.BuildPathByExploration(branch, Leaf);
+            _path.AddRange(internalPath._path);
+            _NodeRawKind = Leaf.RawKind;
         }
 
         public override string ToString()
         {
-            var txt = "Path: ";
-            foreach (var step in _path)
+            string text = "Path: ";
+            foreach (RoslynPathItem item in _path)
             {
-                txt += " " + step.ToString();
+                text = text + " " + item.ToString();
             }
+            return text;
+        }
 
-            return txt;
+        /// <summary>
+        /// Drops the last count steps; count must not exceed the path length, or RemoveRange
+        /// throws.
+        /// </summary>
+        public void RemoveLeaf(int count, int newRawKind)
+        {
+            _path.RemoveRange(_path.Count - count, count);
+            _NodeRawKind = newRawKind;
+        }
+
+        public void AddLeafWithIndex(int index, int newRawKind)
+        {
+            // Index is the path index relative to the nodes new position
+            RoslynPathItem item = RoslynPathItem.NewNodeWithIndex(index);
+            _path.Add(item);
+            _NodeRawKind = newRawKind;
+        }
+
+        /// <summary>
+        /// Only the indexes are compared, not the recorded node kinds.
+        /// </summary>
+        public bool IsSameAs(RoslynPath p)
+        {
+            bool result = true;
+            if (_path.Count != p._path.Count)
+            {
+                result = false;
+            }
+            if (result)
+            {
+                result = ShorterPathMatches(p);
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// True when p is a prefix of this path, so the node p leads to is this node or one of its
+        /// ancestors.
+        /// </summary>
+        public bool StartsWith(RoslynPath p)
+        {
+            bool result = true;
+            if (_path.Count < p._path.Count)
+            {
+                result = false;
+            }
+            if (result)
+            {
+                result = ShorterPathMatches(p);
+            }
+            return result;
+        }
+
+        /// <summary>
+        /// Zip stops at the shorter list, so a longer path whose first steps match still counts as
+        /// a match here.
+        /// </summary>
+        public bool ShorterPathMatches(RoslynPath p)
+        {
+            bool result = true;
+
+            var zipped = _path.Zip(p._path, Tuple.Create);
+            foreach (var pair in zipped)
+            {
+                if (pair.Item1.Index != pair.Item2.Index)
+                {
+                    result = false;
+                    break;
+                }
+            }
+            return result;
+        }
+
+        public void UpdateNodeKind(SyntaxNode node)
+        {
+            _NodeRawKind = node.RawKind;
         }
 
         private void AddToStartOfList(RoslynPathItem i)
@@ -76,101 +171,77 @@ namespace MultiLangCommon
             _path.Insert(0, i);
         }
 
-        /// <summary>
-        /// The index counts only the ChildNodes that come before Child. If Child is not among them,
-        /// no step is added.
-        /// </summary>
         private void AddStep(SyntaxNode Parent, SyntaxNode Child)
         {
-            var ch = Parent.ChildNodes();
-            var i = ch.TakeWhile(x => x != Child).Count();
-            if (i < ch.Count())
+            IEnumerable<SyntaxNode> ChildNodes = Parent.ChildNodes();
+            // The index is the count of siblings before Child; if Child is never found, the count
+            // equals the number of children and no step is added.
+            int PathIndex = ChildNodes.TakeWhile(x => x != Child).Count();
+            if (PathIndex < ChildNodes.Count())
             {
-                RoslynPathItem item = RoslynPathItem.NewNodeWithIndex(i);
+                RoslynPathItem item = RoslynPathItem.NewNodeWithIndex(PathIndex);
                 AddToStartOfList(item);
             }
         }
 
-        /// <summary>
-        /// Returns null when the index is past the child count.
-        /// </summary>
         private SyntaxNode GetChild(SyntaxNode Parent, RoslynPathItem item)
         {
-            SyntaxNode ret = null;
-            if (item.Type == RoslynPathItem.RoslynPathNodeType.NodeIndex && item.Index < Parent.ChildNodes().Count())
+            SyntaxNode result = null;
+            switch (item.Type)
             {
-                ret = Parent.ChildNodes().ElementAt(item.Index);
+                case RoslynPathItem.RoslynPathNodeType.NodeIndex:
+                    // Checking the range first makes an out-of-range step yield null instead of an
+                    // exception from ElementAt.
+                    if (item.Index < Parent.ChildNodes().Count())
+                    {
+                        result = Parent.ChildNodes().ElementAt(item.Index);
+                    }
+                    break;
             }
-
-
-            return ret;
+            return result;
         }
 
-        //'\' This method requires the Leaf to be a subtree of the branch, because it will descend until
-        //'\' it reaches the Leaf node and from that point set up a path from the Leaf back up to the root.
+        /// <summary>
+        /// Depth-first search that prepends the index of each child on the way back up, so the
+        /// steps come out in root-first order.
+        /// </summary>
         private bool BuildPathByExploration(SyntaxNode Branch, SyntaxNode Leaf)
         {
-            var found = false;
-            if (ReferenceEquals(Branch, Leaf))
+            bool Found = false;
+
+            // first do quick, crude test for efficiency
+            if (Branch == Leaf)
             {
-                found = true;
-            }
-            else if (Branch.RawKind == Leaf.RawKind && Branch.ToString() == Leaf.ToString())
-            {
-                // A node of the same kind with the same text also counts as the Leaf, so Leaf may
-                // come from another tree. The first such match in depth-first order wins.
-                found = true;
+                Found = true;
             }
             else
             {
-                var idx = 0;
-                foreach (var child in Branch.ChildNodes())
+                // Nodes of equal kind and equal text are taken as a match, so the first such node
+                // in document order is chosen even if it is a different node.
+                if (Branch.RawKind == Leaf.RawKind && (Branch.ToString() == Leaf.ToString()))
                 {
-                    found = BuildPathByExploration(child, Leaf);
-                    if (found)
+                    Found = true;
+                }
+                else
+                {
                     {
-                        // Steps are prepended while the recursion unwinds, so the list ends up
-                        // ordered from Branch downward. A Branch that matches itself adds no step.
-                        var item = RoslynPathItem.NewNodeWithIndex(idx);
-                        AddToStartOfList(item);
-                        break;
+                        int PathIndex = 0;
+                        foreach (SyntaxNode child in Branch.ChildNodes())
+                        {
+                            Found = BuildPathByExploration(child, Leaf);
+                            if (Found)
+                            {
+                                RoslynPathItem newpathitem = RoslynPathItem.NewNodeWithIndex(PathIndex);
+                                AddToStartOfList(newpathitem);
+                                break;
+                            }
+                            PathIndex += 1;
+                        }
                     }
-
-                    idx++;
                 }
             }
-
-
-            return found;
+            return Found;
         }
     }
 
-    /// <summary>
-    /// One step of a RoslynPath: the position of a node among its parent's ChildNodes.
-    /// </summary>
-    internal class RoslynPathItem
-    {
-        internal enum RoslynPathNodeType
-        {
-            NodeIndex, // these are the only ones we need at the moment
-        }
-
-        public RoslynPathNodeType Type { get; private set; }
-        public int Index { get; private set; }
-
-        internal static RoslynPathItem NewNodeWithIndex(int index)
-        {
-            return new RoslynPathItem
-            {
-                Type = RoslynPathNodeType.NodeIndex,
-                Index = index,
-            };
-        }
-
-
-        public override string ToString()
-        {
-            return $"Index {Index}";
-        }
-    }
 }

@@ -7,16 +7,16 @@ namespace MultiLangCommon
     public static class UITypeExtensionMethods
     {
         /// <summary>
-        /// Four form kinds count as WinForms: forms, controls, property pages and dialog boxes.
+        /// Four form kinds count as WinForms: forms and controls, plain or derived.
         /// </summary>
         public static bool IsWinForms(this enumFormOrControl uitype)
         {
             switch (uitype)
             {
-                case enumFormOrControl.clForm:
-                case enumFormOrControl.clControl:
-                case enumFormOrControl.clPropertyPage:
-                case enumFormOrControl.clDialogBox:
+                case enumFormOrControl.Form:
+                case enumFormOrControl.DerivedForm:
+                case enumFormOrControl.Control:
+                case enumFormOrControl.DerivedControl:
                     return true;
                 default:
                     return false;
@@ -27,8 +27,8 @@ namespace MultiLangCommon
         {
             switch (uitype)
             {
-                case enumFormOrControl.clWPFWindow:
-                case enumFormOrControl.clWPFUserControl:
+                case enumFormOrControl.Window:
+                case enumFormOrControl.WpfUserControl:
                     return true;
                 default:
                     return false;
@@ -36,15 +36,15 @@ namespace MultiLangCommon
         }
 
         /// <summary>
-        /// Web pages, web user controls and clAspNcPage all count as ASP.NET pages.
+        /// Web pages, web controls and master pages all count as ASP.NET pages.
         /// </summary>
         public static bool IsAspx(this enumFormOrControl uitype)
         {
             switch (uitype)
             {
-                case enumFormOrControl.clWebPage:
-                case enumFormOrControl.clWebUserControl:
-                case enumFormOrControl.clAspNcPage:
+                case enumFormOrControl.WebPage:
+                case enumFormOrControl.WebControl:
+                case enumFormOrControl.MasterPage:
                     return true;
                 default:
                     return false;
