@@ -4,7 +4,7 @@ Partial Public Class GlobalDatabase
     Inherits System.Data.DataSet
     Implements IGlobalDatabase
 
-    Public Async Function RemoveStringAsync(StringID As Integer) As System.Threading.Tasks.Task(Of DialogResult)
+    Public Async Function RemoveStringAsync(StringID As Integer) As System.Threading.Tasks.Task(Of DialogResult) Implements IGlobalDatabase.RemoveStringAsync
 
         Dim lResult = DialogResult.OK
 

@@ -389,7 +389,7 @@ Public Class MyCultureInfo
     Friend Sub InitMicrosoftTranslatorSupport()
         ' Support stays False until the translator is initialized. Call this again after
         ' initialization to pick up support.
-        If (MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.IsInitialized) Then
+        If (MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsServiceAvailable) Then
             mMicrosoftTranslatorSupport = MTWrapper.SupportedAsTarget(mCultureInfo)
         Else
             mMicrosoftTranslatorSupport = False
@@ -397,7 +397,7 @@ Public Class MyCultureInfo
     End Sub
 
     Friend Sub InitGoogleTranslatorSupport()
-        If (GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.IsInitialized) Then
+        If (GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsServiceAvailable) Then
             mGoogleTranslatorSupport = GTWrapper.SupportedAsTarget(mCultureInfo)
         Else
             mGoogleTranslatorSupport = False
@@ -405,7 +405,7 @@ Public Class MyCultureInfo
     End Sub
 
     Friend Sub InitDeepLTranslatorSupport()
-        If (DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.IsInitialized) Then
+        If (DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsServiceAvailable) Then
             mDeepLSourceSupport = DLWrapper.SupportedAsSource(mCultureInfo)
             mDeepLTargetSupport = DLWrapper.SupportedAsTarget(mCultureInfo)
         Else

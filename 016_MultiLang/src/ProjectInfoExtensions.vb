@@ -428,7 +428,7 @@ Partial Public Module ProjectInfoExtensions
     <Extension()>
     Public Sub InitMicrosoftTranslatorSupport(p As ProjectInfoEx)
         ' If the translator is not ready, the cultures are left uninitialized.
-        If MTWrapper.Status <> enumTranslatorStatus.Ok Then Return
+        If MTWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then Return
         For Each culture In p.Languages
             culture.InitMicrosoftTranslatorSupport()
         Next
@@ -441,7 +441,7 @@ Partial Public Module ProjectInfoExtensions
     ''' <remarks></remarks>
     <Extension()>
     Public Sub InitGoogleTranslatorSupport(p As ProjectInfoEx)
-        If GTWrapper.Status <> enumTranslatorStatus.Ok Then Return
+        If GTWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then Return
         For Each culture In p.Languages
             culture.InitGoogleTranslatorSupport()
         Next
@@ -454,7 +454,7 @@ Partial Public Module ProjectInfoExtensions
     ''' <remarks></remarks>
     <Extension()>
     Public Sub InitDeepLTranslatorSupport(p As ProjectInfoEx)
-        If DLWrapper.Status <> enumTranslatorStatus.Ok Then Return
+        If DLWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then Return
         For Each culture In p.Languages
             culture.InitDeepLTranslatorSupport()
         Next

@@ -60,11 +60,11 @@ Partial Public Class ctlToolWindow
                         Dim mci = mcicAllAvailableLanguages.AddIetfTag(lang.IetfTag)
                         ' Only the chosen service's support is initialised on each culture.
                         Select Case TranslatorWrapper.ID
-                            Case enumOnlineTranslator.MicrosoftTranslator
+                            Case enumOnlineTranslator.otMicrosoft
                                 mci.InitMicrosoftTranslatorSupport()
-                            Case enumOnlineTranslator.GoogleTranslator
+                            Case enumOnlineTranslator.otGoogle
                                 mci.InitGoogleTranslatorSupport()
-                            Case enumOnlineTranslator.DeepLTranslator
+                            Case enumOnlineTranslator.otDeepL
                                 mci.InitDeepLTranslatorSupport()
                         End Select
                         mci.Selected = lang.Selected

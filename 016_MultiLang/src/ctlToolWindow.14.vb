@@ -172,7 +172,7 @@ Partial Public Class ctlToolWindow
             If AddInSettings.GlobalDBAlwaysScan Then
                 ' The global resource scan runs on a pool thread to keep the UI thread free while
                 ' it works.
-                Await System.Threading.Tasks.Task.Run(Function() ResxTable.Scan(MLProject))
+                Await System.Threading.Tasks.Task.Run(Function() FindGlobalTranslationsAsync(MLProject, LGRows))
             End If
 
             If MLProject.WindowsForms AndAlso

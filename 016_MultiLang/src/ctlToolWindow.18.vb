@@ -96,7 +96,7 @@ Partial Public Class ctlToolWindow
     Private Async Function FromDbSourceCodeSingleComponentAsync(cf As clsFile, ssrDataTable As SourceScanResultsCache.SourceScanResultsDataTable) As Task
         Dim mlproject As ProjectInfoEx = cf.MLProject
         Dim ModuleName As String
-        Dim ProgrammingLanguage As enumLanguage
+        Dim ProgrammingLanguage As enumProgrammingLanguage
         Dim AbsolutePath As String = cf.InternalName
 
         ModuleName = AbsolutePath

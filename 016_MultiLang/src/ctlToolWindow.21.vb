@@ -1,5 +1,5 @@
 Imports MultiLangProject.DTEUtilities
-Imports MultiLangProjectDatabase.ControlsScanResultsCache
+Imports MultiLang.ControlsScanResultsCache
 Imports MultiLangProjectDatabase.GridViewsCache
 Imports MultiLangProject
 Imports TreeGridViewVirtual
@@ -73,7 +73,7 @@ Partial Public Class ctlToolWindow
     ''' </summary>
     Private Async Function FromDbControlsAsync(ByVal MLProject As ProjectInfoEx) As Task
 
-        Code.Log("FromDbControls()")
+        Log("FromDbControls()")
 
         Dim ControlNode As clsControlsNode
         Dim bShowHiddenProperties As Boolean = AddInSettings.ShowHiddenProperties
@@ -160,7 +160,7 @@ Partial Public Class ctlToolWindow
 
             Dim newnode As clsLanguageGridRow
 
-            If Code.IsWPF(currentControl.UiType) Then
+            If IsWPF(currentControl.UiType) Then
                 Dim xamlNode As New clsXamlNode(NodeType, MLProject, FullName, Component, currentControl.MainFile)
                 newnode = xamlNode
                 xamlNode.SimpleName = ShortName

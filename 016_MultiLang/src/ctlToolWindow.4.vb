@@ -664,7 +664,7 @@ Partial Public Class ctlToolWindow
         ' types. Hidden rows are skipped only for non-enabled types, and only while SearchHidden
         ' is off.
         If IsTranslatable(Node.NodeType) Then
-            If SearchInfo.SearchForWhat = enumSearchFor.TextInAnyLanguage Then
+            If SearchInfo.SearchForWhat = enumSearchForWhat.Text Then
                 If Not IsEnabled(Node.NodeType) AndAlso
                    Not SearchInfo.SearchHidden AndAlso
                    (Node.IsHidden OrElse Node.IsHiddenBlock) Then

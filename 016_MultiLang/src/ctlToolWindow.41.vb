@@ -141,35 +141,35 @@ Partial Public Class ctlToolWindow
     Private Async Function InitAccordingToSetupOptionsAsync() As System.Threading.Tasks.Task
         Log("InitAccordingToSetupOptions() start")
 
-        ' A translator is tested only while its status is Untested or NoData. The test is started
+        ' A translator is tested only while its status is tsStatusCheckPending or tsOptionNotSelected. The test is started
         ' without being awaited, so startup does not wait for the online service.
         If GeneralSettings.UseMicrosoftTranslator Then
-            If MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.Untested OrElse
-                MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.NoData Then
+            If MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsStatusCheckPending OrElse
+                MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsOptionNotSelected Then
                 Run(AddressOf TestMicrosoftTranslator)
             End If
         Else
-            ' A disabled translator is reset to NoData so that enabling it again triggers a new
+            ' A disabled translator is reset to tsOptionNotSelected so that enabling it again triggers a new
             ' test.
-            MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.NoData
+            MTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsOptionNotSelected
         End If
 
         If GeneralSettings.UseGoogleTranslator Then
-            If GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.Untested OrElse
-                GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.NoData Then
+            If GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsStatusCheckPending OrElse
+                GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsOptionNotSelected Then
                 Run(AddressOf TestGoogleTranslator)
             End If
         Else
-            GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.NoData
+            GTWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsOptionNotSelected
         End If
 
         If GeneralSettings.UseDeepLTranslator Then
-            If DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.Untested OrElse
-                DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.NoData Then
+            If DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsStatusCheckPending OrElse
+                DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsOptionNotSelected Then
                 Run(AddressOf TestDeepLTranslator)
             End If
         Else
-            DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.NoData
+            DLWrapper.Status = MultiLangOnline.enumTranslatorStatus.tsOptionNotSelected
         End If
 
         HelpProvider1.HelpNamespace = AddInSettings.HelpFileName

@@ -175,7 +175,7 @@ all_done:
     ''' </summary>
     Private Async Function ImportLocalizedResourceStringsAsync(MLProject As ProjectInfoEx,
                                                                foc As clsFormOrControl) As Task
-        Dim pit As IProjectItemTypeInfo
+        Dim pit As ProjectItem
         Dim relPath, relResxPath As String
 
         Dim UnknownProperties As ICollection(Of IControlProperty)

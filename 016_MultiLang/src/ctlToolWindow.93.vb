@@ -147,7 +147,7 @@ End Function
 
     'Plugin needs to get info
     Private Async Sub TestMicrosoftTranslator()
-        ' Any failure leaves the translator in NoTranslator, so the status logged at the end is
+        ' Any failure leaves the translator in tsServiceNotAvailable, so the status logged at the end is
         ' always set.
         Try
             If GeneralSettings.UseMicrosoftTranslator Then
@@ -159,17 +159,17 @@ End Function
                     MLProject.InitMicrosoftTranslatorSupport()
                 Next
             Else
-                MTWrapper.Status = enumTranslatorStatus.NoTranslator
+                MTWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
             End If
         Catch ex As FileNotFoundException
             Log("FileNotFoundException in MicrosoftTranslatorWrapper")
             Log(ex.Message)
             Log(ex.FusionLog)
-            MTWrapper.Status = enumTranslatorStatus.NoTranslator
+            MTWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
         Catch ex As Exception
             Log($"{ex.GetType.ToString} in MicrosoftTranslatorWrapper")
             Log(ex.Message)
-            MTWrapper.Status = enumTranslatorStatus.NoTranslator
+            MTWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
         End Try
 
         Log($"Microsoft Translator status {MTWrapper.Status}")
@@ -181,7 +181,7 @@ End Function
 
     'Plugin needs to get info
     Private Async Sub TestGoogleTranslator()
-        ' Same pattern as the Microsoft Translator test: any failure sets NoTranslator.
+        ' Same pattern as the Microsoft Translator test: any failure sets tsServiceNotAvailable.
         Try
             If GeneralSettings.UseGoogleTranslator Then
                 'quickly get the language list
@@ -190,17 +190,17 @@ End Function
                     MLProject.InitGoogleTranslatorSupport()
                 Next
             Else
-                GTWrapper.Status = enumTranslatorStatus.NoTranslator
+                GTWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
             End If
         Catch ex As FileNotFoundException
             Log("FileNotFoundException in GoogleTranslatorWrapper")
             Log(ex.Message)
             Log(ex.FusionLog)
-            GTWrapper.Status = enumTranslatorStatus.NoTranslator
+            GTWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
         Catch ex As Exception
             Log($"{ex.GetType.ToString} in GootleTranslatorWrapper")
             Log(ex.Message)
-            GTWrapper.Status = enumTranslatorStatus.NoTranslator
+            GTWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
         End Try
 
         Log($"Google Translator status {GTWrapper.Status}")
@@ -212,7 +212,7 @@ End Function
 
     'Plugin needs to get info
     Private Async Sub TestDeepLTranslator()
-        ' Same pattern as the Microsoft Translator test: any failure sets NoTranslator.
+        ' Same pattern as the Microsoft Translator test: any failure sets tsServiceNotAvailable.
         Try
             If GeneralSettings.UseDeepLTranslator Then
                 'quickly get the language list
@@ -221,17 +221,17 @@ End Function
                     MLProject.InitDeepLTranslatorSupport()
                 Next
             Else
-                DLWrapper.Status = enumTranslatorStatus.NoTranslator
+                DLWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
             End If
         Catch ex As FileNotFoundException
             Log("FileNotFoundException in DeepLTranslationWrapper")
             Log(ex.Message)
             Log(ex.FusionLog)
-            DLWrapper.Status = enumTranslatorStatus.NoTranslator
+            DLWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
         Catch ex As Exception
             Log($"{ex.GetType.ToString} in DeepLTranslationWrapper")
             Log(ex.Message)
-            DLWrapper.Status = enumTranslatorStatus.NoTranslator
+            DLWrapper.Status = enumTranslatorStatus.tsServiceNotAvailable
         End Try
 
         Log($"DeepL Translator status {DLWrapper.Status}")

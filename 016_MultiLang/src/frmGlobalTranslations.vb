@@ -847,7 +847,7 @@ Friend Class frmGlobalTranslations
                 Dim Ret As System.Windows.Forms.DialogResult = DialogResult.OK
                 ' A row that was never saved is removed locally without asking the database.
                 If StringID <> -1 Then
-                    Ret = Await gdb.RemoveString(StringID)
+                    Ret = Await gdb.RemoveStringAsync(StringID)
                 End If
                 If Ret = DialogResult.OK Then
                     mLangRows.Remove(gr)

@@ -504,7 +504,7 @@ Friend Class frmTranslationMemory
                 ' none applies, only the heading is shown.
                 If Not GeneralSettings.UseMicrosoftTranslator Then
                     Text &= ml_string(3679, "Microsoft translator disabled in Multi-Language settings")
-                ElseIf MTWrapper.Status <> enumTranslatorStatus.OpenedAndActive Then
+                ElseIf MTWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then
                     Text &= OnlineTranslationStatusText(MTWrapper.Status)
                 ElseIf mMlProject Is Nothing Then
                     Text &= ml_string(3680, "No current project !!!")
@@ -547,7 +547,7 @@ Friend Class frmTranslationMemory
                 Text = ml_string(3678, "Not available because: ") & vbCrLf
                 If Not GeneralSettings.UseGoogleTranslator Then
                     Text &= ml_string(3684, "Google translator disabled in Multi-Language settings")
-                ElseIf GTWrapper.Status <> enumTranslatorStatus.OpenedAndActive Then
+                ElseIf GTWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then
                     Text &= OnlineTranslationStatusText(GTWrapper.Status)
                 ElseIf mMlProject Is Nothing Then
                     Text &= ml_string(3680, "No current project !!!")
@@ -589,7 +589,7 @@ Friend Class frmTranslationMemory
                 Text.AppendLine(ml_string(3678, "Not available because: "))
                 If Not GeneralSettings.UseDeepLTranslator Then
                     Text.Append(ml_string(4028, "DeepL translator disabled in Multi-Language settings"))
-                ElseIf DLWrapper.Status <> enumTranslatorStatus.OpenedAndActive Then
+                ElseIf DLWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then
                     Text.Append(OnlineTranslationStatusText(DLWrapper.Status))
                 ElseIf mMlProject Is Nothing Then
                     Text.Append(ml_string(3680, "No current project !!!"))

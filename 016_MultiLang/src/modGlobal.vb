@@ -1933,4 +1933,11 @@ Module modGlobal
             End If
         End If
     End Function
+    ''' <summary>
+    ''' Shows Message, with its parameters filled in, in a message box with the buttons of
+    ''' MessageType.
+    ''' </summary>
+    Friend Function ShowUserMsgAsync(MessageType As enumMessageType, Message As SystemString) As Task(Of DialogResult)
+        Return ErrorMessageService.ShowMessageAsync(Message.ToString(), CType(MessageType, MessageBoxButtons))
+    End Function
 End Module

@@ -96,13 +96,13 @@ Public Class vmImportFromAnotherProject
     Public ReadOnly Property BrowseResourceFile As ICommand = New RelayCommand(AddressOf Execute_BrowseResourceFile)
 
 
-    Public ReadOnly Property ReadFile As ICommand = New AsyncCommand(AddressOf Execute_ReadFile)
+    Public ReadOnly Property ReadFile As ICommand = New CommunityToolkit.Mvvm.Input.AsyncRelayCommand(AddressOf Execute_ReadFile)
 
     ''' <summary>
     ''' Command to add the selected resources from the resource file to the translation control
     ''' </summary>
     ''' <returns></returns>
-    Public ReadOnly Property ImportCommand As ICommand = New AsyncCommand(AddressOf Execute_ImportCommand)
+    Public ReadOnly Property ImportCommand As ICommand = New CommunityToolkit.Mvvm.Input.AsyncRelayCommand(AddressOf Execute_ImportCommand)
 
     ''' <summary>
     ''' Command to close the Dialog

@@ -1,0 +1,6 @@
+''' <summary>
+''' Result of clsLanguageGridRowEditText.EditText.
+''' </summary>
+Public Enum ModifyTextOutput
+    ModifiedOk
+End Enum
