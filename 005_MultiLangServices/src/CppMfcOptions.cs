@@ -1,36 +1,48 @@
-using System.ComponentModel;
-using System.Drawing.Design;
-using System.Runtime.InteropServices;
-
-using Microsoft.VisualStudio;
 using Microsoft.VisualStudio.Shell;
-using Microsoft.VisualStudio.Shell.Interop;
-using Microsoft.VisualStudio.OLE.Interop;
+using System.ComponentModel;
+using System.Runtime.InteropServices;
+using System;
+using System.Drawing.Design;
+using MultiLang;
+using MultiLangBase;
 
 namespace MultiLangServices
 {
     /// <summary>
-    /// AutoDual exposes the public members to COM through a generated dual interface, so adding,
-    /// removing or reordering public members changes that interface for COM callers.
+    /// AutoDual and ComVisible expose the page to COM automation, which lets the options be read
+    /// through EnvDTE properties.
     /// </summary>
-    [ComVisible(true), ClassInterface(ClassInterfaceType.AutoDual)]
+    [ClassInterface(ClassInterfaceType.AutoDual)]
+    [ComVisible(true)]
     public class CppMfcOptions : DialogPage
     {
-        public CppMfcOptions() : base()
+        public delegate void ApplyDelegate();
+        public event ApplyDelegate Apply;
+
+        /// <summary>
+        /// Defaults are set in code because DefaultValue attributes only describe defaults to the
+        /// grid and do not assign them.
+        /// </summary>
+        public CppMfcOptions()
         {
-            // Every property gets a value here, because the DefaultValue attributes only tell the
-            // property grid what counts as default and never set anything.
             SetDefaultValues();
         }
 
+        /// <summary>
+        /// Base reset runs first so SetDefaultValues has the final say over the values it covers.
+        /// </summary>
         public override void ResetSettings()
         {
             base.ResetSettings();
-            // Runs after the base reset so these values are the ones left in place.
+
             SetDefaultValues();
         }
 
-        private void SetDefaultValues()
+        /// <summary>
+        /// Must agree with the DefaultValue attributes below, or the grid shows values as changed
+        /// right after a reset.
+        /// </summary>
+        void SetDefaultValues()
         {
             // Path.Combine does not expand environment variables, so the stored text keeps the
             // placeholder literally, e.g. "%MultiLangRoot%\Templates\Unmanaged\MlString.cpp".
@@ -41,16 +53,10 @@ namespace MultiLangServices
             Unmanaged_SelectTemplate_h = System.IO.Path.Combine("%MultiLangRoot%", @"Templates\Unmanaged\SelectLanguage.h");
             Unmanaged_SelectTemplate_ini = System.IO.Path.Combine("%MultiLangRoot%", @"Templates\Unmanaged\SelectLanguage.ini");
 
-            // Keep these two values and the one below equal to the DefaultValue attributes on
-            // their properties, or the grid shows them as changed right after a reset.
             MfcSatelliteDllDefault = true;
             MfcAllStringsInStringTable = false;
-
-
             GenerateMfcSatelliteDllsDefault = true;
 
-            // All fifteen resource flags start true, matching their DefaultValue(true) attributes;
-            // a new flag needs both an assignment here and a property below.
             mLocalizedCopyOf_ACCELERATORS = true;
             mLocalizedCopyOf_BITMAP = true;
             mLocalizedCopyOf_CURSOR = true;
@@ -69,113 +75,114 @@ namespace MultiLangServices
         }
 
         /// <summary>
-        /// Each flag's DisplayName is the resource type it controls.
+        /// Load errors for one setting are swallowed so that setting keeps the value already set by
+        /// SetDefaultValues.
         /// </summary>
-        [Category("Create Localized Resources"),
-        DisplayName("BITMAP"),
-        Description("Copy BITMAP resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_BITMAP
-        { get; set; }
+        protected override void LoadSettingFromStorage(PropertyDescriptor prop)
+        {
+            try
+            {
+                base.LoadSettingFromStorage(prop);
+            }
+            catch (Exception)
+            {
+                //ignore错误，使用默认值
+            }
+        }
 
-        [Category("Create Localized Resources"),
-        DisplayName("CURSOR"),
-        Description("Copy CURSOR resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_CURSOR
-        { get; set; }
+        /// <summary>
+        /// Same for a whole load: a failure leaves every property at its default instead of
+        /// stopping the page.
+        /// </summary>
+        public override void LoadSettingsFromStorage()
+        {
+            try
+            {
+                base.LoadSettingsFromStorage();
+            }
+            catch (Exception)
+            {
+                //ignore错误，使用默认值
+            }
+        }
 
-        [Category("Create Localized Resources"),
-        DisplayName("FONT"),
-        Description("Copy FONT resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_FONT
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("BITMAP")]
+        [ml_Description(31, "Copy BITMAP resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_BITMAP { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("HTML"),
-        Description("Copy HTML resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_HTML
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("CURSOR")]
+        [ml_Description(32, "Copy CURSOR resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_CURSOR { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("ICON"),
-        Description("Copy ICON resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_ICON
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("FONT")]
+        [ml_Description(33, "Copy FONT resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_FONT { get; set; }
+
+        [Category("Create Localized Resources"), DisplayName("HTML")]
+        [ml_Description(34, "Copy HTML resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_HTML { get; set; }
 
 
-        [Category("Create Localized Resources"),
-        DisplayName("MESSAGETABLE"),
-        Description("Copy MESSAGETABLE resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_MESSAGETABLE
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("ICON")]
+        [ml_Description(35, "Copy ICON resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_ICON { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("RT_RIBBON_XML"),
-        Description("Copy RT_RIBBON_XML resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_RT_RIBBON_XML
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("MESSAGETABLE")]
+        [ml_Description(36, "Copy MESSAGETABLE resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_MESSAGETABLE { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("CODE"),
-        Description("Copy CODE resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_CODE
-        { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("TYPELIB"),
-        Description("Copy TYPELIB resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_TYPELIB
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("RT_RIBBON_XML")]
+        [ml_Description(37, "Copy RT_RIBBON_XML resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_RT_RIBBON_XML { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("FILE"),
-        Description("Copy FILE resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_FILE
-        { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("PNG"),
-        Description("Copy PNG resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_PNG
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("CODE")]
+        [ml_Description(38, "Copy CODE resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_CODE { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("RT_MANIFEST"),
-        Description("Copy RT_MANIFEST resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_RT_MANIFEST
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("TYPELIB")]
+        [ml_Description(39, "Copy TYPELIB resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_TYPELIB { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("ACCELERATORS"),
-        Description("Copy ACCELERATORS resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_ACCELERATORS
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("FILE")]
+        [ml_Description(40, "Copy FILE resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_FILE { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("TOOLBAR"),
-        Description("Copy TOOLBAR resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_TOOLBAR
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("PNG")]
+        [ml_Description(41, "Copy PNG resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_PNG { get; set; }
 
-        [Category("Create Localized Resources"),
-        DisplayName("RCDATA"),
-        Description("Copy RCDATA resources to all languages."),
-        DefaultValue(true)]
-        public bool mLocalizedCopyOf_RCDATA
-        { get; set; }
+        [Category("Create Localized Resources"), DisplayName("RT_MANIFEST")]
+        [ml_Description(42, "Copy RT_MANIFEST resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_RT_MANIFEST { get; set; }
+
+        [Category("Create Localized Resources"), DisplayName("ACCELERATORS")]
+        [ml_Description(43, "Copy ACCELERATORS resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_ACCELERATORS { get; set; }
+
+        [Category("Create Localized Resources"), DisplayName("TOOLBAR")]
+        [ml_Description(44, "Copy TOOLBAR resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_TOOLBAR { get; set; }
+
+        [Category("Create Localized Resources"), DisplayName("RCDATA")]
+        [ml_Description(45, "Copy RCDATA resources to all languages.")]
+        [DefaultValue(true)]
+        public bool mLocalizedCopyOf_RCDATA { get; set; }
 
         /// <summary>
         /// The template paths carry no DefaultValue attribute, so the grid has nothing to compare
@@ -223,47 +230,29 @@ namespace MultiLangServices
         public string Unmanaged_SelectTemplate_ini
         { get; set; }
 
-        [Category("Unmanaged C++/MFC"),
-        DisplayName("MFC satellite DLLs (default)"),
-        Description("Default option for MFC satellite DLLs in new projects."),
-        DefaultValue(true)]
-        public bool MfcSatelliteDllDefault
-        { get; set; }
+        [Category("Unmanaged C++/MFC"), ml_DisplayName(58, "MFC satellite DLLs (default)")]
+        [ml_Description(59, "Default option for MFC satellite DLLs in new projects.")]
+        [DefaultValue(true)]
+        public bool MfcSatelliteDllDefault { get; set; }
 
+        [Category("Unmanaged C++/MFC"), ml_DisplayName(60, "Generate MFC satellite DLLs automatically (default)")]
+        [ml_Description(61, "Default value for the option to generate for MFC satellite DLLs automatically.")]
+        [DefaultValue(true)]
+        public bool GenerateMfcSatelliteDllsDefault { get; set; }
 
-        [Category("Unmanaged C++/MFC"),
-        DisplayName("Generate MFC satellite DLLs automatically (default)"),
-        Description("Default value for the option to generate for MFC satellite DLLs automatically."),
-        DefaultValue(true)]
-        public bool GenerateMfcSatelliteDllsDefault
-        { get; set; }
-
-        [Category("Unmanaged C++/MFC"),
-        DisplayName("Save all to STRINGTABLE"),
-        Description("Save all strings to the STRINGTABLE in the .rc file."),
-        DefaultValue(false)]
-        public bool MfcAllStringsInStringTable
-        { get; set; }
+        [Category("Unmanaged C++/MFC"), ml_DisplayName(62, "Save all to STRINGTABLE")]
+        [ml_Description(63, "Save all strings to the STRINGTABLE in the .rc file.")]
+        [DefaultValue(false)]
+        public bool MfcAllStringsInStringTable { get; set; }
 
         /// <summary>
-        /// Carries no data; subscribers must read the applied values from this page's properties.
-        /// </summary>
-        public delegate void ApplyDelegate();
-        public event ApplyDelegate Apply;
-        /// <summary>
-        /// Subscribers are notified after the base handling and whatever value e.ApplyBehavior
-        /// holds.
+        /// Listeners are told only after the base has applied and stored the new values.
         /// </summary>
         protected override void OnApply(DialogPage.PageApplyEventArgs e)
         {
             base.OnApply(e);
-            // Notify event subscribers.
-            if (Apply != null)
-            {
-                // Handlers run synchronously in subscription order; an exception from one leaves
-                // OnApply and the remaining handlers are not called.
-                Apply();
-            }
+            Apply?.Invoke();
         }
+
     }
 }

@@ -2,11 +2,14 @@ using System.Windows;
 
 namespace MultiLangServices
 {
-	public partial class ExceptionView : Window
-	{
-		public ExceptionView()
-		{
-			InitializeComponent();
-		}
-	}
+    /// <summary>
+    /// Interaktionslogik für ExceptionView.xaml
+    /// </summary>
+    public partial class ExceptionView : Window
+    {
+        public ExceptionView()
+        {
+            InitializeComponent();
+        }
+    }
 }

@@ -1,82 +1,160 @@
-using KeyGenMultiLanguage;
 using System;
-using static System.Math;
 using System.Windows;
+
+using EnvDTE;
+
+using KeyGenMultiLanguage;
+
+using Microsoft.VisualStudio.Shell;
+using Microsoft.VisualStudio.Shell.Interop;
+using Microsoft.VisualStudio.ComponentModelHost;
+using Microsoft.VisualStudio.TextManager.Interop;
+using Microsoft.VisualStudio.LanguageServices;
+using Microsoft.VisualStudio.Text;
+using Microsoft.VisualStudio.Editor;
+using Microsoft.VisualStudio.Text.Editor;
+
+using MultiLang;
 
 namespace MultiLangServices
 {
-    /// <summary>
-    /// Licence state lives in statics, so one result applies process-wide and each call to
-    /// CalcLicenseCount overwrites it.
-    /// </summary>
-    public class LicenseService
-    {
-        public static string LicenseKey { get; private set; }
-        public static string LicenseOwner { get; private set; }
-        public static int LicenseCount { get; private set; }
-        public static bool IsLicensed { get; internal set; }
-        public static bool IsCompanyLicense { get; private set; }
-        public static int ChancesLeft { get; set; } = 3;
+	/// <summary>
+	/// The class MultiLang uses to access license information
+	/// </summary>
+	public class LicenseService
+	{
+		/////////////////////
+		// static methods: //
+		/////////////////////
 
-        public static void CalcLicenseCount(string Owner, string Key)
-        {
-            LicenseOwner = Owner;
-            LicenseKey = Key;
-            IsLicensed = false;
+		static bool _Initialized = false;
 
-            // These two owner names are refused whatever the key.
-            if(LicenseOwner == "JonArbuckle")
-                LicenseCount = 0;
-            else if (LicenseOwner == "board4all")
-                LicenseCount = 0;
-            else
-            {
-                LicenseCalc LC = new LicenseCalc();
-                LicenseCount = LC.CalcLicenseCount(Owner, Key);
-            }
-            if (LicenseCount > 0)
-            {
-                IsLicensed = true;
-                // Counts of 243 and above are company licences mapped to a power of two, e.g. 243
-                // becomes 2^2 = 4; the result can never be 240.
-                if(LicenseCount >= 243)
-                {
-                    IsCompanyLicense = true;
-                    LicenseCount = (int)Pow(2.0, LicenseCount -241);
-                }
-                if (LicenseCount == 240) // trial period
-                {
-                    try
-                    {
-                        // The owner must start with the end date as yyyyMMdd; a short owner, a
-                        // non-numeric owner or an impossible date lands in the catch and turns the
-                        // licence off.
-                        string YearPart = LicenseOwner.Substring(0, 4);
-                        string MonthPart = LicenseOwner.Substring(4, 2);
-                        string DayPart = LicenseOwner.Substring(6, 2);
-                        int YearAsInt = Convert.ToInt32(YearPart);
-                        int MonthAsInt = Convert.ToInt32(MonthPart);
-                        int DayAsInt = Convert.ToInt32(DayPart);
-                        DateTime Now = DateTime.Now;
-                        DateTime End = new DateTime(YearAsInt, MonthAsInt, DayAsInt);
-                        // Adding a day keeps the trial valid through the whole end day.
-                        if (End.AddDays(1) > Now) 
-                            LicenseCount = 1;
-                        else
-                        {
-                            LicenseCount = 0;
-                            IsLicensed = false;
-                            MessageBox.Show(string.Format("Trial period expired on {0:D}", End), "Multi-Language", MessageBoxButton.OK);
-                        }
-                    }
-                    catch (Exception )
-                    {
-                        MessageBox.Show("Exception decoding end of trial period", "Multi-Language", MessageBoxButton.OK);
-                        LicenseCount = 0;
-                        IsLicensed = false;
-                    }
-                }
-            }
-        }
-    }
+		/// <summary>
+		/// Get the license key
+		/// </summary>
+		public static string LicenseKey { get; private set; }
+
+		/// <summary>
+		/// Get the license owner name
+		/// </summary>
+		public static string LicenseOwner { get; private set; }
+
+		/// <summary>
+		/// Returns number of remaining licensed projects
+		/// </summary>
+		public static int LicenseCount { get; private set; }
+
+		/// <summary>
+		/// Returns true if current installation is licensed
+		/// </summary>
+		public static bool IsLicensed { get; internal set; }
+
+		/// <summary>
+		/// Returns true for a company license
+		/// </summary>
+		public static bool IsCompanyLicense { get; private set; }
+
+		/// <summary>
+		/// Number of times do display a nag dialog or similar before disabling the function
+		/// </summary>
+		public static int ChancesLeft { get; set; } = 3;
+
+		/// <summary>
+		/// Initialize the service
+		/// </summary>
+		public static void InitService(string Owner, string Key)
+		{
+			// Only the first call computes the licence. Later calls are ignored even when they
+			// pass another owner or key; use CalcLicenseCount to recompute.
+			if (!_Initialized)
+			{
+				CalcLicenseCount(Owner, Key);
+				_Initialized = true;
+			}
+		}
+
+		/// <summary>
+		/// Calculate license value
+		/// </summary>
+		/// <param name="Owner">Owner name</param>
+		/// <param name="Key">The encrypted license key</param>
+		public static void CalcLicenseCount(string Owner, string Key)
+		{
+			LicenseOwner = Owner;
+			LicenseKey = Key;
+			// Reset before evaluation, so any path that ends with a count of 0 reports unlicensed.
+			IsLicensed = false;
+
+			// These owner names always get a count of 0, and the key is not checked for them.
+			if (LicenseOwner == "JaneDoe")
+				{ LicenseCount = 0; }
+			else
+				if (LicenseOwner == "board4all")
+				{ LicenseCount = 0;}
+				else
+				{
+					LicenseCalc calc = new LicenseCalc();
+					LicenseCount = calc.CalcLicenseCount(Owner, Key);
+				}
+
+			//Post process license
+			if (LicenseCount > 0)
+			{
+				IsLicensed = true;
+				// Counts of 243 and above become 2 raised to (count - 241). For example, 243 gives
+				// 2^2 = 4 and 245 gives 2^4 = 16.
+				if (LicenseCount >= 243)
+				{
+					IsCompanyLicense = true;
+					LicenseCount = (int)Math.Pow(2, LicenseCount - 241);
+				}
+
+				// The trial branch needs the owner to start with yyyyMMdd. Any non-numeric or
+				// out-of-range date goes to the catch block below.
+				if (LicenseCount == 240)
+				{ //Trial (24 hours)
+					try
+					{
+						int lYear = Convert.ToInt32(LicenseOwner.Substring(0, 4));
+						int lMonth = Convert.ToInt32(LicenseOwner.Substring(4, 2));
+						int lDay = Convert.ToInt32(LicenseOwner.Substring(6, 2));
+						DateTime Now = DateTime.Now;
+						DateTime Stop = new DateTime(lYear, lMonth, lDay);
+						// The stop date has midnight as its time, so the trial is valid until
+						// midnight at the end of the following day, by local time.
+						if (Stop.AddDays(1) > Now)
+							LicenseCount = 1;
+						else
+						{
+							LicenseCount = 0;
+							IsLicensed = false;
+							System.Windows.Forms.MessageBox.Show(
+								string.Format(ml.ml_string(252, "Trial period expired on {0:D}"), Stop), "Multi-Language", System.Windows.Forms.MessageBoxButtons.OK);
+						}
+					}
+					catch (System.Exception)
+					{
+						System.Windows.Forms.MessageBox.Show("Exception decoding end of trial period", "Multi-Language", System.Windows.Forms.MessageBoxButtons.OK);
+						LicenseCount = 0;
+						IsLicensed = false;
+					}
+				}
+			}
+		}
+
+		/// <summary>
+		/// Show a window that's displayed by unlicensed copies each time the tool runs.
+		/// </summary>
+		public static void ShowNagScreen()
+		{
+			if (IsLicensed)
+				return;
+
+			// Shown modally on every call while unlicensed, and owned by the window that hosts the
+			// tool window.
+			NagScreen win = new NagScreen();
+			win.Owner = System.Windows.Window.GetWindow(GlobalService.WPFToolWindow);
+			win.ShowDialog();
+		}
+	}
 }

@@ -3,10 +3,12 @@ using System.ComponentModel;
 using System.Drawing.Design;
 using System.IO;
 using System.Runtime.InteropServices;
+using System.Web.UI.Design;
 
 using Microsoft.VisualStudio.Shell;
 
 using MultiLang;
+using MultiLangBase;
 
 namespace MultiLangServices
 {

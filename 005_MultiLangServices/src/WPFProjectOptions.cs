@@ -1,9 +1,12 @@
 using System;
 using System.Runtime.InteropServices;
 using System.ComponentModel;
+using System.Drawing.Design;
+using System.IO;
 using Microsoft.VisualStudio.Shell;
 
 using MultiLang;
+using MultiLangBase;
 
 namespace MultiLangServices
 {
@@ -49,6 +52,13 @@ namespace MultiLangServices
 		/// </summary>
 		private void SetDefaultValues()
 		{
+			this.WpfXamlLangSelectTemplate = Path.Combine("%MultiLangRoot%", @"Templates\WPF\SelectLanguage.xaml");
+			this.WpfVbLangSelectTemplate = Path.Combine("%MultiLangRoot%", @"Templates\WPF\SelectLanguage.xaml.vb");
+			this.WpfCsLangSelectTemplate = Path.Combine("%MultiLangRoot%", @"Templates\WPF\SelectLanguage.xaml.cs");
+			this.VBMLWpfTemplate = Path.Combine("%MultiLangRoot%", @"Templates\WPF\MLWpf.vb");
+			this.CSMLWpfTemplate = Path.Combine("%MultiLangRoot%", @"Templates\WPF\MLWpf.cs");
+			this.VBLangExtensionTemplate = Path.Combine("%MultiLangRoot%", @"Templates\WPF\MLExtension.vb");
+			this.CSLangExtensionTemplate = Path.Combine("%MultiLangRoot%", @"Templates\WPF\MLExtension.cs");
 			WpfGenerateUid = false;
 		}
 
@@ -87,6 +97,48 @@ namespace MultiLangServices
 		[ml_Description(251, "Generate x:Uid attribute when a text is selected. (Always generated for Windows Store / UWP projects).")]
 		[DefaultValue(false)]
 		public bool WpfGenerateUid { get; set; }
+
+		[Category("WPF and Silverlight")]
+		[DisplayName("Lang markup extension (VB.NET)")]
+		[Description("Code file with markup extension Lang for WPF and Silverlight projects.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string VBLangExtensionTemplate { get; set; }
+
+		[Category("WPF and Silverlight")]
+		[DisplayName("Lang markup extension (C#)")]
+		[Description("Code file with markup extension Lang for WPF and Silverlight projects.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CSLangExtensionTemplate { get; set; }
+
+		[Category("WPF and Silverlight")]
+		[DisplayName("Support code module (VB.NET)")]
+		[Description("Code file with support code for WPF and Silverlight projects.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string VBMLWpfTemplate { get; set; }
+
+		[Category("WPF and Silverlight")]
+		[DisplayName("Support code module (C#)")]
+		[Description("Code file with support code for WPF and Silverlight projects.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CSMLWpfTemplate { get; set; }
+
+		[Category("WPF and Silverlight")]
+		[DisplayName("Language selection template (.xaml)")]
+		[Description("This is the template file for the language selection dialog (.xaml file).")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string WpfXamlLangSelectTemplate { get; set; }
+
+		[Category("WPF and Silverlight")]
+		[DisplayName("Language selection template (.vb)")]
+		[Description("This is the template file for the language selection dialog (.vb file).")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string WpfVbLangSelectTemplate { get; set; }
+
+		[Category("WPF and Silverlight")]
+		[DisplayName("Language selection template (.cs)")]
+		[Description("This is the template file for the language selection dialog (.cs file).")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string WpfCsLangSelectTemplate { get; set; }
 
 		/// <summary>
 		/// Apply button pressed

@@ -1,8 +1,11 @@
 using System.ComponentModel;
+using System.Drawing.Design;
+using System.IO;
 using System.Runtime.InteropServices;
 using Microsoft.VisualStudio.Shell;
 
 using MultiLang;
+using MultiLangBase;
 
 namespace MultiLangServices
 {
@@ -50,6 +53,18 @@ namespace MultiLangServices
         /// </summary>
         void SetDefaultValues()
         {
+            this.Web_VBMlStringTemplate =
+                Path.Combine("%MultiLangRoot%", @"Templates\WebProjects\VB\MlString.vb");
+            this.WebApp_VBMlStringTemplate =
+                Path.Combine("%MultiLangRoot%", @"Templates\WebApplications\VB\MlString.vb");
+            this.Web_VBLangSelectTemplate =
+                Path.Combine("%MultiLangRoot%", @"Templates\WebProjects\VB\SelectLanguage.ascx");
+            this.Web_CSMlStringTemplate =
+                Path.Combine("%MultiLangRoot%", @"Templates\WebProjects\CS\MlString.cs");
+            this.WebApp_CSMlStringTemplate =
+                Path.Combine("%MultiLangRoot%", @"Templates\WebApplications\CS\MlString.cs");
+            this.Web_CSLangSelectTemplate =
+                Path.Combine("%MultiLangRoot%", @"Templates\WebProjects\CS\SelectLanguage.ascx");
             WebShowAllProperties = false;
             WebScanCodeInAspFiles = false;
         }
@@ -99,6 +114,42 @@ namespace MultiLangServices
         [ml_Description(225, "Scan script code embedded in ASP files.")]
         [DefaultValue(false)]
         public bool WebScanCodeInAspFiles { set; get; }
+
+        [Category("Web projects VB.NET")]
+        [DisplayName("MLString template for web sites")]
+        [Description("This is the template file for the module MLString.vb.")]
+        [Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+        public string Web_VBMlStringTemplate { get; set; }
+
+        [Category("Web projects VB.NET")]
+        [DisplayName("MLString template for web apps")]
+        [Description("This is the template file for the module MLString.vb.")]
+        [Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+        public string WebApp_VBMlStringTemplate { get; set; }
+
+        [Category("Web projects VB.NET")]
+        [DisplayName("Language selection template")]
+        [Description("This is the template file for the language selection dialog.")]
+        [Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+        public string Web_VBLangSelectTemplate { get; set; }
+
+        [Category("Web projects C#")]
+        [DisplayName("MLString template for web sites")]
+        [Description("This is the template file for the module MLString.cs.")]
+        [Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+        public string Web_CSMlStringTemplate { get; set; }
+
+        [Category("Web projects C#")]
+        [DisplayName("MLString template for web apps")]
+        [Description("This is the template file for the module MLString.cs.")]
+        [Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+        public string WebApp_CSMlStringTemplate { get; set; }
+
+        [Category("Web projects C#")]
+        [DisplayName("Language selection template")]
+        [Description("This is the template file for the language selection dialog.")]
+        [Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+        public string Web_CSLangSelectTemplate { get; set; }
 
         /// <summary>
         /// Apply was pressed

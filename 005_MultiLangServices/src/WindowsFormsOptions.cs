@@ -1,10 +1,13 @@
 using System;
 using System.ComponentModel;
+using System.Drawing.Design;
+using System.IO;
 using System.Runtime.InteropServices;
 
 using Microsoft.VisualStudio.Shell;
 
 using MultiLang;
+using MultiLangBase;
 
 namespace MultiLangServices
 {
@@ -50,6 +53,17 @@ namespace MultiLangServices
 		/// </summary>
 		private void SetDefaultValues()
 		{
+			this.VBMlStringTemplate = Path.Combine("%MultiLangRoot%", @"Templates\MlString.vb");
+			this.VBLangSelectTemplate = Path.Combine("%MultiLangRoot%", @"Templates\SelectLanguage.vb");
+			this.CSMlStringTemplate = Path.Combine("%MultiLangRoot%", @"Templates\MlString.cs");
+			this.CSLangSelectTemplate = Path.Combine("%MultiLangRoot%", @"Templates\SelectLanguage.cs");
+			this.CPPMlStringTemplate_cpp = Path.Combine("%MultiLangRoot%", @"Templates\MlString.cpp");
+			this.CPPMlStringTemplate_h = Path.Combine("%MultiLangRoot%", @"Templates\MlString.h");
+			this.CPPLangSelectTemplate_cpp = Path.Combine("%MultiLangRoot%", @"Templates\SelectLanguage.cpp");
+			this.CPPLangSelectTemplate_h = Path.Combine("%MultiLangRoot%", @"Templates\SelectLanguage.h");
+			this.CPPLangSelectTemplate_resx = Path.Combine("%MultiLangRoot%", @"Templates\SelectLanguage.ResX");
+			this.VBMLRuntimeTemplate = Path.Combine("%MultiLangRoot%", @"Templates\MLRuntimeVB\MLRuntime.vbproj");
+			this.CSMLRuntimeTemplate = Path.Combine("%MultiLangRoot%", @"Templates\MLRuntimeCS\MLRuntime.csproj");
 			RefreshLocalization = false;
 		}
 
@@ -88,6 +102,72 @@ namespace MultiLangServices
 		[ml_Description(231, "Refresh the localization of Windows Forms components by setting and resetting the language after each scan")]
 		[DefaultValue(false)]
 		public bool RefreshLocalization { set; get; }
+
+		[Category("VB.NET")]
+		[DisplayName("MLString template file")]
+		[Description("This is the template file for the module MLString.vb.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string VBMlStringTemplate { get; set; }
+
+		[Category("VB.NET")]
+		[DisplayName("Language selection template")]
+		[Description("This is the template file for the language selection dialog.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string VBLangSelectTemplate { get; set; }
+
+		[Category("C#")]
+		[DisplayName("MLString template file")]
+		[Description("This is the template file for the module MLString.cs.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CSMlStringTemplate { get; set; }
+
+		[Category("C#")]
+		[DisplayName("Language selection template")]
+		[Description("This is the template file for the language selection dialog.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CSLangSelectTemplate { get; set; }
+
+		[Category("Managed C++")]
+		[DisplayName("mlstring.cpp template file")]
+		[Description("This is the template file for the module mlstring.cpp.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CPPMlStringTemplate_cpp { get; set; }
+
+		[Category("Managed C++")]
+		[DisplayName("mlstring.h template file")]
+		[Description("This is the template file for the module mlstring.h.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CPPMlStringTemplate_h { get; set; }
+
+		[Category("Managed C++")]
+		[DisplayName("Language selection template (.cpp)")]
+		[Description("This is the template file for the language selection dialog (.cpp file).")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CPPLangSelectTemplate_cpp { get; set; }
+
+		[Category("Managed C++")]
+		[DisplayName("Language selection template (.h)")]
+		[Description("This is the template file for the language selection dialog (.h file).")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CPPLangSelectTemplate_h { get; set; }
+
+		[Category("Managed C++")]
+		[DisplayName("Language selection template (.resx)")]
+		[Description("This is the template file for the language selection dialog (.resx file).")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CPPLangSelectTemplate_resx { get; set; }
+
+		[Category("VB.NET")]
+		[DisplayName("MLRuntime project template")]
+		[Description("This is the template file for the MLRuntime project.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string VBMLRuntimeTemplate { get; set; }
+
+		[Category("C#")]
+		[DisplayName("MLRuntime project template")]
+		[Description("This is the template file for the MLRuntime project.")]
+		[Editor(typeof(MLFileNameEditor), typeof(UITypeEditor))]
+		public string CSMLRuntimeTemplate { get; set; }
 
 		/// <summary>
 		/// Apply button pressed

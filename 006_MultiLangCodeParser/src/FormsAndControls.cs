@@ -56,46 +56,46 @@ namespace MultiLangCodeParser
 
             // Winforms
             if (FullName == "System.Windows.Forms.Form")                 // A Winforms form
-                uiType = enumFormOrControl.winDotNetForm;
+                uiType = enumFormOrControl.Form;
             else if (FullName == "System.Windows.Forms.UserControl")     // A Winforms Control
-                uiType = enumFormOrControl.winDotNetControl;
+                uiType = enumFormOrControl.Control;
 
             // Office Ribbons
             else if (FullName == "Microsoft.Office.Tools.Ribbon.OfficeRibbon")  // A VSTO Ribbon
-                uiType = enumFormOrControl.winDotNetControl;
+                uiType = enumFormOrControl.Control;
             else if (FullName == "AddinExpress.MSO.ADXAddinModule")  // An AddinExpress Ribbon
-                uiType = enumFormOrControl.winDotNetControl;
+                uiType = enumFormOrControl.Control;
 
             // ASP.NET
             else if (FullName == "System.Web.UI.Page")                   // A Asp Web form
-                uiType = enumFormOrControl.aspNetUserForm;
+                uiType = enumFormOrControl.WebPage;
             else if (FullName == "System.Web.UI.UserControl")            // A Asp ascx control
-                uiType = enumFormOrControl.aspNetUserControl;
+                uiType = enumFormOrControl.WebControl;
             else if (FullName == "System.Web.UI.MasterPage")             // A Asp Master page
-                uiType = enumFormOrControl.aspNetMasterPage;
+                uiType = enumFormOrControl.MasterPage;
 
             // WPF
             else if (FullName == "System.Windows.Window")                // A Wpf form
-                uiType = enumFormOrControl.wpfWindow;
+                uiType = enumFormOrControl.Window;
             else if (FullName == "System.Windows.Controls.UserControl")  // A Wpf control
-                uiType = enumFormOrControl.wpfUserControl;
+                uiType = enumFormOrControl.WpfUserControl;
 
             // UWP
             else if (FullName == "Windows.UI.Xaml.Controls.Page")      // A UWP page
-                uiType = enumFormOrControl.wpfWindow;
+                uiType = enumFormOrControl.Window;
             else if (FullName == "Windows.UI.Xaml.Controls.UserControl")  // A UWP control
-                uiType = enumFormOrControl.wpfWindow;
+                uiType = enumFormOrControl.Window;
 
             else
-                uiType = enumFormOrControl.undefined;
+                uiType = enumFormOrControl.NoneOfThem;
 
             return uiType;
         }
 
         /// <summary>
         /// Walks up the base type chain until a known UI base type is found. For example, MyForm :
-        /// BaseForm : Form gives winDotNetForm on the third step. If the chain reaches the top
-        /// without a match, the result is undefined.
+        /// BaseForm : Form gives Form on the third step. If the chain reaches the top
+        /// without a match, the result is NoneOfThem.
         /// </summary>
         internal static enumFormOrControl GetFocType(INamedTypeSymbol NamedSymbol)
         {
@@ -104,10 +104,10 @@ namespace MultiLangCodeParser
             do
             {
                 focType = UiType(NamedSymbol.ToString());
-                if (focType == enumFormOrControl.undefined)
+                if (focType == enumFormOrControl.NoneOfThem)
                     NamedSymbol = NamedSymbol.BaseType;
             }
-            while (focType == enumFormOrControl.undefined && NamedSymbol != null);
+            while (focType == enumFormOrControl.NoneOfThem && NamedSymbol != null);
 
             return focType;
         }

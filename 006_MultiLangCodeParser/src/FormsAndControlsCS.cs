@@ -33,11 +33,11 @@ namespace MultiLangCodeParser
                 // Only this declaration's modifiers are checked, not those of other parts.
                 NewInfo.IsPartial = node.Modifiers.Any(SyntaxKind.PartialKeyword);
                 NewInfo.focType = FormsAndControls.GetFocType(Symbol);
-                if (NewInfo.focType == enumFormOrControl.winDotNetForm || NewInfo.focType == enumFormOrControl.winDotNetControl)
+                if (NewInfo.focType == enumFormOrControl.Form || NewInfo.focType == enumFormOrControl.Control)
                 {
                     // A Winforms form or control without an InitializeComponent method is not treated as a designer class
                     if (!node.DescendantNodes().OfType<MethodDeclarationSyntax>().Any(x => x.Identifier.ToString() == "InitializeComponent"))
-                        NewInfo.focType = enumFormOrControl.undefined;
+                        NewInfo.focType = enumFormOrControl.NoneOfThem;
                 }
 
                 Infos.Add(NewInfo);

@@ -33,11 +33,11 @@ namespace MultiLangCodeParser
                 // Only this declaration's modifiers are checked, not those of other parts.
                 NewInfo.IsPartial = classSyntax.Modifiers.Any(SyntaxKind.PartialKeyword);
                 NewInfo.focType = FormsAndControls.GetFocType(Symbol);
-                if (NewInfo.focType == enumFormOrControl.winDotNetForm || NewInfo.focType == enumFormOrControl.winDotNetControl)
+                if (NewInfo.focType == enumFormOrControl.Form || NewInfo.focType == enumFormOrControl.Control)
                 {
                     // We have a Winforms form or control but we need to check if it has an InitializeComponent method
                     if (!node.DescendantNodes().OfType<MethodStatementSyntax>().Any(x => x.Identifier.ToString() == "InitializeComponent"))
-                        NewInfo.focType = enumFormOrControl.undefined;
+                        NewInfo.focType = enumFormOrControl.NoneOfThem;
                 }
                 Infos.Add(NewInfo);
             }

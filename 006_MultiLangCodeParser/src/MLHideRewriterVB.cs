@@ -35,7 +35,7 @@ namespace MultiLangCodeParser
                 FileLinePositionSpan FileLinePosSpan = _tree.GetLineSpan(trivia.Span);
                 LinePosition LinePos = FileLinePosSpan.StartLinePosition;
                 if (_lineNumbers.Contains(LinePos.Line) && !_mlhideDetected.Contains(LinePos.Line))
-                    return SyntaxFactory.EndOfLine("    'MLHIDE");
+                    return SyntaxFactory.EndOfLine("    'MLHIDE" + trivia.ToString());
             }
 
             // If we want to unhide something or if we want to hide something and there is no MLHide already in that line

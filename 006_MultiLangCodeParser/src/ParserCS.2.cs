@@ -210,7 +210,7 @@ namespace MultiLangCodeParser
                                 // gives start 11, the column of a. The end character is 0-based
                                 // exclusive, so +1-1 lands on the closing quote in 1-based terms:
                                 // 14 for the same literal.
-                                SourceStringInfo info = new SourceStringInfo(tk.ValueText, false, lpinner.StartLinePosition.Line + 1, lpinner.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lpinner.EndLinePosition.Line + 1, lpinner.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, HasPrefixChar, '"') { StringID = iNameID };
+                                SourceStringInfo info = new SourceStringInfo(tk.ValueText, false, lpinner.StartLinePosition.Line + 1, lpinner.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lpinner.EndLinePosition.Line + 1, lpinner.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, HasPrefixChar, '"') { StringID = iNameID };
                                 // The outer span is the whole ml.ml_string(...) call, so a
                                 // replacement covers the ID and the text together.
                                 info.SetOuterPosStartEnd2(lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1, x.ToString());
@@ -273,7 +273,7 @@ namespace MultiLangCodeParser
                                         // inner span at the literal's first character, because the
                                         // text shown is the resource value and not what is written
                                         // in the source.
-                                        SourceStringInfo info = new SourceStringInfo(r1.Text, false, lpinner.StartLinePosition.Line + 1, lpinner.StartLinePosition.Character + 1, lpinner.StartLinePosition.Line + 1, lpinner.StartLinePosition.Character + 1, enumProgrammingLanguage.CSharp, false, '"');
+                                        SourceStringInfo info = new SourceStringInfo(r1.Text, false, lpinner.StartLinePosition.Line + 1, lpinner.StartLinePosition.Character + 1, lpinner.StartLinePosition.Line + 1, lpinner.StartLinePosition.Character + 1, enumProgrammingLanguage.clCSharp, false, '"');
                                         info.SetOuterPosStartEnd2(lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1, x.ToString());
 
                                         bool IsHiddenLine = HiddenLines.Contains(lp.StartLinePosition.Line);
@@ -428,7 +428,7 @@ namespace MultiLangCodeParser
                                             // a verbatim literal in an ma_ attribute is offset
                                             // differently from other branches, and the entry is
                                             // never marked as verbatim.
-                                            info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, false, '"');
+                                            info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, false, '"');
 
                                             info.IsAttribute = true;
                                             info.AttribPosLine = lpattr.StartLinePosition.Line + 1;
@@ -459,7 +459,7 @@ namespace MultiLangCodeParser
                                             AttributeArgumentSyntax arg2 = attributeargumentlist.Arguments[0];
                                             int.TryParse(arg2.ToString(), out var ID);
 
-                                            info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, HasPrefixChar, '"') { StringID = ID };
+                                            info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, HasPrefixChar, '"') { StringID = ID };
                                             info.IsAttribute = true;
                                             info.AttribPosLine = lpattr.StartLinePosition.Line + 1;
                                             info.AttribPosChar = lpattr.StartLinePosition.Character + 1;
@@ -505,7 +505,7 @@ namespace MultiLangCodeParser
                                             // Display produce no entry.
                                             if (Part1 == "Name" || Part1 == "ShortName" || Part1 == "Prompt" || Part1 == "Description")
                                             {
-                                                info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, HasPrefixChar, '"');
+                                                info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, HasPrefixChar, '"');
                                                 info.StringID = -1;
                                                 info.SetOuterPosStartEnd2(lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1, x.ToString());
                                                 info.IsAttribute = true;
@@ -548,7 +548,7 @@ namespace MultiLangCodeParser
                                                 if (arg1.NameEquals != null && arg1.NameEquals.Name.ToString() == "ErrorMessage")
                                                 {
 
-                                                    info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, HasPrefixChar, '"');
+                                                    info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, HasPrefixChar, '"');
                                                     info.StringID = -1;
                                                     info.IsValidationAttribute = true;
                                                     info.SetOuterPosStartEnd2(lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1, x.ToString());
@@ -599,7 +599,7 @@ namespace MultiLangCodeParser
                                             else if (!typeInfo.Type.IsSealed) // skip things like Log() etc, which could also be named resources though...
                                             {
                                                 // Has no base type of Validation Attribute...
-                                                info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, HasPrefixChar, '"');
+                                                info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, HasPrefixChar, '"');
                                                 info.StringID = -1;
                                                 info.SetOuterPosStartEnd2(lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1, x.ToString());
                                                 info.IsAttribute = true;
@@ -639,7 +639,7 @@ namespace MultiLangCodeParser
                                             if(LocalizerMap[ClassName] == varname)
                                             {
                                                 IsLocalizer = true;
-                                                info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, HasPrefixChar, '"');
+                                                info = new SourceStringInfo(tk.ValueText, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, HasPrefixChar, '"');
                                                 info.StringID = -1;
                                                 info.IsLocalizer = true;
                                                 info.LocalizerKey = tkstring;
@@ -741,7 +741,7 @@ namespace MultiLangCodeParser
                                     // The raw contents, holes included, are stored with the
                                     // interpolated flag. The start skips the two-character $"
                                     // prefix, and no verbatim form is detected.
-                                    SourceStringInfo info = new SourceStringInfo(x.Contents.ToString(), true, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (2), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, false, '"');
+                                    SourceStringInfo info = new SourceStringInfo(x.Contents.ToString(), true, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (2), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, false, '"');
 
                                     info.StringID = -1;
                                     info.IsInterpolatedString = true;
@@ -808,7 +808,7 @@ namespace MultiLangCodeParser
 
                                 // As with ml.GetString, the inner span is empty at the access's
                                 // start, because the text comes from the resource.
-                                SourceStringInfo info = new SourceStringInfo(r1.Text, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, enumProgrammingLanguage.CSharp, IsMultiLine, '"');
+                                SourceStringInfo info = new SourceStringInfo(r1.Text, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, enumProgrammingLanguage.clCSharp, IsMultiLine, '"');
                                 info.SetOuterPosStartEnd2(lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1, lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1, x.ToString());
 
                                 bool IsHiddenLine = HiddenLines.Contains(lp.StartLinePosition.Line);
@@ -914,7 +914,7 @@ namespace MultiLangCodeParser
             string tkstring = t.ValueText;
             bool HasPrefixChar = t.Text[0] == '@';
 
-            SourceStringInfo info = new SourceStringInfo(tkstring, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.CSharp, HasPrefixChar, '"') { StringID = -1 };
+            SourceStringInfo info = new SourceStringInfo(tkstring, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (HasPrefixChar ? 2 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clCSharp, HasPrefixChar, '"') { StringID = -1 };
             info.SetOuterPosStartEnd2(lpOuter.StartLinePosition.Line + 1, lpOuter.StartLinePosition.Character + 1, lpOuter.EndLinePosition.Line + 1, lpOuter.EndLinePosition.Character + 1, OuterString);
             return info;
         }

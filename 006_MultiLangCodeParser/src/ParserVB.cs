@@ -20,7 +20,7 @@ namespace MultiLangCodeParser
         /// are reordered with the new ones. NamespaceResourceMap is keyed first by namespace or
         /// resource type name as written in source, then by string name or text.
         /// </summary>
-        public async Task Parse(Document RoslynDoc, Dictionary<string, Dictionary<string, ResourceString>> NamespaceResourceMap, List<SourceStringInfo> StringInfos, string NamespaceForNamedResources, string MLHideString, Dictionary<string, string> LocalizerMap, List<string> BlockedFunctions)
+        public async Task ParseAsync(Document RoslynDoc, Dictionary<string, Dictionary<string, ResourceString>> NamespaceResourceMap, List<SourceStringInfo> StringInfos, string NamespaceForNamedResources, string MLHideString, Dictionary<string, string> LocalizerMap, List<string> BlockedFunctions)
         {
             var Tree = await RoslynDoc.GetSyntaxTreeAsync();
             var Root = Tree.GetRoot();
@@ -230,7 +230,7 @@ namespace MultiLangCodeParser
                                 // trimmed to the text inside the quotes. For "ab" at 0-based
                                 // column 0, the span is 0..4 (end exclusive), giving a start of 2
                                 // (the 'a') and an end of 4 (the closing quote).
-                                var _stringInfo = new SourceStringInfo(theToken.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+                                var _stringInfo = new SourceStringInfo(theToken.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                 _stringInfo.StringID = curStringID;
                                 _stringInfo.IsVerbatim = false;
@@ -375,7 +375,7 @@ namespace MultiLangCodeParser
                                     {
                                         string curStringDefault = theToken.ValueText;
 
-                                        curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+                                        curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                         curStringInfo.IsAttribute = true;
                                         curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
@@ -405,7 +405,7 @@ namespace MultiLangCodeParser
                                         string curStringDefault = theToken.ValueText;
                                         char curCtrlChar = curStringDefault[0];
 
-                                        curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+                                        curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                         curStringInfo.IsAttribute = true;
                                         curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
@@ -452,7 +452,7 @@ namespace MultiLangCodeParser
                                                     // When the token text starts with '@', one more
                                                     // character is skipped at the start, on top of the
                                                     // opening quote.
-                                                    curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+                                                    curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                                     curStringInfo.StringID = -1;
                                                     curStringInfo.IsVerbatim = isVerbatim;
@@ -508,7 +508,7 @@ namespace MultiLangCodeParser
                                                 char curCtrlChar = curTok.Text[0];
                                                 bool isVerbatim = curCtrlChar == '@';
 
-                                                curStringInfo = new SourceStringInfo(curStr, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+                                                curStringInfo = new SourceStringInfo(curStr, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
                                                 curStringInfo.StringID = -1;
                                                 curStringInfo.IsVerbatim = isVerbatim;
                                                 curStringInfo.IsValidationAttribute = true;
@@ -567,7 +567,7 @@ namespace MultiLangCodeParser
                                             char curCtrlChar = curStr[0];
                                             bool isVerbatim = curCtrlChar == '@';
                                             
-                                            curStringInfo = new SourceStringInfo(curTok.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+                                            curStringInfo = new SourceStringInfo(curTok.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                             curStringInfo.StringID = -1;
                                             curStringInfo.IsVerbatim = isVerbatim;
@@ -667,7 +667,7 @@ namespace MultiLangCodeParser
                                 // +2 skips the leading $ and the opening quote, so for $"ab" at
                                 // column 0 the start is 3. The stored text keeps the {...} holes
                                 // as written.
-                                curStringInfo = new SourceStringInfo(curInterpolated.Contents.ToString(), curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 2, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+                                curStringInfo = new SourceStringInfo(curInterpolated.Contents.ToString(), curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 2, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                 curStringInfo.StringID = -1;
                                 curStringInfo.IsVerbatim = false;
@@ -734,7 +734,7 @@ namespace MultiLangCodeParser
                                                 // There is no literal to point into, so start and
                                                 // end are both set to the start of the expression;
                                                 // the text comes from the resource entry.
-                                                var curStringInfo = new SourceStringInfo(resourceStr.Text, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, enumProgrammingLanguage.VB, '\"');
+                                                var curStringInfo = new SourceStringInfo(resourceStr.Text, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                                 curStringInfo.SetOuterPosStartEnd2(curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1, curLiteralExpr.ToString());
 
@@ -831,7 +831,7 @@ namespace MultiLangCodeParser
             var curStr = theToken.ValueText;
             bool isVerbatim = theToken.Text[0] == '@';
 
-            var _stringInfo = new SourceStringInfo(curStr, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.VB, '\"');
+            var _stringInfo = new SourceStringInfo(curStr, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
             _stringInfo.StringID = -1;
             _stringInfo.IsVerbatim = isVerbatim;

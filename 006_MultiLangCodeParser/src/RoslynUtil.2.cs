@@ -497,11 +497,11 @@ namespace MultiLangCodeParser
             // still rewritten below.
             if (CodeLanguage == "C#")
             {
-                InterpolatedString = EscapeUtil.UnEscape(InterpolatedString, enumProgrammingLanguage.CSharp, false);
+                InterpolatedString = EscapeUtil.UnEscape(InterpolatedString, enumProgrammingLanguage.clCSharp, false);
             }
             else if (CodeLanguage == "Visual Basic")
             {
-                InterpolatedString = EscapeUtil.UnEscape(InterpolatedString, enumProgrammingLanguage.VisualBasic, false);
+                InterpolatedString = EscapeUtil.UnEscape(InterpolatedString, enumProgrammingLanguage.clVisualBasic, false);
             }
 
             Regex r = new Regex(@"\{(?<param>.*?)(\}|,|:)");
@@ -726,8 +726,7 @@ namespace MultiLangCodeParser
         }
 
         /// <summary>
-        /// The inserted node returned by InsertAtEndOfModuleAsync is not used; the change is
-        /// recorded through the DocumentEditor.
+        /// The change is recorded through the DocumentEditor.
         /// </summary>
         public async Task AddAttributeClass_MLStringAsync(string CodeLanguage, DocumentEditor RoslyinDocEditor, string NewName, string BaseName)
         {
@@ -735,13 +734,13 @@ namespace MultiLangCodeParser
             {
                 SyntaxNode node = await _RoslynUtilCS.Get_AttributeClass_MLStringAsync(NewName, BaseName);
 
-                var newMethod = await _RoslynUtilCS.InsertAtEndOfModuleAsync(RoslyinDocEditor, node);
+                await _RoslynUtilCS.InsertAtEndOfModuleAsync(RoslyinDocEditor, node);
             }
             else if (CodeLanguage == "Visual Basic")
             {
                 SyntaxNode vbNode = await _RoslynUtilVB.Get_AttributeClass_MLStringAsync(NewName, BaseName);
 
-                var vbNewMethod = await _RoslynUtilVB.InsertAtEndOfModuleAsync(RoslyinDocEditor, vbNode);
+                await _RoslynUtilVB.InsertAtEndOfModuleAsync(RoslyinDocEditor, vbNode);
             }
         }
 
@@ -751,13 +750,13 @@ namespace MultiLangCodeParser
             {
                 SyntaxNode node = await _RoslynUtilCS.Get_AttributeClass_ResourceAsync(NewName, BaseName, RootNamespace);
 
-                var newMethod = await _RoslynUtilCS.InsertAtEndOfModuleAsync(RoslyinDocEditor, node);
+                await _RoslynUtilCS.InsertAtEndOfModuleAsync(RoslyinDocEditor, node);
             }
             else if (CodeLanguage == "Visual Basic")
             {
                 SyntaxNode vbNode = await _RoslynUtilVB.Get_AttributeClass_ResourceAsync(NewName, BaseName, RootNamespace);
 
-                var vbNewMethod = await _RoslynUtilVB.InsertAtEndOfModuleAsync(RoslyinDocEditor, vbNode);
+                await _RoslynUtilVB.InsertAtEndOfModuleAsync(RoslyinDocEditor, vbNode);
             }
         }
 

@@ -14,12 +14,12 @@ using CSharp = Microsoft.CodeAnalysis.CSharp ;
 namespace MultiLangCodeParser
 {
 
-    public class RoslynUtilCS
+    public partial class RoslynUtilCS
     {
 
         public SyntaxToken LiteralStringToken ( string UnescapedText , bool IsVerbatim )
         {
-            string fred = EscapeUtil.Escape ( UnescapedText , enumProgrammingLanguage.CSharp , IsVerbatim ) ;
+            string fred = EscapeUtil.Escape ( UnescapedText , enumProgrammingLanguage.clCSharp , IsVerbatim ) ;
             string esc = IsVerbatim ? "@\"" + fred + "\"" : "\"" + fred + "\"" ;
             // Literal(text, value) keeps the quoted, escaped form as the token's source text and
             // UnescapedText as its value. Roslyn does not check that the two agree, so the
@@ -173,19 +173,17 @@ namespace MultiLangCodeParser
             return CSharp.SyntaxFactory.ConstructorDeclaration ( className ).WithParameterList ( CSharp.SyntaxFactory.ParameterList ( pslist ) ).WithBody ( CSharp.SyntaxFactory.Block ( LocalizerAsignment ( ) ) ) ;
         }
 
-        public async System.Threading.Tasks.Task CheckForUsingNamespace ( string namespaceName , Microsoft.CodeAnalysis.Document RoslynDoc , DocumentEditor RoslynEditor )
+        public async System.Threading.Tasks.Task<NamespaceUpdateStatus> CheckForUsingNamespaceAsync ( string namespaceName , Microsoft.CodeAnalysis.Document RoslynDoc , DocumentEditor RoslynEditor )
         {
             SyntaxTree root = await RoslynDoc.GetSyntaxTreeAsync ( ) ;
             SyntaxNode Root = root.GetRoot ( ) ;
             SemanticModel semanticModel = await RoslynDoc.GetSemanticModelAsync ( ) ;
             bool found = false ;
 
-            // Compares the directive's qualified name as text, for example "System.Linq". Only
-            // QualifiedNameSyntax children are examined, so a single-part name like "System" is
-            // not a QualifiedNameSyntax and is not found by this loop.
+            // Compares the directive's name as text, for example "System.Linq" or "MultiLang".
             foreach ( UsingDirectiveSyntax usingStatement in Root.DescendantNodes ( ) . OfType<UsingDirectiveSyntax> ( ) )
             {
-                foreach ( QualifiedNameSyntax aliasStatement in usingStatement.ChildNodes ( ) . OfType<QualifiedNameSyntax> ( ) )
+                foreach ( NameSyntax aliasStatement in usingStatement.ChildNodes ( ) . OfType<NameSyntax> ( ) )
                 {
                     if ( aliasStatement.ToString ( ) == namespaceName )
                     {
@@ -195,13 +193,16 @@ namespace MultiLangCodeParser
                 }
             }
 
-            if ( !found )
-            {
-                UsingDirectiveSyntax ads = UsingStatement ( namespaceName ) ;
-                CompilationUnitSyntax cu = Root as CompilationUnitSyntax ;
-                // Inserts the new directive ahead of the file's first existing using directive.
-                RoslynEditor.InsertBefore ( cu.Usings.First ( ) , ads ) ;
-            }
+            if ( found ) return NamespaceUpdateStatus.NoneRequired ;
+
+            UsingDirectiveSyntax ads = UsingStatement ( namespaceName ) ;
+            CompilationUnitSyntax cu = Root as CompilationUnitSyntax ;
+            // With no using directive there is no anchor, so Failed is returned;
+            // AddFirstUsingNamespace handles that case.
+            if ( cu.Usings.Count == 0 ) return NamespaceUpdateStatus.Failed ;
+            // Inserts the new directive ahead of the file's first existing using directive.
+            RoslynEditor.InsertBefore ( cu.Usings.First ( ) , ads ) ;
+            return NamespaceUpdateStatus.OK ;
 
         }
 
@@ -545,7 +546,7 @@ namespace MultiLangCodeParser
                     node is InvocationExpressionSyntax ;
         }
 
-        public async System.Threading.Tasks.Task<SyntaxNode> FindClassInProject ( Microsoft.CodeAnalysis.Project RoslynProject , string ClassName )
+        public async System.Threading.Tasks.Task<SyntaxNode> FindClassInProjectAsync ( Microsoft.CodeAnalysis.Project RoslynProject , string ClassName )
         {
             Microsoft.CodeAnalysis.CSharp.Syntax.ClassDeclarationSyntax cdn ;
 
@@ -569,7 +570,7 @@ namespace MultiLangCodeParser
             return null ; // no joy
         }
 
-        public async System.Threading.Tasks.Task InsertAtEndOfModule ( DocumentEditor RoslyinDocEditor , SyntaxNode NewNode )
+        public async System.Threading.Tasks.Task InsertAtEndOfModuleAsync ( DocumentEditor RoslyinDocEditor , SyntaxNode NewNode )
         {
             // Nodes are taken from OriginalDocument because the editor tracks positions against
             // the original tree.
@@ -583,9 +584,9 @@ namespace MultiLangCodeParser
             RoslyinDocEditor.InsertAfter ( nds.ChildNodes ( ) . Last ( ) , NewNode ) ;
         }
 
-        public async System.Threading.Tasks.Task<SyntaxNode> ParseAndGetRootAsync ( string Code )
+        public async System.Threading.Tasks.Task<SyntaxNode> ParseAndGetRootAsync ( string Code , bool asScript = false )
         {
-            SyntaxTree rntree = CSharp.CSharpSyntaxTree.ParseText ( Code , ( CSharpParseOptions ) null , "" , null ) ;
+            SyntaxTree rntree = CSharp.CSharpSyntaxTree.ParseText ( Code , asScript ? new CSharpParseOptions ( kind: SourceCodeKind.Script ) : null , "" , null ) ;
 
             SyntaxNode sn = ( await rntree.GetRootAsync ( ) ) as CompilationUnitSyntax ;
 
@@ -595,7 +596,7 @@ namespace MultiLangCodeParser
         }
 
 
-        public async System.Threading.Tasks.Task<SyntaxNode> Get_AttributeClass_MLString ( string NewName , string BaseName )
+        public async System.Threading.Tasks.Task<SyntaxNode> Get_AttributeClass_MLStringAsync ( string NewName , string BaseName )
         {
             // The doubled braces in this interpolated verbatim string emit literal braces. Only
             // NewName and BaseName are substituted. The base constructor call is resolved at run
@@ -613,7 +614,7 @@ internal class {NewName} : {BaseName}
 
         }
 
-        public async System.Threading.Tasks.Task<SyntaxNode> Get_AttributeClass_Resource ( string NewName , string BaseName , string RootNamespace )
+        public async System.Threading.Tasks.Task<SyntaxNode> Get_AttributeClass_ResourceAsync ( string NewName , string BaseName , string RootNamespace )
         {
             // Expects a generated resources class at RootNamespace.Properties.Resources. The
             // string is looked up by key each time the attribute is constructed.

@@ -18,7 +18,7 @@ namespace MultiLangCodeParser
     using Microsoft.CodeAnalysis.VisualBasic.Syntax;
     using VBKind = Microsoft.CodeAnalysis.VisualBasic.SyntaxKind;
 
-    public class RoslynUtilVB
+    public partial class RoslynUtilVB
     {
         //   ***************************************************
         //   
@@ -27,9 +27,9 @@ namespace MultiLangCodeParser
         //   ***************************************************        
         public SyntaxToken LiteralStringToken(string UnescapedText)
         {
-            // Escapes with the C# rules; the raw text is also passed as the token value, so
+            // Escapes with the Visual Basic rules; the raw text is also passed as the token value, so
             // ValueText holds the unescaped string.
-            string Text     = EscapeUtil.Escape(UnescapedText, enumProgrammingLanguage.CS, false);
+            string Text     = EscapeUtil.Escape(UnescapedText, enumProgrammingLanguage.clVisualBasic, false);
             var    StrToken = SyntaxFactory.Literal("\"" + Text + "\"", UnescapedText);
             
             return StrToken;
@@ -84,7 +84,7 @@ namespace MultiLangCodeParser
                                             )
         {
             // Same literal building as LiteralStringToken, repeated inline.
-            string Text     = EscapeUtil.Escape(UnescapedText, enumProgrammingLanguage.CS, false);
+            string Text     = EscapeUtil.Escape(UnescapedText, enumProgrammingLanguage.clVisualBasic, false);
             var    StrToken = SyntaxFactory.Literal("\"" + Text + "\"", UnescapedText);
             
             var StrLiteralNode = SyntaxFactory.LiteralExpression(VBKind.StringLiteralExpression,StrToken);
@@ -1047,7 +1047,7 @@ namespace MultiLangCodeParser
             {
                 var FocT =  GetIsFormControlPage(semanticModel, ClassElement);
 
-                if (FocT != enumFormOrControl.neither)
+                if (FocT != enumFormOrControl.NoneOfThem)
                 {
                     if (ClassName != null)
                     {
@@ -1079,63 +1079,63 @@ namespace MultiLangCodeParser
         //   ***************************************************
         private enumFormOrControl GetIsFormControlPage (SemanticModel Model, ClassBlockSyntax ClassElement)
         {
-            enumFormOrControl Result = enumFormOrControl.neither;
+            enumFormOrControl Result = enumFormOrControl.NoneOfThem;
             
             var symbol  = Model.GetDeclaredSymbol(ClassElement);
             
             // Walks up the base types until a known type is hit; a class inheriting from a custom
             // form still resolves through its own base classes.
-            for (var b=symbol?.BaseType ; b != null && Result == enumFormOrControl.neither; b = b.BaseType)
+            for (var b=symbol?.BaseType ; b != null && Result == enumFormOrControl.NoneOfThem; b = b.BaseType)
             {
                 string st = b.ToString();
                 
                 if (st == "System.Windows.Forms.Form")
                 {
-                    Result = enumFormOrControl.formVB;
+                    Result = enumFormOrControl.Form;
                 }
                 else if (st == "System.Windows.Forms.UserControl")
                 {
-                    Result = enumFormOrControl.controlVB;
+                    Result = enumFormOrControl.Control;
                 }
                 else if (st == "Microsoft.Office.Tools.Ribbon.OfficeRibbon")
                 {
-                    Result = enumFormOrControl.controlVB;
+                    Result = enumFormOrControl.Control;
                 }
                 else if (st == "AddinExpress.MSO.ADXAddinModule")
                 {
-                    Result = enumFormOrControl.controlVB;
+                    Result = enumFormOrControl.Control;
                 }
                 else if (st == "System.Web.UI.Page")
                 {
-                    Result = enumFormOrControl.formASPNetCS;
+                    Result = enumFormOrControl.WebPage;
                 }
                 else if (st == "System.Web.UI.UserControl")
                 {
-                    Result = enumFormOrControl.lineOfBusinessASPNetCS;
+                    Result = enumFormOrControl.WebControl;
                 }
                 else if (st == "System.Web.UI.MasterPage")
                 {
-                    Result = enumFormOrControl.masterPageASPNetCS;
+                    Result = enumFormOrControl.MasterPage;
                 }
                 else if (st == "System.Windows.Window")
                 {
-                    Result = enumFormOrControl.formWPFCS;
+                    Result = enumFormOrControl.Window;
                 }
                 else if (st == "System.Windows.Controls.UserControl")
                 {
-                    Result = enumFormOrControl.lineOfBusinessWPFCS;
+                    Result = enumFormOrControl.WpfUserControl;
                 }
                 else if (st == "Windows.UI.Xaml.Controls.Page")
                 {
-                    Result = enumFormOrControl.formWPFCS;
+                    Result = enumFormOrControl.Window;
                 }
                 else if (st == "Windows.UI.Xaml.Controls.UserControl")
                 {
-                    Result = enumFormOrControl.formWPFCS;
+                    Result = enumFormOrControl.Window;
                 }
                 else
                 {
-                    Result = enumFormOrControl.neither;
+                    Result = enumFormOrControl.NoneOfThem;
                 }
             }
 

@@ -258,8 +258,16 @@ namespace MultiLangDteUtil
             if (File.Exists(prj.FullName))
             {
                 // A fresh ProjectCollection is used, so this evaluation does not share state with
-                // the global collection.
-                p = new Microsoft.Build.Evaluation.Project(prj.FullName, null, null, new ProjectCollection());
+                // the global collection. Where the file cannot be evaluated (no MSBuild for it, as
+                // under Mono), p stays null as for a web site.
+                try
+                {
+                    p = new Microsoft.Build.Evaluation.Project(prj.FullName, null, null, new ProjectCollection());
+                }
+                catch (Exception e)
+                {
+                    log.Log("Project file not evaluated: {0}", e.Message);
+                }
             }
 
             if (Path.GetExtension(prj.FullName).ToLower() == ".shproj")
@@ -605,29 +613,29 @@ namespace MultiLangDteUtil
             switch (prjType)
             {
                 case "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}":
-                    mProgrammingLanguage = enumProgrammingLanguage.visualBasic;
+                    mProgrammingLanguage = enumProgrammingLanguage.clVisualBasic;
                     break;
                 case "{CB4CE8C6-1BDB-4DC7-A4D3-65A1999772F8}":
-                    mProgrammingLanguage = enumProgrammingLanguage.visualBasic;
+                    mProgrammingLanguage = enumProgrammingLanguage.clVisualBasic;
                     break;
                 case "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}":
-                    mProgrammingLanguage = enumProgrammingLanguage.cSharp;
+                    mProgrammingLanguage = enumProgrammingLanguage.clCSharp;
                     break;
                 case "{20D4826A-C6FA-45DB-90F4-C717570B9F32}":
-                    mProgrammingLanguage = enumProgrammingLanguage.cSharp;
+                    mProgrammingLanguage = enumProgrammingLanguage.clCSharp;
                     break;
                 case "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}":
-                    mProgrammingLanguage = enumProgrammingLanguage.cPlusPlus;
+                    mProgrammingLanguage = enumProgrammingLanguage.clCpp;
                     break;
                 // For a web site the default C# is only a starting value. It is passed by ref and
                 // may be replaced by the language found among the project items.
                 case "{E24C65DC-7377-472B-9ABA-BC803B73C61A}":
-                    mProgrammingLanguage = enumProgrammingLanguage.cSharp;
+                    mProgrammingLanguage = enumProgrammingLanguage.clCSharp;
                     // https://msdn.microsoft.com/en-us/library/hh445031.aspx
                     ProjectUtil.FindProjectItemWithLanguage(mProj.ProjectItems, ref mProgrammingLanguage);
                     break;
                 default:
-                    mProgrammingLanguage = enumProgrammingLanguage.cSharp;
+                    mProgrammingLanguage = enumProgrammingLanguage.clCSharp;
                     break;
             }
 
@@ -645,13 +653,13 @@ namespace MultiLangDteUtil
                 // the named resources in the base directory.
                 switch (ProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.visualBasic:
+                    case enumProgrammingLanguage.clVisualBasic:
                         {
                             mNamedResxDirectoryRel = "My Project";
                             break;
                         }
 
-                    case enumProgrammingLanguage.cSharp:
+                    case enumProgrammingLanguage.clCSharp:
                         {
                             mNamedResxDirectoryRel = "Properties";
                             break;
@@ -682,12 +690,12 @@ namespace MultiLangDteUtil
 
                 switch (ProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.visualBasic:
+                    case enumProgrammingLanguage.clVisualBasic:
                         {
                             break;
                         }
 
-                    case enumProgrammingLanguage.cSharp:
+                    case enumProgrammingLanguage.clCSharp:
                         {
                             break;
                         }
@@ -713,12 +721,12 @@ namespace MultiLangDteUtil
 
                 switch (ProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.visualBasic:
+                    case enumProgrammingLanguage.clVisualBasic:
                         {
                             break;
                         }
 
-                    case enumProgrammingLanguage.cSharp:
+                    case enumProgrammingLanguage.clCSharp:
                         {
                             break;
                         }
@@ -734,13 +742,13 @@ namespace MultiLangDteUtil
 
                 switch (ProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.visualBasic:
+                    case enumProgrammingLanguage.clVisualBasic:
                         {
                             mNamedResxDirectoryRel = "My Project";
                             break;
                         }
 
-                    case enumProgrammingLanguage.cSharp:
+                    case enumProgrammingLanguage.clCSharp:
                         {
                             mNamedResxDirectoryRel = "Properties";
                             break;
@@ -757,13 +765,13 @@ namespace MultiLangDteUtil
 
                 switch (ProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.visualBasic:
+                    case enumProgrammingLanguage.clVisualBasic:
                     {
                         mNamedResxDirectoryRel = "My Project";
                         break;
                     }
 
-                    case enumProgrammingLanguage.cSharp:
+                    case enumProgrammingLanguage.clCSharp:
                     {
                         mNamedResxDirectoryRel = "Properties";
                         break;

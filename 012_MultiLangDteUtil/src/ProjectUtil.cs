@@ -42,16 +42,16 @@ namespace MultiLangDteUtil
 			switch (DotExtension(Pit).ToLower())
 			{
 				case (".vb" ):
-					Lang = enumProgrammingLanguage.VB;
+					Lang = enumProgrammingLanguage.clVisualBasic;
 					return true;
 				case (".cs" ):
-					Lang = enumProgrammingLanguage.CSharp;
+					Lang = enumProgrammingLanguage.clCSharp;
 					return true;
 				case (".c"):
 				case (".cpp"):
 				case (".h"):
 				case (".hpp"):
-					Lang = enumProgrammingLanguage.CPP;
+					Lang = enumProgrammingLanguage.clCpp;
 					return true;
 				default:
 					return false;
