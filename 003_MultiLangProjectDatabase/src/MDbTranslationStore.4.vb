@@ -98,7 +98,7 @@ Partial Public Class MdbTranslationStore
             Success = Await CommonInitForProjectAsync(Project, CreateNewStore, AdditionalInfo)
 
             ' mStorageMode is only tested after CommonInitForProjectAsync has run.
-            If mStorageMode = enumStorageMode.DbaseAccess Then
+            If mStorageMode = enumStorageMode.AccessDatabase Then
 
                 mAdapterGeneralIDs = New MultiLangProjectDatabase.MdbTranslationStoreTableAdapters.GeneralIdsTableAdapter
                 mAdapterLanguages = New MultiLangProjectDatabase.MdbTranslationStoreTableAdapters.LanguagesTableAdapter
@@ -130,7 +130,7 @@ Partial Public Class MdbTranslationStore
 
             ' In DbaseAccess mode there is no version handling here. Other modes write version 1
             ' for a new store or check the version of an existing one.
-            If mStorageMode = enumStorageMode.DbaseAccess Then
+            If mStorageMode = enumStorageMode.AccessDatabase Then
             ElseIf CreateNewStore Then
                 Await SetIntegerAttributeAsync("XmlDatabaseVersion", 1)
 

@@ -12,7 +12,7 @@ Partial Public Class MdbTranslationStore
 
     Private Async Function RemoveTranslationAsync(Translation As ITranslation) As Task(Of Boolean) Implements ITranslationStore.RemoveTranslationAsync
 
-        Dim TextRow = mGeneralTextsTable.Where(Function(pTextRow) pTextRow.StringID = Translation.StringID AndAlso pTextRow.LanguageID = Translation.LCID).FirstOrDefault
+        Dim TextRow = mGeneralTextsTable.Where(Function(pTextRow) pTextRow.StringID = Translation.ID AndAlso pTextRow.LanguageID = GetLanguage(Translation.IetfTag).LCID).FirstOrDefault
         If TextRow IsNot Nothing Then TextRow.Delete()
 
         Await SaveTextsAsync()
@@ -21,7 +21,7 @@ Partial Public Class MdbTranslationStore
 
     Private Async Function TransferAsync(Destination As ILanguage, Source As ILanguage) As Task(Of Boolean) Implements ITranslationStore.TransferAsync
 
-        If mStorageMode = enumStorageMode.MDB Then
+        If mStorageMode = enumStorageMode.AccessDatabase Then
 
             Dim LOleCommand As String = $"UPDATE GeneralTexts SET LanguageID = {Destination.LCID} WHERE LanguageID = {Source.LCID}"
             Dim LAccessCommand = New OleDbCommand(LOleCommand, mPdbAdoNetConnection)
@@ -33,7 +33,7 @@ Partial Public Class MdbTranslationStore
 
         End If
 
-        IncrementBulkUpdateTS()
+        IncrementBulkUpdate()
 
         Dim LLanguagesRow = mLanguagesTable.FindByLanguageID(Destination.LCID)
         For Each GeneralTextRow As GeneralTextsRow In mGeneralTextsTable.Select($"LanguageID = {Source.LCID}")
@@ -41,7 +41,7 @@ Partial Public Class MdbTranslationStore
             GeneralTextRow.AcceptChanges()
         Next
 
-        Await DecrementBulkUpdateTSAsync()
+        Await DecrementBulkUpdate()
 
         If mStorageMode = enumStorageMode.XML Then
             Await InternalWriteXmlAsync()
@@ -95,7 +95,7 @@ Partial Public Class MdbTranslationStore
 
             LResult = Await CommonInitForProjectAsync(Project, CreateNewStore, AdditionalInfo)
 
-            If mStorageMode = enumStorageMode.MDB Then
+            If mStorageMode = enumStorageMode.AccessDatabase Then
 
                 Dim LGeneralAttributesAdapter As New GeneralAttributesTableAdapter With {
                     .Connection = mPdbAdoNetConnection,
@@ -171,7 +171,7 @@ Partial Public Class MdbTranslationStore
             Return
         End If
 
-        If mStorageMode = enumStorageMode.MDB Then
+        If mStorageMode = enumStorageMode.AccessDatabase Then
 
             Dim LConnection = New OleDbConnection(mConnectionString)
             LConnection.Open()
@@ -197,7 +197,7 @@ Partial Public Class MdbTranslationStore
 
     Private Async Function SavePropertiesAsync() As Task Implements IProjectInfo.SavePropertiesAsync
 
-        If mStorageMode = enumStorageMode.MDB Then
+        If mStorageMode = enumStorageMode.AccessDatabase Then
 
             Try
 

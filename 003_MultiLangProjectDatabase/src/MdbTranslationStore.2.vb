@@ -328,7 +328,7 @@ Partial Public Class MdbTranslationStore
 
 #End Region
 
-  Private Shared Function CompareTranslationByStringID(x As ITranslation, y As ITranslation) As Integer
+  Friend Shared Function CompareTranslationByStringID(x As ITranslation, y As ITranslation) As Integer
     ' A negative result puts x first. For example, IDs 5 and 12 give -7, so 5 sorts before 12.
     Return x.ID - y.ID
   End Function

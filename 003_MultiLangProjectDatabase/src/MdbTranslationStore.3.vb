@@ -24,7 +24,7 @@ Partial Public Class MdbTranslationStore
 
             Dim row As GeneralTextsRow
             For Each row In tabelTmp.Rows
-                row.LanguageText = EscapeUtil.UnEscape(row.LanguageText, enumProgrammingLanguage.VB, False)
+                row.LanguageText = EscapeUtil.UnEscape(row.LanguageText, enumProgrammingLanguage.clVisualBasic, False)
                 ' A row with a null Status is given 0 before it is written back, so every updated
                 ' row carries a status.
                 If row.IsStatusNull Then
@@ -148,7 +148,7 @@ Partial Public Class MdbTranslationStore
     ''' Collects the namespace declarations of one node only; child nodes are not visited.
     ''' Attributes is Nothing for nodes that are not elements, such as a document node.
     ''' </summary>
-    Private Sub ProcessNamespaces(ByVal RootNode As XmlNode, ByVal xn As XmlNamespaceManager)
+    Friend Shared Sub ProcessNamespaces(ByVal RootNode As XmlNode, ByVal xn As XmlNamespaceManager)
         If (Not RootNode.Attributes Is Nothing) Then
             For Each attr As XmlAttribute In RootNode.Attributes
                 If attr.Prefix = "xmlns" Then

@@ -25,7 +25,7 @@ Partial Public Class MdbTranslationStore
         If mBulkUpdateTS_Counter = 0 Then
             mBulkUpdateTS_ClearedFirstTime = True
             Dim n As Integer
-            If mStorageMode = eStorageMode.SingleXmlFile Then
+            If mStorageMode = enumStorageMode.AccessDatabase Then
                 n = mAdapterGeneralIDs.Update(Me)
                 _log.Log("Update GeneralIDs table. {0} records updated.", n)
                 n = mAdapterLanguages.Update(Me)
@@ -44,7 +44,7 @@ Partial Public Class MdbTranslationStore
         If mBulkUpdatePI_Counter = 0 Then
             mBulkUpdatePI_ClearedFirstTime = True
             Dim n As Integer
-            If mStorageMode = eStorageMode.SingleXmlFile Then
+            If mStorageMode = enumStorageMode.AccessDatabase Then
                 Dim AdoNetConnection1 = New OleDbConnection(mConnectionString)
                 AdoNetConnection1.Open()
 
@@ -99,7 +99,7 @@ Partial Public Class MdbTranslationStore
             mAddingRowInternal = True
             Dim newr = GeneralIds.AddGeneralIdsRow(Comment, "")
             newr.SetResourceNameNull()
-            If mStorageMode = eStorageMode.SingleXmlFile Then
+            If mStorageMode = enumStorageMode.AccessDatabase Then
                 mAdapterGeneralIDs.Update(newr)
                 Dim cmd As New OleDbCommand("SELECT @@IDENTITY", mPdbAdoNetConnection)
                 ret = CInt(cmd.ExecuteScalar())
@@ -123,7 +123,7 @@ Partial Public Class MdbTranslationStore
             Exit Function
         End If
 
-        If mStorageMode = eStorageMode.SingleXmlFile Then
+        If mStorageMode = enumStorageMode.AccessDatabase Then
             mAdapterGeneralIDs.Update(GeneralIds)
             Dim sql = "INSERT INTO GeneralIds (StringID) VALUES (?)"
             Dim cmd As New OleDbCommand(sql, mPdbAdoNetConnection)

@@ -45,6 +45,11 @@ Partial Public Class MdbTranslationStore
 
     Private mInitialised As Boolean = False
 
+    Private Enum enumStorageMode
+        AccessDatabase
+        XML
+    End Enum
+
     Private mStorageMode As enumStorageMode = enumStorageMode.AccessDatabase
 
     Private mMdbFileName As String
@@ -590,7 +595,7 @@ Partial Public Class MdbTranslationStore
         Me.mPdbAdoNetConnection = Nothing
     End Sub
 
-    Private Sub ITranslationStore_TryCheckOut(ByVal VisStudioDTE As EnvDTE.DTE) Implements ITranslationStore.TryCheckOut
+    Private Sub TryCheckOut(ByVal VisStudioDTE As EnvDTE.DTE) Implements ITranslationStore.TryCheckOut
         ' The check-out is tried once per instance. The flag is set only after CheckOutFile
         ' returns, so if that call throws, the next call tries again.
         If mCheckOutAttempted = False Then
@@ -603,7 +608,7 @@ Partial Public Class MdbTranslationStore
         End If
     End Sub
 
-    Private Function ITranslationStore_GetLanguage(ByVal IetfTag As String) As ILanguage _
+    Private Function GetLanguage(ByVal IetfTag As String) As ILanguage _
                                                    Implements ITranslationStore.GetLanguage
         ' The tag is placed inside single quotes in a DataTable filter expression, so the match
         ' follows the table's CaseSensitive setting.
@@ -623,7 +628,7 @@ Partial Public Class MdbTranslationStore
         End Select
     End Function
 
-    Private Function ITranslationStore_TranslationsForID(ByVal Id As Integer) As ICollection(Of ITranslation) _
+    Private Function TranslationsForID(ByVal Id As Integer) As ICollection(Of ITranslation) _
                                                          Implements ITranslationStore.TranslationsForID
         ' Select returns an empty array, not Nothing, when no row has this StringID. The
         ' conversion to ICollection(Of ITranslation) is checked only at run time under Option

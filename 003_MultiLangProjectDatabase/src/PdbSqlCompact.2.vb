@@ -358,7 +358,7 @@ Partial Public Class PdbSqlCompact
 
 
     ''' <summary>
-    ''' Builds a value from the counts of Reviewed and New texts only. Each count adds 4 bytes, so 8
+    ''' Builds a value from the counts of imported-localization and online-translation texts only. Each count adds 4 bytes, so 8
     ''' bytes go into SHA-1, and the 20-byte digest becomes a 28-character Base64 string. A change
     ''' to texts in any other status leaves the result unchanged.
     ''' </summary>
@@ -368,8 +368,8 @@ Partial Public Class PdbSqlCompact
         Dim hash As System.Security.Cryptography.SHA1Managed
         Dim stream As List(Of Byte)
 
-        reviewedCount = mAdapterGeneralTexts.GetCountForStatus(Status.Reviewed).Value
-        newCount = mAdapterGeneralTexts.GetCountForStatus(Status.New).Value
+        reviewedCount = mAdapterGeneralTexts.GetCountForStatus(ITranslation.enumTranslationStatus.tsImportedLocalization).Value
+        newCount = mAdapterGeneralTexts.GetCountForStatus(ITranslation.enumTranslationStatus.tsOnlineTranslation).Value
         stream = New List(Of Byte)
         stream.AddRange(BitConverter.GetBytes(reviewedCount))
         stream.AddRange(BitConverter.GetBytes(newCount))

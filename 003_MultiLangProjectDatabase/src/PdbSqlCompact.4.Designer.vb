@@ -3,7 +3,7 @@ Option Explicit On
 
 Partial Public Class PdbSqlCompact
     Inherits Global.System.Data.DataSet
-    Implements MultiLangServices.ITranslationStore, MultiLangServices.IProjectInfo
+    Implements ITranslationStore, IProjectInfo
     
     Partial Public Class GeneralTextsDataTable
         Inherits Global.System.Data.TypedTableBase(Of GeneralTextsRow)

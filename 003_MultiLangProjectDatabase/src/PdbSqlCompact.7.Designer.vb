@@ -1,12 +1,12 @@
 Partial Public Class PdbSqlCompact
   Inherits Global.System.Data.DataSet
-  Implements Global.MultiLangCommon.ITranslationStore, Global.MultiLangCommon.IProjectInfo
+  Implements ITranslationStore, IProjectInfo
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_AddTranslationAsync(ID As Integer, IetfTag As String, Text As String, TranslationStatus As Global.MultiLangCommon.ITranslation.enumTranslationStatus, OldText As Global.MultiLangCommon.Ref(Of String), Status As Global.MultiLangCommon.Ref(Of Global.MultiLangCommon.ITranslationStore.AddTranslationStatus), OldTranslationStatus As Global.MultiLangCommon.Ref(Of Global.MultiLangCommon.ITranslation.enumTranslationStatus)) As Global.System.Threading.Tasks.Task(Of Global.MultiLangCommon.ITranslation) Implements Global.MultiLangCommon.ITranslationStore.AddTranslationAsync
+  Private Async Function Global_MultiLangCommon_ITranslationStore_AddTranslationAsync(ID As Integer, IetfTag As String, Text As String, TranslationStatus As ITranslation.enumTranslationStatus, OldText As Global.MultiLangCommon.Ref(Of String), Status As Global.MultiLangCommon.Ref(Of ITranslationStore.AddTranslationStatus), OldTranslationStatus As Global.MultiLangCommon.Ref(Of ITranslation.enumTranslationStatus)) As Global.System.Threading.Tasks.Task(Of ITranslation) Implements ITranslationStore.AddTranslationAsync
     Dim StringIDRow As GeneralIDsRow = GetGeneralIDsRowByStringID(ID)
-    Dim TargetLanguage As Global.MultiLangCommon.ILanguage = GetLanguage(IetfTag)
+    Dim TargetLanguage As ILanguage = GetLanguage(IetfTag)
     Dim TranslationRow As GeneralTextsRow = Nothing
-    OldTranslationStatus.Value = Global.MultiLangCommon.ITranslation.enumTranslationStatus.tsUnknown
+    OldTranslationStatus.Value = ITranslation.enumTranslationStatus.tsUnknown
 
     If TargetLanguage Is Nothing Then
       _log.Log("Language IetfTag={0} not found in Languages DataTable. Cannot add translation.", New Object() {IetfTag})
@@ -15,24 +15,24 @@ Partial Public Class PdbSqlCompact
     Else
       TranslationRow = CType(TranslationForIDAndLang(ID, IetfTag), GeneralTextsRow)
       If Not TranslationRow Is Nothing Then
-        Dim TT As Global.MultiLangCommon.ITranslation = TranslationRow
+        Dim TT As ITranslation = TranslationRow
         OldText.Value = TT.Text
         OldTranslationStatus.Value = TT.Status
         If OldText.Value = Text Then
           _log.Log("Identical text")
-          Status.Value = Global.MultiLangCommon.ITranslationStore.AddTranslationStatus.IdenticalText
+          Status.Value = ITranslationStore.AddTranslationStatus.IdenticalText
         Else
           _log.Log("Text modified. Old: {0}, New: {1}", OldText, Text)
           TranslationRow.LanguageText = Text
           TranslationRow.Status = TranslationStatus
           mAdapterGeneralTexts.Update(TranslationRow)
-          Status.Value = Global.MultiLangCommon.ITranslationStore.AddTranslationStatus.ModifiedText
+          Status.Value = ITranslationStore.AddTranslationStatus.ModifiedText
         End If
       Else
         _log.Log("Adding new translation")
         mAdapterGeneralTexts.AddTranslation(ID, IetfTag, Text, TranslationStatus)
         TranslationRow = CType(TranslationForIDAndLang(ID, IetfTag), GeneralTextsRow)
-        Status.Value = Global.MultiLangCommon.ITranslationStore.AddTranslationStatus.NewTranslation
+        Status.Value = ITranslationStore.AddTranslationStatus.NewTranslation
         OldText.Value = String.Empty
       End If
     End If
@@ -40,18 +40,18 @@ Partial Public Class PdbSqlCompact
     Return TranslationRow
   End Function
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_SetTranslationStatusAsync(Translation As Global.MultiLangCommon.ITranslation, Status As Global.MultiLangCommon.ITranslation.enumTranslationStatus) As Global.System.Threading.Tasks.Task Implements Global.MultiLangCommon.ITranslationStore.SetTranslationStatusAsync
+  Private Async Function Global_MultiLangCommon_ITranslationStore_SetTranslationStatusAsync(Translation As ITranslation, Status As ITranslation.enumTranslationStatus) As Global.System.Threading.Tasks.Task Implements ITranslationStore.SetTranslationStatusAsync
     mAdapterGeneralTexts.UpdateStatus(Status, Translation.ID, Translation.IetfTag)
     Await SaveHashAttributeAsync()
   End Function
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_DecrementBulkUpdateAsync() As Global.System.Threading.Tasks.Task Implements Global.MultiLangCommon.ITranslationStore.DecrementBulkUpdateAsync
+  Private Async Function Global_MultiLangCommon_ITranslationStore_DecrementBulkUpdateAsync() As Global.System.Threading.Tasks.Task Implements ITranslationStore.DecrementBulkUpdateAsync
     Await Task.CompletedTask
     mBulkUpdateTS_Counter -= 1
     If mBulkUpdateTS_Counter < 0 Then mBulkUpdateTS_Counter = 0
   End Function
 
-  Private Async Function Global_MultiLangCommon_IProjectInfo_DecrementBulkUpdateAsync() As Global.System.Threading.Tasks.Task Implements Global.MultiLangCommon.IProjectInfo.DecrementBulkUpdateAsync
+  Private Async Function Global_MultiLangCommon_IProjectInfo_DecrementBulkUpdateAsync() As Global.System.Threading.Tasks.Task Implements IProjectInfo.DecrementBulkUpdateAsync
     Dim i As Integer
     Await Task.CompletedTask
     mBulkUpdatePI_Counter -= 1
@@ -65,7 +65,7 @@ Partial Public Class PdbSqlCompact
     End If
   End Function
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_NewStringIDAsync(Comment As String) As Global.System.Threading.Tasks.Task(Of Integer) Implements Global.MultiLangCommon.ITranslationStore.NewStringIDAsync
+  Private Async Function Global_MultiLangCommon_ITranslationStore_NewStringIDAsync(Comment As String) As Global.System.Threading.Tasks.Task(Of Integer) Implements ITranslationStore.NewStringIDAsync
     Dim MaxStringID As Integer
     Dim i As Integer?
     Await Task.CompletedTask
@@ -85,11 +85,11 @@ Partial Public Class PdbSqlCompact
     Return MaxStringID
   End Function
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_NewStringIDAsync(StringID As Integer) As Global.System.Threading.Tasks.Task Implements Global.MultiLangCommon.ITranslationStore.NewStringIDAsync
-    Await NewStringIDAsync(StringID, Nothing, Nothing)
+  Private Async Function Global_MultiLangCommon_ITranslationStore_NewStringIDAsync(StringID As Integer) As Global.System.Threading.Tasks.Task Implements ITranslationStore.NewStringIDAsync
+    Await Global_MultiLangCommon_ITranslationStore_NewStringIDAsync(StringID, Nothing, Nothing)
   End Function
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_NewStringIDAsync(StringID As Integer, Comment As String, ResourceName As String) As Global.System.Threading.Tasks.Task Implements Global.MultiLangCommon.ITranslationStore.NewStringIDAsync
+  Private Async Function Global_MultiLangCommon_ITranslationStore_NewStringIDAsync(StringID As Integer, Comment As String, ResourceName As String) As Global.System.Threading.Tasks.Task Implements ITranslationStore.NewStringIDAsync
     Await Task.CompletedTask
     If GetGeneralIDsRowByStringID(StringID) Is Nothing Then
       If String.IsNullOrEmpty(Comment) Then
@@ -108,14 +108,14 @@ Partial Public Class PdbSqlCompact
     End If
   End Function
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_RemoveLanguageAsync(Language As Global.MultiLangCommon.ILanguage) As Global.System.Threading.Tasks.Task(Of Boolean) Implements Global.MultiLangCommon.ITranslationStore.RemoveLanguageAsync
+  Private Async Function Global_MultiLangCommon_ITranslationStore_RemoveLanguageAsync(Language As ILanguage) As Global.System.Threading.Tasks.Task(Of Boolean) Implements ITranslationStore.RemoveLanguageAsync
     Await Task.CompletedTask
     mAdapterGeneralTexts.DeleteForIetfTag(Language.IetfTag)
     mAdapterLanguages.DeleteForIetfTag(Language.IetfTag)
     Return True
   End Function
 
-  Private Async Function Global_MultiLangCommon_ITranslationStore_RemoveStringIDAsync(StringId As Global.MultiLangCommon.IStringID) As Global.System.Threading.Tasks.Task(Of Boolean) Implements Global.MultiLangCommon.ITranslationStore.RemoveStringIDAsync
+  Private Async Function Global_MultiLangCommon_ITranslationStore_RemoveStringIDAsync(StringId As IStringID) As Global.System.Threading.Tasks.Task(Of Boolean) Implements ITranslationStore.RemoveStringIDAsync
     Await Task.CompletedTask
     If Not StringId Is Nothing Then
       mAdapterGeneralTexts.DeleteForStringID(StringId.ID)

@@ -189,7 +189,7 @@ Partial Public Class PdbXml_TranslationStore
                         If tFolder Is Nothing Then
                             ' This runs only when no matching folder was found, so the file is
                             ' never added to a second, new folder.
-                            tFolder = modVisualStudioSdkUtil.CreateSolutionItemsFolder()
+                            tFolder = CType(tDte.Solution, EnvDTE80.Solution2).AddSolutionFolder("Solution Items")
                         End If
                         Me._log.Log("Adding file to solution items: " & Me.mXmlFileName)
                         tFolder.ProjectItems.AddFromFile(Me.mXmlFileName)

@@ -11,7 +11,7 @@ Partial Public Class PdbXml_TranslationStore
 
 #Region "ITranslationStore interface"
 
-    Private Async Function ITranslationStore_DecrementBulkUpdateAsync() As Task Implements ITranslationStore.DecrementBulkUpdateAsync
+    Private Async Function DecrementBulkUpdateAsync() As Task Implements ITranslationStore.DecrementBulkUpdateAsync
         mBulkUpdateTS_Counter -= 1
         ' An extra decrement clamps the counter at zero instead of going negative. The file is
         ' written only when the last batch closes.
@@ -72,7 +72,21 @@ Partial Public Class PdbXml_TranslationStore
     End Function
 
     Private Async Function ITranslationStore_RemoveLanguageAsync(Language As ILanguage) As Task(Of Boolean) Implements ITranslationStore.RemoveLanguageAsync
+        'Delete all rows with translations of the language
+        For Each grow As GeneralTextsRow In mGeneralTextsTable.Select("LanguageID = " & Language.LCID)
+            ' Child text rows are removed before the language. The foreign key has DeleteRule
+            ' None, so deleting a parent that still has children would be rejected.
+            mGeneralTextsTable.Rows.Remove(grow)
+        Next
 
+        Dim row As LanguagesRow = mLanguagesTable.FindByLanguageID(Language.LCID)
+        If row IsNot Nothing Then
+            row.Delete()
+            'WriteXml will be done when BulkUpdate is set to False
+            Await InternalWriteXmlIfNotBulkUpdateAsync()
+        End If
+
+        Return True
     End Function
 
     Private Async Function ITranslationStore_RemoveStringIDAsync(StringId As IStringID) As Task(Of Boolean) Implements ITranslationStore.RemoveStringIDAsync

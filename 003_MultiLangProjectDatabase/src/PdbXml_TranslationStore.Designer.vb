@@ -26,7 +26,7 @@ Partial Public Class PdbXml_TranslationStore
     ''' Writes data to the XML file.
     ''' </summary>
     Private Async Function InternalWriteXmlIfNotBulkUpdateAsync() As Task
-        Await InternalWriteXmlAsync()
+        If mBulkUpdateTS_Counter = 0 Then Await InternalWriteXmlAsync()
     End Function
 
     ''' <summary>
@@ -160,7 +160,7 @@ Partial Public Class PdbXml_TranslationStore
         doc.Load(mXmlFileName)
         Dim nsmgr As New System.Xml.XmlNamespaceManager(doc.NameTable)
         For Each XmlNode As System.Xml.XmlNode In doc.ChildNodes
-            ProcessNamespaces(XmlNode, nsmgr)
+            MdbTranslationStore.ProcessNamespaces(XmlNode, nsmgr)
         Next
         Dim nodes As System.Xml.XmlNodeList = doc.SelectNodes("/def:MdbTranslationStore/def:GeneralIds[def:ContainsEscape='true']/def:StringID", nsmgr)
         For Each node As System.Xml.XmlNode In nodes
@@ -170,7 +170,7 @@ Partial Public Class PdbXml_TranslationStore
                 Dim oldText As New Ref(Of String)(Nothing) ' Don't care about the old text which could be inconsistent
                 Dim addStatus As New Ref(Of ITranslationStore.AddTranslationStatus)
                 Dim newStatus As New Ref(Of ITranslation.enumTranslationStatus)
-                Dim newText As String = EscapeUtil.UnEscape(translation.Text, enumProgrammingLanguage.VBNet, False)
+                Dim newText As String = EscapeUtil.UnEscape(translation.Text, enumProgrammingLanguage.clVisualBasic, False)
                 Await AddTranslationAsync(StringID, translation.IetfTag, newText, translation.Status, oldText, addStatus, newStatus)
             Next
         Next

@@ -544,7 +544,7 @@ Partial Public Class PdbXml_TranslationStore
         If Lang IsNot Nothing Then
             Result.AddRange(TranslationsForLCID(Lang.LCID))
             If Sort = ITranslationStore.SortTranslations.stStringIDAscending Then
-                Result.Sort(AddressOf CompareTranslationByStringID)
+                Result.Sort(AddressOf MdbTranslationStore.CompareTranslationByStringID)
             End If
         End If
         Return Result
