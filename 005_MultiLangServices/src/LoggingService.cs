@@ -120,10 +120,10 @@ namespace MultiLangServices
 		public LoggingService()
 		{
 			string DocumentsFolder = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments);
-			_LogDirectory = Path.Combine(DocumentsFolder, @"MultiLang\Log"); ;
+			_LogDirectory = Path.Combine(DocumentsFolder, "MultiLang", "Log");
 			// Creating a directory that already exists succeeds, so this is safe on every start.
 			Directory.CreateDirectory(_LogDirectory);
-			_LogName = _LogDirectory + "\\MultiLang.log";
+			_LogName = Path.Combine(_LogDirectory, "MultiLang.log");
 			lock (_lock)
 			{
 				_LogFile = null;
@@ -142,7 +142,7 @@ namespace MultiLangServices
 				// _LogFile stays null and every Log call does nothing.
 				while ((_LogFile == null) && (idx < 20))
 				{
-					_LogName = string.Format("{0}\\MultiLang{1}.log", _LogDirectory, idx);
+					_LogName = Path.Combine(_LogDirectory, string.Format("MultiLang{0}.log", idx));
 					idx++;
 					try
 					{

@@ -9,7 +9,7 @@ namespace MultiLangOnline
     { otMicrosoft = 0, otGoogle = 1, otDeepL = 2}
 
     public enum enumTranslatorStatus
-    { mtCheckRequired = 0, mtCheckInProgress = 1, mtNotAvailable = 2, mtAvailable = 3, mtOptionNotSelected = 4 }
+    { tsStatusCheckPending = 0, tsStatusCheckInProgress = 1, tsServiceNotAvailable = 2, tsServiceAvailable = 3, tsOptionNotSelected = 4 }
 
     //------------------------------------------------------------------------
     public class OnlineService
