@@ -7,7 +7,8 @@ namespace MultiLangCommon
     {
         MLString,
         NamedResources,
-        StringLocalizer
+        StringLocalizer,
+        None
     }
 
     public enum enumFormOrControl

@@ -34,12 +34,12 @@ namespace MultiLangUI
             // Remove all wizard steps that we do not need
             if (vm.MLProject.ManagedCode)
                 wiz.Items.Remove(Step2Options);
-            // A Windows Store app skips the source code step and is always given C# source code
-            // support, whatever its programming language.
+            // A Windows Store app skips the source code step and is always given named resources,
+            // whatever its programming language.
             if (vm.MLProject.WindowsStoreApp)
             {
                 wiz.Items.Remove(Step3SourceCode);
-                _mlProject.SourceCodeSupport = enumSourceCodeSupport.CSharp;
+                _mlProject.SourceCodeSupport = enumSourceCodeSupport.NamedResources;
             }
             else
             {
@@ -47,8 +47,8 @@ namespace MultiLangUI
                 {
                     // Preselects the code example tab matching the project's language, so the step
                     // opens on relevant examples.
-                    case enumProgrammingLanguage.VB: tabCodeExamples.SelectedItem = tabVisualBasic; break;
-                    case enumProgrammingLanguage.CS: tabCodeExamples.SelectedItem = tabCSharp; break;
+                    case enumProgrammingLanguage.clVisualBasic: tabCodeExamples.SelectedItem = tabVisualBasic; break;
+                    case enumProgrammingLanguage.clCSharp: tabCodeExamples.SelectedItem = tabCSharp; break;
                     // Only VB and C# projects keep the source code step; any other language drops
                     // it and gets no source code support.
                     default: wiz.Items.Remove(Step3SourceCode); _mlProject.SourceCodeSupport = enumSourceCodeSupport.None; break;
@@ -65,9 +65,4 @@ namespace MultiLangUI
 
         #endregion Private fields and constructor
     }
-
-    /// <summary>
-    /// Checks whether a culture, given by its IETF tag, is available.
-    /// </summary>
-    public delegate bool CultureInGDB(string ietfTag);
 }

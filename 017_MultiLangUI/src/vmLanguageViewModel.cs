@@ -231,7 +231,7 @@ namespace MultiLangUI
         /// </summary>
         private bool ServiceAvailable(ITranslatorService ts)
         {
-            if ((ts.Status == enumTranslatorStatus.AVAIL) && (OriginalLanguages.Any(x => ts.SupportedAsSource(x))) && (_selectedLanguage != null))
+            if ((ts.Status == enumTranslatorStatus.tsServiceAvailable) && (OriginalLanguages.Any(x => ts.SupportedAsSource(x))) && (_selectedLanguage != null))
             {
                 if (ts.SupportedAsTarget(_selectedLanguage))
                     return true;

@@ -82,6 +82,8 @@ namespace MultiLangUI
             }
         }
 
+        public string SelectedSourceLanguageISO => SelectedLanguage?.IetfLanguageTag;
+
         private async void Execute_HelpCommand()
         {
             await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync();

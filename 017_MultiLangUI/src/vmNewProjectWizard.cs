@@ -158,7 +158,7 @@ namespace MultiLangUI
             // Applied after the named-resources choice so the ASP.NET Core setting overrides it
             // for such projects.
             if (mlProject.AspNetCore && SettingsService.GeneralSettings.AspCoreLocalization)
-                SourceCodeSupport = enumSourceCodeSupport.ISpecializedString;
+                SourceCodeSupport = enumSourceCodeSupport.StringLocalizer;
 
             CppCliAsManagedCode = SettingsService.GeneralSettings.CppCliAsManagedCode;
 
@@ -212,12 +212,12 @@ namespace MultiLangUI
         {
             get
             {
-                return (SourceCodeSupport == enumSourceCodeSupport.ISpecializedString);
+                return (SourceCodeSupport == enumSourceCodeSupport.StringLocalizer);
             }
             set
             {
                 if (value)
-                    SourceCodeSupport = enumSourceCodeSupport.ISpecializedString;
+                    SourceCodeSupport = enumSourceCodeSupport.StringLocalizer;
             }
         }
 
@@ -328,8 +328,8 @@ namespace MultiLangUI
                 // forced to MLString.
                 switch (_mlProject.ProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.CSharp:
-                    case enumProgrammingLanguage.VisualBasic:
+                    case enumProgrammingLanguage.clCSharp:
+                    case enumProgrammingLanguage.clVisualBasic:
                         _mlProject.SourceCodeSupport = SourceCodeSupport;
                         break;
                     default:

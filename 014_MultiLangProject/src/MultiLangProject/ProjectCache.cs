@@ -49,6 +49,15 @@ namespace MultiLangProject
         async public Task Initialize_Async()
         {
             await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync();
+            // The field keeps the DTE event object alive; the handlers keep ProjectMap in step
+            // with the solution, which is read once here.
+            _solutionEv = _dte.Events.SolutionEvents;
+            _solutionEv.Opened += SolutionEv_Opened;
+            _solutionEv.AfterClosing += SolutionEv_AfterClosing;
+            _solutionEv.ProjectAdded += SolutionEv_ProjectAdded;
+            _solutionEv.ProjectRemoved += SolutionEv_ProjectRemoved;
+            _solutionEv.ProjectRenamed += SolutionEv_ProjectRenamed;
+            await InitialzeProjectMap_Async();
         }
         #endregion
 

@@ -526,7 +526,7 @@ namespace MultiLangProject
                     return true;
                 }
 
-                if ((mSourceCodeSupport == enumSourceCodeSupport.UseMlString))
+                if ((mSourceCodeSupport == enumSourceCodeSupport.MLString))
                 {
                     return true;
                 }
@@ -562,7 +562,7 @@ namespace MultiLangProject
                     return false;
                 }
 
-                if ((mSourceCodeSupport == enumSourceCodeSupport.UseMlString))
+                if ((mSourceCodeSupport == enumSourceCodeSupport.MLString))
                 {
                     return false;
                 }
@@ -584,8 +584,8 @@ namespace MultiLangProject
 
                 switch (mProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.VB:
-                    case enumProgrammingLanguage.CSharp:
+                    case enumProgrammingLanguage.clVisualBasic:
+                    case enumProgrammingLanguage.clCSharp:
                         {
                             return true;
                         }
@@ -605,7 +605,7 @@ namespace MultiLangProject
                 // Windows Store apps report named resources even when a different value is stored.
                 if (mWindowsStoreApp)
                 {
-                    return enumSourceCodeSupport.UseNamedResources;
+                    return enumSourceCodeSupport.NamedResources;
                 }
 
                 return mSourceCodeSupport;
@@ -618,11 +618,11 @@ namespace MultiLangProject
             {
                 if (mWindowsStoreApp)
                 {
-                    value = enumSourceCodeSupport.UseNamedResources;
+                    value = enumSourceCodeSupport.NamedResources;
                 }
-                else if (((!UseNamedResourcesEnabled) && (value == enumSourceCodeSupport.UseNamedResources)))
+                else if (((!UseNamedResourcesEnabled) && (value == enumSourceCodeSupport.NamedResources)))
                 {
-                    value = enumSourceCodeSupport.UseMlString;
+                    value = enumSourceCodeSupport.MLString;
                 }
 
                 if (this.StoreEnumProperty(ref this.mSourceCodeSupport, value))
@@ -661,18 +661,18 @@ namespace MultiLangProject
         {
             get
             {
-                return (this.mHtmlLocalization == PlainHtmlLocalization.HtmlTextUseAspLiteral);
+                return (this.mHtmlLocalization == PlainHtmlLocalization.UseAspLiteral);
             }
 
             set
             {
                 if (value)
                 {
-                    this.HtmlLocalization = PlainHtmlLocalization.HtmlTextUseAspLiteral;
+                    this.HtmlLocalization = PlainHtmlLocalization.UseAspLiteral;
                 }
                 else
                 {
-                    this.HtmlLocalization = PlainHtmlLocalization.HtmlTextUseGlobalResource;
+                    this.HtmlLocalization = PlainHtmlLocalization.UseGlobalResource;
                 }
             }
         }
@@ -681,18 +681,18 @@ namespace MultiLangProject
         {
             get
             {
-                return (this.mHtmlLocalization == PlainHtmlLocalization.HtmlTextUseGlobalResource);
+                return (this.mHtmlLocalization == PlainHtmlLocalization.UseGlobalResource);
             }
 
             set
             {
                 if (value)
                 {
-                    this.HtmlLocalization = PlainHtmlLocalization.HtmlTextUseGlobalResource;
+                    this.HtmlLocalization = PlainHtmlLocalization.UseGlobalResource;
                 }
                 else
                 {
-                    this.HtmlLocalization = PlainHtmlLocalization.HtmlTextUseAspLiteral;
+                    this.HtmlLocalization = PlainHtmlLocalization.UseAspLiteral;
                 }
             }
         }
@@ -705,14 +705,14 @@ namespace MultiLangProject
         {
             get
             {
-                return ((this.SourceCodeSupport == enumSourceCodeSupport.UseMlString));
+                return ((this.SourceCodeSupport == enumSourceCodeSupport.MLString));
             }
 
             set
             {
                 if (value)
                 {
-                    this.SourceCodeSupport = enumSourceCodeSupport.UseMlString;
+                    this.SourceCodeSupport = enumSourceCodeSupport.MLString;
                 }
             }
         }
@@ -721,14 +721,14 @@ namespace MultiLangProject
         {
             get
             {
-                return ((this.SourceCodeSupport == enumSourceCodeSupport.UseNamedResources));
+                return ((this.SourceCodeSupport == enumSourceCodeSupport.NamedResources));
             }
 
             set
             {
                 if (value)
                 {
-                    this.SourceCodeSupport = enumSourceCodeSupport.UseNamedResources;
+                    this.SourceCodeSupport = enumSourceCodeSupport.NamedResources;
                 }
             }
         }
@@ -737,14 +737,14 @@ namespace MultiLangProject
         {
             get
             {
-                return ((this.SourceCodeSupport == enumSourceCodeSupport.UseLocalizer));
+                return ((this.SourceCodeSupport == enumSourceCodeSupport.StringLocalizer));
             }
 
             set
             {
                 if (value)
                 {
-                    this.SourceCodeSupport = enumSourceCodeSupport.UseLocalizer;
+                    this.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer;
                 }
             }
         }
@@ -880,14 +880,14 @@ namespace MultiLangProject
         {
             get
             {
-                return Convert.ToBoolean(((this.RescanControlsAction) == enumScanRestore.DoNothing));
+                return Convert.ToBoolean(((this.RescanControlsAction) == enumScanRestore.NoAction));
             }
 
             set
             {
                 if (value)
                 {
-                    RescanControlsAction = enumScanRestore.DoNothing;
+                    RescanControlsAction = enumScanRestore.NoAction;
                 }
             }
         }
@@ -928,14 +928,14 @@ namespace MultiLangProject
         {
             get
             {
-                return Convert.ToBoolean(((this.RescanSourceAction) == enumScanRestore.DoNothing));
+                return Convert.ToBoolean(((this.RescanSourceAction) == enumScanRestore.NoAction));
             }
 
             set
             {
                 if (value)
                 {
-                    RescanSourceAction = enumScanRestore.DoNothing;
+                    RescanSourceAction = enumScanRestore.NoAction;
                 }
             }
         }
@@ -1080,7 +1080,7 @@ namespace MultiLangProject
             this.FindDataStore(ref XmlFileName, ref XmlFileFound, ref MdbFileName, ref MdbFileFound, ref SdfFileName, ref SdfFileFound, ref XmlProjectInfoName, ref XmlTranslationStoreName, ref XmlFilePairFound);
             if (XmlFilePairFound)
             {
-                mProjectStorage = enumProjectStorage.XmlPair;
+                mProjectStorage = enumProjectStorage.SolutionLevelXML;
                 this.mProjectInfoFileName = XmlProjectInfoName;
                 this.mTranslationStoreFileName = XmlTranslationStoreName;
                 this.mProjectInfo = new PdbXml_ProjectInfo();
@@ -1104,7 +1104,7 @@ namespace MultiLangProject
             }
             else if (XmlFileFound)
             {
-                mProjectStorage = enumProjectStorage.XmlBase;
+                mProjectStorage = enumProjectStorage.SingleXML;
                 this.mProjectInfoFileName = XmlFileName;
                 this.mTranslationStoreFileName = XmlFileName;
                 // XmlBase is also served by MdbTranslationStore. In all single-file formats one
@@ -1117,7 +1117,7 @@ namespace MultiLangProject
             }
             else if (MdbFileFound)
             {
-                mProjectStorage = enumProjectStorage.AccessDB;
+                mProjectStorage = enumProjectStorage.AccessDatabase;
                 this.mProjectInfoFileName = MdbFileName;
                 this.mTranslationStoreFileName = MdbFileName;
                 this.mProjectInfo = new MdbTranslationStore();
@@ -1127,7 +1127,7 @@ namespace MultiLangProject
             }
             else if (SdfFileFound)
             {
-                this.mProjectStorage = enumProjectStorage.SqlCompactDB;
+                this.mProjectStorage = enumProjectStorage.SqlCompactDatabase;
                 this.mProjectInfoFileName = SdfFileName;
                 this.mTranslationStoreFileName = SdfFileName;
                 this.mProjectInfo = new PdbSqlCompact();
@@ -1143,19 +1143,19 @@ namespace MultiLangProject
                 mProjectStorage = SettingsService.GeneralSettings.DefaultProjectStorage;
                 switch (mProjectStorage)
                 {
-                    case enumProjectStorage.AccessDB:
+                    case enumProjectStorage.AccessDatabase:
                         {
                             MdbFileName = mDataDirectory + @"\" + mProjectName + "_ml.mlb";
                             break;
                         }
 
-                    case enumProjectStorage.XmlBase:
+                    case enumProjectStorage.SingleXML:
                         {
                             MdbFileName = mDataDirectory + @"\" + mProjectName + "_ml.xml";
                             break;
                         }
 
-                    case enumProjectStorage.SqlCompactDB:
+                    case enumProjectStorage.SqlCompactDatabase:
                         {
                             MdbFileName = mDataDirectory + @"\" + mProjectName + "_ml.mlsdf";
                             break;
@@ -1163,7 +1163,7 @@ namespace MultiLangProject
 
                     default:
                         {
-                            mProjectStorage = enumProjectStorage.XmlBase;
+                            mProjectStorage = enumProjectStorage.SingleXML;
                             MdbFileName = mDataDirectory + @"\" + mProjectName + "_ml.xml";
                             break;
                         }
@@ -1175,15 +1175,15 @@ namespace MultiLangProject
                 // SqlCompactDB, so one of these cases always assigns the store.
                 switch (mProjectStorage)
                 {
-                    case enumProjectStorage.AccessDB:
-                    case enumProjectStorage.XmlBase:
+                    case enumProjectStorage.AccessDatabase:
+                    case enumProjectStorage.SingleXML:
                         {
                             this.mProjectInfo = new MdbTranslationStore();
                             this.mTranslationStore = (ITranslationStore)this.mProjectInfo;
                             break;
                         }
 
-                    case enumProjectStorage.SqlCompactDB:
+                    case enumProjectStorage.SqlCompactDatabase:
                         {
                             this.mProjectInfo = new PdbSqlCompact();
                             this.mTranslationStore = (ITranslationStore)this.mProjectInfo;
@@ -1311,7 +1311,7 @@ namespace MultiLangProject
                 await TimeSliceService.ShortWait_Async();
                 if (XmlFilePairFound)
                 {
-                    mProjectStorage = enumProjectStorage.XmlPair;
+                    mProjectStorage = enumProjectStorage.SolutionLevelXML;
                     this.mProjectInfoFileName = XmlProjectInfoName;
                     this.mTranslationStoreFileName = XmlTranslationStoreName;
                     this.mProjectInfo = new PdbXml_ProjectInfo();
@@ -1331,7 +1331,7 @@ namespace MultiLangProject
                 }
                 else if (XmlFileFound)
                 {
-                    mProjectStorage = enumProjectStorage.XmlBase;
+                    mProjectStorage = enumProjectStorage.SingleXML;
                     this.mProjectInfoFileName = XmlFileName;
                     this.mTranslationStoreFileName = XmlFileName;
                     this.mProjectInfo = new MdbTranslationStore();
@@ -1340,7 +1340,7 @@ namespace MultiLangProject
                 }
                 else if (MdbFileFound)
                 {
-                    mProjectStorage = enumProjectStorage.AccessDB;
+                    mProjectStorage = enumProjectStorage.AccessDatabase;
                     this.mProjectInfoFileName = MdbFileName;
                     this.mTranslationStoreFileName = MdbFileName;
                     this.mProjectInfo = new MdbTranslationStore();
@@ -1349,7 +1349,7 @@ namespace MultiLangProject
                 }
                 else if (SdfFileFound)
                 {
-                    this.mProjectStorage = enumProjectStorage.SqlCompactDB;
+                    this.mProjectStorage = enumProjectStorage.SqlCompactDatabase;
                     this.mProjectInfoFileName = SdfFileName;
                     this.mTranslationStoreFileName = SdfFileName;
                     this.mProjectInfo = new PdbSqlCompact();
@@ -1373,7 +1373,7 @@ namespace MultiLangProject
             // The cast holds only for the single-file formats, where the project info object also
             // implements the translation store. XmlPair is excluded because its separate shared
             // store was already assigned in InitInactive_Async; its state is not touched here.
-            if ((this.mProjectInitState == ProjectInitialisationState.InitialisedInactive) && (this.mProjectStorage != enumProjectStorage.XmlPair))
+            if ((this.mProjectInitState == ProjectInitialisationState.InitialisedInactive) && (this.mProjectStorage != enumProjectStorage.SolutionLevelXML))
             {
                 this.mTranslationStore = (ITranslationStore)this.mProjectInfo;
                 await this.mTranslationStore.InitForProjectAsync(this.mProj, false, this.mTranslationStoreFileName);
@@ -1412,11 +1412,11 @@ namespace MultiLangProject
                 // Not Found
                 if (UseNamedResources)
                 {
-                    this.mSourceCodeSupport = enumSourceCodeSupport.UseNamedResources;
+                    this.mSourceCodeSupport = enumSourceCodeSupport.NamedResources;
                 }
                 else
                 {
-                    this.mSourceCodeSupport = enumSourceCodeSupport.UseMlString;
+                    this.mSourceCodeSupport = enumSourceCodeSupport.MLString;
                 }
             }
             else
@@ -1441,7 +1441,7 @@ namespace MultiLangProject
                 this.mUsesJavaScript = false;
             }
 
-            var htmlLocalization = SettingsService.GeneralSettings != null ? SettingsService.GeneralSettings.HtmlLocalization : PlainHtmlLocalization.HtmlTextUseAspLiteral;
+            var htmlLocalization = SettingsService.GeneralSettings != null ? SettingsService.GeneralSettings.HtmlLocalization : PlainHtmlLocalization.UseAspLiteral;
             this.mHtmlLocalization = (PlainHtmlLocalization)this.mProjectInfo.GetIntegerAttribute("HtmlLocalization", (int)htmlLocalization);
             this._columnMode = (enumColumnMode)this.mProjectInfo.GetIntegerAttribute("ColumnMode", 0);
 
@@ -1472,7 +1472,7 @@ namespace MultiLangProject
 
                 // Uses SourceCodeSupport as set just above. Without a stored value, the default is
                 // true only when UseMlString is in effect and MultiLang.resx is in the project.
-                this.mGenerateMultilangResx = this.mProjectInfo.GetBooleanAttribute("GenerateMultilangResx", ((this.SourceCodeSupport == enumSourceCodeSupport.UseMlString) & MultiLangResxFileExists));
+                this.mGenerateMultilangResx = this.mProjectInfo.GetBooleanAttribute("GenerateMultilangResx", ((this.SourceCodeSupport == enumSourceCodeSupport.MLString) & MultiLangResxFileExists));
                 this.mGenerateMfcSatelliteDlls = false;
                 this.mEnableCodeFix = this.mProjectInfo.GetBooleanAttribute("EnableCodeFix", true);
             }
@@ -1515,17 +1515,17 @@ namespace MultiLangProject
         {
             switch (this.mProgrammingLanguage)
             {
-                case enumProgrammingLanguage.VB:
+                case enumProgrammingLanguage.clVisualBasic:
                     {
                         return "MlString.vb";
                     }
 
-                case enumProgrammingLanguage.CSharp:
+                case enumProgrammingLanguage.clCSharp:
                     {
                         return "MlString.cs";
                     }
 
-                case enumProgrammingLanguage.CPlusPlus:
+                case enumProgrammingLanguage.clCpp:
                     {
                         if (this.ManagedCode)
                         {
@@ -1633,13 +1633,13 @@ namespace MultiLangProject
                     {
                         switch (this.mProgrammingLanguage)
                         {
-                            case enumProgrammingLanguage.VB:
+                            case enumProgrammingLanguage.clVisualBasic:
                                 {
                                     await AddFileFromTemplateExAsync("MlString.vb", TemplateFilesObj.Web_VBMlStringTemplate, MlStringModuleAdded, Pit);
                                     break;
                                 }
 
-                            case enumProgrammingLanguage.CSharp:
+                            case enumProgrammingLanguage.clCSharp:
                                 {
                                     await AddFileFromTemplateExAsync("MlString.cs", TemplateFilesObj.Web_CSMlStringTemplate, MlStringModuleAdded, Pit);
                                     break;

@@ -81,11 +81,11 @@ namespace MultiLangProject
                 // Visual Basic uses an apostrophe. Every other language gets "//".
                 switch (MLProject.ProgrammingLanguage)
                 {
-                    case enumProgrammingLanguage.VisualBasic:
+                    case enumProgrammingLanguage.clVisualBasic:
                         return "'";
-                    case enumProgrammingLanguage.CSharp:
+                    case enumProgrammingLanguage.clCSharp:
                         return "//";
-                    case enumProgrammingLanguage.CPP:
+                    case enumProgrammingLanguage.clCpp:
                         return "//";
                     default:
                         return "//";
@@ -159,13 +159,13 @@ namespace MultiLangProject
         {
             get
             {
-                return NewProjectStorage == enumProjectStorage.SolutionLevel;
+                return NewProjectStorage == enumProjectStorage.SolutionLevelXML;
             }
 
             set
             {
                 if (value)
-                    NewProjectStorage = enumProjectStorage.SolutionLevel;
+                    NewProjectStorage = enumProjectStorage.SolutionLevelXML;
             }
         }
 
