@@ -88,7 +88,10 @@ namespace Microsoft.VisualStudio.StandIn
 
         public void Activate()
         {
-            ((DocumentsImpl)_dte.Documents).Active = this;
+            var before = _dte.DocumentList.Active;
+            _dte.DocumentList.Active = this;
+            if (before != this)
+                _dte.EventsImpl.OnWindowActivated(_window, before?.ActiveWindow);
         }
 
         public vsSaveStatus Save(string FileName = "")
@@ -104,6 +107,7 @@ namespace Microsoft.VisualStudio.StandIn
                 return;
             if (Save != vsSaveChanges.vsSaveChangesNo && !Buffer.Saved)
                 Buffer.Save();
+            _dte.EventsImpl.OnWindowClosing(_window);
             IsClosed = true;
             _dte.DocumentList.Closed(this);
             _dte.ForgetBuffer(Buffer);

@@ -8,7 +8,6 @@ namespace Microsoft.VisualStudio.StandIn
         public string FileName { get => throw new NotImplementedException(); }
         public string Version { get => throw new NotImplementedException(); }
         public object CommandBars { get => throw new NotImplementedException(); }
-        public EnvDTE.Events Events { get => throw new NotImplementedException(); }
         public EnvDTE.AddIns AddIns { get => throw new NotImplementedException(); }
         public EnvDTE.Window MainWindow { get => throw new NotImplementedException(); }
         public EnvDTE.vsDisplay DisplayMode { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
@@ -67,5 +66,29 @@ namespace Microsoft.VisualStudio.StandIn
         public void Clean(bool WaitForCleanToFinish) => throw new NotImplementedException();
         public void Run() => throw new NotImplementedException();
         public void BuildProject(string SolutionConfiguration, string ProjectUniqueName, bool WaitForBuildToFinish) => throw new NotImplementedException();
+    }
+}
+
+namespace Microsoft.VisualStudio.StandIn
+{
+    internal sealed partial class EventsImpl
+    {
+        object EnvDTE80.Events2.get_CommandBarEvents(object CommandBarControl) => get_CommandBarEvents(CommandBarControl);
+        public EnvDTE.SelectionEvents SelectionEvents { get => throw new NotImplementedException(); }
+        public EnvDTE.OutputWindowEvents get_OutputWindowEvents(string Pane = "") => throw new NotImplementedException();
+        public EnvDTE.FindEvents FindEvents { get => throw new NotImplementedException(); }
+        public EnvDTE.TaskListEvents get_TaskListEvents(string Filter = "") => throw new NotImplementedException();
+        public EnvDTE.DTEEvents DTEEvents { get => throw new NotImplementedException(); }
+        public EnvDTE.DocumentEvents get_DocumentEvents(EnvDTE.Document Document = null) => throw new NotImplementedException();
+        public EnvDTE.ProjectItemsEvents SolutionItemsEvents { get => throw new NotImplementedException(); }
+        public EnvDTE.ProjectItemsEvents MiscFilesEvents { get => throw new NotImplementedException(); }
+        public EnvDTE.TextEditorEvents get_TextEditorEvents(EnvDTE.TextDocument TextDocumentFilter = null) => throw new NotImplementedException();
+        public object GetObject(string Name) => throw new NotImplementedException();
+        public EnvDTE.ProjectsEvents ProjectsEvents { get => throw new NotImplementedException(); }
+        public EnvDTE80.PublishEvents PublishEvents { get => throw new NotImplementedException(); }
+        public EnvDTE80.DebuggerProcessEvents DebuggerProcessEvents { get => throw new NotImplementedException(); }
+        public EnvDTE80.DebuggerExpressionEvaluationEvents DebuggerExpressionEvaluationEvents { get => throw new NotImplementedException(); }
+        public EnvDTE80.TextDocumentKeyPressEvents get_TextDocumentKeyPressEvents(EnvDTE.TextDocument TextDocument = null) => throw new NotImplementedException();
+        public EnvDTE80.WindowVisibilityEvents get_WindowVisibilityEvents(EnvDTE.Window WindowFilter = null) => throw new NotImplementedException();
     }
 }

@@ -44,6 +44,14 @@ namespace Microsoft.VisualStudio.StandIn
             var m = Regex.Match(CommandName.Trim(), @"^(\S+)\s*(.*)$");
             var command = m.Groups[1].Value;
             var args = (m.Groups[2].Value + " " + (CommandArgs ?? "")).Trim().Trim('"');
+            if (CommandIds.TryGetValue(command, out var id))
+                _events.RunCommand(StandardCommandSet97, id, () => Execute(command, args));
+            else
+                Execute(command, args);
+        }
+
+        private void Execute(string command, string args)
+        {
             switch (command)
             {
                 case "File.OpenFile":

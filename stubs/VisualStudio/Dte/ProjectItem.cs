@@ -46,7 +46,7 @@ namespace Microsoft.VisualStudio.StandIn
             }
             var dependentUpon = _parent != null && !_parent.IsFolder ? Path.GetFileName(_parent.FullPath) : null;
             var entry = _project.File.AddFile(FileName, dependentUpon);
-            return _project.AllItems().First(i => i.Entry == entry);
+            return Added(_project.AllItems().First(i => i.Entry == entry));
         }
 
         /// <summary>Copies the template file here under the given name and adds it.</summary>
@@ -62,7 +62,13 @@ namespace Microsoft.VisualStudio.StandIn
         {
             var dir = _parent == null ? _project.File.Directory : _parent.FullPath;
             var entry = _project.File.AddFolder(Path.Combine(dir, Name));
-            return _project.AllItems().First(i => i.Entry == entry);
+            return Added(_project.AllItems().First(i => i.Entry == entry));
+        }
+
+        private ProjectItem Added(ProjectItemImpl item)
+        {
+            ((Dte)_project.DTE).EventsImpl.ProjectItems.OnItemAdded(item);
+            return item;
         }
     }
 
@@ -135,6 +141,7 @@ namespace Microsoft.VisualStudio.StandIn
                 child.Remove();
             if (Entry != null)
                 _project.File.RemoveItem(Entry);
+            _dte.EventsImpl.ProjectItems.OnItemRemoved(this);
         }
 
         public void Delete()

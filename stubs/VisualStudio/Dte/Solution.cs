@@ -94,6 +94,7 @@ namespace Microsoft.VisualStudio.StandIn
             var at = text.IndexOf("Global", StringComparison.Ordinal);
             File.WriteAllText(FullName, at < 0 ? text + line : text.Insert(at, line));
             _dte.ProjectsChanged();
+            _dte.SolutionEvents.OnProjectAdded(project);
             return project;
         }
 
@@ -144,6 +145,7 @@ namespace Microsoft.VisualStudio.StandIn
             lines = Regex.Replace(lines, @"[^\n]*" + Regex.Escape(p.Guid) + @"[^\n]*\n", "", RegexOptions.IgnoreCase);
             File.WriteAllText(FullName, lines);
             _dte.ProjectsChanged();
+            _dte.SolutionEvents.OnProjectRemoved(p);
         }
 
         internal string MakeRelative(string full)

@@ -24,6 +24,7 @@ namespace Microsoft.VisualStudio.LanguageServices
         /// <summary>Replaces the current solution (the host builds it from the solution on disk).</summary>
         internal void Load(SolutionInfo solution)
         {
+            ClearSolution();
             OnSolutionAdded(solution);
         }
 
