@@ -44,7 +44,7 @@ Friend Class frmError
             mInfo = mInfo + String.Format(ml_string(869, "File: {0}"), BifExc.FileName)
         End If
 
-        lblVersion.Text = VersionString
+        lblVersion.Text = GlobalService.VersionString
         lblInfo.Text = mInfo
         lblDescription.Text = Exc.Message
         txtStackTrace.Text = Exc.StackTrace
@@ -72,7 +72,7 @@ Friend Class frmError
         ' File version parts 14, 0, 25420, 1 give "14.0.25420.1".
         Dim VsVers As String = String.Format("{0}.{1}.{2}.{3}", vfi.FileMajorPart, vfi.FileMinorPart, vfi.FileBuildPart, vfi.FilePrivatePart)
         sb.Append("Date:  " & Now & vbCrLf)
-        sb.Append("Vers:  " & VersionString & vbCrLf)
+        sb.Append("Vers:  " & GlobalService.VersionString & vbCrLf)
         sb.Append("Win:   " & Environment.OSVersion.VersionString & vbCrLf)
         sb.Append("VS:    " & VsVers & vbCrLf)
         sb.Append("Excep: " & mExc.GetType.ToString & vbCrLf)
@@ -146,7 +146,7 @@ Friend Class frmError
             Dim sText As String = ReportString()
             Dim sSubject As String = ml_string(868, "Error in Multi-Language for Visual Studio")
             Dim m As New MAPI
-            m.AddAttachment(LogName)
+            m.AddAttachment(LoggingService.GetService().LogName)
             m.AddRecipientTo("errors@vendor.example")
             m.SendMailPopup(sSubject, sText)
         Catch exc As Exception

@@ -4,6 +4,7 @@ Public Interface IProjectInfo
   ''' returns a Task, so await it.
   ''' </summary>
   ReadOnly Property BulkUpdate As Boolean
+  ReadOnly Property IsReadOnly As Boolean
   Sub IncrementBulkUpdate()
   Function DecrementBulkUpdateAsync() As Task
   Sub ZeroBulkUpdate()
@@ -40,6 +41,7 @@ Public Interface IProjectInfo
   Function PropertiesForStringID(StringID As Integer) As ICollection(Of IControlProperty)
   Function Components() As ICollection(Of String)
   Function IsIgnoredModule(ModuleName As String) As Boolean
+  Function IgnoredModuleNames() As ICollection(Of String)
   Function IgnoreModuleAsync(ModuleName As String, Ignore As Boolean) As Task
 
   Function SavePropertyAsync(pirogue As IControlProperty) As Task

@@ -18,6 +18,7 @@ Public Interface ITranslationStore
   ReadOnly Property ProjectTranslations As ICollection(Of ITranslation)
   ReadOnly Property AllLanguages As IEnumerable
   ReadOnly Property BulkUpdate As Boolean
+  ReadOnly Property IsReadOnly As Boolean
   Sub IncrementBulkUpdate()
   Function DecrementBulkUpdateAsync() As Task
   Sub ZeroBulkUpdate()

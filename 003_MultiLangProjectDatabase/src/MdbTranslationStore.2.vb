@@ -200,7 +200,7 @@ Partial Public Class MdbTranslationStore
 
 #End Region
 
-  Private ReadOnly Property IsReadOnly As Boolean
+  Private ReadOnly Property IsReadOnly As Boolean Implements ITranslationStore.IsReadOnly, IProjectInfo.IsReadOnly
     Get
       Return mPdbReadOnly
     End Get
@@ -434,6 +434,10 @@ Partial Public Class MdbTranslationStore
     GetStringAttribute = lAttr.TextValue
     _log.Log("Attribute {0} = {1}", New Object() {Name, GetStringAttribute})
 
+  End Function
+
+  Private Function IgnoredModuleNames() As ICollection(Of String) Implements IProjectInfo.IgnoredModuleNames
+    Return Me.IgnoredModules.Select(Function(r) r.ModuleName).ToList()
   End Function
 
   Function IsIgnoredModule(ModuleName As String) As Boolean Implements IProjectInfo.IsIgnoredModule

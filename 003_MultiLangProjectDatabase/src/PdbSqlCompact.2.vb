@@ -263,7 +263,7 @@ Partial Public Class PdbSqlCompact
     End Function
 
 
-    Public Function IgnoredModuleNames() As ICollection(Of String)
+    Public Function IgnoredModuleNames() As ICollection(Of String) Implements IProjectInfo.IgnoredModuleNames
         Dim result As HashSet(Of String)
 
         result = New HashSet(Of String)

@@ -69,7 +69,7 @@ Partial Public Class PdbSqlCompact
     ''' <summary>
     ''' False until TryCheckOut has run, whatever the file's real attribute.
     ''' </summary>
-    Private ReadOnly Property IsReadOnly() As Boolean
+    Private ReadOnly Property IsReadOnly() As Boolean Implements ITranslationStore.IsReadOnly, IProjectInfo.IsReadOnly
         Get
             IsReadOnly = mPdbReadOnly
         End Get

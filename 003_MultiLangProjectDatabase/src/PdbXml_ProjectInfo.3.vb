@@ -196,6 +196,16 @@ Partial Public Class PdbXml_ProjectInfo
         Return result
     End Function
 
+    Private Function IgnoredModuleNames() As ICollection(Of String) Implements IProjectInfo.IgnoredModuleNames
+        Return Me.IgnoredModules.Select(Function(r) r.ModuleName).ToList()
+    End Function
+
+    Private ReadOnly Property IsReadOnly As Boolean Implements IProjectInfo.IsReadOnly
+        Get
+            Return mPdbReadOnly
+        End Get
+    End Property
+
     Private Function IsIgnoredModule(ModuleName As String) As Boolean Implements IProjectInfo.IsIgnoredModule
         Return Me.IgnoredModules.FindByModuleName(ModuleName) IsNot Nothing
     End Function

@@ -475,6 +475,12 @@ Partial Public Class PdbXml_TranslationStore
 #End Region
 
 #Region "Open & Checkout & SaveAs"
+    Private ReadOnly Property IsReadOnly As Boolean Implements ITranslationStore.IsReadOnly
+        Get
+            Return mPdbReadOnly
+        End Get
+    End Property
+
     ''' <summary>
     ''' The checkout is tried at most once per store instance. The flag is set even if the checkout
     ''' did not succeed, so later calls never retry.

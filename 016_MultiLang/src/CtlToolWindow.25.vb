@@ -78,7 +78,7 @@ Partial Public Class ctlToolWindow
                                                                         MessageBoxDefaultButton.Button1)
 
                 ' Anything other than OK empties the list, so no project is changed.
-                If dlgres <> Windows.Forms.DialogResult.OK Then ProjectsToBeChanged.Clear()
+                If dlgres <> System.Windows.Forms.DialogResult.OK Then ProjectsToBeChanged.Clear()
 
             End If
 

@@ -30,7 +30,7 @@ Partial Public Class ctlToolWindow
         ' and shown after the Try block ends. The other commands follow the same pattern.
         Dim exError As Exception = Nothing
         Try
-            Await DoubleScanAllProjectsAsync(enumScanRestore.None, enumScanRestore.None, True, False)
+            Await DoubleScanAllProjectsAsync(enumScanRestore.NoAction, enumScanRestore.NoAction, True, False)
         Catch ex As Exception
             exError = ex
         End Try
@@ -52,7 +52,7 @@ Partial Public Class ctlToolWindow
 
                 ' Runs on a thread-pool thread so the tool window's UI thread stays responsive
                 ' during the scan.
-                Await Task.Run(AddressOf RescanDoubleDirectiveComponentsByFolder)
+                Await Task.Run(Function() DoubleScanAsync(Me.MenuCommandProject, enumScanRestore.NoAction, enumScanRestore.NoAction, True, False))
 
                 Await Me.MenuCommandProject.TranslationStore.DecrementBulkUpdateAsync()
 
@@ -69,12 +69,11 @@ Partial Public Class ctlToolWindow
     Private Async Function Execute_Command_rescan_controls_current_project() As Task
         Dim exError As Exception = Nothing
         Try
-            ' Non-web projects are rescanned folder by folder. Web projects use the plain
-            ' component rescan.
+            ' Non-web projects rescan their controls, web projects their ASP/HTML pages.
             If Not Me.MenuCommandProject.WebProject Then
-                Await Task.Run(AddressOf RescanDoubleDirectiveComponentsByFolder)
+                Await Task.Run(Function() ControlsScanOnlyAsync(Me.MenuCommandProject))
             Else
-                Await Task.Run(AddressOf RescanDoubleDirectiveComponents)
+                Await Task.Run(Function() HtmlScanOnlyAsync(Me.MenuCommandProject))
             End If
         Catch ex As Exception
             exError = ex
@@ -87,7 +86,7 @@ Partial Public Class ctlToolWindow
     Private Async Function Execute_Command_rescan_source_current_project() As Task
         Dim exError As Exception = Nothing
         Try
-            Await Task.Run(AddressOf RescanSources)
+            Await Task.Run(Function() SourceScanOnlyAsync(Me.MenuCommandProject))
         Catch ex As Exception
             exError = ex
         End Try
@@ -99,7 +98,7 @@ Partial Public Class ctlToolWindow
     Private Async Function Execute_Command_rescan_resources_current_project() As Task
         Dim exError As Exception = Nothing
         Try
-            Await Task.Run(AddressOf RescanResources)
+            Await Task.Run(Function() AdditionalResourcesScanOnlyAsync(Me.MenuCommandProject))
         Catch ex As Exception
             exError = ex
         End Try

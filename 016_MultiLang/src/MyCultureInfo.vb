@@ -237,7 +237,7 @@ Public Class MyCultureInfo
     End Property
 
     ' fallback: e.g. 'fr' for 'fr-BE', 'fr' for 'fr-FR'
-    Friend ReadOnly Property FallbackIetfTagInProject(ByVal MLProject As MultiLangProject.ProjectInfoEx) As String
+    Default Friend ReadOnly Property FallbackIetfTagInProject(ByVal MLProject As MultiLangProject.ProjectInfoEx) As String
         Get
             If (mCultureInfo.IsNeutralCulture OrElse (mCultureInfo.Parent Is CultureInfo.InvariantCulture)) Then Return ("")
             Dim FallBack As String = mCultureInfo.Parent.Name
@@ -437,7 +437,7 @@ Public Class MyCultureInfo
         If (StoredFontSize Is Nothing) Then If (NeutralLangId <> &H1000) Then StoredFontSize = RegCurUsr.GetValue(NeutralLangIdAsStr & "size")
         ' Used when no size is stored or the stored size is not numeric.
         Dim FontSize As Integer = 8
-        If (IsNumeric(StoredFontSize)) Then
+        If (Information.IsNumeric(StoredFontSize)) Then
             ' A numeric value can still fail to convert, e.g. one too large for Integer. The
             ' size then stays 8.
             Try

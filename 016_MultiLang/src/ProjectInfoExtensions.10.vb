@@ -18,6 +18,7 @@ Partial Public Module ProjectInfoExtensions
     ''' declarations are replaced. Missing ones are inserted at the end of a known module, class
     ''' or namespace.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Async Function GenSupportedCulturesListInMlStringModuleAsync(p As ProjectInfoEx) As Task
 
         ' The code model and edit points are COM objects of the environment, which must be
@@ -26,13 +27,13 @@ Partial Public Module ProjectInfoExtensions
 
         Dim mlHideCommentString As String = String.Empty
         Select Case p.ProgrammingLanguage
-            Case enumProgrammingLanguage.VB
+            Case enumProgrammingLanguage.clVisualBasic
                 ' The hide comment is appended only to newly inserted lines. Replacements keep
                 ' whatever follows the element on its line. C++ files use the // form.
                 mlHideCommentString = " '" & p.MlHideCommentString
-            Case enumProgrammingLanguage.CSharp
+            Case enumProgrammingLanguage.clCSharp
                 mlHideCommentString = " //" & p.MlHideCommentString
-            Case enumProgrammingLanguage.VBCLR
+            Case enumProgrammingLanguage.clVisualBasic
                 mlHideCommentString = " //" & p.MlHideCommentString
         End Select
 
@@ -50,7 +51,7 @@ Partial Public Module ProjectInfoExtensions
         If rsln IsNot Nothing Then
             ' Documents are matched by file path. With no Roslyn project or no matching
             ' document, the code model branch below is used instead.
-            rdoc = rsln.Documents.FirstOrDefault(Function(d) FilePath(d) = FilePath(pit))
+            rdoc = rsln.Documents.FirstOrDefault(Function(d) d.FilePath = pit.FileNames(0))
         End If
 
         If rdoc IsNot Nothing Then
@@ -108,7 +109,7 @@ Partial Public Module ProjectInfoExtensions
                         ' ml. For C#, class ml. For C++, class ml when managed, otherwise
                         ' namespace MultiLang.
                         Select Case p.ProgrammingLanguage
-                            Case enumProgrammingLanguage.VB
+                            Case enumProgrammingLanguage.clVisualBasic
                                 cePos = RecursiveFindCodeElement("MLString",
                                                             vsCMElement.vsCMElementModule, pit.FileCodeModel.CodeElements, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
                                 If cePos Is Nothing Then
@@ -117,10 +118,10 @@ Partial Public Module ProjectInfoExtensions
                                                                      enumScanClasses.Yes, False, 0)
                                 End If
 
-                            Case enumProgrammingLanguage.CSharp
+                            Case enumProgrammingLanguage.clCSharp
                                 cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                  enumScanClasses.Yes, False, 0)
-                            Case enumProgrammingLanguage.VBCLR
+                            Case enumProgrammingLanguage.clVisualBasic
                                 If p.ManagedCode Then
                                     cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                      enumScanClasses.Yes, False, 0)
@@ -167,11 +168,11 @@ Partial Public Module ProjectInfoExtensions
 
                             Dim snippet As String
                             Select Case p.ProgrammingLanguage
-                                Case enumProgrammingLanguage.VB
+                                Case enumProgrammingLanguage.clVisualBasic
                                     snippet = String.Format("Private RootNamespace As String = ""{0}""", rootNameSpace)
-                                Case enumProgrammingLanguage.CSharp
+                                Case enumProgrammingLanguage.clCSharp
                                     snippet = String.Format("private static string RootNamespace = ""{0}"" ;", rootNameSpace)
-                                Case enumProgrammingLanguage.VBCLR
+                                Case enumProgrammingLanguage.clVisualBasic
                                     If p.ManagedCode Then
                                         snippet = String.Format("private: static String^ RootNamespace = ""{0}"" ;", rootNameSpace)
                                     Else
@@ -195,7 +196,7 @@ Partial Public Module ProjectInfoExtensions
                             Else
 
                                 Select Case p.ProgrammingLanguage
-                                    Case enumProgrammingLanguage.VB
+                                    Case enumProgrammingLanguage.clVisualBasic
                                         cePos = RecursiveFindCodeElement("MLString",
                                                                          vsCMElement.vsCMElementModule, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                          enumScanClasses.Yes, False, 0)
@@ -205,11 +206,11 @@ Partial Public Module ProjectInfoExtensions
                                                                              enumScanClasses.Yes, False, 0)
                                         End If
 
-                                    Case enumProgrammingLanguage.CSharp
+                                    Case enumProgrammingLanguage.clCSharp
                                         cePos = RecursiveFindCodeElement("ml",
                                                                      vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                      enumScanClasses.Yes, False, 0)
-                                    Case enumProgrammingLanguage.VBCLR
+                                    Case enumProgrammingLanguage.clVisualBasic
                                         If p.ManagedCode Then
                                             cePos = RecursiveFindCodeElement("ml",
                                                                      vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
@@ -261,7 +262,7 @@ Partial Public Module ProjectInfoExtensions
                         Else
 
                             Select Case p.ProgrammingLanguage
-                                Case enumProgrammingLanguage.VB
+                                Case enumProgrammingLanguage.clVisualBasic
                                     cePos = RecursiveFindCodeElement("MLString",
                                                                  vsCMElement.vsCMElementModule, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                  enumScanClasses.Yes, False, 0)
@@ -272,9 +273,9 @@ Partial Public Module ProjectInfoExtensions
                                                                    enumScanClasses.Yes, False, 0)
                                     End If
 
-                                Case enumProgrammingLanguage.CSharp
+                                Case enumProgrammingLanguage.clCSharp
                                     cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
-                                Case enumProgrammingLanguage.VBCLR
+                                Case enumProgrammingLanguage.clVisualBasic
                                     If p.ManagedCode Then
                                         cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
                                     Else

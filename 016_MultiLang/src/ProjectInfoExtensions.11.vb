@@ -37,9 +37,9 @@ Partial Public Module ProjectInfoExtensions
         ' types return without touching any file.
         If p.WPFProjectNotWinStore Then
             Select Case p.ProgrammingLanguage
-                Case enumProgrammingLanguage.VB
+                Case enumProgrammingLanguage.clVisualBasic
                     TemplateFile = Tf.VBLangExtensionTemplate
-                Case enumProgrammingLanguage.CSharp
+                Case enumProgrammingLanguage.clCSharp
                     TemplateFile = Tf.CSLangExtensionTemplate
             End Select
             Dim Fn As String = IO.Path.GetFileName(TemplateFile)

@@ -26,18 +26,18 @@ Partial Public Module ProjectInfoExtensions
             Dim sTemplate As String = ""
             Dim tf As New TemplateFiles()
             Select Case p.ProgrammingLanguage
-                Case enumProgrammingLanguage.VB
+                Case enumProgrammingLanguage.clVisualBasic
                     sTemplate = tf.VBLangExtensionTemplate
-                Case enumProgrammingLanguage.CS
+                Case enumProgrammingLanguage.clCSharp
                     sTemplate = tf.CSLangExtensionTemplate
             End Select
 
             If sTemplate.HasContent() Then
                 Dim roslyn As New RoslynUtil()
                 Dim sLanguage As String = String.Empty
-                If p.ProgrammingLanguage = enumProgrammingLanguage.VB Then
+                If p.ProgrammingLanguage = enumProgrammingLanguage.clVisualBasic Then
                     sLanguage = "Visual Basic"
-                ElseIf p.ProgrammingLanguage = enumProgrammingLanguage.CS Then
+                ElseIf p.ProgrammingLanguage = enumProgrammingLanguage.clCSharp Then
                     sLanguage = "C#"
                 End If
 

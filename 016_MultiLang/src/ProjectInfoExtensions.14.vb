@@ -15,6 +15,7 @@ Imports VSLangProj
 
 Partial Public Module ProjectInfoExtensions
 
+    <System.Runtime.CompilerServices.Extension>
     Public Async Function CommonStuffNamedResourcesAsync(p As ProjectInfoEx, StringID As Integer, Text As String, ResourceName As String, CanBeRenamed As Boolean) As Task
         Dim foc = Await GetFocForNamedResourcesAsync(p)
         Dim mfc = foc.MainFile
@@ -48,10 +49,11 @@ Partial Public Module ProjectInfoExtensions
         oNode.IsHidden = False
         oNode.FullName = ResourceName
         ' Renamable resources get the formatted node type, others the plain one.
-        oNode.NodeType = If(CanBeRenamed, enumNodeType.ntNamedResourceFmt, enumNodeType.ntNamedResourceNoFmt)
+        oNode.NodeType = If(CanBeRenamed, enumNodeType.ntNamedResourceRequired, enumNodeType.ntFixedResourceRequired)
         oNode.InvalidateRow()
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Async Function SimilarStuffLocalizerResourcesAsync(p As ProjectInfoEx, StringID As Integer, ClassName As String, Text As String) As Task
         ' For localizer resources the text itself serves as both the resource name and its value.
         Await AddPropertyWithExistingStringIdAsync(p, ClassName, Text, Text, StringID)
@@ -103,6 +105,7 @@ Partial Public Module ProjectInfoExtensions
         oNode.InvalidateRow()
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Async Function RemoveLocalizerResoourceIfNotUsedAsync(p As ProjectInfoEx, ClassName As String, ResourceName As String) As Task
         Dim oLst As New List(Of clsLanguageGridRow)
         GetNodesForLocalizerResource(RootNodeSource(p).Nodes, oLst, ClassName, ResourceName)

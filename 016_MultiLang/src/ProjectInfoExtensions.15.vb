@@ -33,7 +33,7 @@ Partial Public Module ProjectInfoExtensions
                         Await p.AddFileFromTemplateAsync("MlString.h", Templates.CPPMlStringTemplate_h, bOK)
                         Await IncludeMlHeaderFile(p, "MlString.h")
                     End If
-                ElseIf p.UnmanagedStringClass = UnmanagedCodeStringType.ATL Then
+                ElseIf p.UnmanagedStringClass = UnmanagedCodeStringType.atl_CString Then
                     If Await p.AddFileFromTemplateAsync("MlString.cpp", Templates.Unmanaged_atl_MlString_cpp, bOK) = DialogResult.OK Then
                         Await p.AddFileFromTemplateAsync("MlString.h", Templates.Unmanaged_atl_MlString_h, bOK)
                         Await IncludeMlHeaderFile(p, "MlString.h")
@@ -92,7 +92,7 @@ Partial Public Module ProjectInfoExtensions
     Public Async Function CleanUpIgnoredModulesAsync(p As ProjectInfoEx) As Task
         ' Without ProjectInfo there is no ignored-module list to clean.
         If p.ProjectInfo IsNot Nothing Then
-            Dim IgnoredModules As ICollection(Of String) = p.ProjectInfo.IgnoredModules
+            Dim IgnoredModules As ICollection(Of String) = p.ProjectInfo.IgnoredModuleNames()
             Dim ModulesToIgnore As List(Of String) = New List(Of String)
             For Each f As clsFormOrControl In FormsAndControls(p)
                 ModulesToIgnore.Add(f.InternalName)

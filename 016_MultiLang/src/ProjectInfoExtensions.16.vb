@@ -37,6 +37,7 @@ Partial Public Module ProjectInfoExtensions
         Return Result
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Private Async Function ImportMissingMultiLangResourcesAsync(p As ProjectInfoEx) As Task
         Const MultiLangResxName As String = "MultiLang.resx"
         Dim ResX As String = p.MultiLangResxDirectory & "\" & MultiLangResxName
@@ -75,7 +76,7 @@ Partial Public Module ProjectInfoExtensions
                                         If Not String.IsNullOrEmpty(Value) Then
                                             Log("Importing StringID {0} to project database", StringID)
                                             Await p.TranslationStore.NewStringIDAsync(StringID, ResDataNode.Comment, ResID)
-                                            Await p.TranslationStore.AddTranslationAsync(StringID, p.OriginalIetfTag, Value, ITranslation.enumTranslationStatus._3_NoCleanupNeeded, OldText, AddStatus, OldStatus)
+                                            Await p.TranslationStore.AddTranslationAsync(StringID, p.OriginalIetfTag, Value, ITranslation.enumTranslationStatus.tsOriginalText, OldText, AddStatus, OldStatus)
                                         End If
                                     End If
                                 End If
@@ -115,7 +116,7 @@ Partial Public Module ProjectInfoExtensions
                                                 Await p.TranslationStore.NewStringIDAsync(StringID, ResDataNode.Comment, ResID)
                                             End If
                                             Log("Import ID={0}, IetfTag={1}, Text = {2}", StringID, Language.IetfTag, Value)
-                                            Await p.TranslationStore.AddTranslationAsync(StringID, Language.IetfTag, Value, ITranslation.enumTranslationStatus._3_NoCleanupNeeded, OldText, AddStatus, OldStatus)
+                                            Await p.TranslationStore.AddTranslationAsync(StringID, Language.IetfTag, Value, ITranslation.enumTranslationStatus.tsImportedLocalization, OldText, AddStatus, OldStatus)
                                         End If
                                     End If
                                 End If

@@ -8,6 +8,7 @@ Imports MultiLangProject
 
 Partial Public Module ProjectInfoExtensions
 
+    <System.Runtime.CompilerServices.Extension>
     Private Async Function GetLanguagesFromWindowsStoreAppAsync(p As ProjectInfoEx, LanguageAdded As Ref(Of Boolean)) As Task
 
         For Each pi1 As EnvDTE.ProjectItem In p.Project.ProjectItems
@@ -49,6 +50,7 @@ Partial Public Module ProjectInfoExtensions
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Friend Async Function GetFocForNamedResourcesAsync(p As ProjectInfoEx) As Task(Of clsFormOrControl)
         ' The file is looked up by its bare file name first, then under the named-resource
         ' directory, and is created only if both lookups fail.

@@ -51,7 +51,7 @@ Partial Public Module ProjectInfoExtensions
  End Function
  <Extension()>
  Public Sub CheckForInconsistentCase(p As ProjectInfoEx)
-  Dim origTrans = p.TranslationStore.TranslationsForLang(p.OriginalIetfTag, MultiLangProjectDatabase.ITranslationStore.SortTranslations.None)
+  Dim origTrans = p.TranslationStore.TranslationsForLang(p.OriginalIetfTag, MultiLangProjectDatabase.ITranslationStore.SortTranslations.stNone)
   ' ToUpper groups texts that differ only in case. For "Save", "SAVE" and "Save", all three IDs
   ' land in the case-insensitive list, but only the two "Save" IDs land in the exact list. Empty
   ' texts are never flagged.
@@ -190,7 +190,7 @@ Partial Public Module ProjectInfoExtensions
    End Try
    If String.IsNullOrEmpty(CustomTool) Then
     Select Case p.ProgrammingLanguage
-     Case enumProgrammingLanguage.VB
+     Case enumProgrammingLanguage.clVisualBasic
       If p.WebProject Then
        CustomTool = "VbMyResourcesResXFileCodeGenerator"
       Else
@@ -199,7 +199,7 @@ Partial Public Module ProjectInfoExtensions
       ' Writing the property changes the project item itself, so this call has a side effect on
       ' the item and not only on the returned prefix.
       Pit.Properties.Item("CustomTool").Value = CustomTool
-     Case enumProgrammingLanguage.CS
+     Case enumProgrammingLanguage.clCSharp
       If p.WebProject Then
        CustomTool = "ResXFileCodeGenerator"
       Else
@@ -215,7 +215,7 @@ Partial Public Module ProjectInfoExtensions
    End Try
    Dim AdjustedToolNamespace As String = Nothing
    Select Case p.ProgrammingLanguage
-    Case enumProgrammingLanguage.VB
+    Case enumProgrammingLanguage.clVisualBasic
      Select Case CustomTool
       Case "VbMyResourcesResXFileCodeGenerator", "PublicVbMyResourcesResXFileCodeGenerator"
        'we have a namespace from folder structure concatenate with RootNameSpace
@@ -252,7 +252,7 @@ Partial Public Module ProjectInfoExtensions
       ' Any other generator leaves every field of rp at its default.
       Case Else
      End Select
-    Case enumProgrammingLanguage.CS
+    Case enumProgrammingLanguage.clCSharp
      If CustomToolNamespace.HasContent Then
       ' If a custom namespace does not begin with the root namespace, AdjustedToolNamespace stays
       ' Nothing and CustomToolNamespace is used as written.

@@ -1,4 +1,3 @@
-#If MULTILANG_LEGACY Then
 #Region "Imported Namespaces"
 Imports EnvDTE
 Imports Microsoft.VisualStudio.Shell
@@ -42,4 +41,3 @@ Partial Public Module ProjectInfoExtensions
     End Function
 
 End Module
-#End If

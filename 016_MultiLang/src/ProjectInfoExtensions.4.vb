@@ -48,7 +48,7 @@ Partial Public Module ProjectInfoExtensions
       Select Case NewStorage
          ' Each case finds or decides the data file for the new storage, then initializes the new
          ' store against it with the second argument True.
-         Case enumProjectStorage.OleAccess
+         Case enumProjectStorage.SingleXML
             'Find an existing project info file.
             sProjectXmlFilePath = Await ProjectUtil.FindProjectItemEndsWithRecursiveAsync(p.Project.ProjectItems, "_ml.xml", Nothing)
 
@@ -67,7 +67,7 @@ Partial Public Module ProjectInfoExtensions
 
             Await TempTS.InitForProjectAsync(p.Project, True, sProjectXmlFilePath)
 
-         Case enumProjectStorage.Access
+         Case enumProjectStorage.AccessDatabase
             'Find an existing project info file.
             sProjectInfoPath = Await ProjectUtil.FindProjectItemEndsWithRecursiveAsync(p.Project.ProjectItems, "_ml.mlb", "_ml.mdb")
 
@@ -84,7 +84,7 @@ Partial Public Module ProjectInfoExtensions
 
             Await TempTS.InitForProjectAsync(p.Project, True, sProjectInfoPath)
 
-         Case enumProjectStorage.SqlCE
+         Case enumProjectStorage.SqlCompactDatabase
             'Find an existing project info file.
             sTranslationFilePath = Await ProjectUtil.FindProjectItemEndsWithRecursiveAsync(p.Project.ProjectItems, "_ml.sdf", "_ml.mlsdf")
 
@@ -99,7 +99,7 @@ Partial Public Module ProjectInfoExtensions
 
             Await TempTS.InitForProjectAsync(p.Project, True, sTranslationFilePath)
 
-         Case enumProjectStorage.Xml
+         Case enumProjectStorage.SolutionLevelXML
             'Find an existing project info file.
             sProjectXmlFilePath = Await ProjectUtil.FindProjectItemEndsWithRecursiveAsync(p.Project.ProjectItems, "_mlp.xml", Nothing)
 
@@ -165,7 +165,7 @@ Partial Public Module ProjectInfoExtensions
       If Not p.WebSite Then
          ' ProjectStorage still holds the old storage here, which picks the files to remove.
          Select Case p.ProjectStorage
-            Case enumProjectStorage.Access
+            Case enumProjectStorage.AccessDatabase
                'Remove the old project info file.
                For Each fi In aItems
                   ' Lowercased so the suffix test ignores case.
@@ -176,7 +176,7 @@ Partial Public Module ProjectInfoExtensions
                   End If
                Next
 
-            Case enumProjectStorage.OleAccess
+            Case enumProjectStorage.SingleXML
                'Remove the old project info file.
                sBaseFileName = p.ProjectName & "_ml.xml"
                For Each fi In aItems
@@ -187,7 +187,7 @@ Partial Public Module ProjectInfoExtensions
                   End If
                Next
 
-            Case enumProjectStorage.SqlCE
+            Case enumProjectStorage.SqlCompactDatabase
                'Remove the old project info file.
                For Each fi In aItems
                   sFileName = fi.FileNames(0).ToLower
@@ -197,7 +197,7 @@ Partial Public Module ProjectInfoExtensions
                   End If
                Next
 
-            Case enumProjectStorage.Xml
+            Case enumProjectStorage.SolutionLevelXML
                'Remove the old project info file.
                For Each fi In aItems
                   sFileName = fi.FileNames(0).ToLower

@@ -66,7 +66,7 @@ Partial Public Module ProjectInfoExtensions
 
             ' Worked out again for each clash so the new ID is above both maximums, e.g.
             ' project 120, shared 250 gives 251.
-            Dim NewStringID As Integer = Math.Max(p.TranslationStore.MaxStringID, NewTranslationStore.MaxStringID) + 1
+            Dim NewStringID As Integer = System.Math.Max(p.TranslationStore.MaxStringID, NewTranslationStore.MaxStringID) + 1
             Await p.TranslationStore.NewStringIDAsync(NewStringID, Stid.Comment, Stid.ResourceName)
 
             For Each t As MultiLangProjectDatabase.ITranslation In p.TranslationStore.TranslationsForID(StringID)

@@ -31,10 +31,10 @@ Imports Microsoft.VisualStudio.Shell.TableManager
 
 Partial Public Module ProjectInfoExtensions
     <Runtime.CompilerServices.Extension>
-    Public Async Function InitAttributesAsync(p As MultiLangProject.ProjectInfoEx, LanguageAdded As Ref(Of Boolean), MultipleProjectDialogShown As Boolean, WizardWasShown As Ref(Of Boolean)) As Task(Of Forms.DialogResult)
+    Public Async Function InitAttributesAsync(p As MultiLangProject.ProjectInfoEx, LanguageAdded As Ref(Of Boolean), MultipleProjectDialogShown As Boolean, WizardWasShown As Ref(Of Boolean)) As Task(Of System.Windows.Forms.DialogResult)
 
 
-        Dim DialogResult As Forms.DialogResult = Forms.DialogResult.OK
+        Dim DialogResult As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.OK
 
         ' Reset the output flag. Later steps only ever set it to True.
         LanguageAdded.Value = False
@@ -64,18 +64,18 @@ Partial Public Module ProjectInfoExtensions
 
                 ' Assume cancellation until a source language is picked that matches a loaded
                 ' culture. Otherwise OK is never restored and all later setup is skipped.
-                DialogResult = Forms.DialogResult.Cancel
+                DialogResult = System.Windows.Forms.DialogResult.Cancel
 
                 If LanguageSelected Then
                     ' This is Nothing if the selected tag is not among the loaded languages. The
                     ' result then stays Cancel.
-                    p.ExtensionData().OriginalCulture = p.Languages.FirstOrDefault(Function(mci) mci.ExistsByIetfTag(vm.SelectedSourceLanguageISO))
+                    p.ExtensionData().OriginalCulture = p.Languages.FirstOrDefault(Function(mci) mci.CultureInfo.Name = vm.SelectedSourceLanguageISO)
                     If p.ExtensionData().OriginalCulture IsNot Nothing Then
                         p.OriginalIetfTag = p.ExtensionData().OriginalCulture.IetfTag
 
                         Await p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", p.OriginalIetfTag)
 
-                        DialogResult = Forms.DialogResult.OK
+                        DialogResult = System.Windows.Forms.DialogResult.OK
                         WizardWasShown.Value = True
                     End If
                 End If
@@ -83,7 +83,7 @@ Partial Public Module ProjectInfoExtensions
             End If
         End If
 
-        If DialogResult = Forms.DialogResult.OK Then
+        If DialogResult = System.Windows.Forms.DialogResult.OK Then
             If p.WindowsStoreApp AndAlso p.Languages.Count = 0 Then
                 Await p.GetLanguagesFromWindowsStoreAppAsync(LanguageAdded)
             End If
@@ -92,11 +92,11 @@ Partial Public Module ProjectInfoExtensions
             DialogResult = Await p.GetOriginalLanguageAsync(MultipleProjectDialogShown, WizardWasShown)
         End If
 
-        If DialogResult = Forms.DialogResult.OK Then
+        If DialogResult = System.Windows.Forms.DialogResult.OK Then
 
             Dim TheLanguageAdded = False
 
-            If (p.SupportSourceCode AndAlso p.SourceCodeSupport = enumSourceCodeSupport.Standard) OrElse p.UsesJavaScript OrElse p.WindowsStoreApp Then
+            If (p.SupportSourceCode AndAlso p.SourceCodeSupport = enumSourceCodeSupport.MLString) OrElse p.UsesJavaScript OrElse p.WindowsStoreApp Then
                 TheLanguageAdded = Await p.AddMlStringModuleAsync()
             End If
 

@@ -9,7 +9,7 @@ Imports MultiLangServices
 Partial Public Module ProjectInfoExtensions
 
 	<Extension> _
-	Async Function StoreStringIdForPropertyAsync(ByVal p As MultiLangProject.ProjectInfoEx, ByVal CompName As String, ByVal PropName As String, ByVal ResourceName As String, ByVal StringID As Integer) As Tasks.Task
+	Async Function StoreStringIdForPropertyAsync(ByVal p As MultiLangProject.ProjectInfoEx, ByVal CompName As String, ByVal PropName As String, ByVal ResourceName As String, ByVal StringID As Integer) As System.Threading.Tasks.Task
 		' A read-only database or an unknown StringID stores nothing and only logs the reason.
 		If p.ProjectInfo.IsReadOnly Then
 			Log("Not storing StringID {0} for property {1} in component {2} in read only database", StringID, PropName, CompName)
@@ -62,21 +62,21 @@ Partial Public Module ProjectInfoExtensions
 	<Extension>
 	Async Function LicenseCheckAsync(ByVal p As MultiLangProject.ProjectInfoEx, TranslationStatus As ITranslation.enumTranslationStatus) As Task(Of Boolean)
 		If LicenseService.IsLicensed Then Return True
-		' Imported and reused translations are never limited, even when unlicensed.
-		If TranslationStatus = ITranslation.enumTranslationStatus.imported Then Return True
-		If TranslationStatus = ITranslation.enumTranslationStatus.reused Then Return True
-		If TranslationStatus = ITranslation.enumTranslationStatus.copied Then
-			' Only copied translations outside the original language count. The check runs before
+		' Online translations and imported localizations are never limited, even when unlicensed.
+		If TranslationStatus = ITranslation.enumTranslationStatus.tsOnlineTranslation Then Return True
+		If TranslationStatus = ITranslation.enumTranslationStatus.tsImportedLocalization Then Return True
+		If TranslationStatus = ITranslation.enumTranslationStatus.tsGlobalDatabase Then
+			' Only global-database translations outside the original language count. The check runs before
 			' the add, so 49 existing still allows one more.
-			If p.TranslationStore.CountForStatusAndNotLang(ITranslation.enumTranslationStatus.copied, p.OriginalIetfTag) < 50 Then Return True
+			If p.TranslationStore.CountForStatusAndNotLang(ITranslation.enumTranslationStatus.tsGlobalDatabase, p.OriginalIetfTag) < 50 Then Return True
 			Log("Limit for translations from global database reached in unlicensed version")
 			Await ErrorMessageService.ShowMessageAsync(String.Format(ml_string(1278, "Limit of {0} translations from global database in unlicensed version reached"), 50), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
 			Return False
 		End If
 		Dim cnt As Integer = p.TranslationStore.CountForNotLang(p.OriginalIetfTag)
-		Dim cnt_not_copied As Integer = p.TranslationStore.CountForStatusAndNotLang(ITranslation.enumTranslationStatus.imported, p.OriginalIetfTag)
-		' Imported translations do not count toward this cap. For example, 120 translations
-		' outside the original language with 30 imported gives 90, which is under 100, so the add
+		Dim cnt_not_copied As Integer = p.TranslationStore.CountForStatusAndNotLang(ITranslation.enumTranslationStatus.tsOnlineTranslation, p.OriginalIetfTag)
+		' Online translations do not count toward this cap. For example, 120 translations
+		' outside the original language with 30 online gives 90, which is under 100, so the add
 		' proceeds.
 		If cnt - cnt_not_copied < 100 Then Return True
 		Log("Limit reached in unlicensed version")

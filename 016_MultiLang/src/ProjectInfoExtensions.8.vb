@@ -43,7 +43,7 @@ Partial Public Module ProjectInfoExtensions
             b = Not Await LicenseCheckAsync(p, TranslationStatus)
             If b Then
                 'Trial period expired
-                Return ITranslationStore.AddTranslationStatus.TrialPeriodExpired
+                Return ITranslationStore.AddTranslationStatus.Cancelled
             End If
         End If
 
@@ -55,21 +55,21 @@ Partial Public Module ProjectInfoExtensions
         Log("StoreText ID={0}, IetfTag={1}, Text = {2}", StringID, mci.CultureInfo.Name, Text)
         Dim t As ITranslation
         t = Await p.TranslationStore.AddTranslationAsync(StringID, mci.IetfTag, Text, TranslationStatus, PreviousTranslation, AddStatus, OldTransStatus)
-        If TranslationStatus = ITranslation.enumTranslationStatus.SetToExported AndAlso AddInSettings.ImportSetStatusOfAllTexts AndAlso mci IsNot ExtensionData(p).OriginalCulture Then
+        If TranslationStatus = ITranslation.enumTranslationStatus.tsExcelImport AndAlso AddInSettings.ImportSetStatusOfAllTexts AndAlso mci IsNot ExtensionData(p).OriginalCulture Then
             'if text was imported from file and import set status flag, set to exported
-            Await p.TranslationStore.SetTranslationStatusAsync(t, ITranslation.enumTranslationStatus.SetToExported)
+            Await p.TranslationStore.SetTranslationStatusAsync(t, ITranslation.enumTranslationStatus.tsExcelImport)
         End If
         ' For managed code the culture is marked dirty as well. Otherwise, texts that are only
         ' being loaded don't mark the project as changed.
-        If AddStatus.Value <> ITranslationStore.AddTranslationStatus.NoChange Then
+        If AddStatus.Value <> ITranslationStore.AddTranslationStatus.IdenticalText Then
             If p.ManagedCode Then
                 p.Dirty = True
                 mci.Dirty = True
-            ElseIf TranslationStatus <> ITranslation.enumTranslationStatus.SetToLoaded Then
+            ElseIf TranslationStatus <> ITranslation.enumTranslationStatus.tsImportedLocalization Then
                 p.Dirty = True
             End If
         End If
-        If OldTransStatus.Value = ITranslation.enumTranslationStatus.PreviousTranslationSet Then
+        If OldTransStatus.Value = ITranslation.enumTranslationStatus.tsOutOfDate Then
             CheckPreviousTextComment(p, StringID)
         End If
 
@@ -77,9 +77,9 @@ Partial Public Module ProjectInfoExtensions
         ' because the project store has already been updated.
         Try
             'Project database -> global database
-            If AddStatus.Value <> ITranslationStore.AddTranslationStatus.NoChange AndAlso ExtensionData(p).OriginalCulture IsNot Nothing AndAlso _
-                TranslationStatus <> MultiLangProjectDatabase.ITranslation.enumTranslationStatus.SetToImported AndAlso _
-                TranslationStatus <> MultiLangProjectDatabase.ITranslation.enumTranslationStatus.SetToRemoved AndAlso gdb IsNot Nothing AndAlso AddInSettings.GlobalDBStoreAll Then
+            If AddStatus.Value <> ITranslationStore.AddTranslationStatus.IdenticalText AndAlso ExtensionData(p).OriginalCulture IsNot Nothing AndAlso _
+                TranslationStatus <> MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsGlobalDatabase AndAlso _
+                TranslationStatus <> MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOnlineTranslation AndAlso gdb IsNot Nothing AndAlso AddInSettings.GlobalDBStoreAll Then
 
                 ' Empty texts, or texts longer than the global memory allows, are skipped.
                 If Text.Length > 0 AndAlso Text.Length <= gdb.GeneralTexts.MaxTextLength Then

@@ -64,19 +64,19 @@ Partial Public Module ProjectInfoExtensions
         Dim FileHeaderComment As String = String.Empty
         Dim t = New TemplateFiles
         Select Case p.ProgrammingLanguage
-            Case enumProgrammingLanguage.VB
+            Case enumProgrammingLanguage.clVisualBasic
                 FileHeaderComment = " '" & p.MlHideCommentString
-            Case enumProgrammingLanguage.CSharp
+            Case enumProgrammingLanguage.clCSharp
                 FileHeaderComment = " //" & p.MlHideCommentString
-            Case enumProgrammingLanguage.CPP
+            Case enumProgrammingLanguage.clCpp
                 FileHeaderComment = " //" & p.MlHideCommentString
         End Select
         ' Combinations not listed, such as a WPF C++ project, leave FileName as Nothing.
         Dim FileName As String = Nothing
         If p.WPFProject Then
             Select Case p.ProgrammingLanguage
-                Case enumProgrammingLanguage.VB : FileName = t.WpfVbLangSelectTemplate
-                Case enumProgrammingLanguage.CSharp : FileName = t.WpfCsLangSelectTemplate
+                Case enumProgrammingLanguage.clVisualBasic : FileName = t.WpfVbLangSelectTemplate
+                Case enumProgrammingLanguage.clCSharp : FileName = t.WpfCsLangSelectTemplate
             End Select
         ElseIf Not p.ManagedCode Then
             If p.CppMfcProject Then
@@ -87,14 +87,14 @@ Partial Public Module ProjectInfoExtensions
         Else
             If p.SmartDeviceProject Then
                 Select Case p.ProgrammingLanguage
-                    Case enumProgrammingLanguage.VB : FileName = t.SD_VBLangSelectTemplate
-                    Case enumProgrammingLanguage.CSharp : FileName = t.SD_CSLangSelectTemplate
+                    Case enumProgrammingLanguage.clVisualBasic : FileName = t.SD_VBLangSelectTemplate
+                    Case enumProgrammingLanguage.clCSharp : FileName = t.SD_CSLangSelectTemplate
                 End Select
             Else
                 Select Case p.ProgrammingLanguage
-                    Case enumProgrammingLanguage.VB : FileName = t.VBLangSelectTemplate
-                    Case enumProgrammingLanguage.CSharp : FileName = t.CSLangSelectTemplate
-                    Case enumProgrammingLanguage.CPP : FileName = t.CPPLangSelectTemplate_h
+                    Case enumProgrammingLanguage.clVisualBasic : FileName = t.VBLangSelectTemplate
+                    Case enumProgrammingLanguage.clCSharp : FileName = t.CSLangSelectTemplate
+                    Case enumProgrammingLanguage.clCpp : FileName = t.CPPLangSelectTemplate_h
                 End Select
             End If
         End If

@@ -1,7 +1,7 @@
 Imports System.Runtime.CompilerServices
 Imports MultiLangProject
 Imports MultiLangCommon
-Imports Microsoft.Toolkit.Mvvm.ComponentModel
+Imports CommunityToolkit.Mvvm.ComponentModel
 Imports EnvDTE
 Imports System.Collections.ObjectModel
 Imports MultiLang.SourceScanResultsCache
@@ -248,8 +248,8 @@ Partial Public Module ProjectInfoExtensions
     Public Function ReallyShowEscapeSequences(p As ProjectInfoEx) As Boolean
         ' Visual Basic string literals have no backslash escapes, so this is always False for
         ' Visual Basic, whatever the setting.
-        If p.ProgrammingLanguage = enumProgrammingLanguage.VisualBasic Then Return False
-        Return AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.Yes
+        If p.ProgrammingLanguage = enumProgrammingLanguage.clVisualBasic Then Return False
+        Return AddInSettings.ShowEscapeSequences = MultiLangBase.DisplayEscapeSequences.Literal
     End Function
 
     <Extension()>
@@ -428,7 +428,7 @@ Partial Public Module ProjectInfoExtensions
     <Extension()>
     Public Sub InitMicrosoftTranslatorSupport(p As ProjectInfoEx)
         ' If the translator is not ready, the cultures are left uninitialized.
-        If MTWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then Return
+        If MTWrapper.Status <> MultiLangOnline.enumTranslatorStatus.tsServiceAvailable Then Return
         For Each culture In p.Languages
             culture.InitMicrosoftTranslatorSupport()
         Next
@@ -441,7 +441,7 @@ Partial Public Module ProjectInfoExtensions
     ''' <remarks></remarks>
     <Extension()>
     Public Sub InitGoogleTranslatorSupport(p As ProjectInfoEx)
-        If GTWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then Return
+        If GTWrapper.Status <> MultiLangOnline.enumTranslatorStatus.tsServiceAvailable Then Return
         For Each culture In p.Languages
             culture.InitGoogleTranslatorSupport()
         Next
@@ -454,7 +454,7 @@ Partial Public Module ProjectInfoExtensions
     ''' <remarks></remarks>
     <Extension()>
     Public Sub InitDeepLTranslatorSupport(p As ProjectInfoEx)
-        If DLWrapper.Status <> enumTranslatorStatus.tsServiceAvailable Then Return
+        If DLWrapper.Status <> MultiLangOnline.enumTranslatorStatus.tsServiceAvailable Then Return
         For Each culture In p.Languages
             culture.InitDeepLTranslatorSupport()
         Next
@@ -469,13 +469,13 @@ Partial Public Module ProjectInfoExtensions
     ''' <remarks></remarks>
     <Extension()>
     Private Function SupportedCulturesDefinition(p As ProjectInfoEx, IsPrivate As Boolean) As String
-        Dim s As New Text.StringBuilder
+        Dim s As New System.Text.StringBuilder
         Dim first As Boolean = True
         ' This produces source text for the project's language. For Visual Basic with en-US and
         ' de-DE it gives Public SupportedCultures() As String = { "en-US", "de-DE" }. Any other
         ' language gives an empty string, and no languages gives an empty initializer.
         Select Case p.ProgrammingLanguage
-            Case enumProgrammingLanguage.VisualBasic
+            Case enumProgrammingLanguage.clVisualBasic
                 s.Append(If(IsPrivate, "Private ", "Public "))
                 s.Append("SupportedCultures() As String = { ")
                 For Each c In p.Languages
@@ -487,7 +487,7 @@ Partial Public Module ProjectInfoExtensions
                     s.Append("""")
                 Next
                 s.Append(" }")
-            Case enumProgrammingLanguage.CSharp
+            Case enumProgrammingLanguage.clCSharp
                 s.Append(If(IsPrivate, "private ", "public "))
                 s.Append("static string[] SupportedCultures = { ")
                 For Each c In p.Languages
@@ -497,7 +497,7 @@ Partial Public Module ProjectInfoExtensions
                     s.Append("""")
                 Next
                 s.Append(" } ;")
-            Case enumProgrammingLanguage.CPlusPlus
+            Case enumProgrammingLanguage.clCpp
                 If p.ManagedCode Then
                     s.Append(If(IsPrivate, "private: ", "public: "))
                     s.Append("static array<String^>^ SupportedCultures = { ")
@@ -532,11 +532,11 @@ Partial Public Module ProjectInfoExtensions
     ''' <remarks></remarks>
     <Extension()>
     Private Function SupportedCultureObjectsDefinition(p As ProjectInfoEx) As String
-        Dim s As New Text.StringBuilder
+        Dim s As New System.Text.StringBuilder
         Dim first As Boolean = True
         ' Only Visual Basic and C# are generated; other languages get an empty string.
         Select Case p.ProgrammingLanguage
-            Case enumProgrammingLanguage.VisualBasic
+            Case enumProgrammingLanguage.clVisualBasic
                 ' Always Public; this method has no visibility option.
                 s.Append("Public SupportedCultureObjects As New ObservableCollection(Of CultureInfo)() From { ")
                 For Each c In p.Languages
@@ -546,7 +546,7 @@ Partial Public Module ProjectInfoExtensions
                     s.Append(""")")
                 Next
                 s.Append(" }")
-            Case enumProgrammingLanguage.CSharp
+            Case enumProgrammingLanguage.clCSharp
                 s.Append("public static ObservableCollection<CultureInfo> SupportedCultureObjects = " &
                          "new ObservableCollection<CultureInfo> { ")
                 For Each c In p.Languages
@@ -769,13 +769,13 @@ Partial Public Module ProjectInfoExtensions
         Dim s As String = p.ProjectInfo.GetStringAttribute("SelectedComponents", "")
         If String.IsNullOrEmpty(s) Then Return
 
-        ' The stored value is a list of fully qualified class names separated by "|", for example
+        ' The stored value is a list of component internal names separated by "|", for example
         ' "App.Form1|App.Form2". Names with no matching component are ignored.
         Dim nn = s.Split("|"c)
 
         For Each n In nn
             ' If two components share a class name, only the first one is selected.
-            Dim FOC = p.FormsAndControls.FirstOrDefault(Function(f) f.FullyQualifiedClassName = n)
+            Dim FOC = p.FormsAndControls.FirstOrDefault(Function(f) f.InternalName = n)
             If FOC IsNot Nothing Then
                 FOC.Selected = True
             End If

@@ -270,11 +270,11 @@ Public Class clsAddInSettings
             GeneralSettings.SaveSettingsToStorage()
         End Set
     End Property
-    Public Property ShowEscapeSequences As MultiLangServices.DisplayEscapeSequences
+    Public Property ShowEscapeSequences As MultiLangBase.DisplayEscapeSequences
         Get
             Return GeneralSettings.ShowEscapeSequences
         End Get
-        Set(value As MultiLangServices.DisplayEscapeSequences)
+        Set(value As MultiLangBase.DisplayEscapeSequences)
             GeneralSettings.ShowEscapeSequences = value
         End Set
     End Property
@@ -534,7 +534,7 @@ Public Class clsAddInSettings
     ''' </summary>
     Public Property DefaultProjectStorage As MultiLangServices.enumProjectStorage
         Get
-            If GeneralSettings Is Nothing Then Return MultiLangServices.enumProjectStorage.UseSourceControl
+            If GeneralSettings Is Nothing Then Return MultiLangServices.enumProjectStorage.SingleXML
             Return GeneralSettings.DefaultProjectStorage
         End Get
         Set(value As MultiLangServices.enumProjectStorage)

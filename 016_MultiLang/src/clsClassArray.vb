@@ -101,10 +101,10 @@ Friend Class clsClassArray : Inherits ArrayList : Implements IDisposable
     ''' </summary>
     Public Function FormControlPageClass(ByRef ComponentType As MultiLangCommon.enumFormOrControl) As CodeElement
         FormControlPageClass = Nothing
-        ComponentType = MultiLangCommon.enumFormOrControl.NotSet
+        ComponentType = MultiLangCommon.enumFormOrControl.NoneOfThem
         For Each Cls As CodeElement In Me
             Dim tp As MultiLangCommon.enumFormOrControl = CodeElementFormOrControl(Cls)
-            If tp <> MultiLangCommon.enumFormOrControl.NotSet Then
+            If tp <> MultiLangCommon.enumFormOrControl.NoneOfThem Then
                 FormControlPageClass = Cls
                 ComponentType = tp
                 Exit For
@@ -116,7 +116,7 @@ Friend Class clsClassArray : Inherits ArrayList : Implements IDisposable
     ''' This is for callers that need only the element, not its kind.
     ''' </summary>
     Public Function FormControlPageClass() As CodeElement
-        Dim Dummy_ComponentType As MultiLangCommon.enumFormOrControl = MultiLangCommon.enumFormOrControl.NotSet
+        Dim Dummy_ComponentType As MultiLangCommon.enumFormOrControl = MultiLangCommon.enumFormOrControl.NoneOfThem
         Return FormControlPageClass(Dummy_ComponentType)
     End Function
 

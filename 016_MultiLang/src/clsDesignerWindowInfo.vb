@@ -47,7 +47,7 @@ Friend Class clsDesignerWindowInfo : Implements IDisposable
         Doc = Nothing
         Wnd = Nothing
 
-        Dim CurrentProcess As Process = Process.GetCurrentProcess()
+        Dim CurrentProcess As System.Diagnostics.Process = System.Diagnostics.Process.GetCurrentProcess()
         ' The sizes are logged in kilobytes, rounded; for example a WorkingSet64 of 52428800
         ' bytes logs 51200K.
         Log("Mem Usage (Phys): {0}K, (Paged): {1}K, (GC): {2}K", Math.Round(CurrentProcess.WorkingSet64 / 1024), Math.Round(CurrentProcess.PagedMemorySize64 / 1024), Math.Round(GC.GetTotalMemory(False) / 1024))

@@ -41,7 +41,7 @@ Public Class clsDgvGdbTextCell
             If RowGdb IsNot Nothing AndAlso GridTextColumn IsNot Nothing Then _
                 Result = RowGdb(GridTextColumn.LanguageIetfTag)
             'Escape backslash first and line feed by "\n", only if demanded in the options
-            If Result.HasContent AndAlso AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.Off Then Result = EscapeUtil.Escape(Result, enumProgrammingLanguage.FSharp, False)
+            If Result.HasContent AndAlso AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.Literal Then Result = EscapeUtil.Escape(Result, enumProgrammingLanguage.clCSharp, False)
             ' The formatted text is also stored as the cell value.
             Me.SetValue(rowIndex, Result)
         End If

@@ -88,7 +88,7 @@ Friend Class clsDgvSunMoonStarsCell
 
             str_col = CType(OwningColumn, clsDgvSunMoonStarsColumn)
 
-            If e.Button = Windows.Forms.MouseButtons.Left _
+            If e.Button = System.Windows.Forms.MouseButtons.Left _
                                         AndAlso e.X >= str_col.ImageLeft _
                                         AndAlso e.X < str_col.ImageRight Then
                 RaiseCellContentClick(New DataGridViewCellEventArgs(ColumnIndex, e.RowIndex))

@@ -19,7 +19,7 @@ Public Class clsDvgFlagIconsCell
 
             str_col = CType(OwningColumn, clsDvgFlagIconsColumn)
 
-            If e.Button = Windows.Forms.MouseButtons.Left _
+            If e.Button = System.Windows.Forms.MouseButtons.Left _
                                         AndAlso e.X >= str_col.ImageLeft _
                                         AndAlso e.X < str_col.ImageRight Then
                 RaiseCellContentClick(New DataGridViewCellEventArgs(ColumnIndex, e.RowIndex))
@@ -82,7 +82,7 @@ Public Class clsDvgFlagIconsCell
                     ' tsOriginalChanged adds one icon, and Paint shows either the "here" or the
                     ' "not here" image for it.
                     Dim obj_trans As MultiLangProjectDatabase.ITranslation = str_row.MLProject.TranslationStore.TranslationForIDAndLang(str_row.StringId, str_row.MLProject.OriginalIetfTag)
-                    If obj_trans IsNot Nothing AndAlso obj_trans.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalChanged Then
+                    If obj_trans IsNot Nothing AndAlso obj_trans.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate Then
                         l_num_flag += 1
                     End If
                 End If
@@ -178,7 +178,7 @@ Public Class clsDvgFlagIconsCell
                     If str_row.StringId <> -1 Then
 
                         Dim obj_trans As MultiLangProjectDatabase.ITranslation = str_row.MLProject.TranslationStore.TranslationForIDAndLang(str_row.StringId, str_row.MLProject.OriginalIetfTag)
-                        If obj_trans IsNot Nothing AndAlso obj_trans.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalChanged Then
+                        If obj_trans IsNot Nothing AndAlso obj_trans.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate Then
 
                             ' IsConflicted picks between a change made in this row and a change
                             ' made elsewhere for the same string ID.

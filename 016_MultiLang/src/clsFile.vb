@@ -81,7 +81,7 @@ Public Class clsFile
   Public ReadOnly Property RazorFile As Boolean
     Get
       Select Case _ProgLang
-        Case enumProgrammingLanguage.RazorCSharp, enumProgrammingLanguage.RazorVBNet
+        Case enumProgrammingLanguage.clCsHtml, enumProgrammingLanguage.clVbHtml
           Return True
         Case Else
           Return False
@@ -148,22 +148,22 @@ Public Class clsFile
     _ProgLang = mMLProject.ProgrammingLanguage
     Select Case mDotExtension
       Case ".vb"
-        _ProgLang = enumProgrammingLanguage.basicNET
+        _ProgLang = enumProgrammingLanguage.clVisualBasic
       Case ".cs"
-        _ProgLang = enumProgrammingLanguage.cSharp
+        _ProgLang = enumProgrammingLanguage.clCSharp
       Case ".cpp", ".c", ".hpp", ".h"
-        _ProgLang = enumProgrammingLanguage.C_CPP
+        _ProgLang = enumProgrammingLanguage.clCpp
       Case ".vbhtml"
-        _ProgLang = enumProgrammingLanguage.RazorVBNet
+        _ProgLang = enumProgrammingLanguage.clVbHtml
       Case ".cshtml"
-        _ProgLang = enumProgrammingLanguage.RazorCSharp
+        _ProgLang = enumProgrammingLanguage.clCsHtml
     End Select
     ' Only Visual Basic and C# get a Roslyn name; other languages keep the prior value, which is
     ' empty on the first call.
     Select Case _ProgLang
-      Case enumProgrammingLanguage.basicNET
+      Case enumProgrammingLanguage.clVisualBasic
         _RoslynLanguageName = "Visual Basic"
-      Case enumProgrammingLanguage.cSharp
+      Case enumProgrammingLanguage.clCSharp
         _RoslynLanguageName = "C#"
     End Select
   End Sub

@@ -78,7 +78,7 @@ Public Class clsFormOrControl
         mSelected = True
         mCurrentLanguage = Nothing
         mUiType = UiType
-        If UiType = enumFormOrControl.RazorPage Then
+        If UiType = enumFormOrControl.WebPage Then
             ' Needs a non-null Project. mMainPit is Nothing here if no main file was given.
             mResourcePrefixInfo = mMLProject.GetResourcePrefix(mMainPit)
         Else
@@ -171,9 +171,9 @@ Public Class clsFormOrControl
         Get
             ' Only WPF resource dictionaries, Razor pages and ASP.NET Core cshtml files count
             ' as having no designer. Every other type does.
-            Return CBool(Not (mUiType = enumFormOrControl.WpfResourceDic Or
-                              mUiType = enumFormOrControl.RazorPage Or
-                              mUiType = enumFormOrControl.AspCoreCshtmlFile))
+            Return CBool(Not (mUiType = enumFormOrControl.NoneOfThem Or
+                              mUiType = enumFormOrControl.WebPage Or
+                              mUiType = enumFormOrControl.AspCoreResourceFile))
         End Get
     End Property
 
@@ -186,8 +186,8 @@ Public Class clsFormOrControl
     Public ReadOnly Property DerivedClass As Boolean
         Get
             Select Case mUiType
-                Case enumFormOrControl.CustomizedFormOrControl,
-                 enumFormOrControl.DerivedBaseForm
+                Case enumFormOrControl.DerivedForm,
+                 enumFormOrControl.DerivedForm
                     Return True
                 Case Else
                     Return False
@@ -354,19 +354,19 @@ Public Class clsFormOrControl
     ''' <remarks></remarks>
     Friend ReadOnly Property EffectiveUpdateControlsMode As enumUpdateControlsMode
         Get
-            ' Order matters. Web, WPF and alternative-support projects force Off before
-            ' anything else is checked. Only after that does source code support raise Off to
-            ' CustomOrWellKnownProps. Any other user setting is kept.
+            ' Order matters. Web, WPF and alternative-support projects force ImplicitLocal before
+            ' anything else is checked. Only after that does source code support raise ImplicitLocal to
+            ' ExplicitGlobal. Any other user setting is kept.
             EffectiveUpdateControlsMode = AddInSettings.UpdateControlsMode
             If MLProject.WebProject Then
-                EffectiveUpdateControlsMode = enumUpdateControlsMode.Off
+                EffectiveUpdateControlsMode = enumUpdateControlsMode.ImplicitLocal
             ElseIf IsWPF(mUiType) Then
-                EffectiveUpdateControlsMode = enumUpdateControlsMode.Off
+                EffectiveUpdateControlsMode = enumUpdateControlsMode.ImplicitLocal
             ElseIf mMLProject.AlternativeSupport Then
-                EffectiveUpdateControlsMode = enumUpdateControlsMode.Off
-            ElseIf (Not mMLProject.SourceCodeSupport = enumSourceCodeSupport.SCS_None) AndAlso
-                (EffectiveUpdateControlsMode = enumUpdateControlsMode.Off) Then
-                EffectiveUpdateControlsMode = enumUpdateControlsMode.CustomOrWellKnownProps
+                EffectiveUpdateControlsMode = enumUpdateControlsMode.ImplicitLocal
+            ElseIf (Not mMLProject.SourceCodeSupport = enumSourceCodeSupport.None) AndAlso
+                (EffectiveUpdateControlsMode = enumUpdateControlsMode.ImplicitLocal) Then
+                EffectiveUpdateControlsMode = enumUpdateControlsMode.ExplicitGlobal
             End If
         End Get
     End Property
@@ -382,8 +382,8 @@ Public Class clsFormOrControl
 
         ' Razor pages and ASP.NET Core cshtml files skip both checks below, so they are always
         ' marked dirty.
-        If Not mUiType = enumFormOrControl.RazorPage AndAlso
-                Not mUiType = enumFormOrControl.AspCoreCshtmlFile Then
+        If Not mUiType = enumFormOrControl.WebPage AndAlso
+                Not mUiType = enumFormOrControl.AspCoreResourceFile Then
             ' Both checks below can only clear the flag. Either one is enough to skip saving
             ' for this tag.
             If mMLProject.ManagedCode AndAlso
@@ -460,8 +460,8 @@ Public Class clsFormOrControl
     ''' <remarks></remarks>
     Public Sub SwitchToAspCoreResourceFile(ClassName As String)
         ' The check runs only in debug builds. In release builds any UI type is switched.
-        Debug.Assert(mUiType = enumFormOrControl.RazorPage)
-        mUiType = enumFormOrControl.AspCoreCshtmlFile
+        Debug.Assert(mUiType = enumFormOrControl.WebPage)
+        mUiType = enumFormOrControl.AspCoreResourceFile
         ' Needs a non-null main file.
         mMainFile.FullClassName = ClassName
     End Sub

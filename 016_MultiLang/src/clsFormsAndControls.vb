@@ -151,14 +151,14 @@ Public Class clsFormsAndControls
 
   Public ReadOnly Property GlobalResources() As IEnumerable(Of clsFormOrControl)
     Get
-      Return Me.Where(Function(p) p.UiType = enumFormOrControl.ResouceFileGeneral)
+      Return Me.Where(Function(p) p.UiType = enumFormOrControl.GlobalResourceFile)
     End Get
   End Property
 
   ' Return enumerator to instances representing ASP.Net Core resource files
   Public ReadOnly Property AspCoreResourceFiles() As IEnumerable(Of clsFormOrControl)
     Get
-      Return Me.Where(Function(p) p.UiType = enumFormOrControl.AspCoreResource)
+      Return Me.Where(Function(p) p.UiType = enumFormOrControl.AspCoreResourceFile)
     End Get
   End Property
 
@@ -404,7 +404,7 @@ Public Class clsFormsAndControls
               ' The FileId can change according to the part of the class to which we are referring.
               ' In the xxx.designer.vb file, the FileID can be VbControl or VbFormDt (see KB 2624909)
               ' We choose the highest FileID category (see KB 2624909)
-              If FileId = enumFormOrControl.NoControl Then
+              If FileId = enumFormOrControl.NoneOfThem Then
                 FileId = OurFocItem.focType
               End If
 
@@ -474,7 +474,7 @@ Public Class clsFormsAndControls
         For Each ce As CodeElement In ces
 
           ' ALL CLASSES WHOSE DECLARATION IS IN THE MAIN VB STARTUP FILE OF A PROJECT
-          ' SEEM GET RECOGNISED HERE AS HAVING UITYPE enumFormOrControl.Class (UNLESS THEY
+          ' SEEM GET RECOGNISED HERE AS HAVING UITYPE enumFormOrControl.NoneOfThem (UNLESS THEY
           ' REFERENCE EITHER MY.FORMS OR MY.USERCONTROLS FROM WITHIN ANOTHER CLASS). HOWEVER, FOR
           ' VB, THE UITYPE SHOULD BE FOUND BY ANALYSING THE PROJECTITEMS CODE FILES.
 
@@ -489,7 +489,7 @@ Public Class clsFormsAndControls
             ' ... replacing "::" with "." (can occur in c++):
             CodeModelBaseClassName = Replace(CodeModelBaseClassName, "::", ".")
 
-            If focType <> enumFormOrControl.NoControl Then
+            If focType <> enumFormOrControl.NoneOfThem Then
 
               Log("Detected class {0} with base class {1}",
                 ce.FullName, CodeModelBaseClassName)
@@ -565,7 +565,7 @@ Public Class clsFormsAndControls
                         If part IsNot classFilePit AndAlso part IsNot classFileDesignerPit Then
                           Dim classPartFile As clsFile = mFiles.AddProjectItem(mProject, part.ProjectItem)
                           If FindByInternalName(classPartFile.InternalName) Is Nothing Then
-                            Dim foc As New clsFormOrControl(classPartFile, classPartFile, enumFormOrControl.NoControl, mProject, False, False, "")
+                            Dim foc As New clsFormOrControl(classPartFile, classPartFile, enumFormOrControl.NoneOfThem, mProject, False, False, "")
                             Me.Add(foc)
                           End If
                         End If
@@ -850,7 +850,7 @@ Public Class clsFormsAndControls
                   ' created by the code model pass is reused, so each file appears only once.
                   If mProject.WebProject Then
                     f = mFiles.AddProjectItem(mProject, pit)
-                    foc = New clsFormOrControl(f, f, enumFormOrControl.NoControl, mProject, False, False, "")
+                    foc = New clsFormOrControl(f, f, enumFormOrControl.NoneOfThem, mProject, False, False, "")
                     Me.Add(foc)
 
                   Else
@@ -858,7 +858,7 @@ Public Class clsFormsAndControls
                     ' 10-aug-2006: Make reinitialisation inherit-able by setting the second parameter of FindByProjectItem to False
                     If f Is Nothing Then
                       f = mFiles.AddProjectItem(mProject, pit)
-                      foc = New clsFormOrControl(f, f, enumFormOrControl.NoControl, mProject, False, False, "")
+                      foc = New clsFormOrControl(f, f, enumFormOrControl.NoneOfThem, mProject, False, False, "")
                       Me.Add(foc)
 
                     Else
@@ -890,7 +890,7 @@ Public Class clsFormsAndControls
                     Dim resx As clsFile = .FindByProjectItem(pit)
                     If resx Is Nothing Then
                       resx = .AddProjectItem(mProject, pit)
-                      Dim foc As New clsFormOrControl(resx, resx, enumFormOrControl.NoControl, mProject, False, False, "")
+                      Dim foc As New clsFormOrControl(resx, resx, enumFormOrControl.NoneOfThem, mProject, False, False, "")
                       Me.Add(foc)
                     End If
                   End With
@@ -909,7 +909,7 @@ Public Class clsFormsAndControls
                   ' Add a cpp file to the File collection so that it is checked for
                   ' form or control resource references
                   Dim f As clsFile = mFiles.AddProjectItem(mProject, pit)
-                  Dim foc As New clsFormOrControl(f, f, enumFormOrControl.NoControl, mProject, False, False, "")
+                  Dim foc As New clsFormOrControl(f, f, enumFormOrControl.NoneOfThem, mProject, False, False, "")
                   Me.Add(foc)
                 End If
 
@@ -981,13 +981,13 @@ Public Class clsFormsAndControls
                   Dim RuntimeUiType As enumFormOrControl
                   Select Case Extension
                     Case ".aspx"
-                      RuntimeUiType = enumFormOrControl.AspWebForm
+                      RuntimeUiType = enumFormOrControl.WebPage
 
                     Case ".ascx"
-                      RuntimeUiType = enumFormOrControl.AspUserControl
+                      RuntimeUiType = enumFormOrControl.WebControl
 
                     Case ".master"
-                      RuntimeUiType = enumFormOrControl.AspMasterPage
+                      RuntimeUiType = enumFormOrControl.MasterPage
 
                   End Select
                   Dim foc2 As New clsFormOrControl(f, DesignerFile, RuntimeUiType, mProject, True, True, "")
@@ -1116,7 +1116,7 @@ Public Class clsFormsAndControls
                     ' resource file instead of a separate entry. If several are nested under the
                     ' same item, the last one replaces the others.
                     If ParentForLocalItems Is Nothing Then
-                      Dim foc As New clsFormOrControl(f, f, enumFormOrControl.ResouceFileGeneral, mProject, False, False, "")
+                      Dim foc As New clsFormOrControl(f, f, enumFormOrControl.GlobalResourceFile, mProject, False, False, "")
                       Me.Add(foc)
                     Else
                       ParentForLocalItems.LocalResourceFile = f
@@ -1132,7 +1132,7 @@ Public Class clsFormsAndControls
                 ' is Nothing, so .resw files there are never added.
                 If CultureForResources IsNot Nothing AndAlso mProject.OriginalIetfTag = CultureForResources.Name Then
                   Dim f As clsFile = mFiles.AddProjectItem(mProject, pit)
-                  Dim foc As New clsFormOrControl(f, f, enumFormOrControl.ResouceFileGeneral, mProject, False, False, "")
+                  Dim foc As New clsFormOrControl(f, f, enumFormOrControl.GlobalResourceFile, mProject, False, False, "")
                   Me.Add(foc)
                 End If
 

@@ -1,3 +1,4 @@
+Imports System.Windows
 #If VSVERSION = 2019 OrElse VSVERSION = 2022 Then
 Imports System.Threading.Tasks
 Imports Microsoft.VisualBasic.CallType
@@ -18,6 +19,17 @@ Public Class clsMessages
     ''' only once. It stays Nothing until the first request.
     ''' </summary>
     Shared gwndMultilingileMessageBox As wndMultilingileMessageBox
+
+    ''' <summary>
+    ''' The button the user pressed in the message window, which writes it before it hides.
+    ''' </summary>
+    Friend Shared SelectedMultipleLanguageMessageBoxResult As Global.System.Windows.MessageBoxResult
+
+    ''' <summary>
+    ''' Buttons for the following messages, set by clsMessagesMessageBoxContext. OK leaves each
+    ''' message its own buttons.
+    ''' </summary>
+    Friend Shared NextMultipleLanguagesMessageBoxButtons As MessageBoxButtons = MessageBoxButtons.OK
 
     ''' <summary>
     ''' Creates the window lazily, switching to the main thread first because WPF windows must be

@@ -129,6 +129,26 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
     End Function
 
     ''' <summary>
+    ''' Writes the sheet WorksheetName of DestinationFile through ExportToOpenWorkbook, creating the
+    ''' file or the sheet when missing. False when the file is open in another application.
+    ''' </summary>
+    Public Async Function ExportToWorksheet(ByVal MLProject As ProjectInfoEx, ByVal DestinationFile As String, ByVal WorksheetName As String, ByVal UseResourceFallback As Boolean, ByVal OnlySelectedStatus As Boolean, ByVal UseBackgroundColour As Boolean, ByVal UseEscapeSequences As Boolean, ByVal ExportNonSelectedTexts As Boolean) As Task(Of Boolean) Implements ifSpreadsheet.ExportToWorksheet
+        Dim FileInUse As Boolean = False
+        Try
+            mUtil.ExportToWorkbookFile(DestinationFile, WorksheetName, Sub(SheetPart) ExportToOpenWorkbook(MLProject, SheetPart, UseResourceFallback, OnlySelectedStatus, UseBackgroundColour, UseEscapeSequences))
+        Catch ex As IO.IOException
+            FileInUse = True
+        End Try
+        If FileInUse Then
+            Dim strMessage As SystemString
+            strMessage.Value = ml_string(240, "The file is already open in another application. You may retry after it is closed.")
+            Await ShowUserMsgAsync(enumMessageType.OK, strMessage)
+            Return False
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Exports every active project; the project parameter is ignored.
     ''' </summary>
     Public Sub ExportToOpenWorkbook(ByVal NotUsedProjectParam As MultiLangProject.ProjectInfoEx,
@@ -252,7 +272,7 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
                     ' missing translation leaves the cell empty.
                     If TD Is Nothing AndAlso UseResourceFallback Then
 
-                        Dim RFL As String = IT.ResourceFallbackLanguage(MLP)
+                        Dim RFL As String = IT.FallbackIetfTagInProject(MLP)
                         If RFL.Length > 0 Then
                             TD = MLP.TranslationStore.TranslationForIDAndLang(iStringId, RFL)
                         End If
@@ -268,7 +288,7 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
                         Dim Fmt As Integer = mUtil.CellFormat_LanguageText
                         If UseEscapeSequences Then
 
-                            StringToWrite = MultiLangCommon.EscapeUtil.Escape(StringToWrite, MultiLangCommon.enumProgrammingLanguage.Xml, False)
+                            StringToWrite = MultiLangCommon.EscapeUtil.Escape(StringToWrite, MultiLangCommon.enumProgrammingLanguage.clExcelExport, False)
                         End If
 
                         ' The status colour format replaces the normal language text format.
@@ -508,7 +528,7 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
                                     If OtherLanguage Is Nothing Then Continue For
                                     Dim OtherColumn As Integer = OtherItem.ExcelColumn
                                     Dim OtherText As String = mUtil.GetStringFromCell(OtherColumn, RowIndex, ExlBookPart, ExlSheetPart)
-                                    Await MLP.StoreTextAsync(StringId, OtherLanguage, OtherText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Translated)
+                                    Await MLP.StoreTextAsync(StringId, OtherLanguage, OtherText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsExcelImport)
                                 Next
 
                                 ' New IDs are reported for the project even when only a
@@ -519,14 +539,14 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
                             ' This must use the same setting as the export, which escaped the
                             ' texts for XML before writing.
                             If UseEscapeSequences Then
-                                NewText = MultiLangCommon.EscapeUtil.UnEscape(NewText, MultiLangCommon.enumProgrammingLanguage.Xml, False)
+                                NewText = MultiLangCommon.EscapeUtil.UnEscape(NewText, MultiLangCommon.enumProgrammingLanguage.clExcelExport, False)
                             End If
 
 
                             ' Add translated text to PDB2.0
-                            Dim ImportResult As MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus = Await MLP.StoreTextAsync(StringId, Language, NewText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Translated)
+                            Dim ImportResult As MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus = Await MLP.StoreTextAsync(StringId, Language, NewText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsExcelImport)
 
-                            If ImportResult = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.LimitReached Then
+                            If ImportResult = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.Cancelled Then
                                 ' The message always shows a limit of 100 strings.
                                 RaiseEvent ProgressText(String.Format(MLString.ml_string(800, "Limited to {0} strings in the unlicensed version"), 100))
                                 Log("Aborting excel import. Limit reached in unlicensed version")
@@ -537,7 +557,7 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
 
                             ' Only a text that really changed marks its components dirty and
                             ' records original-language IDs.
-                            If ImportResult <> MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.Unchanged Then
+                            If ImportResult <> MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.IdenticalText Then
                                 ' The multi-dictionary indexer yields an empty collection for an
                                 ' ID with no components, so the loop simply does nothing for such
                                 ' IDs.

@@ -282,6 +282,26 @@ Partial Class clsOpenXmlSimpleFormat
 
 #Region "Worksheet Export"
 
+	''' <summary>
+	''' Writes the sheet WorksheetName of DestinationFile through ExportToOpenWorkbook, creating the
+	''' file or the sheet when missing. False when the file is open in another application.
+	''' </summary>
+	Public Async Function ExportToWorksheet(ByVal MLProject As ProjectInfoEx, ByVal DestinationFile As String, ByVal WorksheetName As String, ByVal UseResourceFallback As Boolean, ByVal OnlySelectedStatus As Boolean, ByVal UseBackgroundColour As Boolean, ByVal UseEscapeSequences As Boolean, ByVal ExportNonSelectedTexts As Boolean) As Task(Of Boolean) Implements ifSpreadsheet.ExportToWorksheet
+		Dim FileInUse As Boolean = False
+		Try
+			mUtil.ExportToWorkbookFile(DestinationFile, WorksheetName, Sub(SheetPart) ExportToOpenWorkbook(MLProject, SheetPart, UseResourceFallback, OnlySelectedStatus, UseBackgroundColour, UseEscapeSequences))
+		Catch ex As IO.IOException
+			FileInUse = True
+		End Try
+		If FileInUse Then
+			Dim strMessage As SystemString
+			strMessage.Value = ml_string(240, "The file is already open in another application. You may retry after it is closed.")
+			Await ShowUserMsgAsync(enumMessageType.OK, strMessage)
+			Return False
+		End If
+		Return True
+	End Function
+
 	Public Sub ExportToOpenWorkbook(ByVal MLProject As ProjectInfoEx, ByVal ExlSheet As WorksheetPart, ByVal UseResourceFallback As Boolean, ByVal OnlySelectedStatus As Boolean, ByVal UseBackgroundColour As Boolean, ByVal UseEscapeSequences As Boolean) Implements ifSpreadsheet.ExportToOpenWorkbook
 		Log("Excel simple format export started (OpenXML)")
 
@@ -446,7 +466,7 @@ Partial Class clsOpenXmlSimpleFormat
 					' Texts are escaped only when non-empty. Import unescapes with the same
 					' setting, so export and import must agree on UseEscapeSequences.
 					If aText.Length > 0 AndAlso UseEscapeSequences Then
-						aText = EscapeUtil.Escape(aText, enumProgrammingLanguage.Plaintext, False)
+						aText = EscapeUtil.Escape(aText, enumProgrammingLanguage.clExcelExport, False)
 					End If
 
 					mUtil.InsertTextCellInWorksheetWithFormat(LangIndex, LineNumber, aWorksheet, aText, CellFormatId)
@@ -640,10 +660,10 @@ Partial Class clsOpenXmlSimpleFormat
 											Dim ColumnIDOther = item.ExcelColumn
 											Dim TextOther As String = mUtil.GetStringFromCell(ColumnIDOther, iLineNum, ExlBookPart, ExlSheetPart)
 											If UseEscapeSequences Then
-												TextOther = EscapeUtil.UnEscape(TextOther, enumProgrammingLanguage.Plaintext, False)
+												TextOther = EscapeUtil.UnEscape(TextOther, enumProgrammingLanguage.clExcelExport, False)
 											End If
 											TextOther = NormalizeCRLF(TextOther)
-											Await ProjectInfoExtensions.StoreTextAsync(MLProject, aStringID, aLangOTher, TextOther, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Fuzzy)
+											Await ProjectInfoExtensions.StoreTextAsync(MLProject, aStringID, aLangOTher, TextOther, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsExcelImport)
 										End If
 									End If
 								Next
@@ -651,17 +671,17 @@ Partial Class clsOpenXmlSimpleFormat
 							End If
 
 							If UseEscapeSequences Then
-								aImportText = EscapeUtil.UnEscape(aImportText, enumProgrammingLanguage.Plaintext, False)
+								aImportText = EscapeUtil.UnEscape(aImportText, enumProgrammingLanguage.clExcelExport, False)
 							End If
 							aImportText = NormalizeCRLF(aImportText)
-							Dim rv As MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus = Await ProjectInfoExtensions.StoreTextAsync(MLProject, aStringID, aLanguage, aImportText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Fuzzy)
+							Dim rv As MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus = Await ProjectInfoExtensions.StoreTextAsync(MLProject, aStringID, aLanguage, aImportText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsExcelImport)
 							' The limit ends only the rows of this language, and the outer loop
 							' moves on to the next selected language.
-							If rv = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.ErrorLimitedVersion Then
+							If rv = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.Cancelled Then
 								RaiseEvent ProgressText(String.Format(MLString.ml_string(800, "Limited to {0} strings in the unlicensed version"), 100))
 								Log("Aborting excel import. Limit reached in unlicensed version")
 								Exit For
-							ElseIf rv = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.NotAddedDue2ReadOnly Then
+							ElseIf rv = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.Cancelled Then
 							Else
 								' Every control mapped to this ID is marked dirty for the imported
 								' language.

@@ -518,7 +518,7 @@ Friend Class clsOpenXmlStandardFormat
                         Dim OriginalText = mUtil.GetStringFromCell(iColumn, LineNumber, ExlBookPart, ExlSheetPart)
 
                         ' get all the translations in that language
-                        For Each TIL As ITranslation In MLProject.TranslationStore.TranslationsForLang(IetfTag, ITranslationStore.SortTranslations.NoSort)
+                        For Each TIL As ITranslation In MLProject.TranslationStore.TranslationsForLang(IetfTag, ITranslationStore.SortTranslations.stNone)
                             ' Every stored text in that language that equals this cell is a
                             ' candidate. The first candidate whose other import languages all
                             ' match is reused, so the result follows the order
@@ -862,7 +862,7 @@ Friend Class clsOpenXmlStandardFormat
                             ' Escaping is applied only to non-empty text. The import must use
                             ' the same UseEscapeSequences setting to turn it back.
                             If CellText.HasContent Then
-                                If UseEscapeSequences Then CellText = EscapeUtil.Escape(CellText, enumProgrammingLanguage.VB, False)
+                                If UseEscapeSequences Then CellText = EscapeUtil.Escape(CellText, enumProgrammingLanguage.clVisualBasic, False)
                             End If
 
                             Log("Cell ({0},{1}) = {2}", Line, iColumn, CellText)
@@ -991,7 +991,7 @@ Friend Class clsOpenXmlStandardFormat
                             End If
 
                             If CellText.HasContent Then
-                                If UseEscapeSequences Then CellText = EscapeUtil.Escape(CellText, enumProgrammingLanguage.VB, False)
+                                If UseEscapeSequences Then CellText = EscapeUtil.Escape(CellText, enumProgrammingLanguage.clVisualBasic, False)
                             End If
 
                             Log("Cell ({0},{1}) = {2}", Line, iColumn, CellText)
@@ -1096,7 +1096,7 @@ Friend Class clsOpenXmlStandardFormat
                             End If
 
                             If CellText.HasContent Then
-                                If UseEscapeSequences Then CellText = EscapeUtil.Escape(CellText, enumProgrammingLanguage.VB, False)
+                                If UseEscapeSequences Then CellText = EscapeUtil.Escape(CellText, enumProgrammingLanguage.clVisualBasic, False)
                             End If
 
                             Log("Cell ({0},{1}) = {2}", Line, iColumn, CellText)
@@ -1142,9 +1142,8 @@ Friend Class clsOpenXmlStandardFormat
         Dim FileInUse As Boolean = False
         Dim SaveFailed As Boolean = False
 
-        ' Every early Exit Function below returns this False. Only a save without error
+        ' Every early Exit Function below returns False. Only a save without error
         ' reaches the Return True at the end.
-        ExportToWorksheet = False
 
         ' Retrieve usage map for string IDs used in source or controls
         mUsageMap = CreateUsageMap(MLProject)
@@ -1242,7 +1241,8 @@ Friend Class clsOpenXmlStandardFormat
             ' A Sheet entry is appended only for a new sheet. Its Id links the workbook entry
             ' to the worksheet part.
             If ExlExcelSheet Is Nothing Then
-                ExlExcelSheet = ExlBookPart.Workbook.AppendChild(Of Sheet)(New Sheet)
+                ExlExcelSheet = ExlBookPart.Workbook.Sheets.AppendChild(Of Sheet)(New Sheet)
+                ExlExcelSheet.SheetId = ExlBookPart.Workbook.Sheets.Elements(Of Sheet)().Max(Function(s) If(s.SheetId?.Value, 0UI)) + 1UI
 
                 ExlExcelSheet.Name = WorksheetName
                 ExlExcelSheet.Id = ExlBookPart.GetIdOfPart(ExlSheetPart)
@@ -1417,7 +1417,7 @@ Friend Class clsOpenXmlStandardFormat
                 If UseEscapeSequences Then
                     ' Unescaping comes first so that NormalizeCRLF also sees line breaks that
                     ' were written as escape sequences.
-                    ExcelString = EscapeUtil.UnEscape(ExcelString, enumProgrammingLanguage.VB, False)
+                    ExcelString = EscapeUtil.UnEscape(ExcelString, enumProgrammingLanguage.clVisualBasic, False)
                 End If
 
                 ' Change possible CRLF if used in another non escape sequence oriented language to VB
@@ -1427,8 +1427,8 @@ Friend Class clsOpenXmlStandardFormat
                 TranslationText = ExcelString
 
                 ' Imported texts are always stored with status Reviewed.
-                Select Case Await MLProject.StoreTextAsync(StringID, MultiLangCi, TranslationText, ITranslation.enumTranslationStatus.Reviewed)
-                    Case ITranslationStore.AddTranslationStatus.LicenseExhausted
+                Select Case Await MLProject.StoreTextAsync(StringID, MultiLangCi, TranslationText, ITranslation.enumTranslationStatus.tsExcelImport)
+                    Case ITranslationStore.AddTranslationStatus.Cancelled
                         RaiseEvent ProgressText(String.Format(ml_string(266, "Unlicensed version is limited to {0} translations."), 100))
                         ' Setting the flag makes the caller stop the whole import, not just
                         ' this row.
@@ -1438,7 +1438,7 @@ Friend Class clsOpenXmlStandardFormat
                         Exit For
 
                     ' An identical text marks no control as changed.
-                    Case ITranslationStore.AddTranslationStatus.Unchanged
+                    Case ITranslationStore.AddTranslationStatus.IdenticalText
                         ' The translation existed identically before - nothing to do
 
                     Case Else

@@ -334,24 +334,24 @@ ByVal FillColour As System.Drawing.Color, ByVal FontColour As System.Drawing.Col
 	Function GetCellFormatForStatus(ByVal Status As ITranslation.enumTranslationStatus) As Integer
 
 		Select Case Status
-			Case Is = ITranslation.enumTranslationStatus.Unknown
+			Case Is = ITranslation.enumTranslationStatus.tsUnknown
 				Return CellFormat_Status_Unknown
-			Case Is = ITranslation.enumTranslationStatus.OriginalText
+			Case Is = ITranslation.enumTranslationStatus.tsOriginalText
 				Return CellFormat_Status_OriginalText
-			Case Is = ITranslation.enumTranslationStatus.Edited
+			Case Is = ITranslation.enumTranslationStatus.tsEdited
 				Return CellFormat_Status_Edited
-			Case Is = ITranslation.enumTranslationStatus.GlobalDatabase
+			Case Is = ITranslation.enumTranslationStatus.tsGlobalDatabase
 				Return CellFormat_Status_GlobalDatabase
-			Case Is = ITranslation.enumTranslationStatus.ExcelImport
+			Case Is = ITranslation.enumTranslationStatus.tsExcelImport
 				Return CellFormat_Status_ExcelImport
-			Case Is = ITranslation.enumTranslationStatus.OnlineTranslation
+			Case Is = ITranslation.enumTranslationStatus.tsOnlineTranslation
 				Return CellFormat_Status_OnlineTranslation
-			Case Is = ITranslation.enumTranslationStatus.ImportedLocalisation
+			Case Is = ITranslation.enumTranslationStatus.tsImportedLocalization
 				Return CellFormat_Status_ImportedLocalization
-			Case Is = ITranslation.enumTranslationStatus.OutOfDate
+			Case Is = ITranslation.enumTranslationStatus.tsOutOfDate
 				Return CellFormat_Status_OutOfDate
 			' UpgradeMT uses the same format as OriginalText.
-			Case Is = ITranslation.enumTranslationStatus.UpgradeMT
+			Case Is = ITranslation.enumTranslationStatus.tsConflicted
 				Return CellFormat_Status_OriginalText
 			' Any other status falls back to the plain language text format.
 			Case Else
@@ -406,4 +406,27 @@ ByVal FillColour As System.Drawing.Color, ByVal FontColour As System.Drawing.Col
 
 #End Region
 
+
+	''' <summary>
+	''' Opens (or creates) the workbook file, finds or adds the sheet WorksheetName, lets Export fill
+	''' it and saves the workbook. An IOException (the file is open elsewhere) reaches the caller.
+	''' </summary>
+	Sub ExportToWorkbookFile(ByVal FileName As String, ByVal WorksheetName As String, ByVal Export As Action(Of WorksheetPart))
+		Using Doc As SpreadsheetDocument = OpenWorkbookFile(FileName, True)
+			Dim BookPart As WorkbookPart = Doc.WorkbookPart
+			Dim ExlSheet As Sheet = BookPart.Workbook.Descendants(Of Sheet)().FirstOrDefault(Function(s) s.Name = WorksheetName)
+			Dim SheetPart As WorksheetPart
+			If ExlSheet Is Nothing Then
+				SheetPart = BookPart.AddNewPart(Of WorksheetPart)()
+				SheetPart.Worksheet = New Worksheet(New SheetData())
+				Dim BookSheets As Sheets = If(BookPart.Workbook.Sheets, BookPart.Workbook.AppendChild(New Sheets()))
+				BookSheets.Append(New Sheet With {.Name = WorksheetName, .Id = BookPart.GetIdOfPart(SheetPart),
+					.SheetId = BookSheets.Elements(Of Sheet)().Select(Function(s) s.SheetId.Value).DefaultIfEmpty(0UI).Max() + 1UI})
+			Else
+				SheetPart = CType(BookPart.GetPartById(ExlSheet.Id), WorksheetPart)
+			End If
+			Export(SheetPart)
+			BookPart.Workbook.Save()
+		End Using
+	End Sub
 End Class

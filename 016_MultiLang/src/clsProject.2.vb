@@ -867,7 +867,7 @@ Partial Class clsProject
             If mProgrammingLanguage = enumProgrammingLanguage.VisualBasic Then
                 Return False
             Else
-                Return AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.True
+                Return AddInSettings.ShowEscapeSequences = MultiLangBase.DisplayEscapeSequences.Literal
             End If
         End Get
     End Property

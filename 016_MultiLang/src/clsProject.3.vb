@@ -50,7 +50,7 @@ Partial Friend Class clsProject
             End If
         ElseIf bUsesAccess Then
             mProjectStorage = enumProjectStorage.SingleXML
-            mProjectInfo = New MultiLang.MdbTranslationStore
+            mProjectInfo = New MultiLangProjectDatabase.MdbTranslationStore
             ' One object serves as both project info and translation store, so both InitForProject
             ' calls run on the same instance with the same file.
             mTranslationStore = mProjectInfo
@@ -58,13 +58,13 @@ Partial Friend Class clsProject
             bOk = mTranslationStore.InitForProject(mProj, oDte, False, AccessFileName)
         ElseIf bUsesSqlServerCE Then
             mProjectStorage = enumProjectStorage.AccessDatabase
-            mProjectInfo = New MultiLang.MdbTranslationStore
+            mProjectInfo = New MultiLangProjectDatabase.MdbTranslationStore
             mTranslationStore = mProjectInfo
             bSuccess = mProjectInfo.InitForProject(mProj, oDte, False, SqlServerCeFileName)
             bOk = mTranslationStore.InitForProject(mProj, oDte, False, SqlServerCeFileName)
         ElseIf bUsesSqlLite Then
             mProjectStorage = enumProjectStorage.SqlCompactDatabase
-            mProjectInfo = New MultiLang.PdbSqlCompact
+            mProjectInfo = New MultiLangProjectDatabase.PdbSqlCompact
             mTranslationStore = mProjectInfo
             bSuccess = mProjectInfo.InitForProject(mProj, oDte, False, SQLiteFileName)
             bOk = mTranslationStore.InitForProject(mProj, oDte, False, SQLiteFileName)
@@ -205,17 +205,17 @@ Partial Friend Class clsProject
                 mProjectInitState = ProjectInitialisationState.InitialisedInactive
             ElseIf bUsesAccess Then
                 mProjectStorage = enumProjectStorage.SingleXML
-                mProjectInfo = New MultiLang.MdbTranslationStore
+                mProjectInfo = New MultiLangProjectDatabase.MdbTranslationStore
                 mProjectInfo.InitForProject(mProj, oDte, False, AccessFileName)
                 mProjectInitState = ProjectInitialisationState.InitialisedInactive
             ElseIf bUsesSqlServerCE Then
                 mProjectStorage = enumProjectStorage.AccessDatabase
-                mProjectInfo = New MultiLang.MdbTranslationStore
+                mProjectInfo = New MultiLangProjectDatabase.MdbTranslationStore
                 mProjectInfo.InitForProject(mProj, oDte, False, SqlServerCeFileName)
                 mProjectInitState = ProjectInitialisationState.InitialisedInactive
             ElseIf bUsesSqlLite Then
                 mProjectStorage = enumProjectStorage.SqlCompactDatabase
-                mProjectInfo = New MultiLang.PdbSqlCompact
+                mProjectInfo = New MultiLangProjectDatabase.PdbSqlCompact
                 mProjectInfo.InitForProject(mProj, oDte, False, SQLiteFileName)
                 mProjectInitState = ProjectInitialisationState.InitialisedInactive
             End If

@@ -244,6 +244,16 @@ Partial Friend Class clsRazorParser : Implements IDisposable
     Return CSharpSymbolType.Unknown
   End Function
 
+  ''' <summary>
+  ''' The C# symbol type of a Razor symbol; VB and HTML symbols are mapped to their C# counterparts.
+  ''' </summary>
+  Private Function GetCSharpSymbolType(ByVal rs As ISymbol) As CSharpSymbolType
+    If TypeOf rs Is CSharpSymbol Then Return CType(rs, CSharpSymbol).Type
+    If TypeOf rs Is VBSymbol Then Return VBSymbolToCSharpSymbol(CType(rs, VBSymbol).Type)
+    If TypeOf rs Is HtmlSymbol Then Return HtmlSymbolToCSharpSymbol(CType(rs, HtmlSymbol).Type)
+    Return CSharpSymbolType.Unknown
+  End Function
+
   Private Function PeekSymbolType(ByVal s As Span, ByVal i As Integer) As CSharpSymbolType
     ' Past the end of the span Unknown is returned, which stops every scanning loop at the span
     ' boundary.

@@ -557,7 +557,7 @@ Partial Public Class clsRcFile
 
                             ' A language without a LANGUAGE define is reported and skipped, and
                             ' the loop goes on with the next language.
-                            If idLangStart.IsNullOrEmpty Then
+                            If String.IsNullOrEmpty(idLangStart) Then
                                 Await MultiLangServices.ErrorMessageService.ShowMessageAsync(String.Format(ml_string(1415, "Don't know the LANGUAGE_XXX define for {0}"), cultureInfo.DisplayName), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                             Else
                                 FsOut.WriteLine()

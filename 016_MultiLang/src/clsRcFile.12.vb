@@ -213,7 +213,7 @@ Partial Public Class clsRcFile
         ' The ID is rejected once the search has passed mMaxStringID.
         If Id <= mMaxStringID Then
             NewId = Id
-            If NewIdName.IsNullOrWhiteSpace Then
+            If String.IsNullOrWhiteSpace(NewIdName) Then
                 ' NewIdName is always empty at this point, so the name is the prefix followed by
                 ' the decimal ID.
                 NewIdName = mMLProject.UnmanagedResourcePrefix & Id.ToString

@@ -251,22 +251,22 @@ Partial Public Class clsRcFile
 
     ' Convert any escaped text that needs to be
     DecodeableString = QuotedString.Substring(1, QuotedString.Length - 2)
-    DecodeableString = EscapeUtil.UnEscape(DecodeableString, enumProgrammingLanguage.RC_VDP6, False)
+    DecodeableString = EscapeUtil.UnEscape(DecodeableString, enumProgrammingLanguage.clRCFile, False)
 
     ' If we can't get the original text or if it is not the same then resave all of it.
     If Not GetTextForStringID(StringID, IetfTag, NeutralIetfTag, OriginalIetfTag, OriginalString) OrElse (DecodeableString <> OriginalString) Then
       ' Text in the original language is stored as Current. Other languages are stored as
       ' AutoTranslation only while the licence limit has not been reached.
       If IetfTag = OriginalIetfTag Then
-        resStatus = Await mMLProject.StoreTextAsync(StringID, mci, DecodeableString, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Current)
+        resStatus = Await mMLProject.StoreTextAsync(StringID, mci, DecodeableString, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText)
       ElseIf Not UnlicensedLimit.Value Then
-        resStatus = Await mMLProject.StoreTextAsync(StringID, mci, DecodeableString, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.AutoTranslation)
+        resStatus = Await mMLProject.StoreTextAsync(StringID, mci, DecodeableString, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsImportedLocalization)
       End If
       ' Take note that we spent time importing...
       StringsImported.Value = True
       ' UnlicensedLimit is a shared Ref, so once it is set, later calls stop storing text in
       ' languages other than the original.
-      If resStatus = ITranslationStore.AddTranslationStatus.UnlicensedInsert Then
+      If resStatus = ITranslationStore.AddTranslationStatus.Cancelled Then
         ' Tell all others that we are now unlicensed.
         UnlicensedLimit.Value = True
       End If

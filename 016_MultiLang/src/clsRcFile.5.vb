@@ -11,13 +11,11 @@ Imports MultiLang.MultiLangTextEditor
 Imports MultiLang.MultiLangTextEditor.WPF
 Imports MultiLangCommon
 Imports MultiLangProjectDatabase
-Imports MultiLangProjectDatabase.ITranslation
-Imports MultiLangProjectDatabase.ITranslationStore
 Imports MultiLangServices
 Imports MultiLangUI
 Imports MultiLangUtil
 Imports Prodige.Drawing
-Imports Microsoft.Toolkit.Mvvm.Input
+Imports CommunityToolkit.Mvvm.Input
 Imports WizardBase.Localizer
 Imports System.Threading.Tasks
 Imports MultiLang.OpenDocument.OfficeDocument
@@ -50,7 +48,7 @@ Partial Public Class clsRcFile
         Dim LanguageLine As String
 
         Dim ReadLineLcid As Integer
-        Dim ReadLineCultureInfo As Globalization.CultureInfo = Nothing
+        Dim ReadLineCultureInfo As System.Globalization.CultureInfo = Nothing
         Dim ReadLIneLanguage As MyCultureInfo = Nothing
         Dim ReadLineLanguageString As String = Nothing
         Dim ReadLineLanguageIetfTag As String = Nothing
@@ -59,7 +57,7 @@ Partial Public Class clsRcFile
 
         Dim SaveLanguageLcid As Integer
         Dim SaveLanguageLanguage As MyCultureInfo = Nothing
-        Dim SaveLanguageCultureInfo As Globalization.CultureInfo = Nothing
+        Dim SaveLanguageCultureInfo As System.Globalization.CultureInfo = Nothing
         Dim SaveLanguageLanguageString As String = Nothing
         Dim SaveLanguageIetfTag As String = Nothing
         Dim SaveLanguageCountryString As String = Nothing
@@ -288,7 +286,7 @@ Partial Public Class clsRcFile
                         ' a tab, B. Two characters or fewer (for example "") give an empty text.
                         If LanguageLine.Length > 2 Then
                             DefaultStringText = LanguageLine.Substring(1, LanguageLine.Length - 2)
-                            DefaultStringText = EscapeUtil.UnEscape(DefaultStringText, MultiLangCommon.enumProgrammingLanguage.CPlusPlus, False)
+                            DefaultStringText = EscapeUtil.UnEscape(DefaultStringText, MultiLangCommon.enumProgrammingLanguage.clCpp, False)
                         Else
                             DefaultStringText = ""
                         End If
@@ -298,7 +296,7 @@ Partial Public Class clsRcFile
 
                         ' "0x1F" is parsed as hex 1F, giving 31.
                         If CurrentResourceKey.ToLower.StartsWith("0x") Then
-                            DeterminedRCStringKey = Integer.TryParse(CurrentResourceKey.Substring(2), Globalization.NumberStyles.HexNumber, Nothing, ID)
+                            DeterminedRCStringKey = Integer.TryParse(CurrentResourceKey.Substring(2), System.Globalization.NumberStyles.HexNumber, Nothing, ID)
                         Else
                             DeterminedRCStringKey = Integer.TryParse(CurrentResourceKey, ID)
                         End If
@@ -458,13 +456,13 @@ Partial Public Class clsRcFile
                                 ' Confirmed.
                                 If ReadLIneLanguage Is ProjectOriginalLanguage Then
 
-                                    Dim ExistingTranslation = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.Confirmed)
+                                    Dim ExistingTranslation = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.tsOriginalText)
 
                                 ElseIf Not ConfirmedTranslationFound Then
 
-                                    Dim ExistingTranslation = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.NeedTranslationButHasProposal)
+                                    Dim ExistingTranslation = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.tsImportedLocalization)
 
-                                    If ExistingTranslation = AddTranslationStatus.ConfirmedTranslationExists Then
+                                    If ExistingTranslation = ITranslationStore.AddTranslationStatus.IdenticalText Then
                                         ConfirmedTranslationFound = True
                                     End If
 

@@ -161,7 +161,7 @@ Partial Public Class clsRcFile
                             ' This drops the first and last character, the surrounding quotes,
                             ' before unescaping.
                             wMatchControlTextId = wMatchControlTextId.Substring(1, wMatchControlTextId.Length - 2)
-                            wMatchControlTextId = EscapeUtil.UnEscape(wMatchControlTextId, enumProgrammingLanguage.Resources, False)
+                            wMatchControlTextId = EscapeUtil.UnEscape(wMatchControlTextId, enumProgrammingLanguage.clRCFile, False)
                             Await NodeFromRcFileAsync(ComponentName, wResourceTemplateName, "CAPTION", "CAPTION", wMatchControlTextId, wCurrentParentGridRow, wCustLang, "A")
                         End If
 
@@ -177,7 +177,7 @@ Partial Public Class clsRcFile
                             wLeadingTableColumn = wTokenMatchCollection(2).Value
                             wControlPropertyName = wTokenMatchCollection(1).Value
                             wControlPropertyName = wControlPropertyName.Substring(1, wControlPropertyName.Length - 2)
-                            wControlPropertyName = EscapeUtil.UnEscape(wControlPropertyName, enumProgrammingLanguage.Resources, False)
+                            wControlPropertyName = EscapeUtil.UnEscape(wControlPropertyName, enumProgrammingLanguage.clRCFile, False)
                             'Generate the language table as soon as we have scanned
                             ' the dialog (wAddRowsToLanguageTable is set to true)
                             '=========================================
@@ -204,7 +204,7 @@ Partial Public Class clsRcFile
                             wControlTextColumn = wTokenMatchCollection(2).Value
                             wItemName = wTokenMatchCollection(1).Value
                             wItemName = wItemName.Substring(1, wItemName.Length - 2)
-                            wItemName = EscapeUtil.UnEscape(wItemName, enumProgrammingLanguage.Resources, False)
+                            wItemName = EscapeUtil.UnEscape(wItemName, enumProgrammingLanguage.clRCFile, False)
                             ' This uses the same top-first prepending. An item ID_OPEN in popup 2
                             ' of popup 1 becomes "1.2.ID_OPEN".
                             For Each wCurrPopup In wPopupStack
@@ -238,7 +238,7 @@ Partial Public Class clsRcFile
                             wTmpStr = "Popup" & wTmpStr
                             wControlTextId = wTokenMatchCollection(1).Value
                             wControlTextId = wControlTextId.Substring(1, wControlTextId.Length - 2)
-                            wControlTextId = EscapeUtil.UnEscape(wControlTextId, enumProgrammingLanguage.Resources, False)
+                            wControlTextId = EscapeUtil.UnEscape(wControlTextId, enumProgrammingLanguage.clRCFile, False)
                             ' The popup row becomes the parent of the following rows until its END
                             ' pops the previous parent back.
                             wCurrentParentGridRow = Await NodeFromRcFileAsync(ComponentName, wParentItem, wTmpStr, "POPUP", wControlTextId, wCurrentParentGridRow, wCustLang, "B")

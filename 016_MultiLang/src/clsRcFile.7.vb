@@ -18,7 +18,7 @@ Partial Public Class clsRcFile
         ' This strips the first and last character, the surrounding quotes, so the token must be
         ' at least two characters long.
         StringValue = QuotedString.Substring(1, QuotedString.Length - 2)
-        StringValue = EscapeUtil.UnEscape(StringValue, enumProgrammingLanguage.Cpp, False)
+        StringValue = EscapeUtil.UnEscape(StringValue, enumProgrammingLanguage.clCpp, False)
 
         Dim PropertyFullName = ComponentName & "." & PropertyName
 
@@ -26,7 +26,7 @@ Partial Public Class clsRcFile
         ' An existing translation for this ID and language is never overwritten; only missing ones
         ' are stored.
         If ip IsNot Nothing AndAlso mMLProject.TranslationStore.TranslationForIDAndLang(ip.StringID, mci.IetfTag) Is Nothing Then
-            Await mMLProject.StoreTextAsync(ip.StringID, mci, StringValue)
+            Await mMLProject.StoreTextAsync(ip.StringID, mci, StringValue, ITranslation.enumTranslationStatus.tsImportedLocalization)
         End If
 
         'Should we add it to the control info now? We could use the lanHash if we require need a return value

@@ -57,34 +57,34 @@ Public Class clsResXUtil
 						Pit.Properties.Item("CustomToolNamespace").Value = ml_resources_namespace()
 					Else
 						Select Case mMLProject.ProgrammingLanguage
-							Case enumProgrammingLanguage.VB
+							Case enumProgrammingLanguage.clVisualBasic
 								Pit.Properties.Item("CustomTool").Value = "PublicVbMyResourcesResXFileCodeGenerator"
 								Pit.Properties.Item("CustomToolNamespace").Value = "My.Resources"
-							Case enumProgrammingLanguage.CS
+							Case enumProgrammingLanguage.clCSharp
 								Pit.Properties.Item("CustomTool").Value = "PublicResXFileCodeGenerator"
 								Pit.Properties.Item("CustomToolNamespace").Value = ""
 						End Select
 					End If
 				ElseIf mMLProject.WebProject Then
 					Select Case mMLProject.ProgrammingLanguage
-						Case enumProgrammingLanguage.VB
+						Case enumProgrammingLanguage.clVisualBasic
 							Pit.Properties.Item("CustomTool").Value = "PublicVbMyResourcesResXFileCodeGenerator"
 							Pit.Properties.Item("CustomToolNamespace").Value = "My.Resources"
-						Case enumProgrammingLanguage.CS
+						Case enumProgrammingLanguage.clCSharp
 							Pit.Properties.Item("CustomTool").Value = "PublicResXFileCodeGenerator"
 							Pit.Properties.Item("CustomToolNamespace").Value = ""
 					End Select
 				Else
 					Select Case mMLProject.ProgrammingLanguage
-						Case enumProgrammingLanguage.VB
+						Case enumProgrammingLanguage.clVisualBasic
 							Pit.Properties.Item("CustomTool").Value = "VbMyResourcesResXFileCodeGenerator"
-						Case enumProgrammingLanguage.CS
+						Case enumProgrammingLanguage.clCSharp
 							Pit.Properties.Item("CustomTool").Value = "PublicResXFileCodeGenerator"
 					End Select
 					Select Case mMLProject.ProgrammingLanguage
-						Case enumProgrammingLanguage.VB
+						Case enumProgrammingLanguage.clVisualBasic
 							Pit.Properties.Item("CustomToolNamespace").Value = "My.Resources"
-						Case enumProgrammingLanguage.CS
+						Case enumProgrammingLanguage.clCSharp
 							Pit.Properties.Item("CustomToolNamespace").Value = ""
 					End Select
 				End If
@@ -97,7 +97,7 @@ Public Class clsResXUtil
 			' and VB shared projects get nothing.
 			If mMLProject.SharedProject Then
 				'Shared projects, projects that contain source code files only use a single language.
-				If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.CS Then
+				If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.clCSharp Then
 					Dim CodeGen As New MultiLangCS.ResxCodeGeneratorCS
 					CodeGen.GenerateCodeCS(Pit.FileNames(0), mMLProject.RootNamespace, mMLProject.TypeResolver)
 					mMLProject.AddLogicalName(Path.GetFileName(Pit.FileNames(0)))
@@ -133,7 +133,7 @@ Public Class clsResXUtil
 		Dim strNamespace As String
 
 		strNamespace = String.Empty
-		If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.VB Then
+		If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.clVisualBasic Then
 			strNamespace = "ml_resources"
 		Else
 			Dim RootNamespace As String
@@ -161,9 +161,9 @@ Public Class clsResXUtil
 		' "C:\p\Strings.designer.cs". Other languages return before the file is read.
 		strDesignerFile = Path.Combine(strResxFile, strClass)
 		Select Case mMLProject.ProgrammingLanguage
-			Case enumProgrammingLanguage.VB
+			Case enumProgrammingLanguage.clVisualBasic
 				strDesignerFile &= ".designer.vb"
-			Case enumProgrammingLanguage.CS
+			Case enumProgrammingLanguage.clCSharp
 				strDesignerFile &= ".designer.cs"
 			Case Else
 				Return
@@ -174,10 +174,10 @@ Public Class clsResXUtil
 			strFileText = SR.ReadToEnd
 		End Using
 		Select Case mMLProject.ProgrammingLanguage
-			Case enumProgrammingLanguage.VB
+			Case enumProgrammingLanguage.clVisualBasic
 				' Replaces every "Friend Sub New" in the generated file.
 				strFileTextNew = strFileText.Replace("Friend Sub New", "Public Sub New")
-			Case enumProgrammingLanguage.CS
+			Case enumProgrammingLanguage.clCSharp
 				' This matches the constructor declaration "internal Strings(" but not
 				' "internal class Strings". Only the constructor becomes public.
 				strFileTextNew = strFileText.Replace("internal " & strClass, "public " & strClass)
@@ -185,7 +185,7 @@ Public Class clsResXUtil
 		' An empty designer file is not written back. The rewrite overwrites the file as
 		' UTF-8.
 		If strFileTextNew.HasContent Then
-			Using writer As New StreamWriter(strDesignerFile, False, Text.Encoding.UTF8)
+			Using writer As New StreamWriter(strDesignerFile, False, System.Text.Encoding.UTF8)
 				writer.Write(strFileTextNew)
 			End Using
 		End If
@@ -199,7 +199,7 @@ Public Class clsResXUtil
 		Dim NewItem As EnvDTE.ProjectItem
 		NewItem = ParentProjectItems.AddFromFile(ResXFileName)
 		' VC and web projects keep the build action they were given when added.
-		If Not mMLProject.ProgrammingLanguage = enumProgrammingLanguage.VC AndAlso Not mMLProject.WebProject Then
+		If Not mMLProject.ProgrammingLanguage = enumProgrammingLanguage.clCpp AndAlso Not mMLProject.WebProject Then
 			' Normal app projects get a BuildAction property.
 			' VC projects don't have a BuildAction property.
 			' Web projects get a built-in action when adding the ASPX file (BuildAction = 0 which is None)
@@ -243,7 +243,7 @@ Public Class clsResXUtil
 			Exit Sub
 		End If
 		' C++ projects just have ResX resource files without custom tools.
-		If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.VC Then
+		If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.clCpp Then
 			Exit Sub
 		End If
 		' Site.Master.resx files don't need a custom tool.
@@ -263,7 +263,7 @@ Public Class clsResXUtil
 		If IsLocalResourceFile Then
 			Pit.Properties.Item("CustomTool").Value = ""
 			Pit.Properties.Item("CustomToolNamespace").Value = ""
-		ElseIf IsNeutral AndAlso mMLProject.SourceCodeSupport = enumSourceCodeSupport.CodeDom Then
+		ElseIf IsNeutral AndAlso mMLProject.SourceCodeSupport = enumSourceCodeSupport.NamedResources Then
 			SetAndRunCustomTool(Pit, IsLocalResourceFile)
 		Else
 			Pit.Properties.Item("CustomTool").Value = ""
@@ -421,7 +421,7 @@ Public Class clsResXUtil
 
 			Await ExportToResx_AllStr_NeutralAsync(ResxPitArray)
 
-			If WithProgress = enumProgress.Yes Then
+			If WithProgress = enumProgress.WithProgress Then
 				IncrementProgressBar()
 			End If
 
@@ -434,7 +434,7 @@ Public Class clsResXUtil
 					End If
 				End If
 				Await Me.ExportToResx_AllStr_SingleLangAsync(ResxPitArray, mci)
-				If WithProgress = enumProgress.Yes Then
+				If WithProgress = enumProgress.WithProgress Then
 					IncrementProgressBar()
 				End If
 			Next
@@ -514,7 +514,7 @@ Public Class clsResXUtil
 				Exit Function
 			End If
 			Dim TranslationOriginal As ICollection(Of ITranslation)
-			TranslationOriginal = mMLProject.TranslationStore.TranslationsForLang(mMLProject.OriginalIetfTag, ITranslationStore.SortTranslations.No)
+			TranslationOriginal = mMLProject.TranslationStore.TranslationsForLang(mMLProject.OriginalIetfTag, ITranslationStore.SortTranslations.stNone)
 			Directory.CreateDirectory(ResxDirectoryAbs)
 			Log("Creating Resource Writer object")
 			resWriter = New ResXResourceWriter(ResXFileNameAbs)
@@ -593,7 +593,7 @@ Public Class clsResXUtil
 				End With
 				' Add the named resource file to the project's forms and controls.
 				ProjectFile = mMLProject.FormsAndControls.Files.AddProjectItem(mMLProject, PitNamedResourceIW)
-				foc = New clsFormOrControl(ProjectFile, ProjectFile, enumFormOrControl.ResX, mMLProject, False, False, "")
+				foc = New clsFormOrControl(ProjectFile, ProjectFile, enumFormOrControl.GlobalResourceFile, mMLProject, False, False, "")
 				mMLProject.FormsAndControls.Add(foc)
 			Else
 
@@ -619,19 +619,19 @@ Public Class clsResXUtil
 					Else
 						If mMLProject.WebProject Then
 							Select Case mMLProject.ProgrammingLanguage
-								Case enumProgrammingLanguage.VB
+								Case enumProgrammingLanguage.clVisualBasic
 									NewItem.Properties.Item("CustomTool").Value = "PublicVbMyResourcesResXFileCodeGenerator"
 									NewItem.Properties.Item("CustomToolNamespace").Value = "My.Resources"
-								Case enumProgrammingLanguage.CS
+								Case enumProgrammingLanguage.clCSharp
 									NewItem.Properties.Item("CustomTool").Value = "PublicResXFileCodeGenerator"
 									NewItem.Properties.Item("CustomToolNamespace").Value = ""
 							End Select
 						Else
 							Select Case mMLProject.ProgrammingLanguage
-								Case enumProgrammingLanguage.VB
+								Case enumProgrammingLanguage.clVisualBasic
 									NewItem.Properties.Item("CustomTool").Value = "VbMyResourcesResXFileCodeGenerator"
 									NewItem.Properties.Item("CustomToolNamespace").Value = "My.Resources"
-								Case enumProgrammingLanguage.CS
+								Case enumProgrammingLanguage.clCSharp
 									' Plain desktop C# projects use ResXFileCodeGenerator
 									' here. SetAndRunCustomTool uses
 									' PublicResXFileCodeGenerator for the same file.
@@ -643,7 +643,7 @@ Public Class clsResXUtil
 				End If
 				' Add the named resource file to the project's forms and controls.
 				ProjectFile = mMLProject.FormsAndControls.Files.AddProjectItem(mMLProject, NewItem)
-				foc = New clsFormOrControl(ProjectFile, ProjectFile, enumFormOrControl.ResX, mMLProject, False, False, "")
+				foc = New clsFormOrControl(ProjectFile, ProjectFile, enumFormOrControl.GlobalResourceFile, mMLProject, False, False, "")
 				mMLProject.FormsAndControls.Add(foc)
 			End If
 		Catch ex As Exception
@@ -687,7 +687,7 @@ Public Class clsResXUtil
 				Dim ResxName As String
 				Dim ResxNode As ResXDataNode
 
-				TranstionsForCurrentLanguage = mMLProject.TranslationStore.TranslationsForLang(mci.IetfTag, ITranslationStore.SortTranslations.No)
+				TranstionsForCurrentLanguage = mMLProject.TranslationStore.TranslationsForLang(mci.IetfTag, ITranslationStore.SortTranslations.stNone)
 				' A language without translations still gets a file on disk, but it is not
 				' added to the project.
 				If TranstionsForCurrentLanguage.Count > 0 Then
@@ -1012,7 +1012,7 @@ Public Class clsResXUtil
 							StringTranslation = mMLProject.TranslationStore.TranslationForIDAndLang(Prop.StringID, LanguageLookup)
 
 							' Empty strings are not exported to the neutral resx file.
-							If StringTranslation Is Nothing OrElse Not String.IsNullOrEmpty(IetfTag) OrElse StringTranslation.Status <> ITranslation.enumTranslationStatus.EmptyString Then
+							If StringTranslation Is Nothing OrElse Not String.IsNullOrEmpty(IetfTag) OrElse StringTranslation.Status <> ITranslation.enumTranslationStatus.tsUnknown Then
 								If StringTranslation IsNot Nothing Then
 									Translated = StringTranslation.Text
 								End If
@@ -1351,7 +1351,7 @@ Public Class clsResXUtil
 	End Function
 
 	Public Async Function AddGlobalResxToProjectAsync(ResxPitArray As clsProjectItemArray, IsWpf As Boolean, ResXFileName As String, IsNeutral As Boolean) As Task
-		If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.VC Then
+		If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.clCpp Then
 			' In VC projects the file is nested under the MlString.h item.
 			Dim mlStringPit As EnvDTE.ProjectItem = Await mMLProject.GetPitAsync("MlString.h")
 			Dim C_Items = mlStringPit.ProjectItems

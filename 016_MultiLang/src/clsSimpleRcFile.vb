@@ -127,7 +127,7 @@ Public Class clsSimpleRcFile
                                                 ' or fewer, such as "", becomes the empty string.
                                                 If StringVal.Length > 2 Then
                                                     Value = StringVal.Substring(1, StringVal.Length - 2)
-                                                    Value = MultiLangCommon.EscapeUtil.UnEscape(Value, MultiLangCommon.enumProgrammingLanguage.RC, False)
+                                                    Value = MultiLangCommon.EscapeUtil.UnEscape(Value, MultiLangCommon.enumProgrammingLanguage.clRCFile, False)
                                                 Else
                                                     Value = ""
                                                 End If

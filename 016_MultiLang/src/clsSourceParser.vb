@@ -68,7 +68,7 @@ Friend Class clsSourceParser
 	''' <summary>
 	''' Entries come from the parser's own list, which the next Parse clears and refills.
 	''' </summary>
-	Default Public ReadOnly Property SubString(Index As Integer) As SourceStringInfo
+	Default Public ReadOnly Property Item(Index As Integer) As SourceStringInfo
 		Get
 			Return mSubStrings(Index)
 		End Get
@@ -125,7 +125,7 @@ Friend Class clsSourceParser
 
 		' The flag passed to clsNamedResources is True for C# as well as VB.
 		Select Case mParserLanguage
-			Case enumProgrammingLanguage.enumVB, enumProgrammingLanguage.enumCsharp
+			Case enumProgrammingLanguage.clVisualBasic, enumProgrammingLanguage.clCSharp
 				bIsVB = True
 			Case Else
 
@@ -150,20 +150,16 @@ Friend Class clsSourceParser
 		End If
 
 		Select Case mParserLanguage
-			Case MultiLangCommon.enumProgrammingLanguage.enumVB
+			Case MultiLangCommon.enumProgrammingLanguage.clVisualBasic
 				ReturnVal = ParseVB(CodeBuf)
-			Case MultiLangCommon.enumProgrammingLanguage.enumCsharp
+			Case MultiLangCommon.enumProgrammingLanguage.clCSharp
 				ReturnVal = ParseCs(CodeBuf)
-			Case MultiLangCommon.enumProgrammingLanguage.enumCpp
+			Case MultiLangCommon.enumProgrammingLanguage.clCpp
 				ReturnVal = ParseCpp(CodeBuf)
-			Case MultiLangCommon.enumProgrammingLanguage.enumJavascript
+			Case MultiLangCommon.enumProgrammingLanguage.clJavascript
 				ReturnVal = ParseJavascript(CodeBuf)
 			' MFC, DBA and other languages return 0 without clearing SubStrings, so the list from
 			' an earlier Parse stays visible.
-			Case MultiLangCommon.enumProgrammingLanguage.enumMFC
-				ReturnVal = 0
-			Case MultiLangCommon.enumProgrammingLanguage.enumDBA
-				ReturnVal = 0
 			Case Else
 				ReturnVal = 0
 		End Select
@@ -1668,10 +1664,10 @@ AllDone:
 
             ' Then insert the hide comment
             Select Case mParserLanguage
-                Case enumProgrammingLanguage.enumVB
+                Case enumProgrammingLanguage.clVisualBasic
                     Await ViewWrapper.InsertAsync(epEOL, mMlHideStringVB)
 
-                Case enumProgrammingLanguage.enumCsharp, enumProgrammingLanguage.enumCpp, enumProgrammingLanguage.enumJavascript
+                Case enumProgrammingLanguage.clCSharp, enumProgrammingLanguage.clCpp, enumProgrammingLanguage.clJavascript
                     Await ViewWrapper.InsertAsync(epEOL, mMlHideStringC)
 
                 Case Else
@@ -1687,7 +1683,7 @@ AllDone:
             ' there to the end of the line.
             epStartC.MoveToLineAndOffset(mCommentStartLine, mCommentStartChar)
             Select Case mParserLanguage
-                Case enumProgrammingLanguage.enumVB
+                Case enumProgrammingLanguage.clVisualBasic
                     ' The prefixed form is removed first so the comment sign goes with it. The
                     ' bare form then catches a marker placed further inside an existing comment.
                     ' In the reverse order, the bare removal would leave a lone comment sign
@@ -1695,7 +1691,7 @@ AllDone:
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideStringVB, "", 0)
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideString, "", 0)
 
-                Case enumProgrammingLanguage.enumCsharp, enumProgrammingLanguage.enumCpp, enumProgrammingLanguage.enumJavascript
+                Case enumProgrammingLanguage.clCSharp, enumProgrammingLanguage.clCpp, enumProgrammingLanguage.clJavascript
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideStringC, "", 0)
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideString, "", 0)
 
@@ -1745,10 +1741,10 @@ AllDone:
             Select Case ScriptLanguage
                 ' The inserted marker follows ScriptLanguage, while the removal below selects the
                 ' marker by the parser's own language.
-                Case enumProgrammingLanguage.enumVB
+                Case enumProgrammingLanguage.clVisualBasic
                     Await ViewWrapper.InsertAsync(epEOL, mMlHideStringVB)
 
-                Case enumProgrammingLanguage.enumCsharp, enumProgrammingLanguage.enumCpp, enumProgrammingLanguage.enumJavascript
+                Case enumProgrammingLanguage.clCSharp, enumProgrammingLanguage.clCpp, enumProgrammingLanguage.clJavascript
                     Await ViewWrapper.InsertAsync(epEOL, mMlHideStringC)
 
                 Case Else
@@ -1761,11 +1757,11 @@ AllDone:
             Dim epStartC As EditPoint = sp.CreateEditPoint
             epStartC.MoveToLineAndOffset(mCommentStartLine, mCommentStartChar)
             Select Case mParserLanguage
-                Case enumProgrammingLanguage.enumVB
+                Case enumProgrammingLanguage.clVisualBasic
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideStringVB, "", 0)
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideString, "", 0)
 
-                Case enumProgrammingLanguage.enumCsharp, enumProgrammingLanguage.enumCpp, enumProgrammingLanguage.enumJavascript
+                Case enumProgrammingLanguage.clCSharp, enumProgrammingLanguage.clCpp, enumProgrammingLanguage.clJavascript
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideStringC, "", 0)
                     Await ViewWrapper.ReplacePatternAsync(epStartC, epEOL, mMlHideString, "", 0)
 

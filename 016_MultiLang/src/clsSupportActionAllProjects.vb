@@ -45,7 +45,7 @@ Friend Class clsSupportActionAllProjects
     ''' <summary>
     ''' Reading a project that was never set returns False and does not add an entry.
     ''' </summary>
-    Default Public Property Performed(MLProject As MultiLangProject.ProjectInfoEx) As Boolean
+    Default Public Property Item(MLProject As MultiLangProject.ProjectInfoEx) As Boolean
         Get
             If mPerformed.ContainsKey(MLProject) Then
                 Return mPerformed(MLProject)

@@ -801,9 +801,9 @@ Friend Class clsXamlParser
         If RootNs IsNot Nothing Then
             Dim NamespaceValue As String = Nothing
             Select Case MLProject.ProgrammingLanguage
-                Case enumProgrammingLanguage.VisualBasic
+                Case enumProgrammingLanguage.clVisualBasic
                     NamespaceValue = $"clr-namespace:{RootNs}.My.Resources"
-                Case enumProgrammingLanguage.CSharp
+                Case enumProgrammingLanguage.clCSharp
                     NamespaceValue = $"clr-namespace:{RootNs}.Properties"
                 Case Else
                     NamespaceValue = $"clr-namespace:{RootNs}.Properties"

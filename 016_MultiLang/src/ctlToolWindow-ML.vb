@@ -142,7 +142,7 @@ Partial Public Class ctlToolWindow
             Dim InfraGisticsFullDir As String
             Dim InfraGisticsFileName As String
 
-            If MLProject.AspNetCore AndAlso fmc.UiType = enumFormOrControl.frmFormRazor Then
+            If MLProject.AspNetCore AndAlso fmc.UiType = enumFormOrControl.WebPage Then
                 InfraGisticsFullDir = IO.Path.Combine(MLProject.BaseDirectory, MLProject.AspNetCoreResourceDirectory)
                 ' Razor pages in ASP.NET Core keep their resources in the shared resource
                 ' directory, named by the localizer namespace.

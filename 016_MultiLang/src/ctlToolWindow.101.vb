@@ -39,7 +39,7 @@ Partial Public Class ctlToolWindow
             Await VisualStudio.Shell.ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
             frmSearch = New frmSearch
             Using frmSearch
-                If frmSearch.ShowSearchDialog = Windows.Forms.DialogResult.OK Then
+                If frmSearch.ShowSearchDialog = System.Windows.Forms.DialogResult.OK Then
                     ' Next and previous stay disabled until a valid search has been entered, and
                     ' bound controls only refresh after the change notification.
                     Enabled_search_next_prev = SearchInfo.Valid
@@ -166,7 +166,7 @@ Partial Public Class ctlToolWindow
 
             Dim frmCopy As New frmCopy
             Using frmCopy
-                If frmCopy.ShowCopyDialog(MLProj, Nothing, oldText, StringId, oldFile) = Windows.Forms.DialogResult.OK Then
+                If frmCopy.ShowCopyDialog(MLProj, Nothing, oldText, StringId, oldFile) = System.Windows.Forms.DialogResult.OK Then
                     ' Rows changed by the copy are gathered here and stored together only after
                     ' the whole copy has finished.
                     Dim DirtyResources As New List(Of clsLanguageGridRow)

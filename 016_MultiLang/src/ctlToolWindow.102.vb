@@ -67,7 +67,7 @@ Partial Public Class ctlToolWindow
 
     Try
       Dim sRegEx As String = Nothing
-      Dim eDialogResult As DialogResult = Windows.Forms.DialogResult.Cancel
+      Dim eDialogResult As DialogResult = System.Windows.Forms.DialogResult.Cancel
 
       ' The modal filter dialog is a Windows Forms window and must be created on the UI thread.
       Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
@@ -80,7 +80,7 @@ Partial Public Class ctlToolWindow
 
       ' Only OK applies the filter; the result starts as Cancel, so any other way of closing the
       ' dialog changes nothing.
-      If eDialogResult = Windows.Forms.DialogResult.OK Then
+      If eDialogResult = System.Windows.Forms.DialogResult.OK Then
         Await FilterInSourceCodeAsync(sRegEx, eFilterAction, bCapitalization, bDiacriticRemoval, eSearchOption)
 
       End If
@@ -146,12 +146,12 @@ Partial Public Class ctlToolWindow
   End Function
 
   Private Async Sub cmiSMHideIndividualString_Click(sender As Object, e As EventArgs) Handles cmiSMHideIndividualString.Click
-    Await ContextMenuHideString(enumHideInSourceCode.hisIndividualString)
+    Await ContextMenuHideString(enumHideInSourceCode.HideWithDoubleBrackets)
 
   End Sub
 
   Private Async Sub cmiSMHideLine_Click(sender As Object, e As EventArgs) Handles cmiSMHideLine.Click
-    Await ContextMenuHideString(enumHideInSourceCode.hisLine)
+    Await ContextMenuHideString(enumHideInSourceCode.HideLineWithComment)
 
   End Sub
 

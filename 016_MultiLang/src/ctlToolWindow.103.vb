@@ -4,7 +4,7 @@ Imports System.Threading.Tasks
 Imports System.Windows.Controls
 Imports EnvDTE
 Imports EnvDTE80
-Imports Microsoft.Toolkit.Mvvm.Input
+Imports CommunityToolkit.Mvvm.Input
 Imports Microsoft.VisualStudio.Shell
 Imports Microsoft.VisualStudio.Threading
 Imports Microsoft.Win32
@@ -45,7 +45,7 @@ Partial Public Class ctlToolWindow
             Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
 
             Using frm As New frmRemoveSupportAllProjects
-                If frm.RemoveSupport(Nothing) = Windows.Forms.DialogResult.OK Then
+                If frm.RemoveSupport(Nothing) = System.Windows.Forms.DialogResult.OK Then
                     Await CloseAllProjectsAsync()
                     ' Once the projects are closed, the selection is reset so it does not refer to
                     ' a closed project.

@@ -120,7 +120,7 @@ Partial Public Class ctlToolWindow
         Try
             Await Shell.ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
             Using frmRemove As New frmRemoveSupportAllProjects
-                If frmRemove.RemoveSupport(MenuCommandProject) = Windows.Forms.DialogResult.OK Then
+                If frmRemove.RemoveSupport(MenuCommandProject) = System.Windows.Forms.DialogResult.OK Then
                     Await ProjectCloseAsync(MenuCommandProject)
                     ' The closed project must no longer stay selected in the project list.
                     ProjectListSelectedItem = NoProject

@@ -29,7 +29,7 @@ Imports MultiLangProjectDatabase
 Imports System.Collections.Immutable
 Imports Microsoft.VisualStudio.Text
 Imports System.Windows.Documents
-Imports Microsoft.Toolkit.Mvvm.Messaging
+Imports CommunityToolkit.Mvvm.Messaging
 Imports MultiLangCommon.SettingsProvider
 Imports MultiLangCommon.TranslationStore
 Imports System.Security.Permissions
@@ -107,7 +107,7 @@ Partial Public Class ctlToolWindow
 
             ' The global search runs on a thread-pool thread, not the UI thread. It fills
             ' translationsToLook, which is read only after the await below.
-            Dim findAllTask As Task = Task.Run(Async Function() Await FindGlobalTranslationsAsync(MenuCommandProject, translationsToLook))
+            Dim findAllTask As Task = Task.Run(Function() FindGlobalTranslationsAsync(MenuCommandProject, translationsToLook))
 
             Await findAllTask
 

@@ -1,5 +1,5 @@
 Imports Microsoft.VisualStudio
-Imports Microsoft.Toolkit.Mvvm.ComponentModel
+Imports CommunityToolkit.Mvvm.ComponentModel
 
 Imports System.ComponentModel
 Imports System.Data.SqlServerCe

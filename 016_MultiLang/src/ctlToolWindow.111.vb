@@ -108,7 +108,7 @@ Partial Public Class ctlToolWindow
                 ' Only annotated nodes are formatted, so the rest of the file keeps its layout.
                 changedRoot = Formatting.Formatter.Format(changedRoot, Formatting.Formatter.Annotation, GlobalService.VSWorkspace)
 
-                If Status = NamespaceUpdateStatus.Added Then
+                If Status = NamespaceUpdateStatus.Failed Then
                     ' The import is added after formatting and only when the check reported it as
                     ' newly needed.
                     changedRoot = _RoslynUtil.AddFirstUsingNamespace(fl.RoslynLanguageName, "MultiLang", changedRoot)
@@ -162,7 +162,7 @@ Partial Public Class ctlToolWindow
                     Next
                     ' This uses the project's language, not the file's, to decide on the using
                     ' directive.
-                    If MLProject.ProgrammingLanguage = enumProgrammingLanguage.CSharp Then
+                    If MLProject.ProgrammingLanguage = enumProgrammingLanguage.clCSharp Then
 
                         ' nun sind alle Stellen fertig umgewandelt
                         Await CheckForUsingMultiLangUsingTextDocumentAsync(item)

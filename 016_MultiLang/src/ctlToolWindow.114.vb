@@ -98,7 +98,7 @@ Partial Public Class ctlToolWindow
 
         ' Projects are matched to merge items by translation store, so a project is visited once
         ' for each merge item sharing its store.
-        For Each MLProject In ActiveProjects.Join(MergeItems, Function(x) x.TranslationStore, Function(y) y.TranslationStore, Function(JoinedProject, MergeItem) JoinedProject)
+        For Each MLProject As ProjectInfoEx In ActiveProjects.Join(MergeItems, Function(x) x.TranslationStore, Function(y) y.TranslationStore, Function(JoinedProject, MergeItem) JoinedProject)
             MLProject.Dirty = True
             ' Every language is marked dirty so that all language stores are written.
             For Each Language In MLProject.Languages

@@ -101,7 +101,7 @@ Partial Public Class ctlToolWindow
             ' Without a defined original language the new StringID gets no stored text.
             If MLProject.OriginalLanguageDefined() Then
                 Dim OrigLang = Await MLProject.OriginalLanguageAsync()
-                Await MLProject.StoreTextAsync(Node.StringId, OrigLang, OriginalText, ITranslation.enumTranslationStatus.NotTranslated)
+                Await MLProject.StoreTextAsync(Node.StringId, OrigLang, OriginalText, ITranslation.enumTranslationStatus.tsOriginalText)
 
                 If AddInSettings.GlobalDBAlwaysScan Then
                     ' Global texts are loaded only for a newly created StringID, not for one found

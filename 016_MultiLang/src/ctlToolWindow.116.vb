@@ -31,7 +31,6 @@ Imports Microsoft.CodeAnalysis.VisualBasic
 Imports Microsoft.CodeAnalysis.CSharp
 Imports Microsoft.CodeAnalysis.Editing
 Imports Microsoft.VisualStudio.ComponentModelHost
-Imports Microsoft.VisualStudio.TextManager.Interop.SVsTextManager
 Imports System.EventArgs
 Imports System.Runtime.CompilerServices
 Imports System.Web.Razor
@@ -68,7 +67,7 @@ Partial Public Class ctlToolWindow
             Node.Enabled = True
             Node.IsHiddenString = False
 
-            If proj.SourceCodeSupport = enumSourceCodeSupport.Automated Then
+            If proj.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
                 SetEnabled(Node.NodeType)
                 ClearNamedResource(Node.NodeType)
                 SetLocalizer(Node.NodeType)
@@ -77,11 +76,11 @@ Partial Public Class ctlToolWindow
                 Node.FullName = OldName
 
                 Select Case proj.ProgrammingLanguage
-                    Case enumProgrammingLanguage.CSharp
+                    Case enumProgrammingLanguage.clCSharp
                         ' C# reads the localizer through an indexer (L["Hello"]), VB through a
                         ' call (L("Hello")).
                         NewString = $"{cf.RazorLocalizer}[""{OldName}""]"
-                    Case enumProgrammingLanguage.VB
+                    Case enumProgrammingLanguage.clVisualBasic
                         NewString = $"{cf.RazorLocalizer}(""{OldName}"")"
                 End Select
                 ' In an html part the reference needs "@" to switch from markup into code.
@@ -129,7 +128,7 @@ Partial Public Class ctlToolWindow
             Dim EditStringIdxx = EditStringId
             EditStringId = -1
             Node.StringId = EditStringId
-            If Node.OriginalText.IsNullOrEmpty Then
+            If String.IsNullOrEmpty(Node.OriginalText) Then
                 Await RemoveStringIdIfUnusedAsync(Node.MLProject.TranslationStore, EditStringIdxx, True)
             End If
 
@@ -141,7 +140,7 @@ Partial Public Class ctlToolWindow
                 NewString = """" & Node.OriginalText & """"
             End If
 
-            If proj.SourceCodeSupport = enumSourceCodeSupport.Automated Then
+            If proj.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
                 OldName = Node.OriginalText
                 ' An empty text has no localizer resource key to remove.
                 If Not String.IsNullOrEmpty(OldName) Then

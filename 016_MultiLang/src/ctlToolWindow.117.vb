@@ -74,11 +74,11 @@ Partial Public Class ctlToolWindow
                         ' never overwrite it. Rows with an empty class name are skipped.
                         If (ClassName.HasContent AndAlso Not SuppportModeInClass.ContainsKey(ClassName)) Then
                             If (IsNamedResource(GridNode.NodeType)) Then
-                                SuppportModeInClass.Add(ClassName, enumSourceCodeSupport.SupportedMore)
+                                SuppportModeInClass.Add(ClassName, enumSourceCodeSupport.NamedResources)
                             ElseIf (IsLocalizer(GridNode.NodeType)) Then
-                                SuppportModeInClass.Add(ClassName, enumSourceCodeSupport.SupportedLess)
+                                SuppportModeInClass.Add(ClassName, enumSourceCodeSupport.StringLocalizer)
                             Else
-                                SuppportModeInClass.Add(ClassName, enumSourceCodeSupport.NotSupported)
+                                SuppportModeInClass.Add(ClassName, enumSourceCodeSupport.None)
                             End If
                         End If
                     End If

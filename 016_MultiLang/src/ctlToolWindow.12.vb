@@ -48,7 +48,7 @@ Partial Public Class ctlToolWindow
 
             ' The underscore update needs an opened store and applies only to the Access database
             ' storage.
-            If DialogResult = DialogResult.OK AndAlso MLProject.ProjectStorage = enumProjectStorage.AccessDB Then
+            If DialogResult = DialogResult.OK AndAlso MLProject.ProjectStorage = enumProjectStorage.AccessDatabase Then
                 Await UpdateMlStringToUseUnderscoreAsync(MLProject)
             End If
 
@@ -99,40 +99,40 @@ Partial Public Class ctlToolWindow
                         rescanSource = enumScanRestore.Rescan
                         rescanControls = enumScanRestore.Rescan
                     Case EnumProjectInitMode.NoScan  'Open translation or create new translation
-                        rescanSource = enumScanRestore.Ask
-                        rescanControls = enumScanRestore.Ask
+                        rescanSource = enumScanRestore.NoAction
+                        rescanControls = enumScanRestore.NoAction
                     Case EnumProjectInitMode.FromDB        'open recent translation
                         rescanSource = enumScanRestore.Restore
                         rescanControls = enumScanRestore.Restore
 
                     Case EnumProjectInitMode.SelectComponents 'update translation
-                        rescanSource = enumScanRestore.Ask
-                        rescanControls = enumScanRestore.Ask
+                        rescanSource = enumScanRestore.NoAction
+                        rescanControls = enumScanRestore.NoAction
 
                     Case EnumProjectInitMode.MultipleProjects
                         rescanSource = If(MLProject.AlwaysRescanSource, enumScanRestore.Rescan, enumScanRestore.Restore)
                         rescanControls = If(MLProject.AlwaysRescanControls, enumScanRestore.Rescan, enumScanRestore.Restore)
                 End Select
 
-                ' With several projects opened together, Restore falls back to Ask when no stored
+                ' With several projects opened together, Restore falls back to NoAction when no stored
                 ' scan results exist, since there is nothing to restore.
                 If Mode = EnumProjectInitMode.MultipleProjects Then
                     If rescanSource = enumScanRestore.Restore AndAlso Not MLProject.SourceScanResultsAvailable() Then
-                        rescanSource = enumScanRestore.Ask
+                        rescanSource = enumScanRestore.NoAction
                     End If
 
                     If rescanControls = enumScanRestore.Restore AndAlso Not MLProject.ControlsScanResultsAvailable() Then
-                        rescanControls = enumScanRestore.Ask
+                        rescanControls = enumScanRestore.NoAction
                     End If
                 End If
 
-                If Not MLProject.SupportControls Then rescanControls = enumScanRestore.Ask     ' no control support is NEVER scanned
-                If Not MLProject.SupportSourceCode Then rescanSource = enumScanRestore.Ask
+                If Not MLProject.SupportControls Then rescanControls = enumScanRestore.NoAction     ' no control support is NEVER scanned
+                If Not MLProject.SupportSourceCode Then rescanSource = enumScanRestore.NoAction
 
 
                 ' for NonAutomatic mode: this line shows the Source page and the MlStatus windows
                 ' so the user can translate source first
-                If MLProject.SourceCodeSupport = enumSourceCodeSupport.Manual Then
+                If MLProject.SourceCodeSupport = enumSourceCodeSupport.MLString Then
                     Await SetTabIndexAsync(enumTabNumbers.tnSource)
                 End If
 
@@ -152,13 +152,13 @@ Partial Public Class ctlToolWindow
                 ' in which an MLString() function call was inserted
                 If Not UsesJavaScript AndAlso MLProject.UsesJavaScript AndAlso Not _
                      (MLProject.SupportSourceCode AndAlso
-                      MLProject.SourceCodeSupport = enumSourceCodeSupport.Disabled) Then
+                      MLProject.SourceCodeSupport = enumSourceCodeSupport.None) Then
                     Await MLProject.AddMlStringModuleAsync()
                 End If
 
                 ' Inform the user that all translations are now stored in the global DB
                 ' and ask once whether to copy the existing translations there
-                If MLProject.ProjectStorage = enumProjectStorage.AccessDB AndAlso
+                If MLProject.ProjectStorage = enumProjectStorage.AccessDatabase AndAlso
                     Not MLProject.ProjectInfo.GetBooleanAttribute("QuerySaveToGlobal", False) Then
 
 
@@ -216,6 +216,21 @@ Partial Public Class ctlToolWindow
         For i = ActiveProjects.Count - 1 To 0 Step -1
             Await ProjectCloseAsync(ActiveProjects(i))
         Next
+    End Function
+
+    ''' <summary>
+    ''' Runs Action on the main thread with bInternalUpdate set, so the tool window's handlers
+    ''' ignore the changes it makes; the earlier value is restored afterwards.
+    ''' </summary>
+    Private Async Function RunWithoutEventsAsync(Action As Action) As Task
+        Await Microsoft.VisualStudio.Shell.ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
+        Dim WasInternalUpdate As Boolean = bInternalUpdate
+        bInternalUpdate = True
+        Try
+            Action()
+        Finally
+            bInternalUpdate = WasInternalUpdate
+        End Try
     End Function
 
 #End Region

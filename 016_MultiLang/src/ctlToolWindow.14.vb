@@ -36,11 +36,11 @@ Partial Public Class ctlToolWindow
         ' database, whatever the caller asked for.
         If Not MLProject.SupportControls Then
             Log("No UI support")
-            RescanControls = enumScanRestore.DbImportOnly
+            RescanControls = enumScanRestore.Restore
         End If
         If Not MLProject.SupportSourceCode Then
             Log("No source code support")
-            RescanSource = enumScanRestore.DbImportOnly
+            RescanSource = enumScanRestore.Restore
         End If
 
         Me.CompareToResXMode = False
@@ -57,9 +57,9 @@ Partial Public Class ctlToolWindow
             ' A restore needs stored scan results; if none exist, a full scan runs instead. This
             ' check comes after any cache deletion above.
             If RescanControls = enumScanRestore.Restore AndAlso
-                Not MLProject.ControlsScanResultsAvailable Then RescanControls = enumScanRestore.Scan
+                Not MLProject.ControlsScanResultsAvailable Then RescanControls = enumScanRestore.Rescan
             If RescanSource = enumScanRestore.Restore AndAlso
-                Not MLProject.SourceScanResultsAvailable Then RescanSource = enumScanRestore.Scan
+                Not MLProject.SourceScanResultsAvailable Then RescanSource = enumScanRestore.Rescan
 
             ' The expand status is stored before the forms and controls are initialised again
             ' below.
@@ -87,11 +87,11 @@ Partial Public Class ctlToolWindow
                 ' Web projects have no restore-from-database path, so Restore rescans the pages
                 ' just like Scan. DbImportOnly and any other value scan nothing.
                 Select Case RescanControls
-                    Case enumScanRestore.Scan
+                    Case enumScanRestore.Rescan
                         Await ScanHtmlAsync(MLProject)
                     Case enumScanRestore.Restore
                         Await ScanHtmlAsync(MLProject)
-                    Case enumScanRestore.DbImportOnly
+                    Case enumScanRestore.Restore
                     Case Else
                 End Select
             Else ' Is WinForms or WPF
@@ -103,17 +103,17 @@ Partial Public Class ctlToolWindow
                     If MLProject.WPFProject Then
                         ' WPF projects also rescan on Restore.
                         Select Case RescanControls
-                            Case enumScanRestore.Scan
+                            Case enumScanRestore.Rescan
                                 Await ScanControlsAsync(MLProject)
                             Case enumScanRestore.Restore
                                 Await ScanControlsAsync(MLProject)
-                            Case enumScanRestore.DbImportOnly
+                            Case enumScanRestore.Restore
                             Case Else
                         End Select
 
                     Else     ' Is WinForms
                         Select Case RescanControls
-                            Case enumScanRestore.Scan
+                            Case enumScanRestore.Rescan
                                 Await ScanControlsAsync(MLProject)
                             Case enumScanRestore.Restore
                                 ' Restoring WinForms controls from the database depends on cached
@@ -124,7 +124,7 @@ Partial Public Class ctlToolWindow
                                 Else
                                     Log("Internal error: RescanControls = enumScanRestore.Restore and AddInSettings.CacheAdditionalInformation = False")
                                 End If
-                            Case enumScanRestore.DbImportOnly
+                            Case enumScanRestore.Restore
                             Case Else
                         End Select
                     End If
@@ -132,7 +132,7 @@ Partial Public Class ctlToolWindow
             End If
 
             Select Case RescanSource
-                Case enumScanRestore.Scan
+                Case enumScanRestore.Rescan
                     Await ScanSourceCodeAsync(MLProject)
                 Case enumScanRestore.Restore
                     If AddInSettings.CacheAdditionalInformation Then
@@ -140,7 +140,7 @@ Partial Public Class ctlToolWindow
                     Else
                         Log("Internal error: RescanSource = enumScanRestore.Restore and AddInSettings.CacheAdditionalInformation = False")
                     End If
-                Case enumScanRestore.DbImportOnly
+                Case enumScanRestore.Restore
                 Case Else
             End Select
 

@@ -123,8 +123,8 @@ Partial Class ctlToolWindow
         EnsureRowVisible(tgvSourceGlobal, lgr.VirtualIndex)
       End If
     End If
-    ' Only components of type CREATEGLOBALRESOURCES have their global resource file rescanned.
-    If foc.UiType = CREATEGLOBALRESOURCES Then
+    ' Only global resource files (as in FormsAndControls.GlobalResources) have their global resource file rescanned.
+    If foc.UiType = enumFormOrControl.GlobalResourceFile Then
       Dim xcv As clsLanguageGridRow = Await ScanSingleAdditionalResourceFileGlobalAsync(MLProject, foc)
     End If
 

@@ -35,7 +35,7 @@ Partial Public Class ctlToolWindow
 
         ' Matches by reference to the DTE project, so only projects already in ActiveProjects
         ' qualify.
-        Dim Project As ProjectInfoEx = ActiveProjects.FirstOrDefault(Function(x) x.DteProject Is oItem.ContainingProject)
+        Dim Project As ProjectInfoEx = ActiveProjects.FirstOrDefault(Function(x) x.Project Is oItem.ContainingProject)
         If Project Is Nothing Then Exit Function
         Dim Component As clsFormOrControl = Await Project.FormsAndControls.FindByProjectItem(oItem, True)
         ' Files that aren't a known form or control are skipped.

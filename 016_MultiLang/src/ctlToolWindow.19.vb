@@ -231,7 +231,7 @@ Partial Public Class ctlToolWindow
                             nid = Await GetOrCreateStringIdForPropertyAsync(MLProject, sbs.LocalizerClass, fullName, fullName, sbs.Text)
                         End If
 
-                        If sbs.IsValidationAttribute AndAlso MLProject.SourceCodeSupport = enumSourceCodeSupport.cstSupportedByProject Then
+                        If sbs.IsValidationAttribute AndAlso MLProject.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
                             fullName = sbs.Text
 
                             Dim prop = MLProject.ProjectInfo.FindProperty(sbs.LocalizerClass, fullName)
@@ -253,7 +253,7 @@ Partial Public Class ctlToolWindow
                                 Await MLProject.TranslationStore.NewStringIDAsync(nid)
                                 Dim re As MyCultureInfo = (Await MLProject.OriginalLanguageAsync())
 
-                                Await MLProject.StoreTextAsync(nid, re, text, ITranslation.enumTranslationStatus.tsManuallyTranslated)
+                                Await MLProject.StoreTextAsync(nid, re, text, ITranslation.enumTranslationStatus.tsEdited)
                             End If
                         End If
 

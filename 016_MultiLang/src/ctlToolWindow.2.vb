@@ -18,7 +18,7 @@ Imports MultiLangCS
 Imports Microsoft.VisualStudio.Editor
 Imports Microsoft.VisualStudio.Shell
 Imports System.Collections.ObjectModel
-Imports Microsoft.Toolkit.Mvvm.Input
+Imports CommunityToolkit.Mvvm.Input
 
 
 Partial Public Class ctlToolWindow
@@ -177,68 +177,6 @@ Partial Public Class ctlToolWindow
         AddHandler MLRuntime.MLRuntime.LanguageChanged, New MLRuntime.MLRuntime.LanguageChangedDelegate(AddressOf LanguageChangedHandler)
         AddHandler MultiLangServices.GlobalService.CAEvents.CodeAnalyzerEvent, New CodeAnalyzerEvents.AnalyzerEventHandler(AddressOf CodeAnalyzerEventHandler)
     End Sub
-
-    ''' <summary>
-    ''' EnvDTE event objects stop raising their events once they are garbage-collected. The backing
-    ''' fields keep them referenced, and these getters only read those fields.
-    ''' </summary>
-    Private ReadOnly Property SolutionEv As SolutionEvents
-        Get
-            Return _SolutionEv
-        End Get
-    End Property
-
-    Private ReadOnly Property WindowEv As WindowEvents
-        Get
-            Return _WindowEv
-        End Get
-    End Property
-
-    Private ReadOnly Property BuildEv As BuildEvents
-        Get
-            Return _BuildEv
-        End Get
-    End Property
-
-    Private ReadOnly Property ProjectItemsEv As ProjectItemsEvents
-        Get
-            Return _ProjectItemsEv
-        End Get
-    End Property
-
-    Private ReadOnly Property CodeModelEv As CodeModelEvents
-        Get
-            Return _CodeModelEv
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Each CommandEvents object is bound to the one command it was obtained for. F3, Escape and
-    ''' Options therefore each need their own instance.
-    ''' </summary>
-    Private ReadOnly Property F3Ev As CommandEvents
-        Get
-            Return _F3Ev
-        End Get
-    End Property
-
-    Private ReadOnly Property EscapeEv As CommandEvents
-        Get
-            Return _EscapeEv
-        End Get
-    End Property
-
-    Private ReadOnly Property OptionsEv As CommandEvents
-        Get
-            Return _OptionsEv
-        End Get
-    End Property
-
-    Private ReadOnly Property DebuggerEv As DebuggerEvents
-        Get
-            Return _DebuggerEv
-        End Get
-    End Property
 
     ''' <summary>
     ''' Assigning this WithEvents field detaches the Handles methods from the previous object and

@@ -443,18 +443,18 @@ Partial Public Class ctlToolWindow
                                     Dim vbl As enumProgrammingLanguage = CType(foc.MLProject, MultiLangDteUtil.ProjectInfoBase).ProgrammingLanguage
                                     Select Case foc.MainFile.DotExtension
                                         Case ".vb"
-                                            vbl = enumProgrammingLanguage.csv_VBCode
+                                            vbl = enumProgrammingLanguage.clVisualBasic
                                         Case ".cs"
-                                            vbl = enumProgrammingLanguage.csv_CSharpCode
+                                            vbl = enumProgrammingLanguage.clCSharp
                                         Case ".cpp", ".c", ".hpp", ".h"
-                                            vbl = enumProgrammingLanguage.csv_CPPCode
+                                            vbl = enumProgrammingLanguage.clCpp
                                     End Select
                                     Select Case vbl
-                                        Case enumProgrammingLanguage.csv_VBCode
+                                        Case enumProgrammingLanguage.clVisualBasic
                                             PropCompilerName = "CType(" & PropCompilerName & "," & oElemTypeFullName & ")"
-                                        Case enumProgrammingLanguage.csv_CSharpCode
+                                        Case enumProgrammingLanguage.clCSharp
                                             PropCompilerName = "((" & oElemTypeFullName & ")" & PropCompilerName & ")"
-                                        Case enumProgrammingLanguage.csv_CPPCode
+                                        Case enumProgrammingLanguage.clCpp
                                             PropCompilerName = "((" & oElemTypeFullName & ")" & PropCompilerName & ")"
                                     End Select
                                 End If

@@ -81,7 +81,7 @@ Partial Public Class ctlToolWindow
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
                 End With
             End If
-            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.eleft Then
+            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.Left Then
                 ' Add returns the new column's index, for example 5 when it comes first, with
                 ' languages from 6. Each grid overwrites gCommentCol, and it stays -1 when the
                 ' comment column is hidden.
@@ -101,7 +101,7 @@ Partial Public Class ctlToolWindow
 
                 .Add(dgvLanguageTextColumn)
             Next
-            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.eright Then
+            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.Right Then
                 ' With three languages and the comment column placed last, the comment column
                 ' index is 8.
                 gCommentCol = .Add(dgvCommentColumn)
@@ -126,7 +126,7 @@ Partial Public Class ctlToolWindow
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
                 End With
             End If
-            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.eleft Then
+            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.Left Then
                 gCommentCol = .Add(dgvCommentColumn)
             End If
             For Each mci As MyCultureInfo In ActiveLanguages
@@ -143,7 +143,7 @@ Partial Public Class ctlToolWindow
 
                 .Add(dgvLanguageTextColumn)
             Next
-            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.eright Then
+            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.Right Then
                 gCommentCol = .Add(dgvCommentColumn)
             End If
         End With
@@ -166,7 +166,7 @@ Partial Public Class ctlToolWindow
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.TopLeft
                 End With
             End If
-            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.eleft Then
+            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.Left Then
                 gCommentCol = .Add(dgvCommentColumn)
             End If
             For Each mci As MyCultureInfo In ActiveLanguages
@@ -183,7 +183,7 @@ Partial Public Class ctlToolWindow
 
                 .Add(dgvLanguageTextColumn)
             Next
-            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.eright Then
+            If AddInSettings.ShowCommentColumn AndAlso AddInSettings.CommentInLastColumn = LeftOrRight.Right Then
                 gCommentCol = .Add(dgvCommentColumn)
             End If
         End With

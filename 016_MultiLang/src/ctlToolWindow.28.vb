@@ -41,7 +41,7 @@ Partial Public Class ctlToolWindow
             Else
                 If SelectedProjectSourceNodes.Any(Function(n) IsNamedResource(n.NodeType)) Then
                     Dim RelatedProperties = Project.ProjectInfo.PropertiesForComponent(Project.FileForNamedResources)
-                    Dim ThisProperty = RelatedProperties.FirstOrDefault(Function(y) y.PropertyID = StringId)
+                    Dim ThisProperty = RelatedProperties.FirstOrDefault(Function(y) y.StringID = StringId)
                     NameOfResourceString = ThisProperty.ResourceName
                 End If
             End If
@@ -110,7 +110,7 @@ Partial Public Class ctlToolWindow
                                             CurrentSourceString.CppDefineName = NameOfResourceString
                                             CurrentSourceString.IsCppDefine = True
                                         End If
-                                        Await QuickInsertMlStringAsync(CurrentSourceString, StringId, ThisTextDocument, enumProgrammingLanguage.CS)
+                                        Await QuickInsertMlStringAsync(CurrentSourceString, StringId, ThisTextDocument, enumProgrammingLanguage.clCSharp)
                                     End If
                                 End If
                                 ' Cache rows are updated per node. A node without a cached row is
@@ -219,7 +219,7 @@ Partial Public Class ctlToolWindow
                                                 ThisSourceNode.ParserInfo.RoslynNodeText = OldAttributeNode?.ToString
 
 
-                                            Case enumSourceCodeSupport.MLResource
+                                            Case enumSourceCodeSupport.NamedResources
                                                 If ThisNode.FullName <> NameOfResourceString Then
                                                     ThisSourceNode.FullName = NameOfResourceString
 

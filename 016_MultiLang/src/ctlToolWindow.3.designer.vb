@@ -213,7 +213,7 @@ Partial Public Class ctlToolWindow
         'cmiTranslationStatus
         '
         Me.cmiTranslationStatus.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmiOriginalText, Me.cmiEdited, Me.cmiGlobalDatabase, Me.cmiSpreadsheetImport, Me.cmiOnlineTranslation, Me.cmiImportedLocalization, Me.cmiOutOfDate, Me.cmiFallback, Me.cmiConflicted, Me.ToolStripSeparator2, Me.cmiUseBackgroundColours, Me.cmiUseStatusTooltip})
-        Me.cmiTranslationStatus.Image = Global.MultiLang.My.Resources.ProjectResources.traffic_light
+        Me.cmiTranslationStatus.Image = Global.MultiLang.ProjectResources.traffic_light
         Me.cmiTranslationStatus.Name = "cmiTranslationStatus"
         Me.cmiTranslationStatus.Size = New System.Drawing.Size(317, 22)
         Me.cmiTranslationStatus.Text = "Translation status"
@@ -303,14 +303,14 @@ Partial Public Class ctlToolWindow
         'cmiLanguage
         '
         Me.cmiLanguage.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.cmiRemoveLanguage, Me.cmiSetFontForLanguage, Me.cmiChangeLanguageIdentification, Me.cmiLanguageMicrosoftTranslator, Me.cmiLanguageGoogleTranslator, Me.cmiLanguageDeepLTranslator, Me.cmiLanguageOriginal, Me.cmiLanguageAddToProject, Me.cmiLanguageGoToNextMissingTranslation})
-        Me.cmiLanguage.Image = Global.MultiLang.My.Resources.ProjectResources.speech_bubble_text
+        Me.cmiLanguage.Image = Global.MultiLang.ProjectResources.speech_bubble_text
         Me.cmiLanguage.Name = "cmiLanguage"
         Me.cmiLanguage.Size = New System.Drawing.Size(317, 22)
         Me.cmiLanguage.Text = "Language"
         '
         'cmiRemoveLanguage
         '
-        Me.cmiRemoveLanguage.Image = Global.MultiLang.My.Resources.ProjectResources.RemoveLanguage
+        Me.cmiRemoveLanguage.Image = Global.MultiLang.ProjectResources.RemoveLanguage
         Me.cmiRemoveLanguage.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiRemoveLanguage.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiRemoveLanguage.Name = "cmiRemoveLanguage"
@@ -319,7 +319,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSetFontForLanguage
         '
-        Me.cmiSetFontForLanguage.Image = Global.MultiLang.My.Resources.ProjectResources.font
+        Me.cmiSetFontForLanguage.Image = Global.MultiLang.ProjectResources.font
         Me.cmiSetFontForLanguage.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiSetFontForLanguage.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSetFontForLanguage.Name = "cmiSetFontForLanguage"
@@ -328,7 +328,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiChangeLanguageIdentification
         '
-        Me.cmiChangeLanguageIdentification.Image = Global.MultiLang.My.Resources.ProjectResources.ChangeLanguage
+        Me.cmiChangeLanguageIdentification.Image = Global.MultiLang.ProjectResources.ChangeLanguage
         Me.cmiChangeLanguageIdentification.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiChangeLanguageIdentification.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiChangeLanguageIdentification.Name = "cmiChangeLanguageIdentification"
@@ -337,21 +337,21 @@ Partial Public Class ctlToolWindow
         '
         'cmiLanguageMicrosoftTranslator
         '
-        Me.cmiLanguageMicrosoftTranslator.Image = Global.MultiLang.My.Resources.ProjectResources.BingTranslator
+        Me.cmiLanguageMicrosoftTranslator.Image = Global.MultiLang.ProjectResources.BingTranslator
         Me.cmiLanguageMicrosoftTranslator.Name = "cmiLanguageMicrosoftTranslator"
         Me.cmiLanguageMicrosoftTranslator.Size = New System.Drawing.Size(243, 22)
         Me.cmiLanguageMicrosoftTranslator.Text = "Microsoft Translator (online)"
         '
         'cmiLanguageGoogleTranslator
         '
-        Me.cmiLanguageGoogleTranslator.Image = Global.MultiLang.My.Resources.ProjectResources.google
+        Me.cmiLanguageGoogleTranslator.Image = Global.MultiLang.ProjectResources.google
         Me.cmiLanguageGoogleTranslator.Name = "cmiLanguageGoogleTranslator"
         Me.cmiLanguageGoogleTranslator.Size = New System.Drawing.Size(243, 22)
         Me.cmiLanguageGoogleTranslator.Text = "Google Translator (online)"
         '
         'cmiLanguageDeepLTranslator
         '
-        Me.cmiLanguageDeepLTranslator.Image = Global.MultiLang.My.Resources.ProjectResources.DeepL_16_16
+        Me.cmiLanguageDeepLTranslator.Image = Global.MultiLang.ProjectResources.DeepL_16_16
         Me.cmiLanguageDeepLTranslator.Name = "cmiLanguageDeepLTranslator"
         Me.cmiLanguageDeepLTranslator.Size = New System.Drawing.Size(243, 22)
         Me.cmiLanguageDeepLTranslator.Text = "DeepL Translator (online)"
@@ -364,14 +364,14 @@ Partial Public Class ctlToolWindow
         '
         'cmiLanguageAddToProject
         '
-        Me.cmiLanguageAddToProject.Image = Global.MultiLang.My.Resources.ProjectResources.AddLanguage
+        Me.cmiLanguageAddToProject.Image = Global.MultiLang.ProjectResources.AddLanguage
         Me.cmiLanguageAddToProject.Name = "cmiLanguageAddToProject"
         Me.cmiLanguageAddToProject.Size = New System.Drawing.Size(243, 22)
         Me.cmiLanguageAddToProject.Text = "Add language to project"
         '
         'cmiLanguageGoToNextMissingTranslation
         '
-        Me.cmiLanguageGoToNextMissingTranslation.Image = Global.MultiLang.My.Resources.ProjectResources.Down_16_16
+        Me.cmiLanguageGoToNextMissingTranslation.Image = Global.MultiLang.ProjectResources.Down_16_16
         Me.cmiLanguageGoToNextMissingTranslation.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiLanguageGoToNextMissingTranslation.Name = "cmiLanguageGoToNextMissingTranslation"
         Me.cmiLanguageGoToNextMissingTranslation.Size = New System.Drawing.Size(243, 22)
@@ -384,7 +384,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCopyToCurrentText
         '
-        Me.cmiCopyToCurrentText.Image = Global.MultiLang.My.Resources.ProjectResources.CopyFromCurrent
+        Me.cmiCopyToCurrentText.Image = Global.MultiLang.ProjectResources.CopyFromCurrent
         Me.cmiCopyToCurrentText.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiCopyToCurrentText.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCopyToCurrentText.Name = "cmiCopyToCurrentText"
@@ -393,7 +393,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCopyFromCurrentText
         '
-        Me.cmiCopyFromCurrentText.Image = Global.MultiLang.My.Resources.ProjectResources.CopyToCurrent
+        Me.cmiCopyFromCurrentText.Image = Global.MultiLang.ProjectResources.CopyToCurrent
         Me.cmiCopyFromCurrentText.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiCopyFromCurrentText.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCopyFromCurrentText.Name = "cmiCopyFromCurrentText"
@@ -402,7 +402,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCopyFromResourceString
         '
-        Me.cmiCopyFromResourceString.Image = Global.MultiLang.My.Resources.ProjectResources.Resource
+        Me.cmiCopyFromResourceString.Image = Global.MultiLang.ProjectResources.Resource
         Me.cmiCopyFromResourceString.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiCopyFromResourceString.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCopyFromResourceString.Name = "cmiCopyFromResourceString"
@@ -411,7 +411,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiRemoveTranslation
         '
-        Me.cmiRemoveTranslation.Image = Global.MultiLang.My.Resources.ProjectResources.RemoveTrans
+        Me.cmiRemoveTranslation.Image = Global.MultiLang.ProjectResources.RemoveTrans
         Me.cmiRemoveTranslation.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiRemoveTranslation.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiRemoveTranslation.Name = "cmiRemoveTranslation"
@@ -420,14 +420,14 @@ Partial Public Class ctlToolWindow
         '
         'cmiDeleteResource
         '
-        Me.cmiDeleteResource.Image = Global.MultiLang.My.Resources.ProjectResources.redcross
+        Me.cmiDeleteResource.Image = Global.MultiLang.ProjectResources.redcross
         Me.cmiDeleteResource.Name = "cmiDeleteResource"
         Me.cmiDeleteResource.Size = New System.Drawing.Size(317, 22)
         Me.cmiDeleteResource.Text = "Delete resource"
         '
         'cmiTranslationMemory
         '
-        Me.cmiTranslationMemory.Image = Global.MultiLang.My.Resources.ProjectResources.fishing
+        Me.cmiTranslationMemory.Image = Global.MultiLang.ProjectResources.fishing
         Me.cmiTranslationMemory.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiTranslationMemory.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiTranslationMemory.Name = "cmiTranslationMemory"
@@ -441,7 +441,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSelectDifferentStringID
         '
-        Me.cmiSelectDifferentStringID.Image = Global.MultiLang.My.Resources.ProjectResources.StringId
+        Me.cmiSelectDifferentStringID.Image = Global.MultiLang.ProjectResources.StringId
         Me.cmiSelectDifferentStringID.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiSelectDifferentStringID.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSelectDifferentStringID.Name = "cmiSelectDifferentStringID"
@@ -450,7 +450,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSyncWithGlobalDatabase
         '
-        Me.cmiSyncWithGlobalDatabase.Image = Global.MultiLang.My.Resources.ProjectResources.World_Grey
+        Me.cmiSyncWithGlobalDatabase.Image = Global.MultiLang.ProjectResources.World_Grey
         Me.cmiSyncWithGlobalDatabase.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiSyncWithGlobalDatabase.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSyncWithGlobalDatabase.Name = "cmiSyncWithGlobalDatabase"
@@ -464,7 +464,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiRescanThisModule
         '
-        Me.cmiRescanThisModule.Image = Global.MultiLang.My.Resources.ProjectResources.Refresh
+        Me.cmiRescanThisModule.Image = Global.MultiLang.ProjectResources.Refresh
         Me.cmiRescanThisModule.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiRescanThisModule.Name = "cmiRescanThisModule"
         Me.cmiRescanThisModule.Size = New System.Drawing.Size(317, 22)
@@ -481,7 +481,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiGotoNextMissingTranslation
         '
-        Me.cmiGotoNextMissingTranslation.Image = Global.MultiLang.My.Resources.ProjectResources.Down_16_16
+        Me.cmiGotoNextMissingTranslation.Image = Global.MultiLang.ProjectResources.Down_16_16
         Me.cmiGotoNextMissingTranslation.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiGotoNextMissingTranslation.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiGotoNextMissingTranslation.Name = "cmiGotoNextMissingTranslation"
@@ -490,7 +490,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiGotoNextOutOfDate
         '
-        Me.cmiGotoNextOutOfDate.Image = Global.MultiLang.My.Resources.ProjectResources.Down_16_16
+        Me.cmiGotoNextOutOfDate.Image = Global.MultiLang.ProjectResources.Down_16_16
         Me.cmiGotoNextOutOfDate.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiGotoNextOutOfDate.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiGotoNextOutOfDate.Name = "cmiGotoNextOutOfDate"
@@ -499,7 +499,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiGotoNextLineBreakConflict
         '
-        Me.cmiGotoNextLineBreakConflict.Image = Global.MultiLang.My.Resources.ProjectResources.WrapText_Conflict
+        Me.cmiGotoNextLineBreakConflict.Image = Global.MultiLang.ProjectResources.WrapText_Conflict
         Me.cmiGotoNextLineBreakConflict.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
         Me.cmiGotoNextLineBreakConflict.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiGotoNextLineBreakConflict.Name = "cmiGotoNextLineBreakConflict"
@@ -513,7 +513,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSelectAllNonHidden
         '
-        Me.cmiSelectAllNonHidden.Image = Global.MultiLang.My.Resources.ProjectResources.sun_checked
+        Me.cmiSelectAllNonHidden.Image = Global.MultiLang.ProjectResources.sun_checked
         Me.cmiSelectAllNonHidden.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSelectAllNonHidden.Name = "cmiSelectAllNonHidden"
         Me.cmiSelectAllNonHidden.Size = New System.Drawing.Size(317, 22)
@@ -521,7 +521,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiHideAllNonSelected
         '
-        Me.cmiHideAllNonSelected.Image = Global.MultiLang.My.Resources.ProjectResources.moon_16_16_unchecked
+        Me.cmiHideAllNonSelected.Image = Global.MultiLang.ProjectResources.moon_16_16_unchecked
         Me.cmiHideAllNonSelected.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiHideAllNonSelected.Name = "cmiHideAllNonSelected"
         Me.cmiHideAllNonSelected.Size = New System.Drawing.Size(317, 22)
@@ -529,7 +529,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiFilterUsingRegex
         '
-        Me.cmiFilterUsingRegex.Image = Global.MultiLang.My.Resources.ProjectResources.filter
+        Me.cmiFilterUsingRegex.Image = Global.MultiLang.ProjectResources.filter
         Me.cmiFilterUsingRegex.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiFilterUsingRegex.Name = "cmiFilterUsingRegex"
         Me.cmiFilterUsingRegex.Size = New System.Drawing.Size(317, 22)
@@ -542,7 +542,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiIgnoreThisComponent
         '
-        Me.cmiIgnoreThisComponent.Image = Global.MultiLang.My.Resources.ProjectResources.NoEntry_16_16
+        Me.cmiIgnoreThisComponent.Image = Global.MultiLang.ProjectResources.NoEntry_16_16
         Me.cmiIgnoreThisComponent.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiIgnoreThisComponent.Name = "cmiIgnoreThisComponent"
         Me.cmiIgnoreThisComponent.Size = New System.Drawing.Size(317, 22)
@@ -557,7 +557,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCBSelectProperty
         '
-        Me.cmiCBSelectProperty.Image = Global.MultiLang.My.Resources.ProjectResources.Checked_16_16_Grey
+        Me.cmiCBSelectProperty.Image = Global.MultiLang.ProjectResources.Checked_16_16_Grey
         Me.cmiCBSelectProperty.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCBSelectProperty.Name = "cmiCBSelectProperty"
         Me.cmiCBSelectProperty.Size = New System.Drawing.Size(251, 22)
@@ -565,7 +565,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCBDeselectProperty
         '
-        Me.cmiCBDeselectProperty.Image = Global.MultiLang.My.Resources.ProjectResources.UnChecked_16_16_Grey
+        Me.cmiCBDeselectProperty.Image = Global.MultiLang.ProjectResources.UnChecked_16_16_Grey
         Me.cmiCBDeselectProperty.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCBDeselectProperty.Name = "cmiCBDeselectProperty"
         Me.cmiCBDeselectProperty.Size = New System.Drawing.Size(251, 22)
@@ -578,7 +578,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCBSelectText
         '
-        Me.cmiCBSelectText.Image = Global.MultiLang.My.Resources.ProjectResources.Checked_16_16_Grey
+        Me.cmiCBSelectText.Image = Global.MultiLang.ProjectResources.Checked_16_16_Grey
         Me.cmiCBSelectText.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCBSelectText.Name = "cmiCBSelectText"
         Me.cmiCBSelectText.Size = New System.Drawing.Size(251, 22)
@@ -586,7 +586,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCBDeselectText
         '
-        Me.cmiCBDeselectText.Image = Global.MultiLang.My.Resources.ProjectResources.UnChecked_16_16_Grey
+        Me.cmiCBDeselectText.Image = Global.MultiLang.ProjectResources.UnChecked_16_16_Grey
         Me.cmiCBDeselectText.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCBDeselectText.Name = "cmiCBDeselectText"
         Me.cmiCBDeselectText.Size = New System.Drawing.Size(251, 22)
@@ -599,7 +599,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiCBFilterRegEx
         '
-        Me.cmiCBFilterRegEx.Image = Global.MultiLang.My.Resources.ProjectResources.filter
+        Me.cmiCBFilterRegEx.Image = Global.MultiLang.ProjectResources.filter
         Me.cmiCBFilterRegEx.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiCBFilterRegEx.Name = "cmiCBFilterRegEx"
         Me.cmiCBFilterRegEx.Size = New System.Drawing.Size(251, 22)
@@ -614,7 +614,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSMHideProperty
         '
-        Me.cmiSMHideProperty.Image = Global.MultiLang.My.Resources.ProjectResources.moon_16_16
+        Me.cmiSMHideProperty.Image = Global.MultiLang.ProjectResources.moon_16_16
         Me.cmiSMHideProperty.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSMHideProperty.Name = "cmiSMHideProperty"
         Me.cmiSMHideProperty.Size = New System.Drawing.Size(262, 22)
@@ -622,7 +622,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSMShowProperty
         '
-        Me.cmiSMShowProperty.Image = Global.MultiLang.My.Resources.ProjectResources.sun_16_16
+        Me.cmiSMShowProperty.Image = Global.MultiLang.ProjectResources.sun_16_16
         Me.cmiSMShowProperty.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSMShowProperty.Name = "cmiSMShowProperty"
         Me.cmiSMShowProperty.Size = New System.Drawing.Size(262, 22)
@@ -635,7 +635,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSMHideAllNonSelected
         '
-        Me.cmiSMHideAllNonSelected.Image = Global.MultiLang.My.Resources.ProjectResources.moon_16_16_unchecked
+        Me.cmiSMHideAllNonSelected.Image = Global.MultiLang.ProjectResources.moon_16_16_unchecked
         Me.cmiSMHideAllNonSelected.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSMHideAllNonSelected.Name = "cmiSMHideAllNonSelected"
         Me.cmiSMHideAllNonSelected.Size = New System.Drawing.Size(262, 22)
@@ -648,7 +648,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSMHideText
         '
-        Me.cmiSMHideText.Image = Global.MultiLang.My.Resources.ProjectResources.moon_16_16
+        Me.cmiSMHideText.Image = Global.MultiLang.ProjectResources.moon_16_16
         Me.cmiSMHideText.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSMHideText.Name = "cmiSMHideText"
         Me.cmiSMHideText.Size = New System.Drawing.Size(262, 22)
@@ -656,7 +656,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSMShowText
         '
-        Me.cmiSMShowText.Image = Global.MultiLang.My.Resources.ProjectResources.sun_16_16
+        Me.cmiSMShowText.Image = Global.MultiLang.ProjectResources.sun_16_16
         Me.cmiSMShowText.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSMShowText.Name = "cmiSMShowText"
         Me.cmiSMShowText.Size = New System.Drawing.Size(262, 22)
@@ -669,7 +669,7 @@ Partial Public Class ctlToolWindow
         '
         'cmiSMFilterRegEx
         '
-        Me.cmiSMFilterRegEx.Image = Global.MultiLang.My.Resources.ProjectResources.filter
+        Me.cmiSMFilterRegEx.Image = Global.MultiLang.ProjectResources.filter
         Me.cmiSMFilterRegEx.ImageTransparentColor = System.Drawing.Color.Silver
         Me.cmiSMFilterRegEx.Name = "cmiSMFilterRegEx"
         Me.cmiSMFilterRegEx.Size = New System.Drawing.Size(262, 22)
@@ -682,14 +682,14 @@ Partial Public Class ctlToolWindow
         '
         'cmiSMHideIndividualString
         '
-        Me.cmiSMHideIndividualString.Image = Global.MultiLang.My.Resources.ProjectResources.solar_eclipse_6
+        Me.cmiSMHideIndividualString.Image = Global.MultiLang.ProjectResources.solar_eclipse_6
         Me.cmiSMHideIndividualString.Name = "cmiSMHideIndividualString"
         Me.cmiSMHideIndividualString.Size = New System.Drawing.Size(262, 22)
         Me.cmiSMHideIndividualString.Text = "Hide with double brackets ((""Text""))"
         '
         'cmiSMHideLine
         '
-        Me.cmiSMHideLine.Image = Global.MultiLang.My.Resources.ProjectResources.moon_16_16
+        Me.cmiSMHideLine.Image = Global.MultiLang.ProjectResources.moon_16_16
         Me.cmiSMHideLine.Name = "cmiSMHideLine"
         Me.cmiSMHideLine.Size = New System.Drawing.Size(262, 22)
         Me.cmiSMHideLine.Text = "Hide with comment MLHIDE"

@@ -16,7 +16,6 @@ Imports MultiLangCommon
 Imports MultiLangBase
 Imports MultiLangCS
 
-Imports windows = System.Windows
 
 Imports DTE = EnvDTE
 Imports DTE2 = EnvDTE80
@@ -472,7 +471,7 @@ Partial Public Class ctlToolWindow
         ' Autosize is switched off before the widths are set, so the fixed widths hold instead of
         ' being recomputed by Fill. Column 1 gets 250 and every column from 5 to the last gets
         ' 200. With 8 columns, that is columns 5, 6 and 7.
-        If _ColumnMode = enumColumnMode.FitToWindowSize Then
+        If _ColumnMode = enumColumnMode.FitToWindow Then
           tgvSource.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
           tgvControls.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
           tgvResources.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
@@ -484,7 +483,7 @@ Partial Public Class ctlToolWindow
             tgvControls.Columns(i).Width = 200
             tgvResources.Columns(i).Width = 200
           Next
-        ElseIf value = enumColumnMode.FitToWindowSize Then
+        ElseIf value = enumColumnMode.FitToWindow Then
           tgvSource.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
           tgvControls.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
           tgvResources.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
@@ -511,10 +510,10 @@ Partial Public Class ctlToolWindow
   ''' </summary>
   Property ColumnModeFit As Boolean
     Get
-      Return _ColumnMode = enumColumnMode.FitToWindowSize
+      Return _ColumnMode = enumColumnMode.FitToWindow
     End Get
     Set(value As Boolean)
-      ColumnMode = enumColumnMode.FitToWindowSize
+      ColumnMode = enumColumnMode.FitToWindow
     End Set
   End Property
   ''' <summary>
@@ -522,10 +521,10 @@ Partial Public Class ctlToolWindow
   ''' </summary>
   Property ColumnModeResize As Boolean
     Get
-      Return _ColumnMode = enumColumnMode.ResizeToContents
+      Return _ColumnMode = enumColumnMode.ResizeAndScroll
     End Get
     Set(value As Boolean)
-      ColumnMode = enumColumnMode.ResizeToContents
+      ColumnMode = enumColumnMode.ResizeAndScroll
     End Set
   End Property
   ''' <summary>
@@ -834,7 +833,7 @@ Partial Public Class ctlToolWindow
       Dim p As ProjectInfoEx = PseudoCurrentProject()
       ' Escape sequences are disabled only for VB projects. With no current project they stay
       ' enabled.
-      If p IsNot Nothing AndAlso p.ProgrammingLanguage = enumProgrammingLanguage.VB Then
+      If p IsNot Nothing AndAlso p.ProgrammingLanguage = enumProgrammingLanguage.clVisualBasic Then
         Enabled_show_escape_sequences = False
       Else
         Enabled_show_escape_sequences = True

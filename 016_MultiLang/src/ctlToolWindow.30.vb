@@ -179,9 +179,9 @@ Partial Public Class ctlToolWindow
             ' ParentFOC are skipped.
             For Each file In projectItems.Select(Function(x) x.File.ParentFOC).ToHashSet
                 If file IsNot Nothing Then
-                    ' Controls are flagged for update only in umAlways mode, but every project
+                    ' Controls are flagged for update only in ExplicitGlobal mode, but every project
                     ' language is marked dirty regardless of that mode.
-                    If file.EffectiveUpdateControlsMode = enumUpdateControlsMode.umAlways Then
+                    If file.EffectiveUpdateControlsMode = enumUpdateControlsMode.ExplicitGlobal Then
                         file.MlUpdateControlsDirty = True
                     End If
                     For Each lang As MyCultureInfo In file.MLProject.Languages

@@ -166,11 +166,11 @@ Partial Public Class ctlToolWindow
             Dim FormControlCache As clsFormOrControl = Prj.FormsAndControls.FindByInternalName(Node.ComponentName)
             If FormControlCache IsNot Nothing Then
                 Select Case FormControlCache.UiType
-                    Case enumFormOrControl.WPFUserControlFormType, enumFormOrControl.WPFPageFormType
+                    Case enumFormOrControl.WpfUserControl, enumFormOrControl.Window
                         Await ShowXamlLineAsync(Node)
-                    Case enumFormOrControl.AspNetWebFormType, enumFormOrControl.HTMLStaticFormType, enumFormOrControl.RazorFormType
+                    Case enumFormOrControl.WebPage, enumFormOrControl.WebPage, enumFormOrControl.WebPage
                         Await ShowHtmlLineAsync(Node)
-                    Case enumFormOrControl.CompOneBlazorViewType, enumFormOrControl.CompOneWinFormType, enumFormOrControl.CompOneAspNetType, enumFormOrControl.CompOneWebFormType
+                    Case enumFormOrControl.DerivedControl, enumFormOrControl.Form, enumFormOrControl.Control, enumFormOrControl.DerivedForm
                         If IsTranslatable(Node.NodeType) Then
                             ShowControlsLine(Node)
                         End If

@@ -38,7 +38,7 @@ Partial Public Class ctlToolWindow
                     Doc = SysProject.Documents.FirstOrDefault(Function(d As Microsoft.CodeAnalysis.Document) As Boolean
                                                                   ' Paths are compared case-insensitively by
                                                                   ' lowercasing both sides.
-                                                                  Return d.FilePath.ToLower = f.FullName.ToLower
+                                                                  Return d.FilePath.ToLower = f.FullPath.ToLower
                                                               End Function)
                 End If
 
@@ -72,7 +72,7 @@ Partial Public Class ctlToolWindow
                     SysProject = MLProject.RoslynProject
 
                     Doc = SysProject.Documents.FirstOrDefault(Function(d As Microsoft.CodeAnalysis.Document) As Boolean
-                                                                  Return d.FilePath.ToLower = f.FullName.ToLower
+                                                                  Return d.FilePath.ToLower = f.FullPath.ToLower
                                                               End Function)
                     If SourceNode IsNot Nothing Then
                         If SourceNode.ParserInfo Is Nothing Then
@@ -92,7 +92,7 @@ Partial Public Class ctlToolWindow
                                 ' GetActiveView is expected to return the view of the document
                                 ' just opened here.
                                 DirectCast(VSWorkspace, Workspace).OpenDocument(Doc.Id, True)
-                                VSTextManager.GetActiveView(1, Nothing, pTextView)
+                                GlobalService.VSTextManager.GetActiveView(1, Nothing, pTextView)
                                 ' Roslyn LinePosition and IVsTextView.SetSelection are both
                                 ' zero-based, so the values pass through unchanged.
                                 pTextView.SetSelection(StartPos.Line, StartPos.Character, EndPos.Line, EndPos.Character)

@@ -11,7 +11,7 @@ Imports MultiLangCommon
 Imports MultiLangProject
 Imports MultiLangServices
 Imports VSLangProj
-Imports NodeTypeSet = System.Collections.Generic.HashSet(Of MultiLangCommon.enumNodeType)
+Imports NodeTypeSet = System.Collections.Generic.HashSet(Of MultiLang.enumNodeType)
 
 Partial Public Class ctlToolWindow
     Inherits UserControl

@@ -25,7 +25,7 @@ Imports System.Text.RegularExpressions.Regex
 Imports System.Web.Razor.Generator
 Imports System.Web.Razor.Parser.SyntaxTree
 Imports System.Web.Razor.Tokenizer.Symbols
-Imports Microsoft.Toolkit.Mvvm.Messaging
+Imports CommunityToolkit.Mvvm.Messaging
 Imports System.Web.UI.HtmlTextWriterTag
 Imports Microsoft.VisualStudio.Shell
 Imports Microsoft.CodeAnalysis
@@ -195,7 +195,7 @@ Partial Public Class ctlToolWindow
 				Await SetTabIndexAsync(enumTabNumbers.tnSource)
 
 				' Ejs files go through the Razor parser path as well.
-				If fd.ProgLang = enumProgrammingLanguage.Razor OrElse fd.ProgLang = enumProgrammingLanguage.Ejs Then
+				If fd.ProgLang = enumProgrammingLanguage.clCsHtml OrElse fd.ProgLang = enumProgrammingLanguage.clVbHtml Then
 					Dim sglCodePane As clsLanguageGridRow
 					Dim objSearchNode2 As clsRazorNode
 					Dim intSearchLine1 As System.Web.Razor.Text.SourceLocation

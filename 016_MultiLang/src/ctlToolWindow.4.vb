@@ -670,7 +670,7 @@ Partial Public Class ctlToolWindow
                    (Node.IsHidden OrElse Node.IsHiddenBlock) Then
                     Return False
                 End If
-                If SearchInfo.LanguageMode = enumSearchLanguages.slUseDefaultLanguage OrElse
+                If SearchInfo.LanguageMode = enumSearchLanguages.slCurrentText OrElse
                    SearchInfo.LanguageMode = enumSearchLanguages.slAllLanguagesAndCurrentText Then
                     If CompareToSearchString(Node.OriginalText) Then
                         Return True

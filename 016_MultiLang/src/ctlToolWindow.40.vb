@@ -76,7 +76,7 @@ Partial Public Class ctlToolWindow
             Select Case CopyInfo.SourceSelect
                 Case enumCopySelect.ctCurrentText, enumCopySelect.ctCopyToPreview
                     originalText = CopyInfo.CurrentNode.OriginalText
-                    status = ITranslation.enumTranslationStatus.StatusTranslationNew
+                    status = ITranslation.enumTranslationStatus.tsEdited
                 Case enumCopySelect.ctSelectedLang
                     ' If the source language has no translation, originalText and status keep
                     ' their initial Nothing values for the update below.
@@ -142,7 +142,7 @@ Partial Public Class ctlToolWindow
                             Select Case CopyInfo.SourceSelect
                                 Case enumCopySelect.ctCurrentText, enumCopySelect.ctCopyToPreview
                                     originalText = node.OriginalText
-                                    status = ITranslation.enumTranslationStatus.StatusTranslationNew
+                                    status = ITranslation.enumTranslationStatus.tsEdited
 
                                 Case enumCopySelect.ctSelectedLang
                                     ' Reads each node's own project store, not
@@ -195,7 +195,7 @@ Partial Public Class ctlToolWindow
                 ' so with smAll the bar restarts three times: properties, source code,
                 ' additional resources.
                 Case enumCopySelect.ctCurrentText ' Copy to text in source code
-                    If (CopyInfo.Scope2 = enumSearchMode.smCurrentFile) OrElse (CopyInfo.Scope2 = enumSearchMode.smAll) Then
+                    If (CopyInfo.Scope2 = enumSearchMode.smSourceCode) OrElse (CopyInfo.Scope2 = enumSearchMode.smAll) Then
                         Dim sourceFacs As New List(Of clsFormOrControl)
 
                         ' Build a collection of FACs to get info from
@@ -304,7 +304,7 @@ Partial Public Class ctlToolWindow
                 ' Only smCurrentFile and smAll do anything here; the source-code and
                 ' additional-resources modes copy nothing to the preview.
                 Case enumCopySelect.ctCopyToPreview 'Copy to text not yet in source code
-                    If (CopyInfo.Scope2 = enumSearchMode.smCurrentFile) OrElse (CopyInfo.Scope2 = enumSearchMode.smAll) Then
+                    If (CopyInfo.Scope2 = enumSearchMode.smSourceCode) OrElse (CopyInfo.Scope2 = enumSearchMode.smAll) Then
                         Dim sourceFacs As New List(Of clsFormOrControl)
 
                         ' Build a collection of FACs to get info from

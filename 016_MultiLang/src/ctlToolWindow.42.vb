@@ -320,7 +320,7 @@ Partial Public Class ctlToolWindow
                             Log("Not using this translation, because it is identical to fallback text for language {0}", FallbackIetfTag)
                         Else
                             Await UpdateLanguageStringAsync(oRow, NewText,
-                                        ITranslation.enumTranslationStatus.Used,
+                                        ITranslation.enumTranslationStatus.tsGlobalDatabase,
                                         mci, True, enumMultipleUsageBehaviour.MultipleUsageAlwaysForGlobalOrOnline, False, dirtyNodes, AllDBChecked)
                             ' Stops the whole run, not just this row; the Finally still restores
                             ' the projects list.

@@ -13,24 +13,6 @@ Imports Microsoft.CodeAnalysis
 Imports Microsoft.VisualBasic.FileIO
 Imports Microsoft.VisualStudio.CommandBars
 Imports Microsoft.VisualStudio.OLE.Interop
-Imports MultiLang.ML.Code
-Imports MultiLang.ML.Code.Analysis
-Imports MultiLang.ML.CodeDom
-Imports MultiLang.ML.CodeDom.Python
-Imports MultiLang.ML.CodeDom.VB
-Imports MultiLang.ML.DatabaseAccess.Interfaces
-Imports MultiLang.ML.IDE.Controls.Base
-Imports MultiLang.ML.IDE.Controls.VisualStudio
-Imports MultiLang.ML.IDE.Service
-Imports MultiLang.ML.Interfaces
-Imports MultiLang.ML.Parser
-Imports MultiLang.ML.Parser.Astoria
-Imports MultiLang.ML.ProjectFileFormat
-Imports MultiLang.ML.Razor
-Imports MultiLang.ML.ResX
-Imports MultiLang.ML.Resx.JSON
-Imports MultiLang.ML.Util
-Imports MultiLang.ML.Workspace
 Imports MultiLangBase
 Imports MultiLangProjectDatabase
 Imports MultiLangServices
@@ -125,8 +107,8 @@ Partial Public Class ctlToolWindow
                         End If
                         ' A translation is stored only when none exists or its text differs.
                         If Translation Is Nothing OrElse Text <> Translation.Text Then
-                            Dim AddTranslationStatus = Await MLProject.StoreTextAsync(StringId, CI, Text, ITranslation.enumTranslationStatus.Translated)
-                            If AddTranslationStatus = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.Added Then
+                            Dim AddTranslationStatus = Await MLProject.StoreTextAsync(StringId, CI, Text, ITranslation.enumTranslationStatus.tsEdited)
+                            If AddTranslationStatus = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.NewTranslation Then
                                 Exit For
                             End If
                         End If
@@ -177,7 +159,7 @@ Partial Public Class ctlToolWindow
                 CI.AddToGdb()
             Next
 
-            TranslationsOrig = MLProject.TranslationStore.TranslationsForLang(MLProject.OriginalIetfTag, MultiLangProjectDatabase.ITranslationStore.SortTranslations.None)
+            TranslationsOrig = MLProject.TranslationStore.TranslationsForLang(MLProject.OriginalIetfTag, MultiLangProjectDatabase.ITranslationStore.SortTranslations.stNone)
 
             ShowProgressBar()
             InitProgressBar(TranslationsOrig.Count, MLString.ml_string(597, "Saving translations to Global Database"))

@@ -66,7 +66,7 @@ Partial Public Class ctlToolWindow
         Dim MLProject = foc.MLProject
         Dim NewRow As clsLanguageGridRow = Nothing
         EnableUserInterface(False, False)
-        If WithProgress = enumProgress.Normal Then
+        If WithProgress = enumProgress.WithProgress Then
             Await SetTabIndexAsync(enumTabNumbers.tnControls)
             InitProgressBar(10, ml_string(242, "Rescanning source of ") & foc.InternalName)
             ShowProgressBar()
@@ -97,7 +97,7 @@ Partial Public Class ctlToolWindow
 
         ' save list of ignored controls / view code
         Await MLProject.ProjectInfo.SavePropertiesAsync()
-        If WithProgress = enumProgress.Normal Then
+        If WithProgress = enumProgress.WithProgress Then
             ShowProjectsList()
         End If
 

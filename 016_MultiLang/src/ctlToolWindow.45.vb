@@ -57,7 +57,7 @@ Partial Public Class ctlToolWindow
                 If ExistingStringId Is Nothing Then
                     Await ProjectInfo.TranslationStore.NewStringIDAsync(iStringId)
                     Dim InitialCulture = Await ProjectInfo.OriginalLanguageAsync
-                    Await ProjectInfo.StoreTextAsync(iStringId, InitialCulture, orgtext, ITranslation.enumTranslationStatus.Current)
+                    Await ProjectInfo.StoreTextAsync(iStringId, InitialCulture, orgtext, ITranslation.enumTranslationStatus.tsOriginalText)
                 End If
             End If
 

@@ -6,7 +6,7 @@ Imports System.Diagnostics.CodeAnalysis
 Imports System.Resources
 Imports EnvDTE
 Imports Microsoft.CodeAnalysis
-Imports Microsoft.Toolkit.Mvvm.ComponentModel
+Imports CommunityToolkit.Mvvm.ComponentModel
 Imports Multilang.ProjBase
 Imports MultiLangBase
 Imports MultiLangCodeParser
@@ -101,7 +101,7 @@ Partial Public Class ctlToolWindow
                     If p.TranslationStore.GetStringID(StringId) Is Nothing Then
                         Await p.TranslationStore.NewStringIDAsync(StringId)
                         Dim OriginalLanguage As MyCultureInfo = Await p.OriginalLanguageAsync()
-                        Await p.StoreTextAsync(StringId, OriginalLanguage, DatabaseName, ITranslation.enumTranslationStatus.Ok)
+                        Await p.StoreTextAsync(StringId, OriginalLanguage, DatabaseName, ITranslation.enumTranslationStatus.tsOriginalText)
                     End If
                     NewNode.OriginalText = DatabaseName
                     NewNode.StringId = StringId
@@ -169,7 +169,7 @@ Partial Public Class ctlToolWindow
                                 (CBool(StringIdForResourceKey = -1) OrElse String.IsNullOrEmpty(modDbUtil.GetLangTextForCtrl(p.TranslationStore, StringId, p.OriginalIetfTag))) Then
                                 'We have original text from either the properties tag or a resource key. And the string ID is present and there is no text stored yet in the original language
                                 Dim OriginalLanguage As MyCultureInfo = Await p.OriginalLanguageAsync()
-                                Await p.StoreTextAsync(StringId, OriginalLanguage, OriginalText, ITranslation.enumTranslationStatus.Ok)
+                                Await p.StoreTextAsync(StringId, OriginalLanguage, OriginalText, ITranslation.enumTranslationStatus.tsOriginalText)
                             End If
 
                             'save translations from other pages
@@ -192,7 +192,7 @@ Partial Public Class ctlToolWindow
 
                                 'if this is the original language, we won't have stored this above. Store it from the existing translation in the original language
                                 If p.IsOriginalLanguage(lang) Then
-                                    Await p.StoreTextAsync(StringId, lang, ResourceKeyText, ITranslation.enumTranslationStatus.Ok)
+                                    Await p.StoreTextAsync(StringId, lang, ResourceKeyText, ITranslation.enumTranslationStatus.tsOriginalText)
                                     Continue For
                                 End If
 
@@ -200,8 +200,8 @@ Partial Public Class ctlToolWindow
                                 ' languages of this node. The shared flag then skips storing for
                                 ' every later node.
                                 If Not UnlicensedLimit.Value Then
-                                    Dim status = Await p.StoreTextAsync(StringId, lang, ResourceKeyText, ITranslation.enumTranslationStatus.Unlicensed)
-                                    If status = ITranslationStore.AddTranslationStatus.TranlationLimitReached Then
+                                    Dim status = Await p.StoreTextAsync(StringId, lang, ResourceKeyText, ITranslation.enumTranslationStatus.tsImportedLocalization)
+                                    If status = ITranslationStore.AddTranslationStatus.Cancelled Then
                                         UnlicensedLimit.Value = True
                                         Exit For
                                     End If

@@ -74,7 +74,7 @@ Partial Public Class ctlToolWindow
                         SourceParser.Parse(myCodeBuffer, Node.MLProject, Nothing, False, Nothing, Nothing)
                         ' Unhiding runs both this block and the next one, removing either form of
                         ' hiding. Hiding runs only the block chosen by HideInSourceCode.
-                        If NewHiddenState = False OrElse AddInSettings.HideInSourceCode = enumHideInSourceCode.ShortVersion Then
+                        If NewHiddenState = False OrElse AddInSettings.HideInSourceCode = enumHideInSourceCode.HideLineWithComment Then
                             Await SourceParser.QuickSetHiddenAspScriptAsync(NewHiddenState, ViewWrapper, ScriptEndPoint, SourceStringInfo.ProgrammingLanguage)
                             ' Strings that share a line share one hide marker, so every row on
                             ' that line must change together.
@@ -93,7 +93,7 @@ Partial Public Class ctlToolWindow
                                 Next
                             End If
                         End If
-                        If NewHiddenState = False OrElse AddInSettings.HideInSourceCode = enumHideInSourceCode.FullVersion Then
+                        If NewHiddenState = False OrElse AddInSettings.HideInSourceCode = enumHideInSourceCode.HideWithDoubleBrackets Then
                             SourceStringInfo.StringID = -1
                             Dim OuterString As String = SourceStringInfo.FabricateOuterString(Node.MLProject.ProgrammingLanguage)
                             If NewHiddenState Then
@@ -117,7 +117,7 @@ Partial Public Class ctlToolWindow
                             HiddenModeForUI = HiddenModeUI.PartiallyHidden
                             OnPropertyChanged("HiddenModeForUI")
                         End If
-                    Case enumNodeType.ntAspScriptString, enumNodeType.ntAspScriptStringHidden
+                    Case enumNodeType.ntAspScriptStringEnabled, enumNodeType.ntAspScriptStringDisabled
                         Dim MlHideStartPoint = ViewWrapper.StartEditPoint
                         Dim MlHideEndPoint = ViewWrapper.StartEditPoint
                         If SourceStringInfo.IsHiddenLine Then

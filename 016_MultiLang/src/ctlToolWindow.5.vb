@@ -150,14 +150,14 @@ Partial Public Class ctlToolWindow
                 MLProject.FormsAndControls.Files.Add(LocRes)
                 FOC.LocalResourceFile = LocRes
                 ResourcesNode = clsLanguageGridRow.NewComponentNode(MLProject, LocRes)
-                ResourcesNode.ImageIndex = GridImage.Resources
+                ResourcesNode.ImageIndex = enumToolbarImages.tiResourceResx
                 modNewGridsUtil.InsertNodeAlphabetically(MLProject.RootNodeResources.Nodes, ResourcesNode)
             Else
                 ResourcesNode = modNewGridsUtil.FindComponentInResourcesTreeByRelativeName(MLProject, LocRes.RelativePath)
                 If ResourcesNode Is Nothing Then
                     'Not parsed in resources view yet
                     ResourcesNode = clsLanguageGridRow.NewComponentNode(MLProject, LocRes)
-                    ResourcesNode.ImageIndex = GridImage.Resources
+                    ResourcesNode.ImageIndex = enumToolbarImages.tiResourceResx
                     modNewGridsUtil.InsertNodeAlphabetically(MLProject.RootNodeResources.Nodes, ResourcesNode)
                 End If
             End If
@@ -168,7 +168,7 @@ Partial Public Class ctlToolWindow
                 ChildNode = New clsLanguageGridRow(enumNodeType.ntNamedResourceRequired,
                                                    MLProject,
                                                    ResName,
-                                                   LocRes.InternalName, LocRes)
+                                                   LocRes.InternalName, LocRes, Nothing)
                 ResourcesNode.Nodes.Add(ChildNode)
             End If
             ChildNode.OriginalText = ControlsNode.OriginalText
@@ -391,7 +391,7 @@ Partial Public Class ctlToolWindow
 
     Private Sub OptionsEv_AfterExecute(ByVal Guid As String, ByVal ID As Integer, ByVal CustomIn As Object, ByVal CustomOut As Object)
         Try
-            If AddInSettings.ColourConfig = enumColourConfig.Visual_Studio Then
+            If AddInSettings.ColourConfig = enumColourConfig.UseTextEditorColours Then
                 GetTextEditorColours()
                 SetupColours()
             End If
@@ -457,7 +457,7 @@ Partial Public Class ctlToolWindow
                     'Nothing to cache
                 Case Else
                     Dim LanguageIetfTag As String = Nothing
-                    If TgvNd.NodeType = enumNodeType.ntFormOrControl Then
+                    If TgvNd.NodeType = enumNodeType.ntComponent Then
                         Dim FOC As clsFormOrControl = MLProject.FormsAndControls.FindByInternalName(TgvNd.ComponentName)
                         If FOC IsNot Nothing Then
                             If FOC.CurrentLanguage IsNot Nothing Then

@@ -121,22 +121,22 @@ Private Async Function UpdateMlStringToUseUnderscoreAsync(MLProject As ProjectIn
       Dim docMlString = vwMlString.TextDoc
       If docMlString IsNot Nothing Then
         Select Case MLProject.ProgrammingLanguage
-          Case enumProgrammingLanguage.VisualBasic
+          Case enumProgrammingLanguage.clVisualBasic
             ' The pattern allows any whitespace inside the parentheses around StringID.ToString().
             ' For example, "(StringID.ToString())" becomes "( "_" & StringID.ToString() )". Text
             ' that has already been rewritten no longer matches, so a repeated pass adds no second
             ' prefix.
             docMlString.ReplacePattern("\([ \f\n\r\t\v]*StringID\.ToString\(\)[ \f\n\r\t\v]*\)",
                                        "( ""_"" & StringID.ToString() )",
-                                       vsFindOptions.vsFindOptionsRegularExpression)
-          Case enumProgrammingLanguage.CSharp
+                                       vsFindOptions.vsFindOptionsRegularExpression, Nothing)
+          Case enumProgrammingLanguage.clCSharp
             docMlString.ReplacePattern("\([ \f\n\r\t\v]*StringID\.ToString\(\)[ \f\n\r\t\v]*\)",
                                        "( ""_"" + StringID.ToString() )",
-                                       vsFindOptions.vsFindOptionsRegularExpression)
-          Case enumProgrammingLanguage.CPlusPlus
+                                       vsFindOptions.vsFindOptionsRegularExpression, Nothing)
+          Case enumProgrammingLanguage.clCpp
             docMlString.ReplacePattern("\([ \f\n\r\t\v]*StringID\.ToString\(\)[ \f\n\r\t\v]*\)",
                                        "( String::Concat ( S""_"", StringID.ToString() ) )",
-                                       vsFindOptions.vsFindOptionsRegularExpression)
+                                       vsFindOptions.vsFindOptionsRegularExpression, Nothing)
         End Select
         vwMlString.SaveConditional()
       End If

@@ -139,7 +139,7 @@ Partial Public Class ctlToolWindow
                         Await UpdateLanguageStringAsync(childgridrow,
                                         importedTranslation,
                                         ITranslation.
-                                                enumTranslationStatus.XmlImported,
+                                                enumTranslationStatus.tsImportedLocalization,
                                         CI,
                                         False,
                                         enumMultipleUsageBehaviour.
@@ -283,7 +283,7 @@ all_done:
                     Await MLProject.StoreTextAsync(lStringId,
                                             CI,
                                             importedTranslation,
-                                            ITranslation.enumTranslationStatus.XmlImported)
+                                            ITranslation.enumTranslationStatus.tsImportedLocalization)
 
 skip_row:
                 Next 'prop

@@ -1,6 +1,5 @@
 Imports MultiLangProject
 Imports MultiLangProjectDatabase
-Imports MultiLangProjectDatabase.ITranslation
 Imports MultiLangServices
 
 Partial Public Class ctlToolWindow
@@ -58,7 +57,7 @@ Partial Public Class ctlToolWindow
 				' scan below runs only for newly stored text.
 				If MLProject.OriginalLanguageDefined() Then
 					Dim OriginalLanguage As MyCultureInfo = Await MLProject.OriginalLanguageAsync()
-					Await MLProject.StoreTextAsync(StringId, OriginalLanguage, TextId, enumTranslationStatus.UserTranslation)
+					Await MLProject.StoreTextAsync(StringId, OriginalLanguage, TextId, ITranslation.enumTranslationStatus.tsEdited)
 					Modified = True
 				End If
 

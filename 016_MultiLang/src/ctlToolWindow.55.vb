@@ -58,7 +58,7 @@ Partial Public Class ctlToolWindow
                     ' then is the global scan allowed.
                     If ProjectInfoExtensions.OriginalLanguageDefined(MLProject) Then
                         Dim LangID As MyCultureInfo = Await ProjectInfoExtensions.OriginalLanguageAsync(MLProject)
-                        Await ProjectInfoExtensions.StoreTextAsync(MLProject, StringID, LangID, Text, ITranslation.enumTranslationStatus.Translated)
+                        Await ProjectInfoExtensions.StoreTextAsync(MLProject, StringID, LangID, Text, ITranslation.enumTranslationStatus.tsEdited)
                         FindGlobalTextsStore = True
                     End If
                 End If
@@ -74,12 +74,12 @@ Partial Public Class ctlToolWindow
 
                 ' JavaScript strings never use named resources, and the project is flagged as
                 ' using JavaScript.
-                If SourceString.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.JavaScript Then
+                If SourceString.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.clJavascript Then
 
                     MLProject.UsesJavaScript = True
                     ClearNamedResource(Node.NodeType)
                 Else
-                    If MLProject.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.SupportsGetResources Then
+                    If MLProject.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.NamedResources Then
                         SetNamedResource(Node.NodeType)
                     Else
                         ShowMessageAboutJSSourceStrings = True
@@ -158,7 +158,7 @@ Partial Public Class ctlToolWindow
             'Store the text in the language of the invariant language
             If ProjectInfoExtensions.OriginalLanguageDefined(MLProject) Then
                 Dim LangID As MyCultureInfo = Await ProjectInfoExtensions.OriginalLanguageAsync(MLProject)
-                Await ProjectInfoExtensions.StoreTextAsync(MLProject, RowStringId, LangID, Text, ITranslation.enumTranslationStatus.Translated)
+                Await ProjectInfoExtensions.StoreTextAsync(MLProject, RowStringId, LangID, Text, ITranslation.enumTranslationStatus.tsEdited)
 
                 FindGlobalTextsStore = True
             End If

@@ -39,7 +39,7 @@ Partial Public Class ctlToolWindow
                         If IsAspScript(Node.NodeType) Then
                             Changed = Await SelectOrDeselectAspScriptNodeCoreAsync(NewState, Node, Text)
                             AddImport = AddImport OrElse Changed
-                        ElseIf Node.NodeType = enumNodeType.ntHtmlStringDisabled AndAlso NewState AndAlso .HtmlLocalization = PlainHtmlLocalization.Translate Then
+                        ElseIf Node.NodeType = enumNodeType.ntHtmlStringDisabled AndAlso NewState AndAlso .HtmlLocalization = PlainHtmlLocalization.UseAspLiteral Then
                             Await SelectHtmlTextCoreAsync(Node, Text)
                         ElseIf Node.NodeType = enumNodeType.ntHtmlStringResource AndAlso Not NewState Then
                             Await DeselectHtmlResourceCoreAsync(Node, Text)

@@ -8,7 +8,6 @@ Imports MultiLangOnline
 Imports MultiLangProject
 Imports MultiLangProjectDatabase
 Imports MultiLangProjectDatabase.clsSimpleTranslationStore
-Imports MultiLangProjectDatabase.ITranslation
 Imports MultiLangProjectDatabase.modDatabase
 Imports MultiLangProjectDatabase.modITranslation
 Imports MultiLangServices
@@ -157,7 +156,7 @@ Partial Public Class ctlToolWindow
                                 ' The conflict dialog also opens when the original-language
                                 ' translation itself is marked conflicting.
                                 Dim Tr As ITranslation = tgvRow.MLProject.TranslationStore.TranslationForIDAndLang(tgvRow.StringId, tgvRow.MLProject.OriginalIetfTag)
-                                If Not Tr Is Nothing AndAlso Tr.Status = enumTranslationStatus.ConflictingTranslation Then
+                                If Not Tr Is Nothing AndAlso Tr.Status = ITranslation.enumTranslationStatus.tsConflicted Then
                                     Await ShowConflictedTranslations(tgvRow.MLProject.OriginalCultureInfo, tgvRow.MLProject, tgvRow.StringId)
                                 End If
                             End If

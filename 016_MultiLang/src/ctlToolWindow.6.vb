@@ -59,7 +59,7 @@ Partial Public Class ctlToolWindow
                     Dim col As Color = PlainTextBackground
                     Dim fg As Color = PlainTextForeground
                     Dim fallback As Boolean = False
-                    Dim TranslationStatus As MultiLangProjectDatabase.ITranslation.enumTranslationStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Unknown
+                    Dim TranslationStatus As MultiLangProjectDatabase.ITranslation.enumTranslationStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsUnknown
 
                     Dim pi As ProjectInfoEx = Node.MLProject
                     Dim LangInProject As Boolean = False
@@ -128,23 +128,23 @@ Partial Public Class ctlToolWindow
                                                 Else
                                                     Select Case Translation.Status
                                                         'Show this as a tooltip.
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Unknown
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsUnknown
                                                             t = MLString.ml_string(1276, "Status: Unknown")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.OriginalText
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText
                                                             t = MLString.ml_string(1275, "Status: Original text")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Edited
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited
                                                             t = MLString.ml_string(1274, "Status: Edited")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Global
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsGlobalDatabase
                                                             t = MLString.ml_string(1273, "Status: Global database")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Spreadsheet
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsExcelImport
                                                             t = MLString.ml_string(1272, "Status: Spreadsheet import")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.OnlineTranslation
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOnlineTranslation
                                                             t = MLString.ml_string(1271, "Status: Online translation")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.ImportedLoc
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsImportedLocalization
                                                             t = MLString.ml_string(1270, "Status: Imported localization")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.OutOfDate
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate
                                                             t = MLString.ml_string(1539, "Status: Out of date")
-                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Conflicted
+                                                        Case MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsConflicted
                                                             t = "Status: Conflicted"
                                                     End Select
                                                 End If
@@ -174,7 +174,7 @@ Partial Public Class ctlToolWindow
                                     Else
                                         ' Out-of-date text is drawn in red, even when selected.
                                         ' The background still comes from the status colour.
-                                        If Translation IsNot Nothing AndAlso Translation.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.OutOfDate Then
+                                        If Translation IsNot Nothing AndAlso Translation.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate Then
                                             Cell.Style.ForeColor = Color.Red
                                             Cell.Style.BackColor = col
                                             Cell.Style.SelectionForeColor = Color.Red
@@ -419,7 +419,7 @@ Partial Public Class ctlToolWindow
         ' otherwise nothing is done. Double-bracket mode compares IsHiddenString, and the other
         ' mode compares IsHidden.
         Dim WasHidden As Boolean = True
-        If HideMode = enumHideInSourceCode.HideStringOrSourceCodeInDoubleBrackets Then
+        If HideMode = enumHideInSourceCode.HideWithDoubleBrackets Then
             If Node.IsHiddenString = NewHiddenState Then WasHidden = False
         Else
             If Node.IsHidden = NewHiddenState Then WasHidden = False
@@ -428,7 +428,7 @@ Partial Public Class ctlToolWindow
             'Was visible but is now hidden (and should not be shown) or was invisible but should now be visible.
             Dim db As MultiLangProject.ProjectInfoEx = Node.MLProject
             Dim SourceNode = TryCast(Node, clsSourceNode)
-            If HideMode = enumHideInSourceCode.HideStringOrSourceCodeInDoubleBrackets Then
+            If HideMode = enumHideInSourceCode.HideWithDoubleBrackets Then
                 Node.IsHiddenString = NewHiddenState
             Else
                 Node.IsHidden = NewHiddenState
@@ -445,7 +445,7 @@ Partial Public Class ctlToolWindow
 
             ' ML hide marks the whole source line, so every other node on the same line takes the
             ' same IsHidden state. Double-bracket mode affects only this one string.
-            If HideMode = enumHideInSourceCode.HideStringOrSourceCodeInMlHide Then
+            If HideMode = enumHideInSourceCode.HideLineWithComment Then
                 'Also work for other entries for this line.
                 If Node.OnSameLine IsNot Nothing Then
                     For Each r As clsLanguageGridRow In Node.OnSameLine
@@ -477,7 +477,7 @@ Partial Public Class ctlToolWindow
             Dim Path = SourceNode.ParserInfo.RoslynNodePath
             Dim Comment As Microsoft.CodeAnalysis.SyntaxNode = Nothing
             If n IsNot Nothing Then
-                If HideMode = enumHideInSourceCode.HideStringOrSourceCodeInDoubleBrackets Then
+                If HideMode = enumHideInSourceCode.HideWithDoubleBrackets Then
                     Comment = _RoslynUtil.HideWithDoubleBrackets(LanguageName, Path, n, RoslyinDocEditor, NewHiddenState)
                     Dim FLPS = Comment.GetLocation.GetMappedLineSpan   'GetLocation returns the span in the correct language.
                     Dim bb As Microsoft.CodeAnalysis.Text.LinePosition = FLPS.StartLinePosition
@@ -613,7 +613,7 @@ Partial Public Class ctlToolWindow
                 Dim tgv = DirectCast(LangEdit.EditingControlDataGridView, TreeGridViewVirtual.TreeGridView)
                 Dim langcel As clsDgvLanguageTextCell = TryCast(mEditCell, clsDgvLanguageTextCell)
                 If langcel IsNot Nothing Then
-                    langcel.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Edited
+                    langcel.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited
                 End If
 
             End If
@@ -628,7 +628,7 @@ Partial Public Class ctlToolWindow
             Dim langcel As clsDgvLanguageTextCell = TryCast(mEditCell, clsDgvLanguageTextCell)
 
             If langcel IsNot Nothing Then
-                langcel.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Edited  'Translation status.
+                langcel.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited  'Translation status.
             End If
 
         Catch ex As Exception

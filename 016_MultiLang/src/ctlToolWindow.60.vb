@@ -13,8 +13,8 @@ Imports System.Web
 Imports MultiLangProject
 Imports System.Web.Razor.Tokenizer.Symbols
 Imports System.Runtime.CompilerServices
-Imports Microsoft.Toolkit.Mvvm.ComponentModel
-Imports Microsoft.Toolkit.Mvvm.Input
+Imports CommunityToolkit.Mvvm.ComponentModel
+Imports CommunityToolkit.Mvvm.Input
 Imports System.Threading
 
 #End Region
@@ -82,7 +82,7 @@ Partial Public Class ctlToolWindow
 
          ' EditStatus still holds the status from before this edit, so this must stay ahead of the
          ' assignment below.
-         If DgvEditingCell.EditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Edited Then
+         If DgvEditingCell.EditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited Then
             proj.CheckPreviousTextComment(row.StringId)
          End If
 

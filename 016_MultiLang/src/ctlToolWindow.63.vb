@@ -403,35 +403,35 @@ Partial Public Class ctlToolWindow
                             cmiOriginalText.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.Original)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsOriginalText)
                             cmiEdited.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.Edited)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsEdited)
                             cmiGlobalDatabase.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.GlobalDatabase)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsGlobalDatabase)
                             cmiSpreadsheetImport.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.SpreadsheetImport)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsExcelImport)
                             cmiOnlineTranslation.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.OnlineTranslation)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsOnlineTranslation)
                             cmiImportedLocalization.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.ImportedLocalization)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsImportedLocalization)
                             cmiOutOfDate.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.OutOfDate)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsOutOfDate)
                             cmiConflicted.Checked =
                                 If(mouseClickTranslation Is Nothing,
                                    False,
-                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.Conflicted)
+                                   mouseClickTranslation.Status = ITranslation.enumTranslationStatus.tsConflicted)
 
                             ' Fallback and Conflicted are never enabled here, so neither can be
                             ' picked as a status. The other statuses can be picked only when a

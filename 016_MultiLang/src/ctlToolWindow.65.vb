@@ -88,7 +88,7 @@ Partial Public Class ctlToolWindow
             End If
 
             'Need to check for class/code behind file level support mode
-            If NewState AndAlso Pi.SourceCodeSupport = enumSourceCodeSupport.ClassLevelMlString AndAlso
+            If NewState AndAlso Pi.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer AndAlso
                     Not SourceNode.IsController AndAlso
                     Not IsAttribute(SourceNode.NodeType) Then
                 ' The per-class mode is asked for once per class and then cached. The check
@@ -145,7 +145,7 @@ Partial Public Class ctlToolWindow
                     End If
                     If Pi.OriginalLanguageDefined Then
                         Dim OriginalLanguage = Await Pi.OriginalLanguageAsync
-                        Await Pi.StoreTextAsync(NewStringID, OriginalLanguage, NewText, ITranslation.enumTranslationStatus.Translated)
+                        Await Pi.StoreTextAsync(NewStringID, OriginalLanguage, NewText, ITranslation.enumTranslationStatus.tsEdited)
                         ' Set only for a freshly created ID whose original-language text was
                         ' stored. It decides whether the global-text scan below runs.
                         StringExistedBefore = True
@@ -159,11 +159,11 @@ Partial Public Class ctlToolWindow
 
                 If Not IsAttribute(SourceNode.NodeType) Then
                     Select Case SuppportMode
-                        Case enumSourceCodeSupport.NoSupport
+                        Case enumSourceCodeSupport.None
 
-                        Case enumSourceCodeSupport.FullSupport
+                        Case enumSourceCodeSupport.NamedResources
                             SetNamedResource(SourceNode.NodeType)
-                        Case enumSourceCodeSupport.ClassLevelMlString
+                        Case enumSourceCodeSupport.StringLocalizer
                             SetLocalizer(SourceNode.NodeType)
                         Case Else
 
@@ -174,7 +174,7 @@ Partial Public Class ctlToolWindow
 
                 ' Every language that already has a translation for this ID is marked dirty for
                 ' the class.
-                If SuppportMode = enumSourceCodeSupport.ClassLevelMlString Then
+                If SuppportMode = enumSourceCodeSupport.StringLocalizer Then
                     For Each tran In Pi.TranslationStore.TranslationsForID(NewStringID)
                         Pi.DirtyAspCoreLanguages.Add(SourceNode.ClassName, tran.IetfTag)
                     Next
@@ -268,13 +268,13 @@ Partial Public Class ctlToolWindow
                     End If
 
                 ElseIf IsValidationAttribute(SourceNode.NodeType) Then
-                    If SuppportMode = enumSourceCodeSupport.ClassLevelMlString Then
+                    If SuppportMode = enumSourceCodeSupport.StringLocalizer Then
                         If NewStringID = -1 Then
                             ' When reverting, the literal is marked verbatim exactly when the text
                             ' contains a line break.
                             SourceNode.IsVerbatim = SourceNode.ContainsLineBreak
                             ParserInfo.IsVerbatim = SourceNode.ContainsLineBreak
-                            Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.VB)
+                            Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.clVisualBasic)
                             ResourceName = SourceNode.FullName
                             If Not String.IsNullOrEmpty(ResourceName) Then
                                 Await RemoveLocalizerResoourceIfNotUsedAsync(Pi, SourceNode.ClassName, ResourceName)
@@ -303,9 +303,9 @@ Partial Public Class ctlToolWindow
                     'stringid could be -1
 
                     Select Case SuppportMode
-                        Case enumSourceCodeSupport.NoSupport
+                        Case enumSourceCodeSupport.None
                             Await QuickInsertAttribEncodingAsync(ParserInfo, NewStringID, ViewWrapper)
-                        Case enumSourceCodeSupport.FullSupport
+                        Case enumSourceCodeSupport.NamedResources
                             If NewStringID = -1 Then
                                 Await QuickInsertAttribEncodingAsync(ParserInfo, String.Empty, ViewWrapper)
                             Else
@@ -315,7 +315,7 @@ Partial Public Class ctlToolWindow
                                 Await QuickInsertAttribEncodingAsync(ParserInfo, ResourceName, ViewWrapper)
                             End If
 
-                        Case enumSourceCodeSupport.ClassLevelMlString
+                        Case enumSourceCodeSupport.StringLocalizer
 
                     End Select
 
@@ -330,7 +330,7 @@ Partial Public Class ctlToolWindow
                         Else
                             If SearchText.EndsWith("Attribute") Then SearchText = SearchText.Substring(0, SearchText.Length - 9)
                             rn = SearchText & "Attribute"
-                            If Pi.SourceCodeSupport = enumSourceCodeSupport.NoSupport Then
+                            If Pi.SourceCodeSupport = enumSourceCodeSupport.None Then
                                 SearchText = "ml_" & rn
                             Else
                                 SearchText = "ma_" & rn
@@ -348,7 +348,7 @@ Partial Public Class ctlToolWindow
                             End If
                         End If
 
-                        If Pi.ProgrammingLanguage = enumProgrammingLanguage.CSharp Then
+                        If Pi.ProgrammingLanguage = enumProgrammingLanguage.clCSharp Then
                             If Await CheckForUsingMultiLangUsingTextDocumentAsync(textDoc) Then
                                 ' In C# the added using directive adds one line above the
                                 ' following statements.
@@ -360,7 +360,7 @@ Partial Public Class ctlToolWindow
 
             Else
                 Select Case SuppportMode
-                    Case enumSourceCodeSupport.NoSupport
+                    Case enumSourceCodeSupport.None
                         ' Unmanaged projects refer to the string through a C++ define named after
                         ' the resource.
                         If NewStringID <> -1 Then
@@ -376,9 +376,9 @@ Partial Public Class ctlToolWindow
                         End If
 
                         ' Runs for both states. A -1 ID restores the plain literal.
-                        Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.VB)
+                        Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.clVisualBasic)
 
-                    Case enumSourceCodeSupport.FullSupport
+                    Case enumSourceCodeSupport.NamedResources
                         ' Captured before the rewrite so the line shift can be measured
                         ' afterwards.
                         OldOuterEndLine = ParserInfo.OuterEndLine
@@ -386,7 +386,7 @@ Partial Public Class ctlToolWindow
                         If NewStringID = -1 Then
                             SourceNode.IsVerbatim = SourceNode.ContainsLineBreak
                             ParserInfo.IsVerbatim = SourceNode.ContainsLineBreak
-                            Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.VB)
+                            Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.clVisualBasic)
                             If Not String.IsNullOrEmpty(ResourceName) Then
                                 Await RemoveNamedResourceIfUnusedAsync(Pi, ResourceName)
                             End If
@@ -410,11 +410,11 @@ Partial Public Class ctlToolWindow
                             CumulativeLineOffset.Value += lineCount - OldOuterEndLine
                         End If
 
-                    Case enumSourceCodeSupport.ClassLevelMlString
+                    Case enumSourceCodeSupport.StringLocalizer
                         If NewStringID = -1 Then
                             SourceNode.IsVerbatim = SourceNode.ContainsLineBreak
                             ParserInfo.IsVerbatim = SourceNode.ContainsLineBreak
-                            Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.VB)
+                            Await QuickInsertMlStringAsync(ParserInfo, NewStringID, ViewWrapper, enumProgrammingLanguage.clVisualBasic)
                             ResourceName = SourceNode.FullName
                             If Not String.IsNullOrEmpty(ResourceName) Then
                                 Await RemoveLocalizerResoourceIfNotUsedAsync(Pi, SourceNode.ClassName, ResourceName)
@@ -428,9 +428,9 @@ Partial Public Class ctlToolWindow
                             ' brackets. For any other language QuoteString stays Nothing and the
                             ' source is left unchanged.
                             Select Case Pi.ProgrammingLanguage
-                                Case enumProgrammingLanguage.VB
+                                Case enumProgrammingLanguage.clVisualBasic
                                     QuoteString = $"{MethodName}(""{ParserInfo.Text}"")"
-                                Case enumProgrammingLanguage.CSharp
+                                Case enumProgrammingLanguage.clCSharp
                                     QuoteString = $"{MethodName}[""{ParserInfo.Text}""]"
                                 Case Else
 

@@ -42,7 +42,7 @@ Partial Public Class ctlToolWindow
 
         If NewState Then
             'enable string
-            If ProjectInfo.SourceCodeSupport = enumSourceCodeSupport.ASPSupport AndAlso Not SourceNode.IsController AndAlso Not IsAttribute(SourceNode.NodeType) Then
+            If ProjectInfo.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer AndAlso Not SourceNode.IsController AndAlso Not IsAttribute(SourceNode.NodeType) Then
                 ' The support mode is chosen once per class and cached. The dialog is only
                 ' shown for a class that has no entry yet.
                 If ProjectInfoExtensions.SuppportModeInClass(ProjectInfo).ContainsKey(SourceNode.ClassName) Then
@@ -57,7 +57,7 @@ Partial Public Class ctlToolWindow
                 End If
             End If
 
-            If sourceCodeSupport = enumSourceCodeSupport.ASPSupport Then
+            If sourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
                 Await CheckForLocalisationServicesRoslyn(ProjectInfo)
 
                 ' Attributes do not use a localizer object. Because the name is returned
@@ -121,7 +121,7 @@ Partial Public Class ctlToolWindow
                 ' IsNewString stays False and the global scan is skipped.
                 If ProjectInfo.OriginalLanguageDefined Then
                     Dim originalLanguage As MyCultureInfo = Await ProjectInfo.OriginalLanguageAsync
-                    Await ProjectInfo.StoreTextAsync(stringId, originalLanguage, NewStringText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Undetermined)
+                    Await ProjectInfo.StoreTextAsync(stringId, originalLanguage, NewStringText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsUnknown)
                     IsNewString = True
                 End If
 
@@ -138,10 +138,10 @@ Partial Public Class ctlToolWindow
                 ' node type.
                 Select Case sourceCodeSupport
                     ' set new source node state
-                    Case enumSourceCodeSupport.DefaultSupport
-                    Case enumSourceCodeSupport.ResourceOnly
+                    Case enumSourceCodeSupport.MLString
+                    Case enumSourceCodeSupport.NamedResources
                         SetNamedResource(SourceNode.NodeType)
-                    Case enumSourceCodeSupport.ASPSupport
+                    Case enumSourceCodeSupport.StringLocalizer
                         SetLocalizer(SourceNode.NodeType)
                 End Select
             End If
@@ -152,7 +152,7 @@ Partial Public Class ctlToolWindow
 
             ' Every language that has a translation for this ID is marked dirty for this
             ' class.
-            If sourceCodeSupport = enumSourceCodeSupport.ASPSupport Then
+            If sourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
                 For Each Tag As MultiLangProjectDatabase.ITranslation In ProjectInfo.TranslationStore.TranslationsForID(stringId)
                     ProjectInfoExtensions.DirtyAspCoreLanguages(ProjectInfo).Add(SourceNode.ClassName, Tag.IetfTag)
                 Next
@@ -218,7 +218,7 @@ Partial Public Class ctlToolWindow
                 End If
             ElseIf IsValidationAttribute(SourceNode.NodeType) Then
                 ' This is a validation attribute.
-                If sourceCodeSupport = enumSourceCodeSupport.ASPSupport Then
+                If sourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
                     If Not SourceNode.IsController AndAlso Not IsAttribute(SourceNode.NodeType) Then
                         If ProjectInfoExtensions.SuppportModeInClass(ProjectInfo).ContainsKey(SourceNode.ClassName) Then
                             sourceCodeSupport = ProjectInfoExtensions.SuppportModeInClass(ProjectInfo)(SourceNode.ClassName)
@@ -272,7 +272,7 @@ Partial Public Class ctlToolWindow
                 End If
 
                 Select Case sourceCodeSupport
-                    Case enumSourceCodeSupport.DefaultSupport
+                    Case enumSourceCodeSupport.MLString
                         If stringId = -1 Then
                             Dim NewAttribute As SyntaxNode = _RoslynUtil.Original_Attribute_Node(languageName, AttribName, SourceNode.OriginalText, SourceNode.IsVerbatim, dirtyRoslynNode)
                             Dim NewAttributeList As SyntaxNode = _RoslynUtil.AttributeListWithReplace(languageName, AttributeListNode, AttributeNode, NewAttribute)
@@ -303,7 +303,7 @@ Partial Public Class ctlToolWindow
                             newData.SetOuterPosStartEnd2(Line, StartChar + QuoteStart, Line, StartChar + QuoteEnd, QuotedText)
                             RequiresUsingMultilang.Value = True
                         End If
-                    Case enumSourceCodeSupport.ResourceOnly
+                    Case enumSourceCodeSupport.NamedResources
                         If stringId = -1 Then
                             Dim NewAttribute As SyntaxNode = _RoslynUtil.Original_Attribute_Node(languageName, AttribName, SourceNode.OriginalText, SourceNode.IsVerbatim, dirtyRoslynNode)
                             Dim NewAttributeList As SyntaxNode = _RoslynUtil.AttributeListWithReplace(languageName, AttributeListNode, AttributeNode, NewAttribute)
@@ -324,7 +324,7 @@ Partial Public Class ctlToolWindow
                         End If
                     ' Other attributes are left unchanged in this mode. The prefix-free name
                     ' is still stored below.
-                    Case enumSourceCodeSupport.ASPSupport
+                    Case enumSourceCodeSupport.StringLocalizer
                 End Select
 
                 newData.AttribName = AttribName
@@ -335,7 +335,7 @@ Partial Public Class ctlToolWindow
             nodepath = RoslynPath.PathFromNode(roslynNode)
 
             Select Case sourceCodeSupport
-                Case enumSourceCodeSupport.DefaultSupport
+                Case enumSourceCodeSupport.MLString
                     newData.StringID = stringId
                     newData.IsVerbatim = SourceNode.IsVerbatim
                     If stringId = -1 Then  'No multilang database keys string
@@ -347,7 +347,7 @@ Partial Public Class ctlToolWindow
                     End If
                 ' Resource-only mode points the code at a named resource instead of a
                 ' translation call.
-                Case enumSourceCodeSupport.ResourceOnly   'Resource file only modes
+                Case enumSourceCodeSupport.NamedResources   'Resource file only modes
                     Dim NewEndLine As Integer = newData.OuterEndLine
                     If stringId = -1 Then
                         Dim Is_String_Format_node As SyntaxNode = Nothing
@@ -405,7 +405,7 @@ Partial Public Class ctlToolWindow
                         'now add usings
                         RequiresUsingResources.Value = True
                     End If
-                Case enumSourceCodeSupport.ASPSupport
+                Case enumSourceCodeSupport.StringLocalizer
                     If stringId = -1 Then
                         ' After disabling, the literal is verbatim only if the text contains a
                         ' line break.

@@ -76,7 +76,7 @@ Partial Public Class ctlToolWindow
                         If RoslynProject IsNot Nothing Then
                             ' Matching is by file name alone, so the first document with that
                             ' name is used.
-                            RoslynDocument = RoslynProject.Documents.FirstOrDefault(Function(x) x.Name = FileInfo.Filename)
+                            RoslynDocument = RoslynProject.Documents.FirstOrDefault(Function(x) x.Name = IO.Path.GetFileName(FileInfo.FullPath))
                         End If
 
                         If RoslynDocument IsNot Nothing Then
@@ -94,7 +94,7 @@ Partial Public Class ctlToolWindow
                             ' Roslyn documents are immutable snapshots, so the document is
                             ' fetched again after the correction step before the editor is
                             ' built on it.
-                            RoslynDocument = RoslynProject.Documents.FirstOrDefault(Function(x) x.Name = FileInfo.Filename)
+                            RoslynDocument = RoslynProject.Documents.FirstOrDefault(Function(x) x.Name = IO.Path.GetFileName(FileInfo.FullPath))
                             Editor = Await DocumentEditor.CreateAsync(RoslynDocument)
 
                             ' Async methods cannot take ByRef parameters, so these Ref
@@ -169,13 +169,13 @@ Partial Public Class ctlToolWindow
                                         If NewState Then
                                             ' A namespace using is checked only for Visual Basic
                                             ' projects with Icc support or Store apps.
-                                            If Project.ProgrammingLanguage = enumProgrammingLanguage.VisualBasic AndAlso (Project.SourceCodeSupport = enumSourceCodeSupport.Icc OrElse Project.WindowsStoreApp) Then
+                                            If Project.ProgrammingLanguage = enumProgrammingLanguage.clVisualBasic AndAlso (Project.SourceCodeSupport = enumSourceCodeSupport.MLString OrElse Project.WindowsStoreApp) Then
                                                 Await CheckForUsingMultiLangUsingTextDocumentAsync(Pit)
                                             End If
 
                                             ' With a precompiled header the include is not added
                                             ' to this file.
-                                            If Project.ProgrammingLanguage = enumProgrammingLanguage.CPP AndAlso Not Project.UsesPreCompiledHeader Then
+                                            If Project.ProgrammingLanguage = enumProgrammingLanguage.clCpp AndAlso Not Project.UsesPreCompiledHeader Then
                                                 Await CheckForInclude_MlString_dot_hAsync(TVW)
                                             End If
                                         End If
@@ -191,7 +191,7 @@ Partial Public Class ctlToolWindow
                             If TVW.StartTextPoint Is Nothing Then
                                 Log("Skipping nodes in {0}, because StartPoint=NULL", FileInfo.InternalName)
                             Else
-                                If NewState AndAlso Project.SourceCodeSupport = enumSourceCodeSupport.Aspnet5 Then
+                                If NewState AndAlso Project.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
                                     Await CheckForLocalisationServicesRoslyn(Project)
                                     If FileInfo.RazorLocalizer.IsNullOrEmpty Then
                                         Dim EditPoint = TVW.StartEditPoint

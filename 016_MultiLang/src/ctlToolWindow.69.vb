@@ -26,8 +26,8 @@ Partial Public Class ctlToolWindow : Inherits UserControl : Implements INotifyPr
     ''' </summary>
     Private Async Function NewRootWithNamespaceLogicAsync(CodeLanguage As String,
                                   MLProject As ProjectInfoEx, RoslynDoc As Document, RoslyinDocEditor As DocumentEditor, RequiresUsingResources As Boolean, RequiresUsingMultilang As Boolean) As Task(Of SyntaxNode)
-        Dim NamespaceUpdateStatus As NamespaceUpdateStatus = Nothing
-        Dim MultilangNamespaceUpdateStatus As NamespaceUpdateStatus = Nothing
+        Dim NamespaceUpdateStatus As MultiLangCodeParser.NamespaceUpdateStatus = Nothing
+        Dim MultilangNamespaceUpdateStatus As MultiLangCodeParser.NamespaceUpdateStatus = Nothing
 
         ' The resources namespace is needed only when short resource names are used, the project
         ' is not a Windows Store app, and the project has a namespace configured for named
@@ -58,10 +58,10 @@ Partial Public Class ctlToolWindow : Inherits UserControl : Implements INotifyPr
         newRoot = Formatter.Format(newRoot, Formatter.Annotation, GlobalService.VSWorkspace)
         ' The using lines are added after Format, which only reformats nodes that carry
         ' Formatter.Annotation.
-        If NamespaceUpdateStatus = NamespaceUpdateStatus.NeedsToBeAdded Then
+        If NamespaceUpdateStatus = NamespaceUpdateStatus.Failed Then
             newRoot = _RoslynUtil.AddFirstUsingNamespace(CodeLanguage, MLProject.UsingForNamedResources, newRoot)
         End If
-        If MultilangNamespaceUpdateStatus = NamespaceUpdateStatus.NeedsToBeAdded Then
+        If MultilangNamespaceUpdateStatus = NamespaceUpdateStatus.Failed Then
             newRoot = _RoslynUtil.AddFirstUsingNamespace(CodeLanguage, "MultiLang", newRoot)
         End If
         Return newRoot
@@ -175,7 +175,7 @@ Partial Public Class ctlToolWindow : Inherits UserControl : Implements INotifyPr
     Private Async Function ShowOrHideSourceNodeCoreAsync(NewHiddenState As Boolean, Node As clsLanguageGridRow, ViewWrapper As TextViewWrapper, cf As clsFile, HideMode As enumHideInSourceCode) As Task
 
         If NewHiddenState Then
-            If HideMode = enumHideInSourceCode.HideLine Then
+            If HideMode = enumHideInSourceCode.HideLineWithComment Then
                 Await ShowOrHideSourceLineCoreAsync(True, Node, ViewWrapper, cf)
             Else
                 Await ShowOrHideIndividualStringAsync(True, Node, ViewWrapper, cf)

@@ -133,7 +133,7 @@ Partial Public Class ctlToolWindow
                     ' In Completely mode the editor's node changes are used. In other modes only
                     ' the trivia replacements are applied to the original root, and any editor
                     ' changes are dropped.
-                    Dim NewSyntaxRoot = If(HideMode = enumHideInSourceCode.Completely,
+                    Dim NewSyntaxRoot = If(HideMode = enumHideInSourceCode.HideWithDoubleBrackets,
                                            Editor.GetChangedRoot,
                                            _RoslynUtil.ProcessTriviaReplacementList(SelectedFile.RoslynLanguageName,
                                            Editor.OriginalRoot, TriviaReplacements))

@@ -154,7 +154,7 @@ Partial Public Class ctlToolWindow
         Dim MLProject As ProjectInfoEx = cf.MLProject
         Dim ProjectItemName As String = cf.InternalName
         Dim RoslynLanguageName As String = cf.RoslynLanguageName
-        Dim OK As Boolean = CheckOutProjectItem(cf.Pit)
+        CheckOutProjectItem(cf.Pit)
         Dim RoslynProject As Microsoft.CodeAnalysis.Project = MLProject.RoslynProject()
         ' A missing Roslyn project, or no document whose path matches case-insensitively, sends
         ' the file down the non-Roslyn path.
@@ -211,7 +211,7 @@ Partial Public Class ctlToolWindow
                         ElseIf IsEnabled(Node.NodeType) Then
                             ' In global service mode the literal becomes a call that carries the
                             ' StringId. Otherwise only the literal text is replaced.
-                            If MLProject.SourceCodeSupport = enumSourceCodeSupport.scsGlobalService Then
+                            If MLProject.SourceCodeSupport = enumSourceCodeSupport.MLString Then
                                 Dim SN As Microsoft.CodeAnalysis.SyntaxNode = Nothing
                                 NewNode = _RoslynUtil.MlStringExpression(RoslynLanguageName, Node.StringId, GridRow.TextForUpdate, Node.IsVerbatim, SN)
                             Else

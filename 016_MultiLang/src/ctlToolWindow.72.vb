@@ -104,7 +104,7 @@ Partial Public Class ctlToolWindow
 
                 ' Cancel is the default, so closing the dialog any other way leaves the text and
                 ' status as they were.
-                Dim Result As DialogResult = Windows.Forms.DialogResult.Cancel
+                Dim Result As DialogResult = System.Windows.Forms.DialogResult.Cancel
 
                 Dim NewText = New Ref(Of String)(LangEdit.Text)
 
@@ -146,7 +146,7 @@ Partial Public Class ctlToolWindow
 
                     End Using
 
-                    If Result = Windows.Forms.DialogResult.OK Then
+                    If Result = System.Windows.Forms.DialogResult.OK Then
                         LangEdit.Text = NewText.Value
                         Cell.NewEditStatus = DialogStatus.Value
                     End If
@@ -155,25 +155,25 @@ Partial Public Class ctlToolWindow
 
             ElseIf e.Control AndAlso e.KeyCode = Keys.Up Then
                 ' Ctrl+arrow moves without changing the status. Alt+arrow marks the cell
-                ' NeedsReview before moving.
+                ' out of date before moving.
                 Tgv.SimulateUpKey()
             ElseIf e.Control AndAlso e.KeyCode = Keys.Down Then
                 Tgv.SimulateDownKey()
             ElseIf e.Alt AndAlso e.KeyCode = Keys.Up Then
-                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview
+                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate
                 Tgv.SimulateUpKey()
             ElseIf e.Alt AndAlso e.KeyCode = Keys.Down Then
-                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview
+                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate
                 Tgv.SimulateDownKey()
             ElseIf e.Alt AndAlso e.KeyCode = Keys.Left Then
-                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview
+                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate
                 Tgv.SimulateLeftKey()
             ElseIf e.Alt AndAlso e.KeyCode = Keys.Right Then
-                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview
+                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate
                 Tgv.SimulateRightKey()
             ElseIf e.Alt AndAlso e.KeyCode = Keys.Enter Then
                 ' Alt+Enter marks the cell without moving.
-                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview
+                If Cell IsNot Nothing Then Cell.NewEditStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate
             End If
         Catch ex As Exception
             ' Async Sub: anything not caught here would not reach the caller, so it is logged and

@@ -36,7 +36,7 @@ Partial Public Class ctlToolWindow
                 ' The clicked row is used alone when it is outside the selection or at most one
                 ' row is selected. Otherwise the whole selection is processed.
                 If MouseClickNode.Selected = False OrElse MouseClickGrid.SelectedRows.Count <= 1 Then
-                    Await UpdateLanguageStringAsync(MouseClickNode, MouseClickNode.OriginalText, ITranslation.enumTranslationStatus.WaitingForTranslation, MouseClickLang, False, enumMultipleUsageBehaviour.ShowDialogForAnyStatus, False, dirtyResources, applyToAll)
+                    Await UpdateLanguageStringAsync(MouseClickNode, MouseClickNode.OriginalText, ITranslation.enumTranslationStatus.tsEdited, MouseClickLang, False, enumMultipleUsageBehaviour.ShowDialogForAnyStatus, False, dirtyResources, applyToAll)
                     containingProjects.Add(MouseClickNode.MLProject)
                     ' Skip the selection loop and save only the clicked node's project.
                     GoTo DataBaseAction
@@ -51,7 +51,7 @@ Partial Public Class ctlToolWindow
                 'module type not enabled
                 If IsEnabled(row.NodeType) = False Then Continue For
 
-                Await UpdateLanguageStringAsync(row, row.OriginalText, ITranslation.enumTranslationStatus.WaitingForTranslation, MouseClickLang, True, enumMultipleUsageBehaviour.ShowDialogForAnyStatus, False, dirtyResources, applyToAll)
+                Await UpdateLanguageStringAsync(row, row.OriginalText, ITranslation.enumTranslationStatus.tsEdited, MouseClickLang, True, enumMultipleUsageBehaviour.ShowDialogForAnyStatus, False, dirtyResources, applyToAll)
                 containingProjects.Add(row.MLProject)
 
                 ' Once the dialog sets applyToAll, the loop stops and no further selected rows are

@@ -87,13 +87,13 @@ Partial Public Class ctlToolWindow
                         Dim CompImage As enumToolbarImages
                         If FileInfo.ParentFOC IsNot Nothing Then
                             Select Case FileInfo.ParentFOC.UiType
-                                Case MultiLangCommon.enumFormOrControl.UserControl, MultiLangCommon.enumFormOrControl.WpfUserControl
+                                Case MultiLangCommon.enumFormOrControl.Control, MultiLangCommon.enumFormOrControl.WpfUserControl
                                     CompImage = enumToolbarImages.tiControl
-                                Case MultiLangCommon.enumFormOrControl.Form, MultiLangCommon.enumFormOrControl.WpfWindow
+                                Case MultiLangCommon.enumFormOrControl.Form, MultiLangCommon.enumFormOrControl.Window
                                     CompImage = enumToolbarImages.tiForm
                                 Case MultiLangCommon.enumFormOrControl.WebPage
                                     CompImage = enumToolbarImages.tiWebPage
-                                Case MultiLangCommon.enumFormOrControl.WebUserControl
+                                Case MultiLangCommon.enumFormOrControl.WebControl
                                     CompImage = enumToolbarImages.tiWebControl
                                 Case MultiLangCommon.enumFormOrControl.MasterPage
                                     CompImage = enumToolbarImages.tiMasterPage
@@ -116,7 +116,7 @@ Partial Public Class ctlToolWindow
                     ' add header comment (the "ml ignore" tag) if not exists
 
                     ' CodeFileManager needs to load/reload
-                    Dim _sdoc As Microsoft.CodeAnalysis.Document = prj.RoslynProject?.Documents.FirstOrDefault(Function(x) x.ContainsOriginalFile(FileInfo))
+                    Dim _sdoc As Microsoft.CodeAnalysis.Document = prj.RoslynProject?.Documents.FirstOrDefault(Function(x) String.Equals(x.FilePath, FileInfo.FullPath, StringComparison.InvariantCultureIgnoreCase))
 
                     ' A file without a Roslyn document only gets the database flag and the icon
                     ' change, not the marker in the code.

@@ -72,9 +72,9 @@ Partial Public Class ctlToolWindow
             Dim foc = MouseClickNode.File.ParentFOC
             If foc IsNot Nothing AndAlso foc.HasDesigner Then
                 Await RescanSingleComponentAsync(foc)
-            ElseIf foc IsNot Nothing AndAlso foc.UiType = enumFormOrControl.ResX Then
+            ElseIf foc IsNot Nothing AndAlso foc.UiType = enumFormOrControl.GlobalResourceFile Then
                 Await ScanSingleAdditionalResourceFileGlobalAsync(MyProject, foc)
-            ElseIf foc IsNot Nothing AndAlso foc.UiType = enumFormOrControl.AspCoreResx Then
+            ElseIf foc IsNot Nothing AndAlso foc.UiType = enumFormOrControl.AspCoreResourceFile Then
                 Dim row = Await ScanSingleAdditionalResourceFileAspCoreAsync(MyProject, foc.MainFile)
                 MarkRequiredResourcesAspNetCore2(MyProject, row)
             Else

@@ -17,13 +17,11 @@ Imports Microsoft.CodeAnalysis.Text
 
 Imports MultiLangCommon
 Imports MultiLangProject
-Imports MultiLangProjectDatabase.ITranslationStore
-Imports MultiLangProjectDatabase.ITranslation
 Imports MultiLangCodeParser
 Imports Microsoft.CodeAnalysis.CSharp.Syntax
 Imports Microsoft.CodeAnalysis.CSharp
 Imports System.Collections.Concurrent
-Imports Microsoft.Toolkit.Mvvm.Input
+Imports CommunityToolkit.Mvvm.Input
 Imports Microsoft.VisualStudio.Editor
 Imports System.Web
 Imports System.Web.Razor.Parser.SyntaxTree
@@ -36,7 +34,7 @@ Partial Public Class ctlToolWindow
    ''' update translation of a single node for one language
    '''</summary>
 
-   Private Async Function UpdateLanguageStringAsync(MyRow As clsLanguageGridRow, NewText As String, TranslationStatus As enumTranslationStatus, mci As MyCultureInfo, _
+   Private Async Function UpdateLanguageStringAsync(MyRow As clsLanguageGridRow, NewText As String, TranslationStatus As ITranslation.enumTranslationStatus, mci As MyCultureInfo, _
                                                     AllowPersitent As Boolean, Behaviour As enumMultipleUsageBehaviour, UseOutOfDateLogic As Boolean, _
                                                     dirtyNodes As List(Of clsLanguageGridRow), Cancelled As Ref(Of Boolean)) As Task
       If modGlobal.IsEnabled(MyRow.NodeType) Then
@@ -73,7 +71,7 @@ Partial Public Class ctlToolWindow
                      dirtyNodes.AddRange(SingleNode)
                   End If
                ElseIf Behaviour <> enumMultipleUsageBehaviour.MultipleUsageAsk AndAlso _
-                      (TranslationStatus = enumTranslationStatus.AutoTranslated OrElse TranslationStatus = enumTranslationStatus.TranslationMemory) Then
+                      (TranslationStatus = ITranslation.enumTranslationStatus.tsOnlineTranslation OrElse TranslationStatus = ITranslation.enumTranslationStatus.tsGlobalDatabase) Then
                   dirtyNodes.AddRange(SameIdNodes)
                Else
                   ' This may change wStringId or set Cancelled, and it returns the rows that need
@@ -102,7 +100,7 @@ Partial Public Class ctlToolWindow
             ' CheckForMultipleUse2Async rather than the row's original id.
             Dim mstatus = Await MyProject.StoreTextAsync(wStringId.Value, mci, NewText, TranslationStatus)
             ' A text that is too long cancels the update, so no control or grid refresh follows.
-            If mstatus = AddTranslationStatus.TranslationTooLong Then
+            If mstatus = ITranslationStore.AddTranslationStatus.Cancelled Then
                Cancelled.Value = True
             End If
          End If
@@ -123,7 +121,7 @@ Partial Public Class ctlToolWindow
    ''' update translation of a single node
    '''</summary>
 
-   Private Async Function UpdateAllLanguageStringAsync(MyRow As clsLanguageGridRow, NewText As String, TranslationStatus As enumTranslationStatus, _
+   Private Async Function UpdateAllLanguageStringAsync(MyRow As clsLanguageGridRow, NewText As String, TranslationStatus As ITranslation.enumTranslationStatus, _
                                                AllowPersitant As Boolean, _
                                                dirtyNodes As List(Of clsLanguageGridRow), Cancelled As Ref(Of Boolean)) As Task
       If modGlobal.IsEnabled(MyRow.NodeType) Then
@@ -154,7 +152,7 @@ Partial Public Class ctlToolWindow
             For Each mci In MyProject.Languages
                ' The same text and status are stored for every language of the project.
                Dim mstatus = Await MyProject.StoreTextAsync(MyRow.StringId, mci, NewText, TranslationStatus)
-               If mstatus = AddTranslationStatus.TranslationTooLong Then
+               If mstatus = ITranslationStore.AddTranslationStatus.Cancelled Then
                   Cancelled.Value = True
                   Exit For
                End If

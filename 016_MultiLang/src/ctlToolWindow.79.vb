@@ -69,12 +69,12 @@ Partial Public Class ctlToolWindow
                 ElseIf IsSourceCode(MouseClickNode.NodeType) Then
 
                     Dim containingProjectName As String = MouseClickNode.ComponentName
-                    Dim codeFile As clsCodeFile = MouseClickNode.File
+                    Dim codeFile As clsFile = MouseClickNode.File
 
                     project = mlProject.RoslynProject()
 
                     If project IsNot Nothing Then
-                        theDoc = project.Documents.FirstOrDefault(Function(x) x.Name = codeFile.Name)
+                        theDoc = project.Documents.FirstOrDefault(Function(x) x.Name = codeFile.Pit.Name)
                     End If
 
                     If theDoc IsNot Nothing Then
@@ -104,7 +104,7 @@ Partial Public Class ctlToolWindow
                         ' project and document are fetched again rather than reusing the
                         ' earlier snapshots.
                         project = mlProject.RoslynProject()
-                        theDoc = project.Documents.FirstOrDefault(Function(x) x.FilePath = codeFile.Pit)
+                        theDoc = project.Documents.FirstOrDefault(Function(x) x.FilePath = codeFile.FullPath)
 
                     Else
                         ' Without a Roslyn document, the position is checked against the open

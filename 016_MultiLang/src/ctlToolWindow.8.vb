@@ -41,8 +41,8 @@ Partial Public Class ctlToolWindow : Inherits UserControl
                 For Each ResourceNode As clsLanguageGridRow In ResourcesList
                     If ReferencedNamedResources.Contains(ResourceNode.FullName) Then
                         Select Case ResourceNode.NodeType
-                            Case enumNodeType.ntNone
-                            Case enumNodeType.ntFixedResource
+                            Case enumNodeType.ntUndefined
+                            Case enumNodeType.ntFixedResourceRequired
                         End Select
                         ' A full name containing a dot is marked as a fixed resource and a name
                         ' without one as a named resource.
@@ -157,7 +157,7 @@ Partial Public Class ctlToolWindow : Inherits UserControl
                         Case frmRescanProject.enumRescanResponse.rrSelectProject
                             Await ShowSelectProjectDialogAsync()
                         Case frmRescanProject.enumRescanResponse.rrRescan
-                            Await DoubleScanAllProjectsAsync(enumScanRestore.srDuringScan, enumScanRestore.srDuringScan, True, False)
+                            Await DoubleScanAllProjectsAsync(enumScanRestore.Rescan, enumScanRestore.Rescan, True, False)
                     End Select
                 End Using
             End If

@@ -89,9 +89,9 @@ Partial Public Class ctlToolWindow
                 Dim [Protected] As Ref(Of Boolean) = New Ref(Of Boolean)(False)
                 Dim Translation As MultiLangProjectDatabase.ITranslation = Proj.TranslationStore.TranslationForIDAndLang(MouseClickNode.StringId, MouseClickIetfTag)
                 Dim Status As Ref(Of MultiLangProjectDatabase.ITranslation.enumTranslationStatus) = New Ref(Of MultiLangProjectDatabase.ITranslation.enumTranslationStatus)
-                ' A cell with no stored translation yet is offered to the dialog as Unreviewed.
+                ' A cell with no stored translation yet is offered to the dialog as tsUnknown.
                 If Translation Is Nothing Then
-                    Status.Value = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Unreviewed
+                    Status.Value = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsUnknown
                 Else
                     Status.Value = Translation.Status
                 End If

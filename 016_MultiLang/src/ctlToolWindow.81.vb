@@ -40,7 +40,7 @@ Partial Public Class ctlToolWindow
     ''' Writes the current translations for one source file back into its code, or for all enabled
     ''' rows when StringIDs is Nothing, then refreshes the scan cache and redraws the rows.
     ''' </summary>
-    Friend Async Function CopyToCurrentForSourceAsync(cf As clsFile, Optional StringIDs As ICollection(Of Integer) = Nothing) As Threading.Tasks.Task
+    Friend Async Function CopyToCurrentForSourceAsync(cf As clsFile, Optional StringIDs As ICollection(Of Integer) = Nothing) As System.Threading.Tasks.Task
         '// we are already on the main thread
         Dim pit As EnvDTE.ProjectItem = cf.Pit
         Dim gRows As New List(Of clsLanguageGridRow)
@@ -119,7 +119,7 @@ Partial Public Class ctlToolWindow
         End If
 
     End Function
-    Friend Async Function CopyToCurrentForResourcesAsync(foc As clsFormOrControl, Optional StringIDs As ICollection(Of Integer) = Nothing) As Threading.Tasks.Task
+    Friend Async Function CopyToCurrentForResourcesAsync(foc As clsFormOrControl, Optional StringIDs As ICollection(Of Integer) = Nothing) As System.Threading.Tasks.Task
         '// we are already on the main thread
         Dim gRows As New List(Of clsLanguageGridRow)
         ' Html and Razor items export into their main file. Other types export to a .resx beside
@@ -133,7 +133,7 @@ Partial Public Class ctlToolWindow
             GetEnabledNodesForComponentStringIDsInResourcesTree(proj, foc.InternalName, StringIDs, gRows)
         End If
         GetTextsForCopyToCurrent(gRows, False)
-        If foc.UiType <> enumFormOrControl.Html AndAlso foc.UiType <> enumFormOrControl.Razor Then
+        If foc.UiType <> enumFormOrControl.WebPage AndAlso foc.UiType <> enumFormOrControl.WebPage Then
             Dim ResourceDirectory As String = Path.GetDirectoryName(foc.MainPit.FileNames(0))
             Dim ResourceFilename As String
             If proj.WebProject Then

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports Microsoft.CodeAnalysis
-Imports Microsoft.Toolkit.Mvvm
+Imports CommunityToolkit.Mvvm
 Imports Microsoft.VisualStudio.Shell
 Imports Microsoft.VisualStudio.Shell.Interop
 Imports Microsoft.VisualStudio.Threading

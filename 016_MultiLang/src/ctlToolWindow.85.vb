@@ -25,7 +25,7 @@ Partial Public Class ctlToolWindow
                         ' Matches on FilePath, or Name when FilePath is Nothing, with a
                         ' case-sensitive compare; a file with no match falls back to the code
                         ' model branch.
-                        doc = roslynProject.Documents.FirstOrDefault(Function(d) If((If(d.FilePath, d.Name) IsNot Nothing), (If(d.FilePath, d.Name)).Equals(userCodeFile.FilePath), False))
+                        doc = roslynProject.Documents.FirstOrDefault(Function(d) If((If(d.FilePath, d.Name) IsNot Nothing), (If(d.FilePath, d.Name)).Equals(userCodeFile.FullPath), False))
                     End If
                     If doc IsNot Nothing Then
                         ' Ref wrappers carry the out values, since an Async function cannot
@@ -53,7 +53,7 @@ Partial Public Class ctlToolWindow
                         ' fetched again after applying; an editor built on the old document
                         ' would lack the inserted method.
                         roslynProject = MLProject.RoslynProject
-                        doc = roslynProject.Documents.FirstOrDefault(Function(d) If((If(d.FilePath, d.Name) IsNot Nothing), (If(d.FilePath, d.Name)).Equals(userCodeFile.FilePath), False))
+                        doc = roslynProject.Documents.FirstOrDefault(Function(d) If((If(d.FilePath, d.Name) IsNot Nothing), (If(d.FilePath, d.Name)).Equals(userCodeFile.FullPath), False))
 
                         editor = Await DocumentEditor.CreateAsync(doc, Nothing)
                         classNode = Await _RoslynUtil.FormControlPageClassAsync(userCodeFile.RoslynLanguageName, doc, className, Nothing, Nothing)

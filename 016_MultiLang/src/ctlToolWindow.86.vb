@@ -55,24 +55,24 @@ Partial Public Class ctlToolWindow
             Dim Licensed = True
             Dim TranslationStatus As ITranslation.enumTranslationStatus = Nothing
             If sender Is cmiOriginalText Then
-                TranslationStatus = ITranslation.enumTranslationStatus.OriginalText
+                TranslationStatus = ITranslation.enumTranslationStatus.tsOriginalText
             ElseIf sender Is cmiEdited Then
-                TranslationStatus = ITranslation.enumTranslationStatus.UserEdited
+                TranslationStatus = ITranslation.enumTranslationStatus.tsEdited
             ElseIf sender Is cmiGlobalDatabase Then
-                TranslationStatus = ITranslation.enumTranslationStatus.UserImported
+                TranslationStatus = ITranslation.enumTranslationStatus.tsImportedLocalization
             ElseIf sender Is cmiSpreadsheetImport Then
-                TranslationStatus = ITranslation.enumTranslationStatus.Spreadsheet
+                TranslationStatus = ITranslation.enumTranslationStatus.tsExcelImport
             ElseIf sender Is cmiOutOfDate Then
-                TranslationStatus = ITranslation.enumTranslationStatus.OutOfDate
+                TranslationStatus = ITranslation.enumTranslationStatus.tsOutOfDate
             ElseIf sender Is cmiOnlineTranslation Then
                 If LicenseService.IsLicensed Then
-                    TranslationStatus = ITranslation.enumTranslationStatus.OnlineTranslation
+                    TranslationStatus = ITranslation.enumTranslationStatus.tsOnlineTranslation
                 Else
                     Licensed = False
                 End If
             ElseIf sender Is cmiImportedLocalization Then
                 If LicenseService.IsLicensed Then
-                    TranslationStatus = ITranslation.enumTranslationStatus.ImportedLocalization
+                    TranslationStatus = ITranslation.enumTranslationStatus.tsImportedLocalization
                 Else
                     Licensed = False
                 End If
@@ -118,7 +118,7 @@ Partial Public Class ctlToolWindow
                         If PrevTranslationStatus <> TranslationStatus Then
                             Await ts.SetTranslationStatusAsync(translation, TranslationStatus)
 
-                            If PrevTranslationStatus = ITranslation.enumTranslationStatus.OutOfDate Then
+                            If PrevTranslationStatus = ITranslation.enumTranslationStatus.tsOutOfDate Then
                                 modTranslationStoreUtil.CheckPreviousTextComment2(ts, StringId)
                             End If
                         End If

@@ -89,7 +89,7 @@ Partial Public Class ctlToolWindow
 
     Using ptwModule As New TextViewWrapper(pitModule, False)
       Select Case MLProject.ProgrammingLanguage
-        Case enumProgrammingLanguage.VB
+        Case enumProgrammingLanguage.clVisualBasic
           Dim EndOfDocumentEditPoint As EnvDTE.EditPoint
           Dim str As System.Text.StringBuilder
 
@@ -99,7 +99,7 @@ Partial Public Class ctlToolWindow
           ' Without multi-language source support, the text comes from the project's resources by
           ' name. Otherwise it comes from the translation table by string ID, with the given text
           ' as its default.
-          If MLProject.SourceCodeSupport <> enumSourceCodeSupport.MultiLanguage Then
+          If MLProject.SourceCodeSupport <> enumSourceCodeSupport.MLString Then
             str = New System.Text.StringBuilder()
             ' The leading blank line keeps the new class apart from whatever the file already ends
             ' with.
@@ -134,8 +134,8 @@ Partial Public Class ctlToolWindow
             )
           End If
 
-        Case enumProgrammingLanguage.CSharp _
-        , enumProgrammingLanguage.CPlusPlus
+        Case enumProgrammingLanguage.clCSharp _
+        , enumProgrammingLanguage.clCpp
           ' Without a code model the namespace can't be found, so the insertion is skipped.
           If pitModule.FileCodeModel Is Nothing Then
             Await ErrorMessageService.ShowMessageAsync _
@@ -167,7 +167,7 @@ Partial Public Class ctlToolWindow
             ' puts the new class before that brace, so it ends up inside the namespace.
             EndOfNamespaceEditPoint.CharLeft ( 1 )
 
-            If MLProject.SourceCodeSupport <> enumSourceCodeSupport.MultiLanguage Then
+            If MLProject.SourceCodeSupport <> enumSourceCodeSupport.MLString Then
               Dim str As System.Text.StringBuilder
               str = New System.Text.StringBuilder()
               str.AppendLine()

@@ -30,10 +30,10 @@ Partial Public Class ctlToolWindow
             ' After a reset, the list always holds exactly the two placeholder entries, with
             ' NoProject first and selected. SelectProjects is always last.
             Me.ProjectList.Clear()
-            Me.NoProject = New MultiLangDteUtil.ProjectInfoDummy(MultiLangDteUtil.ProjectInfoDummy.enumSelectionType.ComboboxEntryNone, ml_string(1017, "<No project selected>"))
+            Me.NoProject = New MultiLangDteUtil.ProjectInfoDummy(MultiLangDteUtil.ProjectInfoDummy.enumSelectionType.NoProject, ml_string(1017, "<No project selected>"))
             Me.ProjectList.Add(Me.NoProject)
             Me.ProjectListSelectedItem = Me.NoProject
-            Me.SelectProjects = New MultiLangDteUtil.ProjectInfoDummy(MultiLangDteUtil.ProjectInfoDummy.enumSelectionType.ComboboxEntrySelectMultipleProjects, ml_string(2189, "<Select projects>"))
+            Me.SelectProjects = New MultiLangDteUtil.ProjectInfoDummy(MultiLangDteUtil.ProjectInfoDummy.enumSelectionType.SelectProjects, ml_string(2189, "<Select projects>"))
             Me.ProjectList.Add(Me.SelectProjects)
         Catch ex As Exception
             exError = ex

@@ -71,13 +71,13 @@ Partial Public Class ctlToolWindow
                     Dim trans As ITranslation = store.TranslationForIDAndLang(node.StringId, originalLang)
 
                     ' With no original-language entry in the store, the project text is stored as
-                    ' Manual and no modified item is created for this row.
+                    ' tsEdited and no modified item is created for this row.
                     If trans Is Nothing Then
                         Dim originalLanguage As MyCultureInfo = Await MLProject.OriginalLanguageAsync()
                         Await MLProject.StoreTextAsync(node.StringId,
                                                        originalLanguage,
                                                        node.OriginalText,
-                                                       ITranslation.enumTranslationStatus.Manual)
+                                                       ITranslation.enumTranslationStatus.tsEdited)
                         MLProject.CheckPreviousTextComment(node.StringId)
 
                     Else
@@ -125,7 +125,7 @@ Partial Public Class ctlToolWindow
                                         Next
                                     End If
 
-                                ElseIf node.File.ParentFOC.UiType = enumFormOrControl.Resx Then
+                                ElseIf node.File.ParentFOC.UiType = enumFormOrControl.GlobalResourceFile Then
                                     ' .NET
                                     namespaceAndClass = node.File.ParentFOC.ResourcePrefixInfo.NamespaceAndClass
 
@@ -437,11 +437,11 @@ Partial Public Class ctlToolWindow
 
                                     ' The outdated store text is passed on first, and the
                                     ' original-language text is only replaced after that, with
-                                    ' status Manual.
+                                    ' status tsEdited.
                                     Await SetOutOfDateAsync(store, stringId, item.OriginalText)
 
                                     Await store.AddTranslationAsync(stringId, originalLang, node.OriginalText,
-                                                                    ITranslation.enumTranslationStatus.Manual,
+                                                                    ITranslation.enumTranslationStatus.tsEdited,
                                                                     statusString,
                                                                     statusEnum,
                                                                     statusEnum2)
@@ -459,10 +459,10 @@ Partial Public Class ctlToolWindow
                                         Dim lcid = key.Key
 
                                         ' Keys of OtherTexts are IETF tags. Other-language texts
-                                        ' taken from the project are written with status Conflict
-                                        ' rather than Manual.
+                                        ' taken from the project are written with status tsConflicted
+                                        ' rather than tsEdited.
                                         Await store.AddTranslationAsync(stringId, lcid, key.Value.NewTranslation,
-                                                                        ITranslation.enumTranslationStatus.Conflict,
+                                                                        ITranslation.enumTranslationStatus.tsConflicted,
                                                                         statusString,
                                                                         statusEnum,
                                                                         statusEnum2)
@@ -504,7 +504,7 @@ Partial Public Class ctlToolWindow
                                     Await SetOutOfDateAsync(store, stringId, item.OriginalText)
 
                                     Await store.AddTranslationAsync(stringId, originalLang, node.OriginalText,
-                                                             ITranslation.enumTranslationStatus.Manual,
+                                                             ITranslation.enumTranslationStatus.tsEdited,
                                                              statusString,
                                                              statusEnum,
                                                              statusEnum2)
@@ -519,7 +519,7 @@ Partial Public Class ctlToolWindow
                                         Dim lcid = key.Key
 
                                         Await store.AddTranslationAsync(stringId, lcid, key.Value.NewTranslation,
-                                                                        ITranslation.enumTranslationStatus.Conflict,
+                                                                        ITranslation.enumTranslationStatus.tsConflicted,
                                                                         statusString,
                                                                         statusEnum,
                                                                         statusEnum2)
@@ -604,7 +604,7 @@ Partial Public Class ctlToolWindow
 
                             If item.OriginalLanguageChanged Then
                                 ' The row is set back to the stored text, and the store entry is
-                                ' returned to Manual instead of staying flagged.
+                                ' returned to tsEdited instead of staying flagged.
                                 Await UpdateOriginalStringDirtyNodesAsync(stillConflicted,
                                                                           item.OriginalText)
 
@@ -612,7 +612,7 @@ Partial Public Class ctlToolWindow
                                                                                             MLProject.OriginalIetfTag)
                                 If origTranslation IsNot Nothing Then
                                     Await store.SetTranslationStatusAsync(origTranslation,
-                                                                  ITranslation.enumTranslationStatus.Manual)
+                                                                  ITranslation.enumTranslationStatus.tsEdited)
                                 End If
                             End If
 
@@ -707,7 +707,7 @@ Partial Public Class ctlToolWindow
                                 If item.OriginalLanguageChanged Then
                                     Await SetOutOfDateAsync(store, stringId, item.OriginalText)
                                     Await store.AddTranslationAsync(stringId, originalLang, node.OriginalText,
-                                                                    ITranslation.enumTranslationStatus.Manual,
+                                                                    ITranslation.enumTranslationStatus.tsEdited,
                                                                     statusString,
                                                                     statusEnum,
                                                                     statusEnum2)
@@ -721,7 +721,7 @@ Partial Public Class ctlToolWindow
                                         Dim lcid = key.Key
 
                                         Await store.AddTranslationAsync(stringId, lcid, key.Value.NewTranslation,
-                                                                        ITranslation.enumTranslationStatus.Conflict,
+                                                                        ITranslation.enumTranslationStatus.tsConflicted,
                                                                         statusString,
                                                                         statusEnum,
                                                                         statusEnum2)
@@ -792,7 +792,7 @@ Partial Public Class ctlToolWindow
                                     If item.OriginalLanguageChanged Then
                                         Await SetOutOfDateAsync(store, stringId, item.OriginalText)
                                         Await store.AddTranslationAsync(stringId, originalLang, node.OriginalText,
-                                                                        ITranslation.enumTranslationStatus.Manual,
+                                                                        ITranslation.enumTranslationStatus.tsEdited,
                                                                         statusString,
                                                                         statusEnum,
                                                                         statusEnum2)
@@ -806,7 +806,7 @@ Partial Public Class ctlToolWindow
                                             Dim lcid = key.Key
 
                                             Await store.AddTranslationAsync(stringId, lcid, key.Value.NewTranslation,
-                                                                            ITranslation.enumTranslationStatus.Conflict,
+                                                                            ITranslation.enumTranslationStatus.tsConflicted,
                                                                             statusString,
                                                                             statusEnum,
                                                                             statusEnum2)
@@ -828,7 +828,7 @@ Partial Public Class ctlToolWindow
                                         ' not node.StringId.
                                         Await SetOutOfDateAsync(store, stringId, item.OriginalText)
                                         Await store.AddTranslationAsync(stringId, originalLang, node.OriginalText,
-                                                                        ITranslation.enumTranslationStatus.Manual,
+                                                                        ITranslation.enumTranslationStatus.tsEdited,
                                                                         statusString,
                                                                         statusEnum,
                                                                         statusEnum2)
@@ -842,7 +842,7 @@ Partial Public Class ctlToolWindow
                                             Dim lcid = key.Key
 
                                             Await store.AddTranslationAsync(stringId, lcid, key.Value.NewTranslation,
-                                                                            ITranslation.enumTranslationStatus.Conflict,
+                                                                            ITranslation.enumTranslationStatus.tsConflicted,
                                                                             statusString,
                                                                             statusEnum,
                                                                             statusEnum2)
@@ -944,7 +944,7 @@ Partial Public Class ctlToolWindow
                                                                                             MLProject.OriginalIetfTag)
                             If origTranslation IsNot Nothing Then
                                 Await store.SetTranslationStatusAsync(origTranslation,
-                                                              ITranslation.enumTranslationStatus.OutOfDate)
+                                                              ITranslation.enumTranslationStatus.tsOutOfDate)
                             End If
 
                             node.IsConflicted = True
@@ -964,7 +964,7 @@ Partial Public Class ctlToolWindow
                                                                                         MLProject.OriginalIetfTag)
                         If origTranslation IsNot Nothing Then
                             Await store.SetTranslationStatusAsync(origTranslation,
-                                                          ITranslation.enumTranslationStatus.OutOfDate)
+                                                          ITranslation.enumTranslationStatus.tsOutOfDate)
                         End If
 
                         node.IsConflicted = True

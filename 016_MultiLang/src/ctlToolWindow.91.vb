@@ -28,7 +28,7 @@ Partial Public Class ctlToolWindow
     Log("Setting status us out of date for StringID {0}", StringId)
 
     For Each trans In TransStore.TranslationsForID(StringId)
-      Await TransStore.SetTranslationStatusAsync(trans, ITranslation.enumTranslationStatus.OutOfDate)
+      Await TransStore.SetTranslationStatusAsync(trans, ITranslation.enumTranslationStatus.tsOutOfDate)
     Next
 
     Dim StrID = TransStore.GetStringID(StringId)
@@ -77,7 +77,7 @@ Partial Public Class ctlToolWindow
 
         'Ensure we have the latest code
         Dim RoslynProject = proj.RoslynProject
-        Dim RoslynDocument As Document = Nothing
+        Dim RoslynDocument As Microsoft.CodeAnalysis.Document = Nothing
         If RoslynProject IsNot Nothing Then
           ' File paths are compared case-insensitively. Without a Roslyn document, the text view
           ' is used instead.

@@ -129,7 +129,7 @@ Partial Public Class ctlToolWindow
                             SrcNode.ParserInfo.RoslynNodeText = ExpressionNode?.ToString
                         ElseIf IsValidationAttribute(SrcNode.NodeType) Then
                             'The only thing to change is to add root.X. to that class.property above
-                            If MLProject.SourceCodeSupport = enumSourceCodeSupport.ASPNET_Core Then
+                            If MLProject.SourceCodeSupport = enumSourceCodeSupport.StringLocalizer Then
 
                             Else
                                 Dim ArgList = _RoslynUtil.ContainingAttributeArgumentListNode(Language, AnNode)
@@ -145,7 +145,7 @@ Partial Public Class ctlToolWindow
                             Dim AttributeName = SrcNode.ParserInfo.AttribName
 
                             Select Case MLProject.SourceCodeSupport
-                                Case enumSourceCodeSupport.ASPNET
+                                Case enumSourceCodeSupport.StringLocalizer
                                     Dim Node2 As SyntaxNode = Nothing
                                     ' Node2 receives the generated resource expression, which is
                                     ' recorded below as the node text.
@@ -250,7 +250,7 @@ Partial Public Class ctlToolWindow
                                     ' Like #define someresx.somename
                                     Ssi.IsCppDefine = True
                                     Ssi.CppDefineName = NewResourceName
-                                    sOuterTextForNamedResources = Ssi.FabricateOuterString(enumProgrammingLanguage.LanguageCPP)
+                                    sOuterTextForNamedResources = Ssi.FabricateOuterString(enumProgrammingLanguage.clCpp)
                                 End If
                                 Await QuickInsertOuterStringAsync(Ssi, sOuterTextForNamedResources, tw)
 

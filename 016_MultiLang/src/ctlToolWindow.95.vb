@@ -167,13 +167,13 @@ Partial Public Class ctlToolWindow
             For Each objProject In modGlobal.ActiveProjects
                 ' The first matching flag wins, checked in this order: web, Windows Store,
                 ' unmanaged, alternative support, then the standard managed export.
-                If MenuCommandProject.WebProject Then
+                If objProject.WebProject Then
                     Await ExportResourcesForWebProjectAsync(objProject)
-                ElseIf MenuCommandProject.WindowsStoreApp Then
+                ElseIf objProject.WindowsStoreApp Then
                     Await ExportResourcesForWindowsStoreProjectAsync(objProject)
-                ElseIf Not MenuCommandProject.ManagedCode Then
+                ElseIf Not objProject.ManagedCode Then
                     Await ExportResourcesForUnmanagedProjectsAsync(objProject)
-                ElseIf MenuCommandProject.AlternativeSupport Then
+                ElseIf objProject.AlternativeSupport Then
                     Await Me.ContextMenuAlternativeSupportAsync(objProject)
                 Else
                     Await Me.ContextMenuExportResourcesAsync(objProject)

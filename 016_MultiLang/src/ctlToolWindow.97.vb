@@ -74,7 +74,7 @@ Partial Public Class ctlToolWindow
           ' Starts empty and is filled by the store step with the rows it writes.
           Dim lstDirty As New List(Of clsLanguageGridRow)
           Dim ReinitializeProject As Boolean
-          If frm.ShowExcelImport(MenuCommandProject, LicenseService.IsLicensed, ReinitializeProject) = Windows.Forms.DialogResult.OK Then
+          If frm.ShowExcelImport(MenuCommandProject, LicenseService.IsLicensed, ReinitializeProject) = System.Windows.Forms.DialogResult.OK Then
 
             If ReinitializeProject Then
               ' Cannot reinitialize project before reading from file

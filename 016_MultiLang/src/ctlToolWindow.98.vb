@@ -46,7 +46,7 @@ Partial Class ctlToolWindow
 
 		Try
 			Dim lstRowsChanged As New List(Of clsLanguageGridRow)
-			Dim dlgResult As Windows.Forms.DialogResult
+			Dim dlgResult As System.Windows.Forms.DialogResult
 
 			' Showing the dialog and touching the project must happen on the UI thread, so switch
 			' before the form is created.
@@ -58,7 +58,7 @@ Partial Class ctlToolWindow
 
 			' Only an OK result imports anything; any other result leaves resources and grids
 			' untouched.
-			If dlgResult = Windows.Forms.DialogResult.OK Then
+			If dlgResult = System.Windows.Forms.DialogResult.OK Then
 
 				If boolAddingNewLang Then
 					' The new language is set up before the dirty resources are stored, so the

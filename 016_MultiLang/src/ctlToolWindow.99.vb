@@ -144,7 +144,7 @@ Partial Public Class ctlToolWindow
                         ' ATL uses its own template. Every other string class uses the std
                         ' template. Both the .cpp and .h files are replaced, and the
                         ' supported-cultures list is regenerated into the new module.
-                        If oPrj.UnmanagedStringClass = UnmanagedCodeStringType.Atl Then
+                        If oPrj.UnmanagedStringClass = UnmanagedCodeStringType.atl_CString Then
 
                             Await oPrj.ReplaceFileFromTemplateAsync("MlString.cpp", oTemplateFiles.Unmanaged_atl_MlString_cpp)
                             Await oPrj.ReplaceFileFromTemplateAsync("MlString.h", oTemplateFiles.Unmanaged_atl_MlString_h)
@@ -174,7 +174,7 @@ Partial Public Class ctlToolWindow
                             modNewGridsUtil.AnyPotentialNamedResourceNodes_WPF(oPrj) Then
                             eResp = Await ErrorMessageService.ShowMessageAsync(ml_string(3655, "Do you want to replace ml_string() functions with named resources?"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         End If
-                    ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.NumberedResourceId Then
+                    ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.NamedResources Then
                         If modNewGridsUtil.AnyNamedResourceNodes(oPrj) OrElse
                             modNewGridsUtil.AnyNamedResourceNodes_WPF(oPrj) Then
                             eResp = Await ErrorMessageService.ShowMessageAsync(ml_string(3656, "Do you want to replace named resources with calls to the ml_string() function?"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
@@ -194,7 +194,7 @@ Partial Public Class ctlToolWindow
                                modNewGridsUtil.AnyPotentialNamedResourceNodes_WPF(oPrj) Then
                                 Await ConvertToNamedResources_WPF(oPrj)
                             End If
-                        ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.NumberedResourceId Then
+                        ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.NamedResources Then
                             'change from named resources to numbered resources
 
                             If modNewGridsUtil.AnyNamedResourceNodes(oPrj) Then

@@ -41,11 +41,11 @@ Partial Public Class ctlToolWindow
         fileNode.IsHidden = False
         fileNode.OriginalText = ""
         Select Case foc.UiType
-            Case enumFormOrControl.fctHTML
+            Case enumFormOrControl.WebPage
                 fileNode.ImageIndex = 83
-            Case enumFormOrControl.fctCSHTML
+            Case enumFormOrControl.WebPage
                 fileNode.ImageIndex = 82
-            Case enumFormOrControl.fctRAZOR
+            Case enumFormOrControl.WebPage
                 fileNode.ImageIndex = 84
             Case Else
                 fileNode.ImageIndex = 87
@@ -251,7 +251,7 @@ Partial Public Class ctlToolWindow
 
         rescanInProgress = False
         ' Non-translatable and inferred rows are accepted without comparing them to the file.
-        If nodeType = enumNodeType.undefined Then
+        If nodeType = enumNodeType.ntUndefined Then
             rescanInProgress = False
         ElseIf IsNotTranslatable(nodeType) Then
             rescanInProgress = True
@@ -262,13 +262,13 @@ Partial Public Class ctlToolWindow
         End If
 
         If Not rescanInProgress Then
-            If nodeType = enumNodeType.undefined OrElse IsAsp(nodeType) Then
+            If nodeType = enumNodeType.ntUndefined OrElse IsAsp(nodeType) Then
                 stringInfo = CType(row.AssociatedObject, HtmlStringInfo)
             ElseIf IsAspScript(nodeType) Then
                 sourceInfo = CType(row.AssociatedObject, SourceStringInfo)
             End If
 
-            If nodeType = enumNodeType.undefined OrElse IsAsp(nodeType) Then
+            If nodeType = enumNodeType.ntUndefined OrElse IsAsp(nodeType) Then
                 ' A row with no outer text cannot be checked against the file, so it is accepted
                 ' as it is.
                 If stringInfo.OuterText.IsNullOrEmpty Then
@@ -290,7 +290,7 @@ Partial Public Class ctlToolWindow
 
                 Using textView As New TextViewWrapper(PItem, False)
                     With textView
-                        If nodeType = enumNodeType.undefined OrElse IsAsp(nodeType) Then
+                        If nodeType = enumNodeType.ntUndefined OrElse IsAsp(nodeType) Then
                             orgText = stringInfo.OuterText
                             databaseName = stringInfo.DatabaseName
                             'The TextComment characters are sometimes not counted! Why??
@@ -308,7 +308,7 @@ Partial Public Class ctlToolWindow
                                 sEditText = String.Empty
                             End Try
                             If sEditText = orgText Then
-                                If nodeType = enumNodeType.undefined Then
+                                If nodeType = enumNodeType.ntUndefined Then
                                     rescanInProgress = True
                                 ElseIf stringInfo.InnerPos.AbsoluteOffset < stringInfo.OuterPos.AbsoluteOffset OrElse
                                        stringInfo.InnerPos.AbsoluteOffset >= stringInfo.OuterEnd.AbsoluteOffset Then
@@ -354,7 +354,7 @@ Partial Public Class ctlToolWindow
             matchCount = 0
             ' An undefined row stands for the whole file, so the rescanned file row is taken
             ' directly.
-            If nodeType = enumNodeType.undefined Then
+            If nodeType = enumNodeType.ntUndefined Then
                 compareNode = compareValue
                 matchCount = 1
             Else

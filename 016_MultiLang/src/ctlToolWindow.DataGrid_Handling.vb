@@ -40,7 +40,7 @@ Partial Public Class ctlToolWindow
         ' An unchanged result is not written, so the node is neither marked dirty nor given the
         ' online status.
         If NewText <> oldText Then
-            Await UpdateLanguageStringAsync(Node, NewText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.AutomaticalOnlineTranslationDone,
+            Await UpdateLanguageStringAsync(Node, NewText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOnlineTranslation,
                                       ToLanguage, True, enumMultipleUsageBehaviour.MultipleUsageAlwaysForGlobalOrOnline, False, dirtyNodes, changeAll)
 
         End If

@@ -19,7 +19,6 @@ Imports MultiLangProject.clsClassOrTypeInfo.eClassOrTypeType
 Imports MultiLangProject.ProjectInfoExtensions
 
 Imports MultiLangProjectDatabase
-Imports MultiLangProjectDatabase.IControlProperty
 
 Imports MultiLangServices.ErrorMessageService
 
@@ -109,7 +108,7 @@ Partial Public Class ctlToolWindow
             MLProject.RemoveNodesFromStringIDIndex(.Nodes)
             .Nodes.Clear()
 
-            For Each StringID In IDsInStringTable
+            For Each StringID As Integer In IDsInStringTable
                 Dim StringEntry = MLProject.TranslationStore.GetStringID(StringID)
                 ' IDs with no entries in the translation store get no row.
                 If (MLProject.TranslationStore.CountForId(StringEntry.ID) > 0) Then

@@ -197,7 +197,7 @@ Partial Public Class ctlToolWindow
                     For Each Tr In Node6.MLProject.TranslationStore.TranslationsForID(Node6.StringId)
                         ' One translation in Review status is enough to report the row as out of
                         ' date.
-                        If Tr.Status = ITranslation.enumTranslationStatus.Review Then
+                        If Tr.Status = ITranslation.enumTranslationStatus.tsOutOfDate Then
                             OutOfDate = True
                             Exit For
                         End If

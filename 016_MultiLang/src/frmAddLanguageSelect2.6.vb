@@ -70,7 +70,7 @@ Partial Friend Class frmAddLanguageSelect2
 
                                 End If
                             Else
-                                If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.CPlusPlus_CLR Then
+                                If mMLProject.ProgrammingLanguage = enumProgrammingLanguage.clCpp Then
                                     If Await TemplateFileMissing(Me.LSTemplate) Then
                                         Exit For
                                     End If
@@ -105,11 +105,11 @@ Partial Friend Class frmAddLanguageSelect2
                                         ' Replaces the template's namespace placeholder, as
                                         ' matched by the pattern, with the project's RootNamespace
                                         ' so the copied form belongs to the project's namespace.
-                                        FormCodeTextDoc.TextDoc.ReplacePattern("MultiLang~{\:\:ml}", ns, vsFindOptions.vsFindOptionsRegularExpression)
+                                        FormCodeTextDoc.TextDoc.ReplacePattern("MultiLang~{\:\:ml}", ns, vsFindOptions.vsFindOptionsRegularExpression, Nothing)
                                         FormCodeTextDoc.SaveConditional()
                                     End Using
                                     Using DesignerTextDoc As New TextViewWrapper(DesignerItem, False)
-                                        DesignerTextDoc.TextDoc.ReplacePattern("MultiLang~{\:\:ml}", ns, vsFindOptions.vsFindOptionsRegularExpression)
+                                        DesignerTextDoc.TextDoc.ReplacePattern("MultiLang~{\:\:ml}", ns, vsFindOptions.vsFindOptionsRegularExpression, Nothing)
                                         DesignerTextDoc.SaveConditional()
                                     End Using
                                 ElseIf mMLProject.WPFProject Then
@@ -163,7 +163,7 @@ Partial Friend Class frmAddLanguageSelect2
                                 ' Only VB writes a Sub Main module. Other managed languages leave
                                 ' this item in its current state.
                                 Select Case CType(Me.mMLProject.ProgrammingLanguage, enumProgrammingLanguage)
-                                    Case enumProgrammingLanguage.VB
+                                    Case enumProgrammingLanguage.clVisualBasic
                                         Dim SubMainName As String
                                         Dim SMstm As System.IO.StreamWriter
                                         ' File.CreateText overwrites an existing modMain.vb in the
@@ -271,7 +271,7 @@ Partial Friend Class frmAddLanguageSelect2
                                 mystart.StartOfDocument()
                             Else
                                 Select Case CType(Me.mMLProject.ProgrammingLanguage, enumProgrammingLanguage)
-                                    Case enumProgrammingLanguage.VB
+                                    Case enumProgrammingLanguage.clVisualBasic
                                         Dim starttp As EnvDTE.TextPoint
                                         starttp = Me.SubMain.GetStartPoint(vsCMPart.vsCMPartBody)
                                         Dim mystart As EnvDTE.EditPoint
@@ -308,7 +308,7 @@ Partial Friend Class frmAddLanguageSelect2
                                             Await SubMainCodeElWrap.InsertAsync(EnableStyles, vbCrLf)
                                         End If
 
-                                    Case enumProgrammingLanguage.CSharp
+                                    Case enumProgrammingLanguage.clCSharp
                                         Dim starttp As EnvDTE.TextPoint
                                         starttp = Me.SubMain.GetStartPoint(vsCMPart.vsCMPartBody)
                                         Dim mystart As EnvDTE.EditPoint
@@ -360,7 +360,7 @@ Partial Friend Class frmAddLanguageSelect2
                                             Await SubMainCodeElWrap.InsertAsync(EnableStyles, vbCrLf)
                                         End If
 
-                                    Case enumProgrammingLanguage.CPlusPlus_CLR
+                                    Case enumProgrammingLanguage.clCpp
                                         Dim mystart As EnvDTE.EditPoint
                                         mystart = Me.WinMain.StartPoint.CreateEditPoint()
                                         mystart.FindPattern("{", , mystart)
@@ -485,7 +485,7 @@ Partial Friend Class frmAddLanguageSelect2
                             ' FindByInternalName in AddStartupHandler can find it in the same run.
                             tmpfile = Me.mMLProject.FormsAndControls.Files.AddProjectItem(Me.mMLProject, tmpProjectItem)
                             Dim tmpFormOrcontrol As clsFormOrControl
-                            tmpFormOrcontrol = New clsFormOrControl(tmpfile, tmpfile, enumFormOrControl.ApplicationClass, Me.mMLProject, False, False, "")
+                            tmpFormOrcontrol = New clsFormOrControl(tmpfile, tmpfile, enumFormOrControl.NoneOfThem, Me.mMLProject, False, False, "")
                             Me.mMLProject.FormsAndControls.Add(tmpFormOrcontrol)
 
                             iItem.SetFinalState(clsActionListItem.enumActionState.asDone, MLString.ml_string(846, "Added"))

@@ -22,7 +22,7 @@ Partial Friend Class frmAddLanguageSelect2
 	Private mMLProject As ProjectInfoEx
 
 	Dim _Templates As TemplateFiles
-	Dim Response As Windows.Forms.DialogResult
+	Dim Response As System.Windows.Forms.DialogResult
 
 	Dim Hits As New List(Of clsActionListItem)
 
@@ -51,7 +51,7 @@ Partial Friend Class frmAddLanguageSelect2
 #Region "Form functions"
 
 	Private Sub btClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btClose.Click
-		Response = Windows.Forms.DialogResult.Cancel
+		Response = System.Windows.Forms.DialogResult.Cancel
 		Me.Close()
 	End Sub
 
@@ -109,7 +109,7 @@ Partial Friend Class frmAddLanguageSelect2
 	Public Async Function ShowAddLanguageSelect(ByVal MLProject As ProjectInfoEx, ByVal XamlParser As Global.MultiLang.clsXamlParser) As Task(Of System.Windows.Forms.DialogResult)
 		' Defaults to Cancel, so the caller gets Cancel when no branch below enables the dialog or
 		' when it is closed with Close.
-		Response = Windows.Forms.DialogResult.Cancel
+		Response = System.Windows.Forms.DialogResult.Cancel
 
 		mMLProject = MLProject
 		mXamlParser = XamlParser
@@ -120,28 +120,28 @@ Partial Friend Class frmAddLanguageSelect2
 		Dim bVisible As Boolean = False
 		If mMLProject.WindowsStoreApp Then
 			Select Case mMLProject.ProgrammingLanguage
-				Case Global.MultiLangCommon.enumProgrammingLanguage.VB
+				Case Global.MultiLangCommon.enumProgrammingLanguage.clVisualBasic
 					bVisible = Await Me.InitWindowsStoreForVBAsync
-				Case Global.MultiLangCommon.enumProgrammingLanguage.CS
+				Case Global.MultiLangCommon.enumProgrammingLanguage.clCSharp
 					bVisible = Await Me.InitWindowsStoreForCSAsync
 			End Select
 
 		ElseIf mMLProject.WPFProject Then
 			Select Case mMLProject.ProgrammingLanguage
-				Case Global.MultiLangCommon.enumProgrammingLanguage.VB
+				Case Global.MultiLangCommon.enumProgrammingLanguage.clVisualBasic
 					bVisible = Await Me.InitWPFForVBAsync
-				Case Global.MultiLangCommon.enumProgrammingLanguage.CS
+				Case Global.MultiLangCommon.enumProgrammingLanguage.clCSharp
 					bVisible = Await Me.InitWPFForCSAsync
 			End Select
 		ElseIf Not mMLProject.ManagedCode Then
 			bVisible = Await Me.InitMFCAsync
 		Else
 			Select Case mMLProject.ProgrammingLanguage
-				Case Global.MultiLangCommon.enumProgrammingLanguage.VB
+				Case Global.MultiLangCommon.enumProgrammingLanguage.clVisualBasic
 					bVisible = Await Me.InitForVBAsync
-				Case Global.MultiLangCommon.enumProgrammingLanguage.CS
+				Case Global.MultiLangCommon.enumProgrammingLanguage.clCSharp
 					bVisible = Await Me.InitForCSAsync
-				Case Global.MultiLangCommon.enumProgrammingLanguage.CPP
+				Case Global.MultiLangCommon.enumProgrammingLanguage.clCpp
 					bVisible = Await Me.InitForCPPAsync
 			End Select
 		End If

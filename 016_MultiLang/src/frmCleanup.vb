@@ -197,7 +197,7 @@ Public Class frmCleanup
                     ' least one project. All projects in the list share this store.
                     Dim lr = usir.ProjectList(0).OriginalIetfTag
                     Dim usts = usir.TransStore
-                    Dim usln = usts.TranslationsForLang(lr, ITranslationStore.SortTranslations.ByIDAsNonNegative)
+                    Dim usln = usts.TranslationsForLang(lr, ITranslationStore.SortTranslations.stStringIDAscending)
                     ' The projects column shows comma-joined names, for example "ProjA,ProjB".
                     Dim prjs = ""
                     For Each pri In usir.ProjectList

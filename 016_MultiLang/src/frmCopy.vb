@@ -151,7 +151,7 @@ Friend Class frmCopy
         ' CopyInfo is only written on OK, so Cancel keeps the remembered choices. SourceLang and
         ' DestLang change only when a selected language is chosen; otherwise the old ones are
         ' kept.
-        If ShowCopyDialog = Windows.Forms.DialogResult.OK Then
+        If ShowCopyDialog = System.Windows.Forms.DialogResult.OK Then
             With CopyInfo
                 If rbFromCurrent.Checked Then
                     .SourceSelect = enumCopySelect.ctCurrentText

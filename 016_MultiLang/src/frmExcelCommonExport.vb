@@ -325,7 +325,7 @@ Friend Class frmExcelCommonExport
         InternalChange = True
         ' Setting Checked raises CheckedChanged. InternalChange makes that handler return early,
         ' because the radio buttons are not set yet and the file name is computed once below.
-        cbProjectDirectory.Checked = GeneralSettings.ExcelDirectoryMode = ExportPathMode.ProjectDirectory
+        cbProjectDirectory.Checked = GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory
         InternalChange = False
 
         Dim FileName As String
@@ -336,7 +336,7 @@ Friend Class frmExcelCommonExport
             cboFormat.SelectedItem = DefaultFormatSingle
             cboFormat.Enabled = True
             lbProjects.Enabled = True
-            If GeneralSettings.ExcelDirectoryMode = ExportPathMode.ProjectDirectory Then
+            If GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory Then
                 FileName = mMLProject.DataDirectory & "\" & mMLProject.ProjectName & ".xlsx"
             Else
                 FileName = modGlobal.AddInSettings.ExcelRecentDirectory & "\" & mMLProject.ProjectName & ".xlsx"
@@ -346,7 +346,7 @@ Friend Class frmExcelCommonExport
             cboFormat.SelectedItem = DefaultFormatMultiple
             cboFormat.Enabled = False
             lbProjects.Enabled = False
-            If GeneralSettings.ExcelDirectoryMode = ExportPathMode.ProjectDirectory Then
+            If GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory Then
                 FileName = Path.GetDirectoryName(oDte.Solution.FileName) & "\" & Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".xlsx"
             Else
                 FileName = modGlobal.AddInSettings.ExcelRecentDirectory & "\" & Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".xlsx"

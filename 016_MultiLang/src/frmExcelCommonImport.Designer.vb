@@ -273,7 +273,7 @@ Partial Class frmExcelCommonImport
         Me.btLangInvert.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.HelpProvider1.SetHelpKeyword(Me.btLangInvert, "")
         Me.HelpProvider1.SetHelpString(Me.btLangInvert, "")
-        Me.btLangInvert.Image = Global.MultiLang.My.Resources.ProjectResources.ToggleSelection
+        Me.btLangInvert.Image = Global.MultiLang.ProjectResources.ToggleSelection
         Me.btLangInvert.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btLangInvert.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btLangInvert.Location = New System.Drawing.Point(673, 96)
@@ -290,7 +290,7 @@ Partial Class frmExcelCommonImport
         Me.btLangNone.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.HelpProvider1.SetHelpKeyword(Me.btLangNone, "")
         Me.HelpProvider1.SetHelpString(Me.btLangNone, "")
-        Me.btLangNone.Image = Global.MultiLang.My.Resources.ProjectResources.SelectNone
+        Me.btLangNone.Image = Global.MultiLang.ProjectResources.SelectNone
         Me.btLangNone.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btLangNone.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btLangNone.Location = New System.Drawing.Point(577, 96)
@@ -307,7 +307,7 @@ Partial Class frmExcelCommonImport
         Me.btLangAll.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.HelpProvider1.SetHelpKeyword(Me.btLangAll, "")
         Me.HelpProvider1.SetHelpString(Me.btLangAll, "")
-        Me.btLangAll.Image = Global.MultiLang.My.Resources.ProjectResources.selectall
+        Me.btLangAll.Image = Global.MultiLang.ProjectResources.selectall
         Me.btLangAll.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btLangAll.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btLangAll.Location = New System.Drawing.Point(481, 96)
@@ -348,7 +348,7 @@ Partial Class frmExcelCommonImport
         'cbProjectDirectory
         '
         Me.cbProjectDirectory.Appearance = System.Windows.Forms.Appearance.Button
-        Me.cbProjectDirectory.Image = Global.MultiLang.My.Resources.ProjectResources.ProjectDirectory
+        Me.cbProjectDirectory.Image = Global.MultiLang.ProjectResources.ProjectDirectory
         Me.cbProjectDirectory.Location = New System.Drawing.Point(739, 69)
         Me.cbProjectDirectory.Name = "cbProjectDirectory"
         Me.cbProjectDirectory.Size = New System.Drawing.Size(24, 22)

@@ -79,13 +79,13 @@ Partial Class frmExcelCommonImport
             ' With a single active project, the default file is named after the project; otherwise
             ' it is named after the solution file.
             If ActiveProjects.Count = 1 Then
-                If GeneralSettings.ExcelDirectoryMode = ExportPathMode.ctProjectDirectory Then
+                If GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory Then
                     path = mMLProject.DataDirectory & "\" & mMLProject.ProjectName & ".xlsx"
                 Else
                     path = AddInSettings.ExcelRecentDirectory & "\" & mMLProject.ProjectName & ".xlsx"
                 End If
             Else
-                If GeneralSettings.ExcelDirectoryMode = ExportPathMode.ctProjectDirectory Then
+                If GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory Then
                     path = mMLProject.DataDirectory & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".xlsx"
                 Else
                     path = AddInSettings.ExcelRecentDirectory & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".xlsx"

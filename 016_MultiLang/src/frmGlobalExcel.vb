@@ -442,7 +442,7 @@ Friend Class frmGlobalExcel
 
                             ' Make escape sequences from \t, \n, \\ etc 
                             If mUseEscapeSequences Then
-                                RepString = EscapeUtil.UnEscape(RepString, enumProgrammingLanguage.VB, False)
+                                RepString = EscapeUtil.UnEscape(RepString, enumProgrammingLanguage.clVisualBasic, False)
                             End If
 
                             ' See if this string already exists in the database. 
@@ -476,7 +476,7 @@ Friend Class frmGlobalExcel
                                     If RepString.HasContent Then
                                         ' Make escape sequences from \t, \n, \\ etc 
                                         If mUseEscapeSequences Then
-                                            RepString = EscapeUtil.UnEscape(RepString, enumProgrammingLanguage.VB, False)
+                                            RepString = EscapeUtil.UnEscape(RepString, enumProgrammingLanguage.clVisualBasic, False)
                                         End If
 
                                         ' The first '&' marks the accelerator. It is removed and
@@ -547,6 +547,139 @@ Friend Class frmGlobalExcel
             Me.btCancel.Enabled = True
             Me.btHelp.Enabled = True
             ' Next stays disabled because there is no step after the progress step.
+            Me.btNext.Enabled = False
+            Me.btBack.Enabled = True
+            Me.btFinish.Enabled = True
+            Me.btStart.Enabled = True
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Exports the global database to the selected worksheet in the layout DoImport reads: row 1
+    ''' holds the IETF tags of the selected languages, one column each, and every further row one
+    ''' string ID with its text in each of them. Where a language holds several texts for a string,
+    ''' the preferred translation is written. Strings without a text in any selected language are
+    ''' left out. The sheet is created, or its old content replaced, and the file is saved and
+    ''' closed.
+    ''' </summary>
+    Private Sub DoExport()
+        Dim ExlSheet As Sheet = Nothing
+        Dim ExlWorksheet As Worksheet
+        Dim ExlWorksheetPart As WorksheetPart
+        Dim SheetName As String = Me.cboWorksheet.Text
+        Dim Langs As New List(Of IGdbLanguagesRow)
+        Dim Texts As New Dictionary(Of Integer, Dictionary(Of Integer, IGdbGeneralTextsRow))
+        Dim Col, DataRow As Integer
+        Dim RepString As String
+
+        Me.Cursor = Cursors.WaitCursor
+        Me.btCancel.Enabled = False
+        Me.btHelp.Enabled = False
+        Me.btNext.Enabled = False
+        Me.btBack.Enabled = False
+        Me.btFinish.Enabled = False
+        Me.btStart.Enabled = False
+        Try
+            For Each LangItem As clsImportLangListItem In Me.mLangs
+                If LangItem.Selected Then
+                    Dim Lang As IGdbLanguagesRow = gdb.Languages.FindByIetfTag(LangItem.IetfTag)
+                    If Lang IsNot Nothing Then Langs.Add(Lang)
+                End If
+            Next
+
+            If Langs.Count > 0 Then
+                ' The workbook read at the worksheet step stays open; a new file is created here.
+                If ExlDocument Is Nothing Then
+                    ExlDocument = mUtil.OpenWorkbookFile(Me.txtFilename.Text, True)
+                    ExlBookPart = ExlDocument.WorkbookPart
+                    ExlBook = ExlBookPart.Workbook
+                End If
+
+                For Each S As Sheet In ExlBook.Descendants(Of Sheet)()
+                    If S.Name.Value = SheetName Then
+                        ExlSheet = S
+                        Exit For
+                    End If
+                Next
+                If ExlSheet Is Nothing Then
+                    ExlWorksheetPart = ExlBookPart.AddNewPart(Of WorksheetPart)()
+                    ExlWorksheetPart.Worksheet = New Worksheet(New SheetData())
+                    Dim ExlSheets As Sheets = ExlBook.GetFirstChild(Of Sheets)()
+                    If ExlSheets Is Nothing Then ExlSheets = ExlBook.AppendChild(New Sheets())
+                    ExlSheet = New Sheet With {
+                        .Name = SheetName,
+                        .Id = ExlBookPart.GetIdOfPart(ExlWorksheetPart),
+                        .SheetId = ExlSheets.Elements(Of Sheet)().Select(Function(sh) sh.SheetId.Value).DefaultIfEmpty(0UI).Max() + 1UI}
+                    ExlSheets.Append(ExlSheet)
+                Else
+                    ' An existing sheet of that name gets the new content in place of the old.
+                    ExlWorksheetPart = CType(ExlBookPart.GetPartById(ExlSheet.Id), WorksheetPart)
+                    ExlWorksheetPart.Worksheet = New Worksheet(New SheetData())
+                End If
+                ExlWorksheet = ExlWorksheetPart.Worksheet
+                mUtil.CreateStyleSheet(ExlBookPart)
+
+                For Col = 1 To Langs.Count
+                    mUtil.InsertHeaderCellInWorksheet(Col, ExlWorksheet, Langs(Col - 1).IetfLanguageTag)
+                Next
+
+                ' Collect the texts by string ID and language ID
+                gdb.GeneralIds_Fill()
+                gdb.GeneralTexts_Fill()
+                For Each GdbText As IGdbGeneralTextsRow In gdb.GeneralTexts
+                    Dim ByLang As Dictionary(Of Integer, IGdbGeneralTextsRow) = Nothing
+                    If Not Texts.TryGetValue(GdbText.StringID, ByLang) Then
+                        ByLang = New Dictionary(Of Integer, IGdbGeneralTextsRow)
+                        Texts.Add(GdbText.StringID, ByLang)
+                    End If
+                    If Not ByLang.ContainsKey(GdbText.LanguageID) OrElse GdbText.PreferredTranslation Then
+                        ByLang(GdbText.LanguageID) = GdbText
+                    End If
+                Next
+
+                With Me.spProgress
+                    .Text = ml_string(338, "Exporting")
+                    .Value = 0
+                    .Maximum = gdb.GeneralIds.Count
+                    .Minimum = 0
+
+                    DataRow = 2
+                    For Each gttRow As IGdbGeneralIdsRow In gdb.GeneralIds
+                        Dim ByLang As Dictionary(Of Integer, IGdbGeneralTextsRow) = Nothing
+                        If Texts.TryGetValue(gttRow.StringID, ByLang) AndAlso Langs.Any(Function(l) ByLang.ContainsKey(l.LanguageID)) Then
+                            For Col = 1 To Langs.Count
+                                Dim GdbText As IGdbGeneralTextsRow = Nothing
+                                If ByLang.TryGetValue(Langs(Col - 1).LanguageID, GdbText) Then
+                                    ' The accelerator goes back in as '&', which the import removes again
+                                    RepString = GdbText.TextWithAccelerator
+                                    ' Make \t, \n, \\ etc from the special characters
+                                    If mUseEscapeSequences Then
+                                        RepString = EscapeUtil.Escape(RepString, enumProgrammingLanguage.clVisualBasic, False)
+                                    End If
+                                    mUtil.InsertTextCellInWorksheetWithFormat(Col, DataRow, ExlWorksheet, RepString, mUtil.CellFormat_LanguageText)
+                                End If
+                            Next
+                            DataRow += 1
+                        End If
+                        .Value += 1
+                    Next gttRow
+                End With
+
+                ExlWorksheet.Save()
+                ExlBook.Save()
+                ExlDocument.Close()
+                ExlDocument = Nothing
+                ExlBookPart = Nothing
+                ExlBook = Nothing
+                ' The worksheets are read again if the user steps back to the worksheet step.
+                Me.WorksheetsReadFromFile = ""
+            End If
+
+            Me.spProgress.Text = ml_string(1541, "Export complete")
+        Finally
+            Me.btCancel.Enabled = True
+            Me.btHelp.Enabled = True
             Me.btNext.Enabled = False
             Me.btBack.Enabled = True
             Me.btFinish.Enabled = True

@@ -39,7 +39,7 @@ Friend Class frmGlobalSyncString
         ' removed in frmGlobalSyncString_Disposed.
         ml_UpdateControls()
         HelpProvider1.HelpNamespace = AddInSettings.HelpFileName
-        AddHandler LanguageChanged, AddressOf ml_UpdateControls
+        AddHandler MLRuntime.MLRuntime.LanguageChanged, AddressOf ml_UpdateControls
     End Sub
 
 
@@ -460,7 +460,7 @@ Friend Class frmGlobalSyncString
                 MouseClickRow = DirectCast(tgvAlternatives.GetNodeForVirtualIndex(hti.RowIndex), clsGlobalSyncGridRow)
                 If Not MouseClickRow Is Nothing Then
 
-                    If e.Button = Windows.Forms.MouseButtons.Right Then
+                    If e.Button = System.Windows.Forms.MouseButtons.Right Then
                         cmiAddAsAlternativeTranslation.Enabled = IsAlternativePossible(MouseClickRow)
                         cmPopup.Show(tgvAlternatives, e.Location)
                     ElseIf hti.ColumnIndex = enumColumns.colAction Then
@@ -507,7 +507,7 @@ Friend Class frmGlobalSyncString
     End Function
 
     Private Sub frmGlobalSyncString_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        RemoveHandler LanguageChanged, AddressOf ml_UpdateControls
+        RemoveHandler MLRuntime.MLRuntime.LanguageChanged, AddressOf ml_UpdateControls
     End Sub
     Private Async Function InitFromProjectAndGlobal() As Task
 
@@ -938,8 +938,8 @@ Friend Class frmGlobalSyncString
                             Dim lMci As MyCultureInfo = mMLProject.Languages.GetByIetfTag(lRow.IetfTag)
                             Dim lStatus As ITranslationStore.AddTranslationStatus
 
-                            lStatus = Await mMLProject.StoreTextAsync(mNode.StringId, lMci, lCurrText, ITranslation.enumTranslationStatus.tsOptional)
-                            If lStatus = ITranslationStore.AddTranslationStatus.atError Then lWasAddTranslationError = True
+                            lStatus = Await mMLProject.StoreTextAsync(mNode.StringId, lMci, lCurrText, ITranslation.enumTranslationStatus.tsGlobalDatabase)
+                            If lStatus = ITranslationStore.AddTranslationStatus.Cancelled Then lWasAddTranslationError = True
                         End If
 
                 End Select

@@ -486,7 +486,7 @@ Friend Class frmGlobalTranslations
                     ' left as they are.
                     If Value.HasContent Then
                         If AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.Literal Then
-                            Value = MultiLangCommon.EscapeUtil.UnEscape(Value)
+                            Value = MultiLangCommon.EscapeUtil.UnEscape(Value, enumProgrammingLanguage.clCSharp)
                         End If
                     End If
                     Dim gc As clsGdbCell = Row.Cell(Col.LanguageIetfTag)
@@ -768,7 +768,7 @@ Friend Class frmGlobalTranslations
                     & vbNewLine & MLString.ml_string(930,"You can configure the database connection in the Multi-Language Setup Dialog.") _
                     & vbNewLine & MLString.ml_string(931,"Do you want to open the setup dialog now?"), _
                     MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
-            If i = Windows.Forms.DialogResult.Yes Then
+            If i = System.Windows.Forms.DialogResult.Yes Then
                 GlobalService.OptionPage.ShowOptionPage(GetType(TranslationMemoryOptions))
             End If
         Else
@@ -815,7 +815,7 @@ Friend Class frmGlobalTranslations
                 If tbbEscapeSequences.Pushed Then
                     AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.Literal
                 Else
-                    AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.Formatted
+                    AddInSettings.ShowEscapeSequences = DisplayEscapeSequences.FormattedText
                 End If
                 dgvGlobal.Refresh()
             ElseIf e.Button Is tbbSearch Then

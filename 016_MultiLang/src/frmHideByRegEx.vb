@@ -31,7 +31,7 @@ Partial Friend Class frmHideByRegEx
         Dim rkey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings)
 
         'Set currently used settings
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Action = rkey.GetValue("FilterAction",enumFilterAction.faHide)
         ' An unknown stored value leaves every action unchecked, and on OK Action then keeps that
         ' stored value unless the user picks one.
@@ -173,7 +173,7 @@ Partial Friend Class frmHideByRegEx
         Dim Res As String
         Dim i As Integer
 
-        If IsNullOrEmpty(RegExString) Then
+        If String.IsNullOrEmpty(RegExString) Then
             Return "^$"
         Else
             Res = RegExString

@@ -106,7 +106,7 @@ Partial Friend Class frmImportFromResX
         Me.btLangAll.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.HelpProvider1.SetHelpKeyword(Me.btLangAll, "")
         Me.HelpProvider1.SetHelpString(Me.btLangAll, "")
-        Me.btLangAll.Image = Global.MultiLang.My.Resources.ProjectResources.selectall
+        Me.btLangAll.Image = Global.MultiLang.ProjectResources.selectall
         Me.btLangAll.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btLangAll.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btLangAll.Location = New System.Drawing.Point(12, 32)
@@ -269,7 +269,7 @@ Partial Friend Class frmImportFromResX
         Me.btCompAll.AccessibleDescription = ""
         Me.btCompAll.AccessibleName = ""
         Me.btCompAll.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.btCompAll.Image = Global.MultiLang.My.Resources.ProjectResources.selectall
+        Me.btCompAll.Image = Global.MultiLang.ProjectResources.selectall
         Me.btCompAll.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.btCompAll.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btCompAll.Location = New System.Drawing.Point(12, 32)

@@ -421,7 +421,7 @@ Friend Class frmImportLocalization
                             If mMLProject.OriginalLanguageDefined Then
 
                                 Dim ci = Await mMLProject.OriginalLanguageAsync()
-                                Await mMLProject.StoreTextAsync(nStringID, ci, oLocalization.ResourceText, ITranslation.enumTranslationStatus.TranslationImported)
+                                Await mMLProject.StoreTextAsync(nStringID, ci, oLocalization.ResourceText, ITranslation.enumTranslationStatus.tsImportedLocalization)
                             End If
                         End If
 
@@ -523,7 +523,7 @@ Friend Class frmImportLocalization
                             ' culture file are ignored.
                             For Each kvpImported As KeyValuePair(Of String, Integer) In Me.ImportedResources
                                 If ResText.ContainsKey(kvpImported.Key) Then
-                                    Dim status As ITranslationStore.AddTranslationStatus = Await mMLProject.StoreTextAsync(kvpImported.Value, myci, ResText(kvpImported.Key), ITranslation.enumTranslationStatus.TranslationImportedResx)
+                                    Dim status As ITranslationStore.AddTranslationStatus = Await mMLProject.StoreTextAsync(kvpImported.Value, myci, ResText(kvpImported.Key), ITranslation.enumTranslationStatus.tsImportedLocalization)
                                     If status = ITranslationStore.AddTranslationStatus.Cancelled Then
                                         Cancelled.Value = True
                                         Exit For

@@ -499,14 +499,14 @@ Partial Friend Class frmLanguageSwitching
                         Dim bFound As Boolean
 
                         Select Case mMLProject.ProgrammingLanguage
-                            Case enumProgrammingLanguage.VBNET
+                            Case enumProgrammingLanguage.clVisualBasic
                                 ' The regular expression search starts at the class start and can
                                 ' run past the class end into later code in the file. Only a match
                                 ' that ends before EndTPoint counts.
                                 bFound = ep.FindPattern("AddHandler.*LanguageChanged", EnvDTE.vsFindOptions.vsFindOptionsRegularExpression, EEnd)
-                            Case enumProgrammingLanguage.CharpNET
+                            Case enumProgrammingLanguage.clCSharp
                                 bFound = ep.FindPattern("LanguageChanged.*\+=.*LanguageChangedDelegate", EnvDTE.vsFindOptions.vsFindOptionsRegularExpression, EEnd)
-                            Case enumProgrammingLanguage.ManagedCPP
+                            Case enumProgrammingLanguage.clCpp
                                 bFound = ep.FindPattern("LanguageChanged.*\+=.*LanguageChangedDelegate", EnvDTE.vsFindOptions.vsFindOptionsRegularExpression, EEnd)
                         End Select
                         ' EEnd is only filled by a successful match, so bFound must be tested
@@ -524,11 +524,11 @@ Partial Friend Class frmLanguageSwitching
                         ' recreated so the RemoveHandler search also starts at the class start.
                         ep = StartTPoint.CreateEditPoint
                         Select Case mMLProject.ProgrammingLanguage
-                            Case enumProgrammingLanguage.VBNET
+                            Case enumProgrammingLanguage.clVisualBasic
                                 bFound = ep.FindPattern("RemoveHandler.*LanguageChanged", EnvDTE.vsFindOptions.vsFindOptionsRegularExpression, EEnd)
-                            Case enumProgrammingLanguage.CharpNET
+                            Case enumProgrammingLanguage.clCSharp
                                 bFound = ep.FindPattern("LanguageChanged.*-=.*LanguageChangedDelegate", EnvDTE.vsFindOptions.vsFindOptionsRegularExpression, EEnd)
-                            Case enumProgrammingLanguage.ManagedCPP
+                            Case enumProgrammingLanguage.clCpp
                                 bFound = ep.FindPattern("LanguageChanged.*-=.*LanguageChangedDelegate", EnvDTE.vsFindOptions.vsFindOptionsRegularExpression, EEnd)
                         End Select
 
@@ -646,7 +646,7 @@ Partial Friend Class frmLanguageSwitching
                         Dim rootNodeModified As Boolean = False
 
                         Dim bFormControlPageClassFound As New Ref(Of Boolean)(False)
-                        Dim FormTopControl As New Ref(Of enumFormOrControl)(enumFormOrControl.Undefined)
+                        Dim FormTopControl As New Ref(Of enumFormOrControl)(enumFormOrControl.NoneOfThem)
                         Dim rootNode As SyntaxNode
                         ' All edits for one document are collected in this editor and applied
                         ' once. The nodes given to it must come from the tree of VSDoc that it was

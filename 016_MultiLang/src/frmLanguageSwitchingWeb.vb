@@ -76,8 +76,8 @@ Friend Class frmLanguageSwitchingWeb
 
               If DesignerClass IsNot Nothing Then
                 Select Case CodeElementFormOrControl(DesignerClass)
-                  Case enumFormOrControl.eFormOrControl_WebFormClass _
-                      , enumFormOrControl.eFormOrControl_WebUserControlClass
+                  Case enumFormOrControl.WebPage _
+                      , enumFormOrControl.WebControl
 
                     Dim ClassName As String = DesignerClass.Name
                     If TypeOf DesignerClass Is EnvDTE.CodeClass Then

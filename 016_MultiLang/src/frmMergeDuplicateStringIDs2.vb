@@ -357,7 +357,7 @@ Friend Class frmMergeDuplicateStringIDs2
             mSpecificStringID = SpecificStringID
             If mSpecificProject Is Nothing Then
                 mSpecificTS = Nothing
-            ElseIf mSpecificProject.ProjectStorage = enumProjectStorage.SolutionStorage Then
+            ElseIf mSpecificProject.ProjectStorage = enumProjectStorage.SolutionLevelXML Then
                 mSpecificTS = SolutionLevelTS
             Else
                 mSpecificTS = mSpecificProject.TranslationStore
@@ -462,7 +462,7 @@ Friend Class frmMergeDuplicateStringIDs2
             End If
 
             For Each proj In ActiveProjects
-                If proj.ProjectStorage = enumProjectStorage.SolutionStorage Then Continue For
+                If proj.ProjectStorage = enumProjectStorage.SolutionLevelXML Then Continue For
                 Await InitializeItemsAsync(proj.TranslationStore, proj.ProjectName, CaseSensitive)
             Next
             If mSpecificNode IsNot Nothing Then
@@ -480,7 +480,7 @@ Friend Class frmMergeDuplicateStringIDs2
     ''' stores, so equal texts in two projects stay separate.
     ''' </summary>
     Private Async Function InitializeItemsAsync(ts As ITranslationStore, Scope As String, CaseSensitive As Boolean) As Task
-        Dim oTranslations As ICollection(Of ITranslation) = ts.TranslationsForLang(mOriginalCulture.Name, ITranslationStore.SortTranslations.NoSort)
+        Dim oTranslations As ICollection(Of ITranslation) = ts.TranslationsForLang(mOriginalCulture.Name, ITranslationStore.SortTranslations.stNone)
         Dim itms As IEnumerable(Of String)
         If CaseSensitive Then
             itms = oTranslations.Where(Function(Translation) Not String.IsNullOrEmpty(Translation.Text)).GroupBy(Function(Translation) Translation.Text, Function(Translation) Translation, Function(TranslationText, a) New With {TranslationText, .Group = a}).Where(Function(a) a.Group.Count > 1).Select(Function(a) a.TranslationText)

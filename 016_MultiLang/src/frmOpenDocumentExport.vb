@@ -415,7 +415,7 @@ Class frmOpenDocumentExport
                             ResourceString = Trans.Text
 
                             If UseEscapeSequences Then
-                                ResourceString = Escape(ResourceString, enumProgrammingLanguage.CSharp, False)
+                                ResourceString = Escape(ResourceString, enumProgrammingLanguage.clCSharp, False)
                             End If
                             Dim Style = TransStyle
                             If UseBackgroundColour Then
@@ -633,7 +633,7 @@ Class frmOpenDocumentExport
                 Return TransStyle_tsOutOfDate
             ' tsByDefaultcopyLeft shares the original-text colour. Any status not listed falls
             ' back to the plain TransStyle.
-            Case ITranslation.enumTranslationStatus.tsByDefaultcopyLeft
+            Case ITranslation.enumTranslationStatus.tsConflicted
                 Return TransStyle_tsOriginalText
         End Select
         Return TransStyle
@@ -689,7 +689,7 @@ Class frmOpenDocumentExport
             Dim Path As String
             ' The file goes either into the project's data directory or into the recent directory,
             ' depending on ExcelDirectoryMode.
-            If GeneralSettings.ExcelDirectoryMode = ExportPathMode.ProjectFolder Then
+            If GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory Then
                 Path = mMLProject.DataDirectory & "\" & mMLProject.ProjectName & ".ods"
             Else
                 Path = AddInSettings.ExcelRecentDirectory & "\" & mMLProject.ProjectName & ".ods"
@@ -702,7 +702,7 @@ Class frmOpenDocumentExport
             Dim Path As String
             ' For all projects, the file is named after the solution file, with .ods in place of
             ' its extension.
-            If GeneralSettings.ExcelDirectoryMode = ExportPathMode.ProjectFolder Then
+            If GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory Then
                 Path = System.IO.Path.GetDirectoryName(oDte.Solution.FileName) & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".ods"
             Else
                 Path = AddInSettings.ExcelRecentDirectory & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".ods"

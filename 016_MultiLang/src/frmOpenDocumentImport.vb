@@ -34,13 +34,13 @@ Friend Class frmOpenDocumentImport
         ' A single project takes its own name for the default file, and several projects take the
         ' solution's name.
         If (ActiveProjects.Count() = 1) Then
-            If (GeneralSettings.ExcelDirectoryMode = ExportPathMode.emProjectDirectory) Then
+            If (GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory) Then
                 sDefaultFile = mMLProject.DataDirectory & "\" & mMLProject.ProjectName & ".ods"
             Else
                 sDefaultFile = AddInSettings.ExcelRecentDirectory & "\" & mMLProject.ProjectName & ".ods"
             End If
         Else
-            If (GeneralSettings.ExcelDirectoryMode = ExportPathMode.emProjectDirectory) Then
+            If (GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory) Then
                 sDefaultFile = mMLProject.DataDirectory & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".ods"
             Else
                 sDefaultFile = AddInSettings.ExcelRecentDirectory & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".ods"
@@ -492,7 +492,7 @@ Friend Class frmOpenDocumentImport
                                                             Dim LangToDeleteTranslation = ProjToImport.Languages.GetByIetfTag(LangToDelete.IetfTag)
                                                             If Not LangToDeleteTranslation Is Nothing Then
                                                                 Dim sTransl As String = SimpleTextFromCellOnRow(Row, LangToDelete.ExcelColumn)
-                                                                Await ProjToImport.StoreTextAsync(StrID, LangToDeleteTranslation, sTransl, ITranslation.enumTranslationStatus.tsReleased)
+                                                                Await ProjToImport.StoreTextAsync(StrID, LangToDeleteTranslation, sTransl, ITranslation.enumTranslationStatus.tsExcelImport)
                                                             End If
                                                         End If
                                                     Next
@@ -502,10 +502,10 @@ Friend Class frmOpenDocumentImport
                                                 ' here. The texts stored for unselected languages
                                                 ' above are written exactly as read.
                                                 If mEscapeSequences Then
-                                                    sTranslation = EscapeUtil.UnEscape(sTranslation, MultiLangCommon.enumProgrammingLanguage.VisualBasic, False)
+                                                    sTranslation = EscapeUtil.UnEscape(sTranslation, MultiLangCommon.enumProgrammingLanguage.clVisualBasic, False)
                                                 End If
-                                                Select Case Await ProjToImport.StoreTextAsync(StrID, LangToImport, sTranslation, ITranslation.enumTranslationStatus.tsReleased)
-                                                    Case ITranslationStore.AddTranslationStatus.IsOverLimit
+                                                Select Case Await ProjToImport.StoreTextAsync(StrID, LangToImport, sTranslation, ITranslation.enumTranslationStatus.tsExcelImport)
+                                                    Case ITranslationStore.AddTranslationStatus.Cancelled
                                                         spProgress.Text = String.Format(ml_string(800, "Limited to {0} strings in the unlicensed version"), 100)
                                                         Log("Aborting open office import. Limit reached in unlicensed version")
                                                         ' Leaving both Try blocks by GoTo still runs the
@@ -513,7 +513,7 @@ Friend Class frmOpenDocumentImport
                                                         ' rest of this project, its refresh steps and every
                                                         ' later project are skipped.
                                                         GoTo AbortImport
-                                                    Case ITranslationStore.AddTranslationStatus.WasNotDirty
+                                                    Case ITranslationStore.AddTranslationStatus.IdenticalText
                                                         'should not have been undoing anybody elses work
                                                     Case Else
                                                         ' Indexing with a StringID that has no control

@@ -68,7 +68,7 @@ Friend Class frmRemoveSupportAllProjects
                     HasVbOrCsProject = True
                     If MLProject.FormsAndControls.WpfCount > 0 Then HasWpfProject = True
                 End If
-                If MLProject.ProgrammingLanguage = enumProgrammingLanguage.CSharp Then HasCsProject = True
+                If MLProject.ProgrammingLanguage = enumProgrammingLanguage.clCSharp Then HasCsProject = True
             Else
                 HasCProject = True
             End If
@@ -512,7 +512,7 @@ Friend Class frmRemoveSupportAllProjects
                 End If
 
                 'Initialize project properties so that database gets rebuilt when saving
-                ThisProject.ProjectInitState = ProjectInfoEx.ProjectInitialisationState.NotInitialized
+                ThisProject.ProjectInitState = ProjectInfoEx.ProjectInitialisationState.NotInitialised
 
             Next
 

@@ -190,7 +190,7 @@ Friend Class frmSearch
 
         End With
 
-        DialogResult = Windows.Forms.DialogResult.OK
+        DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
 
 

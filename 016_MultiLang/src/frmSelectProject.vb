@@ -97,7 +97,7 @@ Friend Class frmSelectProject
 	Private Sub btHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btHelp.Click
 		Try
 			' Display context-sensitive Help
-			Windows.Forms.Help.ShowHelp(Me, AddInSettings.HelpFileName, HelpProvider1.GetHelpKeyword(Me))
+			System.Windows.Forms.Help.ShowHelp(Me, AddInSettings.HelpFileName, HelpProvider1.GetHelpKeyword(Me))
 
 		Catch ex As Exception
 			ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")

@@ -492,7 +492,7 @@ Friend Class frmTranslationMemory
                         ShowTranslation(TranslatedText)
                         ' Set after ShowTranslation because its TextChanged handler would
                         ' otherwise leave the status as edited.
-                        mStatus = ITranslation.enumTranslationStatus.tsMechanicallyTranslated
+                        mStatus = ITranslation.enumTranslationStatus.tsGlobalDatabase
                     End If
                 Else
                     Log("Skipping translation of string > 10240 characters")
@@ -540,7 +540,7 @@ Friend Class frmTranslationMemory
                 If translatedText.HasContent Then
                     translatedText = PostProcessOnlineTranslation(translatedText, mc)
                     ShowTranslation(translatedText)
-                    mStatus = ITranslation.enumTranslationStatus.tsMechanicallyTranslated
+                    mStatus = ITranslation.enumTranslationStatus.tsGlobalDatabase
                 End If
             Else
                 Dim Text As String
@@ -582,7 +582,7 @@ Friend Class frmTranslationMemory
                 If translatedText.HasContent Then
                     translatedText = PostProcessOnlineTranslation(translatedText, mc)
                     ShowTranslation(translatedText)
-                    mStatus = ITranslation.enumTranslationStatus.tsMechanicallyTranslated
+                    mStatus = ITranslation.enumTranslationStatus.tsGlobalDatabase
                 End If
             Else
                 Dim Text = New StringBuilder

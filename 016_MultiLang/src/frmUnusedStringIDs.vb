@@ -229,7 +229,7 @@ Friend Class frmUnusedStringIDs
 				lang = uiis.ProjectList(0).OriginalIetfTag
 				' All translations for the given store. They are sorted according to the ID.
 				Dim denTranslsInStore As ICollection(Of ITranslation)
-				denTranslsInStore = uiis.TransStore.TranslationsForLang(lang, ITranslationStore.SortTranslations.stSortedByID)
+				denTranslsInStore = uiis.TransStore.TranslationsForLang(lang, ITranslationStore.SortTranslations.stStringIDAscending)
 
 				' Collect the projects using this list of translations for the list
 				Dim projName As String

@@ -603,7 +603,7 @@ Partial Module modCodeModel
 		Dim NewLineTextWithLineDirective As String
 		' For any other language nothing is inserted and 0 is returned.
 		Select Case ProgrammingLanguage
-			Case enumProgrammingLanguage.CS
+			Case enumProgrammingLanguage.clCSharp
 				' Escaping keeps the dots in the namespace literal. The trailing semicolon means
 				' "using System.Linq;" matches, but "using System.Linq.Expressions;" does not.
 				Pattern = String.Format("^[ \t]*using[ \t]+{0}[ \t]*;", System.Text.RegularExpressions.Regex.Escape(NamespaceName))
@@ -612,14 +612,14 @@ Partial Module modCodeModel
 					Await ViewWrapper.InsertLineAsync(Ep, NewLineTextWithLineDirective)
 					LinesAdded += 1
 				End If
-			Case enumProgrammingLanguage.VB
+			Case enumProgrammingLanguage.clVisualBasic
 				Pattern = String.Format("^[ \t]*Imports[ \t]+{0}", System.Text.RegularExpressions.Regex.Escape(NamespaceName))
 				If Not Ep.FindPattern(Pattern, vsFindOptions.vsFindOptionsRegularExpression) Then
 					NewLineTextWithLineDirective = String.Format("Imports {0}", NamespaceName)
 					Await ViewWrapper.InsertLineAsync(Ep, NewLineTextWithLineDirective)
 					LinesAdded += 1
 				End If
-			Case enumProgrammingLanguage.WebWinform
+			Case enumProgrammingLanguage.clCsHtml
 				' This is a plain-text search, not a regex, and it also looks in hidden text. Any
 				' occurrence of the words anywhere in the file counts as present.
 				Pattern = String.Format("using {0}", NamespaceName)
@@ -631,7 +631,7 @@ Partial Module modCodeModel
 					Await ViewWrapper.InsertLineAsync(Ep, NewLineTextWithLineDirective)
 					LinesAdded += 1
 				End If
-			Case enumProgrammingLanguage.WebVB
+			Case enumProgrammingLanguage.clVbHtml
 				Pattern = String.Format("Imports {0}", NamespaceName)
 				If Not Ep.FindPattern(Pattern, vsFindOptions.vsFindOptionsMatchInHiddenText) Then
 					' An "@page" directive has to stay on the first line, so the new line goes

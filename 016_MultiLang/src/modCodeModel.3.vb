@@ -211,8 +211,8 @@ Partial Module modCodeModel
 
         Await ViewWrapper.InsertAsync(ep1, sFunctionText)
 
-        If ProjectInfo.ProgrammingLanguage = enumProgrammingLanguage.CSharp _
-           AndAlso ProjectInfo.SourceCodeSupport = enumSourceCodeSupport.TextDocument Then
+        If ProjectInfo.ProgrammingLanguage = enumProgrammingLanguage.clCSharp _
+           AndAlso ProjectInfo.SourceCodeSupport = enumSourceCodeSupport.MLString Then
 
           ' Check for "using MultiLang", but only for C# projects that also
           ' support wrapping of code.

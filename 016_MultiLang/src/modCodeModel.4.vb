@@ -35,11 +35,11 @@ Partial Module modCodeModel
             ' Any other language leaves status False, so control reaches the Case Else below and
             ' the form is reported as not supported.
             Select Case MLProject.ProgrammingLanguage
-                Case enumProgrammingLanguage.VB
+                Case enumProgrammingLanguage.clVisualBasic
                     status = epSearch.FindPattern("AddHandler.*LanguageChanged", vsFindOptions.vsFindOptionsRegularExpression, epFound)
-                Case enumProgrammingLanguage.CSharp
+                Case enumProgrammingLanguage.clCSharp
                     status = epSearch.FindPattern("LanguageChanged.*\+=.*LanguageChangedDelegate", vsFindOptions.vsFindOptionsRegularExpression, epFound)
-                Case enumProgrammingLanguage.CPP
+                Case enumProgrammingLanguage.clCpp
                     status = epSearch.FindPattern("LanguageChanged.*\+=.*LanguageChangedDelegate", vsFindOptions.vsFindOptionsRegularExpression, epFound)
             End Select
             ' FindPattern may match past the class, so a match counts only if it starts before the
@@ -50,7 +50,7 @@ Partial Module modCodeModel
                 Exit Function
             End If
             Select Case MLProject.ProgrammingLanguage
-                Case enumProgrammingLanguage.VB
+                Case enumProgrammingLanguage.clVisualBasic
                     el = FindMemberFunction(ClassEl, "New")
                     If el Is Nothing Then
                         ' no constructor found, add an empty constructor
@@ -107,7 +107,7 @@ Partial Module modCodeModel
                     End If
                     ViewWrapper.Save()
 
-                Case enumProgrammingLanguage.CSharp
+                Case enumProgrammingLanguage.clCSharp
                     el = FindMemberFunction(ClassEl, ClassEl.Name)
                     If el Is Nothing Then
                         ' no constructor found, add an empty constructor
@@ -177,7 +177,7 @@ Partial Module modCodeModel
                     End If
                     ViewWrapper.Save()
 
-                Case enumProgrammingLanguage.CPP
+                Case enumProgrammingLanguage.clCpp
                     ' Unlike VB and C#, no C++ constructor is generated. A missing constructor is
                     ' only reported.
                     el = FindMemberFunction(ClassEl, ClassEl.Name)
@@ -258,11 +258,11 @@ Partial Module modCodeModel
                 Dim epFoundTo As EditPoint = Nothing
                 Dim status As Boolean
                 Select Case MLProject.ProgrammingLanguage
-                    Case enumProgrammingLanguage.VB
+                    Case enumProgrammingLanguage.clVisualBasic
                         status = epSearch.FindPattern("AddHandler.*LanguageChanged", vsFindOptions.vsFindOptionsRegularExpression, epFound)
-                    Case enumProgrammingLanguage.CSharp
+                    Case enumProgrammingLanguage.clCSharp
                         status = epSearch.FindPattern("LanguageChanged.*\+=.*LanguageChangedDelegate", vsFindOptions.vsFindOptionsRegularExpression, epFound)
-                    Case enumProgrammingLanguage.CPP
+                    Case enumProgrammingLanguage.clCpp
                         status = epSearch.FindPattern("LanguageChanged.*\+=.*LanguageChangedDelegate", vsFindOptions.vsFindOptionsRegularExpression, epFound)
                 End Select
 

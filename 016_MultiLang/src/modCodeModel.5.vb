@@ -35,7 +35,7 @@ Partial Module modCodeModel
                 IfaceMemberName = ClassEl.Name & "_Unloaded"
                 BaseMemFunName = "Unloaded"
                 HandlerTypeName = "RoutedEventHandler"
-            ElseIf CompType = MultiLangCommon.enumFormOrControl.WpfWindow Then
+            ElseIf CompType = MultiLangCommon.enumFormOrControl.Window Then
                 IfaceMemberName = ClassEl.Name & "_Closed"
                 BaseMemFunName = "Closed"
                 HandlerTypeName = "System.EventHandler"
@@ -69,16 +69,16 @@ Partial Module modCodeModel
 
 
             'Check if the handler has been added
-            If MLProject.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.Basic Then
+            If MLProject.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.clVisualBasic Then
                 ' The search starts at the class start but can run past the class end into later
                 ' code. EdpEndPoint receives the end of the match so that only a match ending
                 ' before ClassElEndPoint counts as already present.
                 IfaceMember = EdpCurrent.FindPattern("RemoveHandler.*LanguageChanged",
                     CInt(EnvDTE.vsFindOptions.vsFindOptionsRegularExpression), EdpEndPoint, Nothing)
-            ElseIf MLProject.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.CSharp Then
+            ElseIf MLProject.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.clCSharp Then
                 IfaceMember = EdpCurrent.FindPattern("LanguageChanged.*-=.*LanguageChangedDelegate",
                     CInt(EnvDTE.vsFindOptions.vsFindOptionsRegularExpression), EdpEndPoint, Nothing)
-            ElseIf MLProject.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.CPlusPlus Then
+            ElseIf MLProject.ProgrammingLanguage = MultiLangCommon.enumProgrammingLanguage.clCpp Then
                 IfaceMember = EdpCurrent.FindPattern("LanguageChanged.*-=.*LanguageChangedDelegate",
                     CInt(EnvDTE.vsFindOptions.vsFindOptionsRegularExpression), EdpEndPoint, Nothing)
             End If
@@ -90,7 +90,7 @@ Partial Module modCodeModel
                 Exit Function
             Else
                 Select Case MLProject.ProgrammingLanguage
-                    Case MultiLangCommon.enumProgrammingLanguage.Basic
+                    Case MultiLangCommon.enumProgrammingLanguage.clVisualBasic
                         'search if it exists in some part of the code (normally would have to be added when the Object is defined)
                         Dim MemFun = FindMemberFunction(ClassEl, IfaceMemberName)
                         If MemFun Is Nothing Then
@@ -143,7 +143,7 @@ Partial Module modCodeModel
                             ListItem.RemoveHandlerText = ml_string(846, "Added")
                             ListItem.RemoveHandlerStatus = enumTristate.IsTrue
                         End If
-                    Case MultiLangCommon.enumProgrammingLanguage.CSharp
+                    Case MultiLangCommon.enumProgrammingLanguage.clCSharp
 
                         'search if it exists in some part of the code
                         Dim MemFun = FindMemberFunction(ClassEl, IfaceMemberName)
@@ -240,7 +240,7 @@ Partial Module modCodeModel
                             ListItem.RemoveHandlerStatus = enumTristate.IsTrue
                         End If
 
-                    Case MultiLangCommon.enumProgrammingLanguage.CPlusPlus
+                    Case MultiLangCommon.enumProgrammingLanguage.clCpp
 
                         'search if it exists in some part of the code
                         Dim MemFun = FindMemberFunction(ClassEl, IfaceMemberName)

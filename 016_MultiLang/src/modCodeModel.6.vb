@@ -42,11 +42,11 @@ Partial Module modCodeModel
         ' Visual Basic code unsubscribes with RemoveHandler; the other languages unsubscribe with
         ' "-=" and the LanguageChangedDelegate.
         Select Case MLProject.ProgrammingLanguage
-          Case enumProgrammingLanguage.VisualBasic
+          Case enumProgrammingLanguage.clVisualBasic
             BlockFound = FirstPoint.FindPattern("RemoveHandler.*LanguageChanged", vsFindOptions.vsFindOptionsRegularExpression, LastPoint)
-          Case enumProgrammingLanguage.CSharp
+          Case enumProgrammingLanguage.clCSharp
             BlockFound = FirstPoint.FindPattern("LanguageChanged.*-=.*LanguageChangedDelegate", vsFindOptions.vsFindOptionsRegularExpression, LastPoint)
-          Case enumProgrammingLanguage.Cpp
+          Case enumProgrammingLanguage.clCpp
             BlockFound = FirstPoint.FindPattern("LanguageChanged.*-=.*LanguageChangedDelegate", vsFindOptions.vsFindOptionsRegularExpression, LastPoint)
         End Select
         ' FindPattern searches past the class end, so a match is only used when it starts before

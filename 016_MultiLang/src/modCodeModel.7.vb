@@ -154,11 +154,11 @@ Partial Module modCodeModel
         Dim RoslynUtil As New RoslynUtil
         Dim LanguageName As String = Nothing
         Select Case MLProject.ProgrammingLanguage
-            Case enumProgrammingLanguage.VB
+            Case enumProgrammingLanguage.clVisualBasic
                 ' These strings must equal Roslyn's language names. Other languages leave
                 ' LanguageName as Nothing.
                 LanguageName = "Visual Basic"
-            Case enumProgrammingLanguage.CSharp
+            Case enumProgrammingLanguage.clCSharp
                 LanguageName = "C#"
         End Select
 
@@ -257,7 +257,7 @@ Partial Module modCodeModel
         Dim NewRoot = Editor.GetChangedRoot
         NewRoot = Microsoft.CodeAnalysis.Formatting.Formatter.Format(NewRoot, Microsoft.CodeAnalysis.Formatting.Formatter.Annotation,
                                    GlobalService.VSWorkspace)
-        If NSStatus = NamespaceUpdateStatus.NotReferenced Then
+        If NSStatus = NamespaceUpdateStatus.Failed Then
             ' The using is added after formatting, so it is left unformatted.
             NewRoot = RoslynUtil.AddFirstUsingNamespace(LanguageName, "Microsoft.AspNetCore.Mvc.Razor", NewRoot)
         End If

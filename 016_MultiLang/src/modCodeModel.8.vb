@@ -7,6 +7,7 @@ Imports MultiLangBase.ExtensionMethodsBase
 Imports MultiLangCodeParser.RoslynUtil
 Imports Microsoft.CodeAnalysis
 Imports Microsoft.CodeAnalysis.Formatting
+Imports Microsoft.CodeAnalysis.Editing
 
 Partial Module modCodeModel
 
@@ -119,10 +120,10 @@ Partial Module modCodeModel
         Dim proj = foc.MLProject
         Dim UpdateControlsMode = foc.EffectiveUpdateControlsMode
         Dim NamespaceImportStatus As MultiLangCodeParser.NamespaceUpdateStatus = Nothing
-        ' The Roslyn path runs only for C# with both the update mode and source code support set
-        ' to None. Any other combination leaves the file unchanged.
+        ' The Roslyn path runs only for C# with the update mode ImplicitLocal and source code support None.
+        ' Any other combination leaves the file unchanged.
         If CodeModule.RoslynLanguageName = "C#" AndAlso
-           UpdateControlsMode = MultiLangServices.enumUpdateControlsMode.None AndAlso
+           UpdateControlsMode = MultiLangServices.enumUpdateControlsMode.ImplicitLocal AndAlso
            proj.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.None Then
             ' Try using Roslyn
             Dim solution = proj.RoslynProject
@@ -133,12 +134,12 @@ Partial Module modCodeModel
 
             ' PresentOkay leaves the document untouched. Any other status applies the editor's
             ' changes, but only NeedToAdd inserts the import.
-            If NamespaceImportStatus <> MultiLangCodeParser.NamespaceUpdateStatus.PresentOkay Then
+            If NamespaceImportStatus <> MultiLangCodeParser.NamespaceUpdateStatus.NoneRequired Then
                 Dim newRoot = RoslynDocEditor.GetChangedRoot()
                 ' Only nodes carrying Formatter.Annotation are formatted. The using added below is
                 ' inserted after this step and is not formatted here.
                 newRoot = Formatter.Format(newRoot, Formatter.Annotation, VSWorkspace)
-                If NamespaceImportStatus = MultiLangCodeParser.NamespaceUpdateStatus.NeedToAdd Then
+                If NamespaceImportStatus = MultiLangCodeParser.NamespaceUpdateStatus.Failed Then
                     newRoot = JustParse.AddFirstUsingNamespace(CodeModule.RoslynLanguageName,
                         "MultiLang",
                         newRoot)

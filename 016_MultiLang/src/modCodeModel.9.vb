@@ -56,11 +56,11 @@ Partial Module modCodeModel
             HandlerType = "RoutedEventHandler"
         Else
             Select Case CompType
-                Case enumFormOrControl.MainWindow
+                Case enumFormOrControl.Window
                     HandlerName = ClassName & "_Closed"
                     EventName = "Closed"
                     HandlerType = "System.EventHandler"
-                Case enumFormOrControl.UserControl
+                Case enumFormOrControl.Control
                     HandlerName = ClassName & "_Unloaded"
                     EventName = "Unloaded"
                     HandlerType = "RoutedEventHandler"

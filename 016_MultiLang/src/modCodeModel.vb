@@ -26,14 +26,14 @@ Partial Module modCodeModel
   ''' <returns> </returns>
   '--------------------------------------------------------------------------------------------------
   Friend Function IsWPF(ByVal FocType As enumFormOrControl) As Boolean
-    Return FocType = enumFormOrControl.WpfWindow OrElse FocType = enumFormOrControl.WpfUserControl
+    Return FocType = enumFormOrControl.Window OrElse FocType = enumFormOrControl.WpfUserControl
   End Function
 
   ''' <summary>
   ''' The Inherit variants count as WinForms too.
   ''' </summary>
   Friend Function IsWinForms(ByVal FocType As enumFormOrControl) As Boolean
-    Return FocType = enumFormOrControl.WinForm OrElse FocType = enumFormOrControl.WinFormInherit OrElse FocType = enumFormOrControl.WinControl OrElse FocType = enumFormOrControl.WinControlInherit
+    Return FocType = enumFormOrControl.Form OrElse FocType = enumFormOrControl.DerivedForm OrElse FocType = enumFormOrControl.Control OrElse FocType = enumFormOrControl.DerivedControl
   End Function
 
   ''' <summary>
@@ -91,25 +91,25 @@ Partial Module modCodeModel
     ' gives others.
     Select Case FullName
       Case "System.Windows.Forms.Form"
-        UiType = enumFormOrControl.WinForm
+        UiType = enumFormOrControl.Form
       Case "System.Windows.Forms.UserControl", "Microsoft.Office.Tools.Ribbon.OfficeRibbon", "AddinExpress.MSO.ADXAddinModule"
-        UiType = enumFormOrControl.WinControl
+        UiType = enumFormOrControl.Control
       Case "System.Web.UI.Page"
-        UiType = enumFormOrControl.WebForm
+        UiType = enumFormOrControl.WebPage
       Case "System.Web.UI.UserControl"
         UiType = enumFormOrControl.WebControl
       Case "System.Web.UI.MasterPage"
-        UiType = enumFormOrControl.WebMaster
+        UiType = enumFormOrControl.MasterPage
       Case "System.Windows.Window"
-        UiType = enumFormOrControl.WpfWindow
+        UiType = enumFormOrControl.Window
       Case "System.Windows.Controls.UserControl"
         UiType = enumFormOrControl.WpfUserControl
       ' Windows Store XAML pages and user controls are both reported as WpfWindow, so IsWPF is
       ' True for them too.
       Case "Windows.UI.Xaml.Controls.Page", "Windows.UI.Xaml.Controls.UserControl"
-        UiType = enumFormOrControl.WpfWindow ' Treat WindowsStore App as Wpf
+        UiType = enumFormOrControl.Window ' Treat WindowsStore App as Wpf
       Case Else
-        UiType = enumFormOrControl.others
+        UiType = enumFormOrControl.NoneOfThem
     End Select
   End Function
 
@@ -128,12 +128,12 @@ Partial Module modCodeModel
     Dim PartialClassDetected As Boolean = False 'The code class found is partial class and we need to detect the parent
     Dim BaseClassTemp As String = ""
 
-    AnyBasesFormOrControl = enumFormOrControl.others
+    AnyBasesFormOrControl = enumFormOrControl.NoneOfThem
     BaseClassName = ""
 
     ' Walks only the first base of each class up the inheritance chain. It stops at the first
     ' known UI type, or at a base it cannot follow.
-    While AnyBasesFormOrControl = enumFormOrControl.others AndAlso Not cc Is Nothing
+    While AnyBasesFormOrControl = enumFormOrControl.NoneOfThem AndAlso Not cc Is Nothing
       ' A class with no location information in the code model ends the walk.
       If cc.InfoLocation = EnvDTE.vsCMInfoLocation.vsCMInfoLocationNone Then Exit While
       If CodeElementsCount(cc.Bases) = 0 Then Exit While
@@ -168,7 +168,7 @@ Partial Module modCodeModel
         If BaseClassName.IsNullOrEmpty() Then BaseClassName = BaseClassTemp
         AnyBasesFormOrControl = UiType(BaseClassTemp)
       End If
-      If AnyBasesFormOrControl = enumFormOrControl.others Then
+      If AnyBasesFormOrControl = enumFormOrControl.NoneOfThem Then
         ' Only class and VC base elements can be followed further up; any other kind ends the
         ' walk.
         If CodeEl.Kind = EnvDTE.vsCMElement.vsCMElementClass Then
@@ -186,13 +186,13 @@ Partial Module modCodeModel
 
     ' Only WinForm and WinControl have Inherit variants, so web and WPF results pass through
     ' unchanged even with a project base.
-    If AnyBasesFormOrControl <> enumFormOrControl.others AndAlso PartialClassDetected Then
+    If AnyBasesFormOrControl <> enumFormOrControl.NoneOfThem AndAlso PartialClassDetected Then
       'We have code class and we need to convert it to partial class of the same type
       Select Case AnyBasesFormOrControl
-        Case enumFormOrControl.WinForm
-          AnyBasesFormOrControl = enumFormOrControl.WinFormInherit
-        Case enumFormOrControl.WinControl
-          AnyBasesFormOrControl = enumFormOrControl.WinControlInherit
+        Case enumFormOrControl.Form
+          AnyBasesFormOrControl = enumFormOrControl.DerivedForm
+        Case enumFormOrControl.Control
+          AnyBasesFormOrControl = enumFormOrControl.DerivedControl
       End Select
     End If
   End Function
@@ -205,7 +205,7 @@ Partial Module modCodeModel
   ''' <returns> </returns>
   '--------------------------------------------------------------------------------------------------
   Friend Function CodeElementFormOrControl(ByVal ce As CodeElement, ByRef BaseClassName As String) As enumFormOrControl
-    CodeElementFormOrControl = enumFormOrControl.others
+    CodeElementFormOrControl = enumFormOrControl.NoneOfThem
     BaseClassName = ""
     ' Elements that are not classes, and classes not exposed as CodeClass, give others with an
     ' empty base name.
@@ -213,7 +213,7 @@ Partial Module modCodeModel
       Dim cc As CodeClass
       cc = TryCast(ce, CodeClass)
       If cc Is Nothing Then
-        CodeElementFormOrControl = enumFormOrControl.others
+        CodeElementFormOrControl = enumFormOrControl.NoneOfThem
       Else
         CodeElementFormOrControl = AnyBasesFormOrControl(cc, BaseClassName)
       End If
@@ -316,7 +316,7 @@ Partial Module modCodeModel
     'Creating the necessary variables .
     Dim frmName As String
     'Creating the necessary variables . resources
-    If UpdateControlsMode = enumUpdateControlsMode.ResourceString OrElse UpdateControlsMode = enumUpdateControlsMode.Resource Then
+    If UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal OrElse UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal Then
       frmName = Path.GetFileNameWithoutExtension(foc.InternalName)
       Select Case Pi.FileCodeModel.Language
         Case CodeModelLanguageConstants.vsCMLanguageVB
@@ -401,8 +401,8 @@ Partial Module modCodeModel
               CompilerName = Replace(CompilerName, "$this", "Me")
               Dim Text As String = Replace(OrigText, """", """""")
               Dim str_name1 As String
-              If UpdateControlsMode = enumUpdateControlsMode.Source Then
-                If MLProject.SourceCodeSupport = enumSourceCodeSupport.WinCvt Then
+              If UpdateControlsMode = enumUpdateControlsMode.ExplicitGlobal Then
+                If MLProject.SourceCodeSupport = enumSourceCodeSupport.MLString Then
                   str_name1 = String.Format("ml_string ( {0}, ""{1}"" )", row.StringId, Text)
                 Else
                   str_name1 = String.Format("ml_string ( {0}, ""{1}"" )", row.StringId, Text)
@@ -416,7 +416,7 @@ Partial Module modCodeModel
                 CompilerName = CompilerName.Replace("?", str_name1)
                 sb.Append(IndentString)
                 sb.AppendLine(String.Format("  {0}", CompilerName))
-              ElseIf UpdateControlsMode = enumUpdateControlsMode.Resource Then
+              ElseIf UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal Then
 
                 ' The root is the part before the first dot, e.g. "button1.Text" gives "button1",
                 ' and one ApplyResources call sets all of button1's resources.
@@ -446,8 +446,8 @@ Partial Module modCodeModel
               Dim Text As String = Replace(OrigText, "\", "\\")
               Text = Replace(Text, """", "\""")
               Dim str_name2 As String
-              If UpdateControlsMode = enumUpdateControlsMode.Source Then
-                If MLProject.SourceCodeSupport = enumSourceCodeSupport.WinCvt Then
+              If UpdateControlsMode = enumUpdateControlsMode.ExplicitGlobal Then
+                If MLProject.SourceCodeSupport = enumSourceCodeSupport.MLString Then
                   str_name2 = String.Format("ml.ml_string ( {0}, ""{1}"" )", row.StringId, Text)
                 Else
                   ' Outside WinCvt mode, C# reads the text from the generated resource class
@@ -461,7 +461,7 @@ Partial Module modCodeModel
                 CompilerName = CompilerName.Replace("?", str_name2)
                 sb.Append(IndentString)
                 sb.AppendLine(String.Format("  {0} ;", CompilerName))
-              ElseIf UpdateControlsMode = enumUpdateControlsMode.Resource Then
+              ElseIf UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal Then
                 Dim rootPropName As String() = ResourceName.Split(DelimiterDot)
                 Dim rootPropNameStr As String = rootPropName(0)
                 If Not visitedProps.Contains(rootPropNameStr) Then
@@ -485,7 +485,7 @@ Partial Module modCodeModel
               Dim Text As String = Replace(OrigText, "\", "\\")
               Text = Replace(Text, """", "\""")
               Dim str_name As String
-              If UpdateControlsMode = enumUpdateControlsMode.Source Then
+              If UpdateControlsMode = enumUpdateControlsMode.ExplicitGlobal Then
                 str_name = String.Format("ML_STRING ( {0}, ""{1}"" )", row.StringId, Text)
               Else
                 str_name = String.Format("resources->GetString(L""{0}"")", ResourceName)
@@ -494,7 +494,7 @@ Partial Module modCodeModel
                 CompilerName = CompilerName.Replace("?", String.Format("ML_STRING ( {0}, ""{1}"" )", row.StringId, Text))
                 sb.Append(IndentString)
                 sb.AppendLine(String.Format("  {0} ;", CompilerName))
-              ElseIf UpdateControlsMode = enumUpdateControlsMode.Resource Then
+              ElseIf UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal Then
                 Dim rootPropName As String() = ResourceName.Split(DelimiterDot)
                 Dim rootPropNameStr As String = rootPropName(0)
                 If Not visitedProps.Contains(rootPropNameStr) Then

@@ -1,5 +1,4 @@
 Imports MultiLangServices
-Imports MultiLangProjectDatabase.ITranslationStore
 Imports System.Runtime.CompilerServices
 Imports MultiLangProjectDatabase
 Imports MultiLangProject
@@ -204,6 +203,7 @@ Module modDbUtil
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Friend Async Function GetOrCreateStringIdForPropertyAsync(ByVal MLProject As ProjectInfoEx,
             ByVal CompName As String,
             ByVal PropName As String,
@@ -252,12 +252,12 @@ Module modDbUtil
                     If StringID = -1 Then
                         ' Must add the text
                         StringID = Await GetNewStringIDValueAsync(MLProject, Nothing)
-                        ' New original texts are stored as NeedsReview.
+                        ' New original texts are stored with the original-text status.
                         Await StoreTextAsync(MLProject,
                                                  StringID,
                                                  Await MLProject.OriginalLanguageAsync(),
                                                  OriginalText,
-                                                 MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview)
+                                                 MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText)
                     End If
 
 
@@ -303,7 +303,7 @@ Module modDbUtil
                              StringID,
                              Await MLProject.OriginalLanguageAsync(),
                              Text,
-                             MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview)
+                             MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText)
 
             Dim fr As clsFormOrControl
 
@@ -345,7 +345,7 @@ Module modDbUtil
                              StringID,
                              Await MLProject.OriginalLanguageAsync(),
                              Text,
-                             MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview)
+                             MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText)
         End If
 
         Await AddPropertyWithExistingStringIdAsync(MLProject, CompName, PropName, ResourceName, StringID)
@@ -371,7 +371,7 @@ Module modDbUtil
                              StringID,
                              Await MLProject.OriginalLanguageAsync(),
                              Text,
-                             MultiLangProjectDatabase.ITranslation.enumTranslationStatus.NeedsReview)
+                             MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText)
         End If
 
         ' The ID is set before the flags so the row is complete once selected.

@@ -89,9 +89,9 @@ Module modEditSelLang
         Dim TemplateFile As String = ""
         Dim RuntimeFiles As New TemplateFiles
         Select Case MLProject.ProgrammingLanguage
-            Case enumProgrammingLanguage.VBasic
+            Case enumProgrammingLanguage.clVisualBasic
                 TemplateFile = RuntimeFiles.VBLangExtensionTemplate
-            Case enumProgrammingLanguage.CSharp
+            Case enumProgrammingLanguage.clCSharp
                 TemplateFile = RuntimeFiles.CSLangExtensionTemplate
         End Select
 
@@ -137,8 +137,8 @@ Module modEditSelLang
 
         ' VB and C# are edited through Roslyn. Every other language falls through to the
         ' text-editor path.
-        If MLProject.ProgrammingLanguage <> enumProgrammingLanguage.VBasic AndAlso
-            MLProject.ProgrammingLanguage <> enumProgrammingLanguage.CSharp Then GoTo DoTextUpdate
+        If MLProject.ProgrammingLanguage <> enumProgrammingLanguage.clVisualBasic AndAlso
+            MLProject.ProgrammingLanguage <> enumProgrammingLanguage.clCSharp Then GoTo DoTextUpdate
 
         Dim LocalParser As New RoslynUtil
         Dim TargetFileName As String = TargetPit.FileNames(0S)
@@ -169,13 +169,13 @@ DoTextUpdate:
             Dim ConditionExists As Boolean = False
 
             Select Case MLProject.ProgrammingLanguage
-                Case MultiLangCommon.enumProgrammingLanguage.VBasic
+                Case MultiLangCommon.enumProgrammingLanguage.clVisualBasic
                     ' A successful FindPattern moves StartEditPoint to the start of the match. The
                     ' replacement below relies on that position.
                     ConditionExists = StartEditPoint.FindPattern("#Const\s+USE_PROJECT_MLRUNTIME", vsFindOptions.vsFindOptionsRegularExpression)
-                Case MultiLangCommon.enumProgrammingLanguage.CSharp
+                Case MultiLangCommon.enumProgrammingLanguage.clCSharp
                     ConditionExists = StartEditPoint.FindPattern("#(undef|define)\s+USE_PROJECT_MLRUNTIME", vsFindOptions.vsFindOptionsRegularExpression)
-                Case MultiLangCommon.enumProgrammingLanguage.CPP
+                Case MultiLangCommon.enumProgrammingLanguage.clCpp
                     ConditionExists = StartEditPoint.FindPattern("#define\s+USE_PROJECT_MLRUNTIME", vsFindOptions.vsFindOptionsRegularExpression)
             End Select
 
@@ -185,11 +185,11 @@ DoTextUpdate:
 
                 If UseMlRuntimeExists Then
                     Select Case MLProject.ProgrammingLanguage
-                        Case MultiLangCommon.enumProgrammingLanguage.VBasic
+                        Case MultiLangCommon.enumProgrammingLanguage.clVisualBasic
                             DirectiveText = "#Const USE_PROJECT_MLRUNTIME = True"
-                        Case MultiLangCommon.enumProgrammingLanguage.CSharp
+                        Case MultiLangCommon.enumProgrammingLanguage.clCSharp
                             DirectiveText = "#define USE_PROJECT_MLRUNTIME"
-                        Case MultiLangCommon.enumProgrammingLanguage.CPP
+                        Case MultiLangCommon.enumProgrammingLanguage.clCpp
                             ' C++ keeps a #define with a value rather than using #undef, because
                             ' the C++ search pattern only finds "#define". Writing 0 keeps the
                             ' line findable on the next run.
@@ -198,11 +198,11 @@ DoTextUpdate:
                 Else
                     ' Switch the condition off if there is no MLRuntime reference
                     Select Case MLProject.ProgrammingLanguage
-                        Case MultiLangCommon.enumProgrammingLanguage.VBasic
+                        Case MultiLangCommon.enumProgrammingLanguage.clVisualBasic
                             DirectiveText = "#Const USE_PROJECT_MLRUNTIME = False"
-                        Case MultiLangCommon.enumProgrammingLanguage.CSharp
+                        Case MultiLangCommon.enumProgrammingLanguage.clCSharp
                             DirectiveText = "#undef USE_PROJECT_MLRUNTIME"
-                        Case MultiLangCommon.enumProgrammingLanguage.CPP
+                        Case MultiLangCommon.enumProgrammingLanguage.clCpp
                             DirectiveText = "#define USE_PROJECT_MLRUNTIME 0"
                     End Select
                 End If

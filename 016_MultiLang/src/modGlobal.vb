@@ -303,6 +303,7 @@ Module modGlobal
     ''' <param name="dgv">The virtual data grid view being examined.</param>
     ''' <param name="RowIndex">The index of the row being examined.</param>
     ''' <returns>The virtual node with that index, or Nothing if dgv is not a tree grid view.</returns>
+    <System.Runtime.CompilerServices.Extension>
     Friend Function GetVirtualNode(dgv As DataGridView, RowIndex As Integer) As TreeGridNode
         Dim tgv As TreeGridView = TryCast(dgv, TreeGridView)
         Dim tgn As TreeGridNode = Nothing
@@ -900,31 +901,31 @@ Module modGlobal
                         IsUntranslated = AddInSettings.ExcelExportStatusMissing
                     Else
                         Select Case tn.Status
-                            Case ITranslation.enumTranslationStatus.tnOriginal
+                            Case ITranslation.enumTranslationStatus.tsOriginalText
                                 ' Original language
                                 IsUntranslated = AddInSettings.ExcelExportStatusOriginal
-                            Case ITranslation.enumTranslationStatus.tnEditedTranslation
+                            Case ITranslation.enumTranslationStatus.tsEdited
                                 ' Translation was edited by hand
                                 IsUntranslated = AddInSettings.ExcelExportStatusEdited
-                            Case ITranslation.enumTranslationStatus.tnGlobalDictionary
+                            Case ITranslation.enumTranslationStatus.tsGlobalDatabase
                                 ' Translation was taken from global dictionary
                                 IsUntranslated = AddInSettings.ExcelExportStatusGlobalDB
-                            Case ITranslation.enumTranslationStatus.tnExcelImport
+                            Case ITranslation.enumTranslationStatus.tsExcelImport
                                 ' Translation was imported from Excel
                                 IsUntranslated = AddInSettings.ExcelExportStatusExcelImp
-                            Case ITranslation.enumTranslationStatus.tnOnlineTranslation
+                            Case ITranslation.enumTranslationStatus.tsOnlineTranslation
                                 ' Translation was done online
                                 IsUntranslated = AddInSettings.ExcelExportStatusOnline
-                            Case ITranslation.enumTranslationStatus.tnImported
+                            Case ITranslation.enumTranslationStatus.tsImportedLocalization
                                 ' Cross-project copy
                                 IsUntranslated = AddInSettings.ExcelExportStatusImported
-                            Case ITranslation.enumTranslationStatus.tnOutOfDate
+                            Case ITranslation.enumTranslationStatus.tsOutOfDate
                                 ' Translation is marked as out of date.
                                 IsUntranslated = AddInSettings.ExcelExportStatusOutOfDate
-                            Case ITranslation.enumTranslationStatus.tnFuzzyMatch
+                            Case ITranslation.enumTranslationStatus.tsConflicted
                                 ' Translation was done through fuzzy match.
                                 IsUntranslated = AddInSettings.ExcelExportStatusOriginal
-                            Case ITranslation.enumTranslationStatus.tnUnknown
+                            Case ITranslation.enumTranslationStatus.tsUnknown
                                 ' For backward compatibility with the original Multi-Language
                                 IsUntranslated = AddInSettings.ExcelExportStatusEdited
                         End Select
@@ -973,31 +974,31 @@ Module modGlobal
                         IsUntranslated = AddInSettings.ExcelExportStatusMissing
                     Else
                         Select Case tn.Status
-                            Case ITranslation.enumTranslationStatus.tnOriginal
+                            Case ITranslation.enumTranslationStatus.tsOriginalText
                                 ' Original language
                                 IsUntranslated = AddInSettings.ExcelExportStatusOriginal
-                            Case ITranslation.enumTranslationStatus.tnEditedTranslation
+                            Case ITranslation.enumTranslationStatus.tsEdited
                                 ' Translation was edited by hand
                                 IsUntranslated = AddInSettings.ExcelExportStatusEdited
-                            Case ITranslation.enumTranslationStatus.tnGlobalDictionary
+                            Case ITranslation.enumTranslationStatus.tsGlobalDatabase
                                 ' Translation was taken from global dictionary
                                 IsUntranslated = AddInSettings.ExcelExportStatusGlobalDB
-                            Case ITranslation.enumTranslationStatus.tnExcelImport
+                            Case ITranslation.enumTranslationStatus.tsExcelImport
                                 ' Translation was imported from Excel
                                 IsUntranslated = AddInSettings.ExcelExportStatusExcelImp
-                            Case ITranslation.enumTranslationStatus.tnOnlineTranslation
+                            Case ITranslation.enumTranslationStatus.tsOnlineTranslation
                                 ' Translation was done online
                                 IsUntranslated = AddInSettings.ExcelExportStatusOnline
-                            Case ITranslation.enumTranslationStatus.tnImported
+                            Case ITranslation.enumTranslationStatus.tsImportedLocalization
                                 ' Cross-project copy
                                 IsUntranslated = AddInSettings.ExcelExportStatusImported
-                            Case ITranslation.enumTranslationStatus.tnOutOfDate
+                            Case ITranslation.enumTranslationStatus.tsOutOfDate
                                 ' Translation is marked as out of date.
                                 IsUntranslated = AddInSettings.ExcelExportStatusOutOfDate
-                            Case ITranslation.enumTranslationStatus.tnFuzzyMatch
+                            Case ITranslation.enumTranslationStatus.tsConflicted
                                 ' Translation was done through fuzzy match.
                                 IsUntranslated = AddInSettings.ExcelExportStatusOriginal
-                            Case ITranslation.enumTranslationStatus.tnUnknown
+                            Case ITranslation.enumTranslationStatus.tsUnknown
                                 ' Unlike the overload taking UsedIds, tnUnknown is always
                                 ' exported here rather than following ExcelExportStatusEdited.
                                 IsUntranslated = True
@@ -1034,31 +1035,31 @@ Module modGlobal
         ' after GetTextEditorColours for them to match. The other statuses use fixed
         ' backgrounds with black text.
         Select Case Status
-            Case ITranslation.enumTranslationStatus.tnUnknown
+            Case ITranslation.enumTranslationStatus.tsUnknown
                 Background = PlainTextBackground
                 Foreground = PlainTextForeground
-            Case ITranslation.enumTranslationStatus.tnOriginal
+            Case ITranslation.enumTranslationStatus.tsOriginalText
                 Background = Color.LightBlue
                 Foreground = Color.Black
-            Case ITranslation.enumTranslationStatus.tnEditedTranslation
+            Case ITranslation.enumTranslationStatus.tsEdited
                 Background = PlainTextBackground
                 Foreground = PlainTextForeground
-            Case ITranslation.enumTranslationStatus.tnGlobalDictionary
+            Case ITranslation.enumTranslationStatus.tsGlobalDatabase
                 Background = Color.Khaki
                 Foreground = Color.Black
-            Case ITranslation.enumTranslationStatus.tnExcelImport
+            Case ITranslation.enumTranslationStatus.tsExcelImport
                 Background = Color.PaleGreen
                 Foreground = Color.Black
-            Case ITranslation.enumTranslationStatus.tnOnlineTranslation
+            Case ITranslation.enumTranslationStatus.tsOnlineTranslation
                 Background = Color.LightCoral
                 Foreground = Color.Black
-            Case ITranslation.enumTranslationStatus.tnImported
+            Case ITranslation.enumTranslationStatus.tsImportedLocalization
                 Background = Color.LightCyan
                 Foreground = Color.Black
-            Case ITranslation.enumTranslationStatus.tnOutOfDate
+            Case ITranslation.enumTranslationStatus.tsOutOfDate
                 Background = PlainTextBackground
                 Foreground = PlainTextForeground
-            Case ITranslation.enumTranslationStatus.tnFuzzyMatch
+            Case ITranslation.enumTranslationStatus.tsConflicted
                 Background = Color.LightBlue
                 Foreground = Color.Black
             Case Else
@@ -1072,23 +1073,23 @@ Module modGlobal
         Dim Color As Color = Color.White
 
         Select Case Status
-            Case ITranslation.enumTranslationStatus.tnUnknown
+            Case ITranslation.enumTranslationStatus.tsUnknown
                 Color = Color.White
-            Case ITranslation.enumTranslationStatus.tnOriginal
+            Case ITranslation.enumTranslationStatus.tsOriginalText
                 Color = Color.FromArgb(255, 204, 255, 255)
-            Case ITranslation.enumTranslationStatus.tnEditedTranslation
+            Case ITranslation.enumTranslationStatus.tsEdited
                 Color = Color.White
-            Case ITranslation.enumTranslationStatus.tnGlobalDictionary
+            Case ITranslation.enumTranslationStatus.tsGlobalDatabase
                 Color = Color.FromArgb(255, 255, 204, 153)
-            Case ITranslation.enumTranslationStatus.tnExcelImport
+            Case ITranslation.enumTranslationStatus.tsExcelImport
                 Color = Color.FromArgb(255, 204, 255, 204)
-            Case ITranslation.enumTranslationStatus.tnOnlineTranslation
+            Case ITranslation.enumTranslationStatus.tsOnlineTranslation
                 Color = Color.FromArgb(255, 255, 153, 204)
-            Case ITranslation.enumTranslationStatus.tnImported
+            Case ITranslation.enumTranslationStatus.tsImportedLocalization
                 Color = Color.White
-            Case ITranslation.enumTranslationStatus.tnOutOfDate
+            Case ITranslation.enumTranslationStatus.tsOutOfDate
                 Color = Color.White
-            Case ITranslation.enumTranslationStatus.tnFuzzyMatch
+            Case ITranslation.enumTranslationStatus.tsConflicted
                 Color = Color.FromArgb(255, 204, 255, 255)
         End Select
 
@@ -1471,7 +1472,7 @@ Module modGlobal
     Friend Sub GetTextEditorColours()
         ' A ColourConfig value outside these three cases leaves the current colours unchanged.
         Select Case AddInSettings.ColourConfig
-            Case enumColourConfig.ccDefault
+            Case enumColourConfig.UseDefaults
                 PlainTextForeground = SystemColors.WindowText
                 PlainTextBackground = SystemColors.Window
                 SelectedTextForeground = SystemColors.HighlightText
@@ -1480,7 +1481,7 @@ Module modGlobal
                 FallbackBackground = SystemColors.Window
                 NotSelectedForeground = Color.DimGray
                 NotSelectedBackground = Color.Gainsboro
-            Case enumColourConfig.ccUser
+            Case enumColourConfig.UseCustomColours
                 PlainTextForeground = AddInSettings.PlainTextForeground
                 PlainTextBackground = AddInSettings.PlainTextBackground
                 SelectedTextForeground = AddInSettings.SelectedTextForeground
@@ -1489,7 +1490,7 @@ Module modGlobal
                 FallbackBackground = AddInSettings.FallbackBackground
                 NotSelectedForeground = AddInSettings.NotSelectedForeground
                 NotSelectedBackground = AddInSettings.NotSelectedBackground
-            Case enumColourConfig.ccVS
+            Case enumColourConfig.UseTextEditorColours
                 Try
                     Dim FoCItems As FontsAndColorsItems
                     ' Colours come from the text editor's Fonts and Colors settings. Any
@@ -1664,6 +1665,7 @@ Module modGlobal
     ''' <returns>The task to be waited upon.</returns>
     ''' <remarks>The routine tgv.ExpandAll must be
     ''' called on the UI thread. This abstracts that requirement.</remarks>
+    <System.Runtime.CompilerServices.Extension>
     Friend Async Function ExpandAllOnMainThreadAsync(tgv As TreeGridView) As Task
         ' Same pattern as ResumeRenumberingOnMainThreadAsync: ExpandAll runs on the UI thread.
         Await Task.Run(Async Function()
@@ -1680,6 +1682,7 @@ Module modGlobal
     ''' <returns>The task to be waited upon.</returns>
     ''' <remarks>The routine tgv.ExpandAll must be
     ''' called on the UI thread. This abstracts that requirement.</remarks>
+    <System.Runtime.CompilerServices.Extension>
     Friend Async Function ExpandAllOnMainThreadAsync(tgv As TreeGridView, Node As TreeGridNode) As Task
         Await Task.Run(Async Function()
                            Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync
@@ -1694,6 +1697,7 @@ Module modGlobal
     ''' <returns>The task to be waited upon.</returns>
     ''' <remarks>The routine tgv.CollapseAll must be
     ''' called on the UI thread. This abstracts that requirement.</remarks>
+    <System.Runtime.CompilerServices.Extension>
     Friend Async Function CollapseAllOnMainThreadAsync(tgv As TreeGridView) As Task
         ' Same pattern as ResumeRenumberingOnMainThreadAsync: CollapseAll runs on the UI
         ' thread.
@@ -1733,6 +1737,7 @@ Module modGlobal
     ''' Expand.</returns>
     ''' <remarks>The routine tgn.Expand must be
     ''' called on the UI thread when the node is sited. This abstracts that requirement.</remarks>
+    <System.Runtime.CompilerServices.Extension>
     Friend Async Function ExpandOnMainThreadAsync(tgn As TreeGridNode) As Task(Of Boolean)
         Return Await Task.Run(Of Boolean)(Async Function()
                                               ' An unsited node is expanded on the thread-pool

@@ -76,7 +76,7 @@ Module modGlobalDbUtil
             OpenFailed = False
 
             Select Case AddInSettings.GlobalDBConnectionMode
-                Case enumGbdConnectionMode.gbdAccess
+                Case enumGbdConnectionMode.Access
                     Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - Access Database")
                     FileName = AddInSettings.GlobalDBAccessFileName
                     If FileName.IsNullOrEmpty() Then
@@ -98,7 +98,7 @@ Module modGlobalDbUtil
                         End If
                     End If
 
-                Case enumGbdConnectionMode.gbdConnectionString
+                Case enumGbdConnectionMode.ConnectionString
                     Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - Connection String")
                     ConnectionString = AddInSettings.GlobalDBConnectString
                     ' An empty string is reported here. ConnectionString is assigned from the
@@ -112,7 +112,7 @@ Module modGlobalDbUtil
                     Else
                         OpenFailed = True
                     End If
-                Case enumGbdConnectionMode.gbdSQLCompact
+                Case enumGbdConnectionMode.SQLServerCompact
                     Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - SQL Server Compact")
                     FileName = AddInSettings.GlobalDBSQLCompactFileName
                     If FileName.IsNullOrEmpty() Then
@@ -131,7 +131,7 @@ Module modGlobalDbUtil
                             ConnectionString = MakeSQLCompactConnectionString(FileName)
                         End If
                     End If
-                Case enumGbdConnectionMode.gbdSQLite
+                Case enumGbdConnectionMode.SQLite
                     Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - SQLite")
                     FileName = AddInSettings.GlobalDBSQLiteFileName
                     If FileName.IsNullOrEmpty() Then
@@ -168,19 +168,19 @@ Module modGlobalDbUtil
                     ' Access files and raw connection strings share the GlobalDatabase class. Only
                     ' the compact and SQLite modes use their own classes.
                     Select Case AddInSettings.GlobalDBConnectionMode
-                        Case enumGbdConnectionMode.gbdAccess, enumGbdConnectionMode.gbdConnectionString
+                        Case enumGbdConnectionMode.Access, enumGbdConnectionMode.ConnectionString
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - before new GlobalDatabase")
                             gdb = New GlobalDatabase
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - before GlobalDatabase.Open")
                             gdb.Open(ConnectionString)
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - after GlobalDatabase.Open")
-                        Case enumGbdConnectionMode.gbdSQLCompact
+                        Case enumGbdConnectionMode.SQLServerCompact
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - before new GdbSqlCompact")
                             gdb = New GdbSqlCompact
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - before GdbSqlCompact.Open")
                             gdb.Open(ConnectionString)
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - after GdbSqlCompact.Open")
-                        Case enumGbdConnectionMode.gbdSQLite
+                        Case enumGbdConnectionMode.SQLite
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - before new GdbSqlite")
                             gdb = New GdbSqlite
                             Log("modGlobalDbUtil.OpenGlobalDatabaseConnection - before GdbSqlite.Open")
@@ -195,16 +195,16 @@ Module modGlobalDbUtil
                     ' connection while the dialog is up.
                     gdb = Nothing
                     Select Case AddInSettings.GlobalDBConnectionMode
-                        Case enumGbdConnectionMode.gbdAccess
+                        Case enumGbdConnectionMode.Access
                             Await ErrorMessageService.ShowMessageAsync(MLString.ml_string(962, "Failed to open global database.") + ControlChars.CrLf +
                                                                        MLString.ml_string(960, "Database is configured to use the Access database file:") + ControlChars.CrLf + AddInSettings.GlobalDBAccessFileName + ControlChars.CrLf +
                                                                        MLString.ml_string(964, "The connection string used was:") + ControlChars.CrLf + ConnectionString,
                                                                        MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-                        Case enumGbdConnectionMode.gbdConnectionString
+                        Case enumGbdConnectionMode.ConnectionString
                             Await ErrorMessageService.ShowMessageAsync(MLString.ml_string(962, "Failed to open global database.") + ControlChars.CrLf +
                                                                        MLString.ml_string(963, "Database is configured to use the connection string:") + ControlChars.CrLf + ConnectionString,
                                                                        MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-                        Case enumGbdConnectionMode.gbdSQLCompact
+                        Case enumGbdConnectionMode.SQLServerCompact
                             Await ErrorMessageService.ShowMessageAsync(MLString.ml_string(962, "Failed to open global database.") + ControlChars.CrLf +
                                                                        MLString.ml_string(1249, "Database is configured to use the SQL Server Compact file:") + ControlChars.CrLf + AddInSettings.GlobalDBSQLCompactFileName + ControlChars.CrLf +
                                                                        MLString.ml_string(964, "The connection string used was:") + ControlChars.CrLf + ConnectionString,

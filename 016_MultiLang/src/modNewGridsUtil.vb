@@ -58,7 +58,7 @@ Module modNewGridsUtil
 		End If
 
 		CurrentComponentNode = clsLanguageGridRow.NewComponentNode(cf.MLProject, cf)
-		CurrentComponentNode.ImageIndex = enumNodeImage.niClosedFolder
+		CurrentComponentNode.ImageIndex = enumToolbarImages.tiClosedFolder
 		InsertNodeAlphabetically(Nodes, CurrentComponentNode)
 
 		Return CurrentComponentNode
@@ -80,7 +80,7 @@ Module modNewGridsUtil
 		End If
 
 		CurrentComponentNode = clsLanguageGridRow.NewComponentNode(cf.MLProject, cf)
-		CurrentComponentNode.ImageIndex = enumNodeImage.niClosedFolder
+		CurrentComponentNode.ImageIndex = enumToolbarImages.tiClosedFolder
 		InsertNodeAlphabetically(Nodes, CurrentComponentNode)
 
 		Return CurrentComponentNode
@@ -105,7 +105,7 @@ Module modNewGridsUtil
 		End If
 
 		CurrentComponentNode = clsLanguageGridRow.NewComponentNode(MLProject, cf)
-		CurrentComponentNode.ImageIndex = enumNodeImage.niClosedFolder
+		CurrentComponentNode.ImageIndex = enumToolbarImages.tiClosedFolder
 		InsertNodeAlphabetically(Nodes, CurrentComponentNode)
 
 		Return CurrentComponentNode
@@ -115,6 +115,7 @@ Module modNewGridsUtil
 	' ' '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 	' ' Find component nodes in all grids of a project, by name:
 
+	<System.Runtime.CompilerServices.Extension>
 	Friend Function FindComponentInSourceTreeByRelativeName(MLProject As MultiLangProject.ProjectInfoEx, ComponentName As String) As clsLanguageGridRow
 		Return FindComponentNodeByRelativeName(MLProject.RootNodeSource.Nodes, ComponentName)
 	End Function
@@ -131,14 +132,17 @@ Module modNewGridsUtil
 	' ' '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 	' ' Find component nodes in all grids of a project, by internal name:
 
+	<System.Runtime.CompilerServices.Extension>
 	Friend Function FindComponentInSourceTreeByInternalName(MLProject As MultiLangProject.ProjectInfoEx, InternalName As String) As clsLanguageGridRow
 		Return FindComponentNodeByInternalName(MLProject.RootNodeSource.Nodes, InternalName)
 	End Function
 
+	<System.Runtime.CompilerServices.Extension>
 	Friend Function FindComponentInResourcesTreeByInternalName(MLProject As MultiLangProject.ProjectInfoEx, InternalName As String) As clsLanguageGridRow
 		Return FindComponentNodeByInternalName(MLProject.RootNodeResources.Nodes, InternalName)
 	End Function
 
+	<System.Runtime.CompilerServices.Extension>
 	Friend Function FindComponentInControlsTreeByInternalName(MLProject As MultiLangProject.ProjectInfoEx, InternalName As String) As clsLanguageGridRow
 		Return FindComponentNodeByInternalName(MLProject.RootNodeControls.Nodes, InternalName)
 	End Function
@@ -316,6 +320,7 @@ Module modNewGridsUtil
 	''' <summary>
 	''' Returns a new list that excludes Node itself and is empty when Node has no children.
 	''' </summary>
+	<System.Runtime.CompilerServices.Extension>
 	Friend Function Where(Node As clsLanguageGridRow, Condition As Func(Of clsLanguageGridRow, Boolean)) As List(Of clsLanguageGridRow)
 		Dim SelectedNodes As New List(Of clsLanguageGridRow)
 
@@ -1363,11 +1368,11 @@ Module modNewGridsUtil
 			ElseIf RootName = "System.Windows.Forms.UserControl" Then
 				ComponentNode.ImageIndex = 81	' user control
 			ElseIf RootName = "System.Web.UI.Page" Then
-				ComponentNode.ImageIndex = enumNodeImage.niWebFormAspx	' web form
+				ComponentNode.ImageIndex = enumToolbarImages.tiWebPage	' web form
 			ElseIf RootName = "System.Web.UI.UserControl" Then
-				ComponentNode.ImageIndex = enumNodeImage.niWebControlAscx	' web control
+				ComponentNode.ImageIndex = enumToolbarImages.tiWebControl	' web control
 			ElseIf RootName = "System.Web.UI.MasterPage" Then
-				ComponentNode.ImageIndex = enumNodeImage.niWebMasterPageMaster	' web master page
+				ComponentNode.ImageIndex = enumToolbarImages.tiMasterPage	' web master page
 
 			ElseIf RootName = "Dialog" Then
 				ComponentNode.ImageIndex = 32	' dialog box
@@ -1387,7 +1392,7 @@ Module modNewGridsUtil
 				ComponentNode.ImageIndex = 109
 
 			Else
-				ComponentNode.ImageIndex = enumNodeImage.niClosedFolder	' closed folder
+				ComponentNode.ImageIndex = enumToolbarImages.tiClosedFolder	' closed folder
 			End If
 		Catch ex As Exception
 			ErrorMessageService.ShowErrorDialog(ex, "Error setting ItemPicture")
@@ -1430,7 +1435,7 @@ Module modNewGridsUtil
 	''' </summary>
 	Friend Sub CreateProjectRootNodeControls(MLProject As MultiLangProject.ProjectInfoEx)
 		Dim Node As New clsControlsNode(enumNodeType.ntProject, MLProject, MLProject.ProjectName, "", Nothing)
-		Node.ImageIndex = enumNodeImage.niClosedFolder
+		Node.ImageIndex = enumToolbarImages.tiClosedFolder
 		Node.SimpleName = MLProject.ProjectName
 		Node.ArrayIndexOrCount = -1
 		Node.ResourceName = ""
@@ -1442,7 +1447,7 @@ Module modNewGridsUtil
 
 	Friend Sub CreateProjectRootNodeSource(MLProject As MultiLangProject.ProjectInfoEx)
 		Dim Node As New clsSourceNode(enumNodeType.ntProject, MLProject, MLProject.ProjectName, "", Nothing)
-		Node.ImageIndex = enumNodeImage.niClosedFolder
+		Node.ImageIndex = enumToolbarImages.tiClosedFolder
 
 		InsertNodeAlphabetically(tgvSourceGlobal.Nodes, Node)
 
@@ -1452,7 +1457,7 @@ Module modNewGridsUtil
 	Friend Sub CreateProjectRootNodeResources(MLProject As MultiLangProject.ProjectInfoEx)
 		Dim Node As clsLanguageGridRow = Nothing
 		Node = New clsLanguageGridRow(enumNodeType.ntProject, MLProject, MLProject.ProjectName, "", Nothing, Nothing)
-		Node.ImageIndex = enumNodeImage.niClosedFolder
+		Node.ImageIndex = enumToolbarImages.tiClosedFolder
 
 		InsertNodeAlphabetically(tgvResourcesGlobal.Nodes, Node)
 
@@ -1728,5 +1733,19 @@ Module modNewGridsUtil
 
 #End Region
 
+
+
+	''' <summary>
+	''' The string IDs an export writes: the IDs used in the project (UsedOnly) or every ID of its
+	''' store; with OnlySelectedStatus only those untranslated in a selected and filtered language.
+	''' </summary>
+	Friend Function GetStringIDListForProject(MLProject As MultiLangProject.ProjectInfoEx, OnlySelectedStatus As Boolean, UsedOnly As Boolean) As List(Of Integer)
+		Dim Tags As New List(Of String)(ProjectInfoExtensions.Languages(MLProject).Where(Function(x) x.Selected AndAlso x.Filtered).Select(Function(x) x.IetfTag))
+		If UsedOnly Then
+			Dim UsedIDs As List(Of Integer) = ListOfUsedIDs(MLProject)
+			Return If(OnlySelectedStatus, ListOfUntranslatedIds(MLProject.TranslationStore, UsedIDs, Tags), UsedIDs)
+		End If
+		Return If(OnlySelectedStatus, ListOfUntranslatedIds(MLProject.TranslationStore, Tags), MLProject.TranslationStore.ProjectStringIDs.Select(Function(x) x.ID).ToList())
+	End Function
 
 End Module

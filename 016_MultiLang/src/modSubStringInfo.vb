@@ -41,7 +41,7 @@ Module modSubStringInfo
     End Function
 
     <System.Runtime.CompilerServices.Extension>
-    Public Async Function QuickInsertMlStringAsync(ByVal this As SourceStringInfo, NewStringID As Integer, ViewWrapper As TextViewWrapper, Optional ProjectProgLang As enumProgrammingLanguage = enumProgrammingLanguage.Undefined) As System.Threading.Tasks.Task
+    Public Async Function QuickInsertMlStringAsync(ByVal this As SourceStringInfo, NewStringID As Integer, ViewWrapper As TextViewWrapper, Optional ProjectProgLang As enumProgrammingLanguage = Nothing) As System.Threading.Tasks.Task
         ' This is set before FabricateOuterString, which builds the new text from this object's
         ' current state.
         this.StringID = NewStringID
@@ -52,7 +52,7 @@ Module modSubStringInfo
     End Function
 
     <System.Runtime.CompilerServices.Extension>
-    Public Async Function QuickUpdateStringAsync(ByVal this As SourceStringInfo, NewString As String, ViewWrapper As TextViewWrapper, Optional ProjectProgLang As enumProgrammingLanguage = enumProgrammingLanguage.Undefined) As Threading.Tasks.Task
+    Public Async Function QuickUpdateStringAsync(ByVal this As SourceStringInfo, NewString As String, ViewWrapper As TextViewWrapper, Optional ProjectProgLang As enumProgrammingLanguage = Nothing) As Threading.Tasks.Task
         this.EscapedText = NewString
 
         Dim OuterString As String = this.FabricateOuterString()

@@ -17,7 +17,7 @@ Module modTranslationStoreUtil
         If iPrev <> -1 Then
             'Check if there is at least one reviewed translation
             For Each Trl In TransStore.TranslationsForID(StringID)
-                If Trl.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Reviewed Then
+                If Trl.Status = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOutOfDate Then
                     bOk = False
                     Exit For
                 End If

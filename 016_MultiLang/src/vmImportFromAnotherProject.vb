@@ -502,7 +502,7 @@ Public Class vmImportFromAnotherProject
         ' The file is read twice: once as plain XML to find the nodes with a mimetype, and once by
         ' the resource reader.
         Dim serializedNames As HashSet(Of String) = ResxSerializedNodeNames(filename)
-        Using resXResourceReader As Resources.ResXResourceReader = New Resources.ResXResourceReader(filename, TypeResolver)
+        Using resXResourceReader As System.Resources.ResXResourceReader = New System.Resources.ResXResourceReader(filename, TypeResolver)
             If resXResourceReader IsNot Nothing Then
 
                 resXResourceReader.BasePath = folder
@@ -515,7 +515,7 @@ Public Class vmImportFromAnotherProject
                 While oEnum.MoveNext
                     dictEntry = oEnum.Current
                     key = dictEntry.Key
-                    Dim res As Resources.ResXDataNode = CType(dictEntry.Value, Resources.ResXDataNode)
+                    Dim res As System.Resources.ResXDataNode = CType(dictEntry.Value, System.Resources.ResXDataNode)
                     ' Nodes named in serializedNames are skipped before GetValue, so their
                     ' contents are never turned into objects.
                     If res IsNot Nothing AndAlso Not serializedNames.Contains(key) Then
@@ -902,7 +902,7 @@ Public Class vmImportFromAnotherProject
                     If (translation.Selected) Then
                         Dim culture As MyCultureInfo = MLProject.Languages.GetByIetfTag(translation.IetfTag)
                         If culture IsNot Nothing Then
-                            Await MLProject.StoreTextAsync(itm.StringID, culture, translation.ImportedTranslation, ITranslation.enumTranslationStatus.TranslatedWithExport)
+                            Await MLProject.StoreTextAsync(itm.StringID, culture, translation.ImportedTranslation, ITranslation.enumTranslationStatus.tsImportedLocalization)
                         End If
                     End If
                 Next

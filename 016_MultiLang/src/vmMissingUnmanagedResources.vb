@@ -63,7 +63,7 @@ Public Class vmMissingUnmanagedResources
     Private Sub Execute_OKCommand(obj As Object)
         Try
             _Result = DialogResult.OK
-            TryCast(obj, Windows.Window).Close()
+            TryCast(obj, System.Windows.Window).Close()
         Catch ex As Exception
             MultiLangServices.ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")
         End Try
@@ -71,7 +71,7 @@ Public Class vmMissingUnmanagedResources
     Private Sub Execute_CancelCommand(obj As Object)
         Try
             _Result = DialogResult.Cancel
-            TryCast(obj, Windows.Window).Close()
+            TryCast(obj, System.Windows.Window).Close()
         Catch ex As Exception
             MultiLangServices.ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")
         End Try

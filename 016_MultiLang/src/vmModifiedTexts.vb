@@ -50,7 +50,7 @@ Public Class vmModifiedTexts
     Public Property ShowNode As Func(Of clsLanguageGridRow, Task)
 
     ''' <summary>
-    ''' The window that uses this DataContext
+    ''' The window that uses this DataContext; set by the wndModifiedTexts constructor.
     ''' </summary>
     Public Property win As Window
 

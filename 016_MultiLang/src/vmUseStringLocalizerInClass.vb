@@ -30,12 +30,12 @@ Friend Class vmUseStringLocalizerInClass
     End Property
 
     Private Sub Execute_LocalizerCommand(obj As Object)
-        Mode = enumSourceCodeSupport.UseLocalizer
+        Mode = enumSourceCodeSupport.StringLocalizer
         win?.Close()
     End Sub
 
     Private Sub Execute_NamedResCommand(obj As Object)
-        Mode = enumSourceCodeSupport.UseNamedRes
+        Mode = enumSourceCodeSupport.NamedResources
         win?.Close()
     End Sub
 

@@ -33,30 +33,30 @@ Partial Public Class wndImportFromAnotherProject
             ' first stops a repeated event from adding duplicate columns.
             datagrid.Columns.Clear()
 
-            Dim CheckboxColumn = MakeCheckBoxColumn(NameOf(LanguageResourceImported.Selected))
+            Dim CheckboxColumn = MakeCheckBoxColumn(NameOf(clsImportFromResource.Selected))
             datagrid.Columns.Add(CheckboxColumn)
 
             Dim ResourceNameColumn As New DataGridTextColumn
             ResourceNameColumn.Header = "Resouce Name"
-            ResourceNameColumn.Binding = New Binding(NameOf(LanguageResourceImported.ResourceName))
+            ResourceNameColumn.Binding = New Binding(NameOf(clsImportFromResource.ResourceName))
             ResourceNameColumn.Width = New DataGridLength(1, DataGridLengthUnitType.Star)
             datagrid.Columns.Add(ResourceNameColumn)
 
             Dim OriginalEnglishTextColumn As New DataGridTextColumn
             OriginalEnglishTextColumn.Header = "Original Text"
-            OriginalEnglishTextColumn.Binding = New Binding(NameOf(LanguageResourceImported.OriginalText))
+            OriginalEnglishTextColumn.Binding = New Binding(NameOf(clsImportFromResource.OriginalText))
             OriginalEnglishTextColumn.Width = New DataGridLength(1, DataGridLengthUnitType.Star)
             datagrid.Columns.Add(OriginalEnglishTextColumn)
 
             For Each culture In _vm.Cultures
                 ' Each culture adds a check box column and then a text column, both indexed by
                 ' culture name. For example, fr-FR gives "Translations[fr-FR].Selected".
-                Dim CellTemplate = MakeCheckBoxColumn($"Translations[{culture.Name}].{NameOf(LanguageResourceTranslation.Selected)}")
+                Dim CellTemplate = MakeCheckBoxColumn($"Translations[{culture.Name}].{NameOf(clsImportFromTranslation.Selected)}")
                 datagrid.Columns.Add(CellTemplate)
 
                 Dim trans As New DataGridTextColumn
                 trans.Header = culture.DisplayName
-                trans.Binding = New Binding($"Translations[{culture.Name}].{NameOf(LanguageResourceTranslation.ImportedTranslation)}")
+                trans.Binding = New Binding($"Translations[{culture.Name}].{NameOf(clsImportFromTranslation.ImportedTranslation)}")
                 trans.Width = New DataGridLength(1, DataGridLengthUnitType.Star)
                 datagrid.Columns.Add(trans)
             Next

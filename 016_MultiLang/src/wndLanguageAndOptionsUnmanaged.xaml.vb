@@ -10,12 +10,12 @@ Partial Public Class wndLanguageAndOptionsUnmanaged
         Me.DataContext = New LanguageAndOptionsUnmanagedViewModel(p)
     End Sub
 
-    Private Sub OK_Click(sender As Object, e As Windows.RoutedEventArgs)
+    Private Sub OK_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         me.DialogResult = True
         Me.Close()
     End Sub
 
-    Private Sub Cancel_Click(sender As Object, e As Windows.RoutedEventArgs)
+    Private Sub Cancel_Click(sender As Object, e As System.Windows.RoutedEventArgs)
         Me.DialogResult = False
         Me.Close()
     End Sub
@@ -23,7 +23,7 @@ Partial Public Class wndLanguageAndOptionsUnmanaged
     ''' <summary>
     ''' Displays the dialog to select original language of an unmanaged ML project
     ''' </summary>
-    Public Async Function SelectOrginalLanguage(MLProject As MultiLangProject.ProjectInfoEx, ciSelected As Ref(Of MyCultureInfo)) As Threading.Tasks.Task(Of Windows.Forms.DialogResult)
+    Public Async Function SelectOrginalLanguage(MLProject As MultiLangProject.ProjectInfoEx, ciSelected As Ref(Of MyCultureInfo)) As System.Threading.Tasks.Task(Of System.Windows.Forms.DialogResult)
         ' The edit started here always ends: EndEditAsync on OK, CancelEdit otherwise.
         MLProject.BeginEdit()
         Dim vm = New LanguageAndOptionsUnmanagedViewModel(MLProject)
@@ -35,10 +35,10 @@ Partial Public Class wndLanguageAndOptionsUnmanaged
             Await MLProject.EndEditAsync
             ' The language is read only after the edit is committed.
             ciSelected.Value = vm.SelectedLanguage
-            Return Windows.Forms.DialogResult.OK
+            Return System.Windows.Forms.DialogResult.OK
         End If
         MLProject.CancelEdit()
         ciSelected.Value = Nothing
-        Return Windows.Forms.DialogResult.Cancel
+        Return System.Windows.Forms.DialogResult.Cancel
     End Function
 End Class

@@ -43,7 +43,7 @@ Partial Public Class wndMultipleUsage
         Dim vm As New vmMultipleUsage(EditedNode, NodesForStringId, AllowPersistent, TranslationRemoved, WhatWasEdited, NewText)
         vm.win = Me
         Me.DataContext = vm
-        Me.Owner = Windows.Window.GetWindow(MultiLangServices.GlobalService.WPFToolWindow)
+        Me.Owner = System.Windows.Window.GetWindow(MultiLangServices.GlobalService.WPFToolWindow)
 
         ' Continues only after the dialog has closed.
         Await Me.ShowDialogAsync
@@ -74,12 +74,12 @@ Partial Public Class wndMultipleUsage
 
     End Sub
 
-    Private Sub NodesGrid_PreviewKeyDown(sender As Object, e As Windows.Input.KeyEventArgs) Handles NodesGrid.PreviewKeyDown
+    Private Sub NodesGrid_PreviewKeyDown(sender As Object, e As System.Windows.Input.KeyEventArgs) Handles NodesGrid.PreviewKeyDown
 
         ' Space sets every selected row to the opposite of the first row's state, so mixed
         ' selections become uniform. Example: first row unchecked and second checked gives both
         ' checked.
-        If e.Key = Windows.Input.Key.Space Then
+        If e.Key = System.Windows.Input.Key.Space Then
             Dim first = True
             Dim saveValue As Boolean = True
             For Each sel In NodesGrid.SelectedItems

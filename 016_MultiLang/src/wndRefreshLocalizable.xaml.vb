@@ -8,13 +8,13 @@ Partial Public Class wndRefreshLocalizable
     Friend Sub ShowWithProject(MLProject As MultiLangProject.ProjectInfoEx)
         _vm = New vmRefreshLocalizable(MLProject)
         Me.DataContext = _vm
-        Me.Owner = Windows.Window.GetWindow(MultiLangServices.GlobalService.WPFToolWindow)
+        Me.Owner = System.Windows.Window.GetWindow(MultiLangServices.GlobalService.WPFToolWindow)
         Me.ShowDialog()
     End Sub
 
     Private _vm As vmRefreshLocalizable
 
-    Private Sub Window_Loaded(sender As Object, e As Windows.RoutedEventArgs)
+    Private Sub Window_Loaded(sender As Object, e As System.Windows.RoutedEventArgs)
         ' ContextIdle lets the window render before the long run starts. Running it directly in
         ' Loaded would block before the first paint.
         Me.Dispatcher.BeginInvoke(New Action(AddressOf Run), DispatcherPriority.ContextIdle)

@@ -8,6 +8,7 @@ Public Class GlobalDatabaseTests
 
     ' A version-4 global database (SQLite) with empty tables, opened through IGlobalDatabase as modGlobalDbUtil does.
     Private Shared Function OpenNew() As IGlobalDatabase
+        MultiLangServices.LoggingService.InitServiceForUnitTests()
         Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".sqlite")
         Dim cs = "Data Source=" & file & "; Version=3;"
         Using c As New SQLiteConnection(cs)
