@@ -12,6 +12,7 @@ using VSLangProj;
 using MultiLangServices;
 using MultiLangBase;
 using MultiLangCommon;
+using MultiLangProjectDatabase;
 
 namespace MultiLangCodeAnalyzer
 {
@@ -65,7 +66,7 @@ namespace MultiLangCodeAnalyzer
             {
                 // Add the resource
                 // Find project in solution based on the projectFile
-                Project project = ProjectUtil.FindProjectInSolution(AnalyzerGlobal.Dte.Solution, _projectFile);
+                EnvDTE.Project project = ProjectUtil.FindProjectInSolution(AnalyzerGlobal.Dte.Solution, _projectFile);
 
                 ITypeResolutionService typeResolutionService = null;
 
@@ -140,14 +141,14 @@ namespace MultiLangCodeAnalyzer
 
                 if (StringId == -1)
                 {
-                    StringId = await MLProject.TranslationStore.NewStringIDAsync();
+                    StringId = await MLProject.TranslationStore.NewStringIDAsync("");
                 }
 
                 // Keeps the named property pointing at the chosen ID. It is updated only when it
                 // differs, so reusing an ID costs no write.
                 if (cp == null)
                 {
-                    cp = await MLProject.ProjectInfo.AddPropertyAsync(MLProject.FileForNamedResources, this._resourceName, StringId, true, this._resourceName);
+                    cp = await MLProject.ProjectInfo.AddPropertyAsync(MLProject.FileForNamedResources, this._resourceName, StringId, true, this._resourceName, false);
                 }
                 else if (StringIdFromResource != StringId)
                 {
@@ -159,11 +160,11 @@ namespace MultiLangCodeAnalyzer
                 if (StringIdFromText == -1 && MLProject.OriginalIetfTag.HasRealContent())
                 {
                     Ref<string> rs = new Ref<string>(string.Empty);
-                    Ref<MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus> UpdatedResultInfo = new Ref<MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus>(MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.NewTranslationIgnoredEmpty);
-                    Ref<MultiLangProjectDatabase.ITranslation.enumTranslationStatus> UpdatedTranslationStatus = new Ref<MultiLangProjectDatabase.ITranslation.enumTranslationStatus>(MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Fuzzy);
+                    Ref<MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus> UpdatedResultInfo = new Ref<MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus>(MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.Cancelled);
+                    Ref<MultiLangProjectDatabase.ITranslation.enumTranslationStatus> UpdatedTranslationStatus = new Ref<MultiLangProjectDatabase.ITranslation.enumTranslationStatus>(MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsUnknown);
 
                     LoggingService.GetService().Log($"StoreOriginalText ID={StringId}, IetfTag={MLProject.OriginalIetfTag}, Text = {this._originalText}");
-                    await MLProject.TranslationStore.AddTranslationAsync(StringId, MLProject.OriginalIetfTag, this._originalText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.Accepted, rs, UpdatedResultInfo, UpdatedTranslationStatus);
+                    await MLProject.TranslationStore.AddTranslationAsync(StringId, MLProject.OriginalIetfTag, this._originalText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText, rs, UpdatedResultInfo, UpdatedTranslationStatus);
                 }
 
                 // Raised whether or not a new resource was created. CAEvents may be null, in which

@@ -1,5 +1,5 @@
-using CodeParser = MultiLangCodeParser.CodeParser;
-using MultiLangDb = MultiLangProjectDatabase.MultiLangDb;
+using CodeParser = MultiLangCodeParser.Parser;
+using MultiLangDb = MultiLangProjectDatabase.MdbTranslationStore;
 using MultiLangBase;
 using MultiLangCommon;
 using MultiLangDteUtil;

@@ -118,12 +118,12 @@ namespace MultiLangCodeAnalyzer
 					if (MLProject.OriginalIetfTag.HasRealContent())
 					{
 						Ref<string> OrigTranslation = new Ref<string>(string.Empty);
-						Ref<ITranslationStore.AddTranslationStatus> AddTransStatus = new Ref<ITranslationStore.AddTranslationStatus>(ITranslationStore.AddTranslationStatus.Failure);
-						Ref<ITranslation.enumTranslationStatus> enumTranslationStatus = new Ref<ITranslation.enumTranslationStatus>(ITranslation.enumTranslationStatus.Internal);
+						Ref<ITranslationStore.AddTranslationStatus> AddTransStatus = new Ref<ITranslationStore.AddTranslationStatus>(ITranslationStore.AddTranslationStatus.Cancelled);
+						Ref<ITranslation.enumTranslationStatus> enumTranslationStatus = new Ref<ITranslation.enumTranslationStatus>(ITranslation.enumTranslationStatus.tsUnknown);
 
 						LoggingService.GetService().Log(string.Format("StoreOriginalText ID={0}, IetfTag={1}, Text = {2}", _stringID, MLProject.OriginalIetfTag, this._originalText));
 
-						bool bStored = await MLProject.TranslationStore.AddTranslationAsync(_stringID, MLProject.OriginalIetfTag, this._originalText, ITranslation.enumTranslationStatus.Current, OrigTranslation, AddTransStatus, enumTranslationStatus);
+						bool bStored = await MLProject.TranslationStore.AddTranslationAsync(_stringID, MLProject.OriginalIetfTag, this._originalText, ITranslation.enumTranslationStatus.tsOriginalText, OrigTranslation, AddTransStatus, enumTranslationStatus) != null;
 					}
 				});
 			}
@@ -194,7 +194,7 @@ namespace MultiLangCodeAnalyzer
 										Root = await RoslynUtil.UpdateRootNamespaceAsync(semanticModel.Language, Root, RootNamespace);
 
 										// Formats only nodes that carry the Formatter annotation.
-										Root = Microsoft.CodeAnalysis.Formatting.Formatter.Format(Root, Microsoft.CodeAnalysis.Formatting.Formatter.Annotation, _vsWorkspace, optionSet: null);
+										Root = Microsoft.CodeAnalysis.Formatting.Formatter.Format(Root, Microsoft.CodeAnalysis.Formatting.Formatter.Annotation, _vsWorkspace, options: null);
 
 										return roslynDoc.WithSyntaxRoot(Root);
 									});

@@ -77,8 +77,8 @@ namespace MultiLangCodeAnalyzer
                 return;
             }
 
-            // Projects in Analyze mode get the ml_string fix instead, so this fix skips them.
-            if (_projectInfo.SourceCodeSupport == enumSourceCodeSupport.Analyze)
+            // Projects in ml_string mode get the ml_string fix instead, so this fix skips them.
+            if (_projectInfo.SourceCodeSupport == enumSourceCodeSupport.MLString)
             {
                 return;
             }

@@ -83,8 +83,8 @@ namespace MultiLangCodeAnalyzer
                 return;
             }
 
-            // The fix is offered only when the project has source code support.
-            if (_projectInfo.SourceCodeSupport != enumSourceCodeSupport.SourceCodeSupportAvailable)
+            // The fix is offered only for projects in ml_string mode.
+            if (_projectInfo.SourceCodeSupport != enumSourceCodeSupport.MLString)
             {
                 return;
             }

@@ -72,9 +72,9 @@ namespace MultiLangCodeAnalyzer
                 return;
             }
 
-            // This fix is offered only for projects in Analyze mode, the opposite of the resource
+            // This fix is offered only for projects in ml_string mode, the opposite of the resource
             // fixes, which skip exactly that mode.
-            if (_projectInfo.SourceCodeSupport != enumSourceCodeSupport.Analyze)
+            if (_projectInfo.SourceCodeSupport != enumSourceCodeSupport.MLString)
             {
                 return;
             }
