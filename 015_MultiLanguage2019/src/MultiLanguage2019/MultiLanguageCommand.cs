@@ -1,6 +1,7 @@
 using System;
 using System.ComponentModel.Design;
 using System.Threading.Tasks;
+using Microsoft.VisualStudio;
 using Microsoft.VisualStudio.Shell;
 using Microsoft.VisualStudio.Shell.Interop;
 using MultiLangServices;

@@ -59,9 +59,10 @@ namespace MultiLanguage2019
             GlobalService.MultiLangRoot = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
             // Lets other code open option pages through IShowOptionPage.
             GlobalService.OptionPage = this;
+            // The log reads GeneralSettings, so the option pages come first.
+            SettingsService.InitOptionsPages(this);
             LoggingService.InitService().Log("MultiLanguagePackage.OnAfterPackageLoadedAsync called");
             GlobalService.CAEvents = new CodeAnalyzerEvents();
-            SettingsService.InitOptionsPages(this);
             OnlineService.InitializeService();
             // The commands are registered last, so a menu click can arrive only after the services
             // above exist.

@@ -4,6 +4,7 @@ using MultiLangServices;
 using System;
 using System.Windows;
 using System.Windows.Input;
+using RelayCommand = MultiLangBase.RelayCommand;
 
 namespace MultiLanguage2019
 {
@@ -30,9 +31,9 @@ namespace MultiLanguage2019
             {
                 switch (b)
                 {
-                    case VisibleBar.Projects: ShowProjectsList(); break;
-                    case VisibleBar.Progress: ShowProgress(); break;
-                    case VisibleBar.Tip: ShowTip(t); break;
+                    case VisibleBar.ProjectsBar: ShowProjectsList(); break;
+                    case VisibleBar.ProgressBar: ShowProgress(); break;
+                    case VisibleBar.ToolTipBar: ShowTip(t); break;
                 }
             });
             FullRescanAllProjectsCommand = new RelayCommand(Execute_FullRescanAllProjectsCommand);
@@ -40,6 +41,7 @@ namespace MultiLanguage2019
         }
         private void Execute_FullRescanAllProjectsCommand()
         {
+            LegacyModel.Command_full_rescan_all_projects.Execute(null);
         }
         private void Execute_TraceBufferCommand()
         {

@@ -17,7 +17,7 @@ namespace MultiLang.Tests.MultiLangServices
         [InlineData(enumGbdConnectionMode.SQLite, "SQLite Database")]
         public void EnumDescConverterShowsAndReadsDescriptions(Enum value, string text)
         {
-            var conv = new EnumDescConverter(value.GetType());
+            var conv = new global::MultiLangServices.EnumDescConverter(value.GetType());
             var en = CultureInfo.GetCultureInfo("en");
 
             Assert.Equal(text, conv.ConvertTo(null, en, value, typeof(string)));
@@ -29,10 +29,10 @@ namespace MultiLang.Tests.MultiLangServices
         [Fact]
         public void EnumDescConverterListsOnlyDescribedValues()
         {
-            var values = new EnumDescConverter(typeof(enumGbdConnectionMode)).GetStandardValues(null).Cast<object>().ToList();
+            var values = new global::MultiLangServices.EnumDescConverter(typeof(enumGbdConnectionMode)).GetStandardValues(null).Cast<object>().ToList();
 
             Assert.Equal(4, values.Count);
-            Assert.Same(typeof(EnumDescConverter), TypeDescriptor.GetConverter(typeof(enumColourConfig)).GetType());
+            Assert.Same(typeof(global::MultiLangServices.EnumDescConverter), TypeDescriptor.GetConverter(typeof(enumColourConfig)).GetType());
         }
 
         [Fact]
