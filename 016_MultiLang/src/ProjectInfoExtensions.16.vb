@@ -129,6 +129,22 @@ Partial Public Module ProjectInfoExtensions
         Next
     End Function
 
+    ''' <summary>
+    ''' Shows the new-project wizard (a WPF window). Kept apart so that GetOriginalLanguageAsync runs
+    ''' where WPF cannot load when the wizard is not needed.
+    ''' </summary>
+    Private Function ShowNewProjectWizard(p As ProjectInfoEx) As DialogResult
+        Dim vmNPW As New vmNewProjectWizard(p)
+        Dim wndNPW As New wndNewProjectWizard(vmNPW)
+        ' ShowDialog returns a nullable Boolean. False or Nothing both mean Cancel, and
+        ' OriginalCultureInfo then stays Nothing.
+        If wndNPW.ShowDialog = True Then
+            p.OriginalCultureInfo = vmNPW.SelectedLanguage
+            Return DialogResult.OK
+        End If
+        Return DialogResult.Cancel
+    End Function
+
     <Extension()>
     Public Async Function GetOriginalLanguageAsync(p As ProjectInfoEx, MultipleProjectDialogShown As Boolean, WizardWasShown As Ref(Of Boolean)) As Task(Of DialogResult)
 
@@ -174,16 +190,7 @@ Partial Public Module ProjectInfoExtensions
                 ' The wizard is a WPF window, so it must be created and shown on the UI thread.
                 Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
                 WizardWasShown.Value = True
-                Dim vmNPW As New vmNewProjectWizard(p)
-                Dim wndNPW As New wndNewProjectWizard(vmNPW)
-                ' ShowDialog returns a nullable Boolean. False or Nothing both mean Cancel, and
-                ' OriginalCultureInfo then stays Nothing.
-                If wndNPW.ShowDialog = True Then
-                    Result = DialogResult.OK
-                    p.OriginalCultureInfo = vmNPW.SelectedLanguage
-                Else
-                    Result = DialogResult.Cancel
-                End If
+                Result = ShowNewProjectWizard(p)
             End If
         End If
         If p.OriginalCultureInfo IsNot Nothing Then

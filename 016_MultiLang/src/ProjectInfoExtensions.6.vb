@@ -59,8 +59,8 @@ Partial Public Module ProjectInfoExtensions
             If p.Languages.Count = 0 AndAlso Not MultipleProjectDialogShown Then
                 Await p.RcUtil.GetLanguagesFromRc(LanguageAdded)
 
-                Dim vm As New MultiLangUI.vmNewProjectUnmanaged(p, p.Languages.Select(Function(mci) mci.CultureInfo).ToList)
-                Dim LanguageSelected = Await MultiLangUI.wndNewProjectUnmanaged.SelectOrginalLanguageStaticAsync(vm)
+                Dim SourceLanguageISO As New Ref(Of String)
+                Dim LanguageSelected = Await SelectOriginalLanguageUnmanagedAsync(p, SourceLanguageISO)
 
                 ' Assume cancellation until a source language is picked that matches a loaded
                 ' culture. Otherwise OK is never restored and all later setup is skipped.
@@ -69,7 +69,7 @@ Partial Public Module ProjectInfoExtensions
                 If LanguageSelected Then
                     ' This is Nothing if the selected tag is not among the loaded languages. The
                     ' result then stays Cancel.
-                    p.ExtensionData().OriginalCulture = p.Languages.FirstOrDefault(Function(mci) mci.CultureInfo.Name = vm.SelectedSourceLanguageISO)
+                    p.ExtensionData().OriginalCulture = p.Languages.FirstOrDefault(Function(mci) mci.CultureInfo.Name = SourceLanguageISO.Value)
                     If p.ExtensionData().OriginalCulture IsNot Nothing Then
                         p.OriginalIetfTag = p.ExtensionData().OriginalCulture.IetfTag
 
@@ -128,6 +128,17 @@ Partial Public Module ProjectInfoExtensions
         ' services are not initialised.
         Return DialogResult
 
+    End Function
+
+    ''' <summary>
+    ''' Asks for the original language of an unmanaged project in its WPF window. Kept apart so that
+    ''' InitAttributesAsync runs where WPF cannot load when the window is not needed.
+    ''' </summary>
+    Private Async Function SelectOriginalLanguageUnmanagedAsync(p As MultiLangProject.ProjectInfoEx, SourceLanguageISO As Ref(Of String)) As Task(Of Boolean)
+        Dim vm As New MultiLangUI.vmNewProjectUnmanaged(p, p.Languages.Select(Function(mci) mci.CultureInfo).ToList)
+        Dim LanguageSelected = Await MultiLangUI.wndNewProjectUnmanaged.SelectOrginalLanguageStaticAsync(vm)
+        SourceLanguageISO.Value = vm.SelectedSourceLanguageISO
+        Return LanguageSelected
     End Function
 
     ''' <summary>
