@@ -32,6 +32,27 @@ namespace MultiLangServices
 
             // The WPF dialog window has to be created and shown on the UI thread.
             await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync();
+            ShowExceptionWindow(ex, AdditionalInfo);
+        }
+
+        /// <summary>
+        /// Shows the exception in its WPF window; where WPF can't load (Mono has none), in a message box.
+        /// </summary>
+        private static void ShowExceptionWindow(Exception ex, string AdditionalInfo)
+        {
+            try
+            {
+                ShowExceptionView(ex, AdditionalInfo);
+            }
+            catch (Exception wpfMissing) when (wpfMissing is System.IO.FileNotFoundException || wpfMissing is TypeLoadException)
+            {
+                System.Windows.Forms.MessageBox.Show(AdditionalInfo + Environment.NewLine + ex, "Multi-Language");
+            }
+        }
+
+        [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+        private static void ShowExceptionView(Exception ex, string AdditionalInfo)
+        {
             var vm = new ExceptionViewModel(ex, AdditionalInfo);
             var view = new ExceptionView();
             view.DataContext = vm;
@@ -62,14 +83,7 @@ namespace MultiLangServices
                 lgs.Log(((System.IO.FileNotFoundException)ex).FusionLog);
             }
 
-            var vm = new ExceptionViewModel(ex, AdditionalInfo);
-            var view = new ExceptionView();
-            view.DataContext = vm;
-            if (GlobalService.WPFToolWindow != null)
-            {
-                view.Owner = Window.GetWindow(GlobalService.WPFToolWindow);
-            }
-            view.ShowDialog();
+            ShowExceptionWindow(ex, AdditionalInfo);
         }
 
         public static System.Windows.Forms.DialogResult ShowMessage(string text,
