@@ -124,7 +124,6 @@ Partial Public Class ctlToolWindow
     Private Async Sub cmiChangeLanguageIdentification_Click(sender As Object, e As EventArgs) _
         Handles cmiChangeLanguageIdentification.Click
         Dim exUnhandled As Exception = Nothing
-        Dim ciClicked As Globalization.CultureInfo
 
         ' Await is not allowed inside a Catch block in VB, so the exception is kept and shown
         ' after the Try. Otherwise this Async Sub would let the exception escape unobserved.
@@ -132,21 +131,47 @@ Partial Public Class ctlToolWindow
             ' The dialog, grids and menus below must be touched on the UI thread.
             Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
 
+            Dim ciSelected = ShowChangeLanguageWindow(MouseClickLang.CultureInfo)
+            If ciSelected IsNot Nothing Then Await ChangeLanguageIdentificationAsync(ciSelected)
+        Catch ex As Exception
+            exUnhandled = ex
+        End Try
 
+        If exUnhandled IsNot Nothing Then
+            Await ShowErrorAndCleanUpAsync(exUnhandled, "Unhandled error", True)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Shows the change-language window (WPF) and returns the chosen culture, Nothing on Cancel.
+    ''' Kept apart so that ChangeLanguageIdentificationAsync runs where WPF cannot load.
+    ''' </summary>
+    Private Function ShowChangeLanguageWindow(ciClicked As Globalization.CultureInfo) As Globalization.CultureInfo
+        'show Dialog with the possibility to change country and language ietf tag.
+        Dim vm As New MultiLangUI.vmChangeLanguage
+        vm.CurrentLanguage = ciClicked
+        vm.SelectedLanguage = ciClicked
+        Dim wnd As New MultiLangUI.wndChangeLanguage(vm)
+        ' The WPF ShowDialog returns a nullable Boolean. Nothing is treated as False here.
+        Return If(wnd.ShowDialog() = True, vm.SelectedLanguage, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Gives the clicked language (MouseClickLang) the identification chosen in the
+    ''' change-language window: stores, grid columns, resources and menu.
+    ''' </summary>
+    Private Async Function ChangeLanguageIdentificationAsync(ciSelected As Globalization.CultureInfo) As Task
+        Dim exUnhandled As Exception = Nothing
+        Dim ciClicked As Globalization.CultureInfo
+
+        Try
             ' The old culture is kept here. The old tag is still needed to find the columns,
             ' resources and menu item after the projects have changed.
             ciClicked = MouseClickLang.CultureInfo
 
-            'show Dialog with the possibility to change country and language ietf tag.
-            Dim vm As New MultiLangUI.vmChangeLanguage
-            vm.CurrentLanguage = ciClicked
-            vm.SelectedLanguage = ciClicked
-            Dim wnd As New MultiLangUI.wndChangeLanguage(vm)
-            Dim dlgres = wnd.ShowDialog()
-
-            ' The WPF ShowDialog returns a nullable Boolean. Nothing is treated as False here.
-            If dlgres Then
-                Dim ciNew As New MyCultureInfo(vm.SelectedLanguage)
+            If ciSelected IsNot Nothing Then
+                Dim ciNew As New MyCultureInfo(ciSelected)
 
                 Await ChangeLanguageInProjectsAsync(MouseClickLang, ciNew)
 
@@ -236,6 +261,6 @@ Partial Public Class ctlToolWindow
             Await ShowErrorAndCleanUpAsync(exUnhandled, "Unhandled error", True)
         End If
 
-    End Sub
+    End Function
 
 End Class

@@ -35,7 +35,7 @@ Public Class clsFormOrControl
     ''' </summary>
     Private mScriptLanguage As enumProgrammingLanguage = Nothing 'Only set for change script language forms
     Private mMLProject As ProjectInfoEx
-    Private mResourcePrefixInfo As ResourcePrefix 'Set only for Razor-Cshtml files, null otherwise
+    Private mResourcePrefixInfo As ResourcePrefix 'Set only for global resource files and web pages, null otherwise
 
     'Combined File/Control info
     '--------------------------
@@ -78,7 +78,7 @@ Public Class clsFormOrControl
         mSelected = True
         mCurrentLanguage = Nothing
         mUiType = UiType
-        If UiType = enumFormOrControl.WebPage Then
+        If UiType = enumFormOrControl.WebPage OrElse UiType = enumFormOrControl.GlobalResourceFile Then
             ' Needs a non-null Project. mMainPit is Nothing here if no main file was given.
             mResourcePrefixInfo = mMLProject.GetResourcePrefix(mMainPit)
         Else

@@ -1213,7 +1213,7 @@ Friend Class clsOpenXmlStandardFormat
                 End If
 
                 ' Write the worksheet including styles if not existing
-                ExlWorksheet = New Worksheet
+                ExlWorksheet = New Worksheet(New SheetData())
                 ExlSheetPart.Worksheet = ExlWorksheet
 
                 ' Delete the stylesheet part if it already exists
@@ -1255,7 +1255,7 @@ Friend Class clsOpenXmlStandardFormat
                 ' Add the Columns object to the worksheet
                 ExlSheetWriter.WriteElement(ExlColumns.CloneNode(True))
 
-                Dim ExlSheetData As New SheetData()
+                Dim ExlSheetData As SheetData = ExlWorksheet.GetFirstChild(Of SheetData)()
 
                 ' Write the SheetData object (containing SheetRows objects) to the Worksheet
                 ExlSheetWriter.WriteElement(ExlSheetData)

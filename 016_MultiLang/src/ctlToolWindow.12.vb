@@ -63,6 +63,11 @@ Partial Public Class ctlToolWindow
             If DialogResult = DialogResult.OK Then
                 ' add to list of active projects
                 ActiveProjects.Add(MLProject)
+                ' its root rows in the three grids (ProjectCloseAsync removes them) and its language columns
+                CreateProjectRootNodeControls(MLProject)
+                CreateProjectRootNodeSource(MLProject)
+                CreateProjectRootNodeResources(MLProject)
+                Await InitLanguageColumnsAsync()
 
                 If MLProject.WebProject Then
                     Caption_controls_tab = MLString.ml_string(805, "ASP / HTML")

@@ -20,6 +20,18 @@ Partial Public Class ctlToolWindow
 
 #Region " Method DoubleScan "
 
+    ''' <summary>
+    ''' Asks whether to refresh the Localizable property and refreshes it (WPF windows). Kept apart so
+    ''' that the scans run where WPF cannot load when the windows are not needed.
+    ''' </summary>
+    Private Sub QueryAndRefreshLocalizable(MLProject As ProjectInfoEx)
+        Dim qrl As New wndQueryRefreshLocalizable
+        If qrl.QueryRefreshLocalizable Then
+            Dim RefreshLocalizable As New wndRefreshLocalizable
+            RefreshLocalizable.ShowWithProject(MLProject)
+        End If
+    End Sub
+
     'Note: The VSProject and the MLProject may 
     'already be accessed by the caller!
     Private Async Function DoubleScanAsync(MLProject As ProjectInfoEx,
@@ -181,11 +193,7 @@ Partial Public Class ctlToolWindow
                 ' Windows Forms dialogs must be created on the UI thread, so this switches to it
                 ' first. Everything after this point also continues on the main thread.
                 Await Microsoft.VisualStudio.Shell.ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
-                Dim qrl As New wndQueryRefreshLocalizable
-                If qrl.QueryRefreshLocalizable Then
-                    Dim RefreshLocalizable As New wndRefreshLocalizable
-                    RefreshLocalizable.ShowWithProject(MLProject)
-                End If
+                QueryAndRefreshLocalizable(MLProject)
             End If
 
             Await StoreDirtyResourcesAsync(LGRows, MLProject)

@@ -51,11 +51,7 @@ Partial Class ctlToolWindow
         ' The query and refresh dialogs are Windows Forms windows, so they must be created on the
         ' main thread.
         Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
-        Dim QueryRefreshLocalizable As New wndQueryRefreshLocalizable
-        If QueryRefreshLocalizable.QueryRefreshLocalizable Then
-          Dim refreshLocalizableForm As New wndRefreshLocalizable
-          refreshLocalizableForm.ShowWithProject(MLProject)
-        End If
+        QueryAndRefreshLocalizable(MLProject)
       End If
 
       Await StoreDirtyResourcesAsync(newResourceRowList, MLProject)

@@ -51,8 +51,7 @@ Partial Public Class ctlToolWindow
                     ' The dialog is UI, so it must run on the main thread. Everything after
                     ' this point stays on the main thread.
                     Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
-                    Dim dlg As New wndUseStringLocalizerInClass()
-                    sourceCodeSupport = dlg.QuerySupportMode(SourceNode.ClassName)
+                    sourceCodeSupport = QuerySupportModeInClass(SourceNode.ClassName)
                     ProjectInfoExtensions.SuppportModeInClass(ProjectInfo).Add(SourceNode.ClassName, sourceCodeSupport)
                 End If
             End If
@@ -225,8 +224,7 @@ Partial Public Class ctlToolWindow
                         Else
                             Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
 
-                            Dim dlg As New wndUseStringLocalizerInClass()
-                            sourceCodeSupport = dlg.QuerySupportMode(SourceNode.ClassName)
+                            sourceCodeSupport = QuerySupportModeInClass(SourceNode.ClassName)
                             ProjectInfoExtensions.SuppportModeInClass(ProjectInfo).Add(SourceNode.ClassName, sourceCodeSupport)
                         End If
                     End If
@@ -500,6 +498,12 @@ Partial Public Class ctlToolWindow
         SourceNode.InvalidateRow()
 
         Return True
+    End Function
+
+    ' The WPF window stays out of the Async state machine, so that it loads where WPF is missing.
+    Private Function QuerySupportModeInClass(ClassName As String) As enumSourceCodeSupport
+        Dim dlg As New wndUseStringLocalizerInClass()
+        Return dlg.QuerySupportMode(ClassName)
     End Function
 
 End Class

@@ -11,6 +11,16 @@ Partial Public Class ctlToolWindow
 
 #Region "Conflicted Comments"
     ''' <summary>
+    ''' Shows the modified texts in their WPF window; True when the dialog returns True. Kept apart so
+    ''' that CheckForModifiedTextsAsync runs where WPF cannot load when no text has changed.
+    ''' </summary>
+    Private Async Function ShowModifiedTextsAsync(vm As vmModifiedTexts) As System.Threading.Tasks.Task(Of Boolean)
+        Dim window As New wndModifiedTexts(vm)
+        Dim result As Boolean? = Await window.ShowDialogAsync()
+        Return result.Value
+    End Function
+
+    ''' <summary>
     ''' Compares project texts with the translation store for every enabled row in the three grids
     ''' and lists the differences in a dialog. The choices are applied in order: Accept, then
     ''' Reject, then a further Accept pass, then Ignore. Returns the rows whose text or StringID was
@@ -379,8 +389,6 @@ Partial Public Class ctlToolWindow
 
                 Dim accepted As Boolean = False
 
-                Dim window As New wndModifiedTexts(vm)
-
                 ' This code block prevents needing to disable _inModalDialog before the first modal dialog pops up
                 Try
 
@@ -389,14 +397,11 @@ Partial Public Class ctlToolWindow
                     _InModalDialog = True
                     vm.ShowNode = AddressOf UsageForm_NodeClickedAsync
 
-                    Dim result As Boolean? = Await window.ShowDialogAsync()
-                    ' accepted is True only when the dialog returns True.
-                    accepted = result.Value
+                    accepted = Await ShowModifiedTextsAsync(vm)
 
                 Finally
 
                     vm.ShowNode = Nothing
-                    window = Nothing
                     _InModalDialog = False
 
                 End Try

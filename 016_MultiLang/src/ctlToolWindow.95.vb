@@ -30,13 +30,6 @@ Partial Public Class ctlToolWindow
             ' on the UI thread.
             Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
 
-            ' This is only a default. When the dialog is accepted, the user's choice replaces it.
-            Dim blnGlobalDBAlwaysScan = modGlobal.AddInSettings.GlobalDBAlwaysScan
-            Dim blnTranslateWithMicrosoft = False
-            Dim blnTranslateWithGoogle = False
-            Dim blnTranslateWithDeepL = False
-            Dim newCultureInfo As MyCultureInfo = Nothing
-
             Dim vm As New vmLanguageViewModel
 
             ' The set holds each original culture once, even when several projects share it.
@@ -51,17 +44,37 @@ Partial Public Class ctlToolWindow
 
             vm.OriginalLanguages = languages
 
-            Dim w = New wndAddLanguage(vm)
-            Dim dblRes = w.ShowDialog()
-            ' ShowDialog returns a nullable Boolean. Only an explicit True counts as accepted;
-            ' False or Nothing cancels.
-            If dblRes = True Then
-                newCultureInfo = New MyCultureInfo(vm.SelectedLanguage)
-                blnGlobalDBAlwaysScan = vm.UseGlobalDatabase
-                blnTranslateWithMicrosoft = vm.UseMicrosoftTranslator
-                blnTranslateWithGoogle = vm.UseGoogleTranslator
-                blnTranslateWithDeepL = vm.UseDeepLTranslator
+            If ShowAddLanguageWindow(vm) Then
+                Await AddLanguageAsync(New MyCultureInfo(vm.SelectedLanguage), vm.UseGlobalDatabase, vm.UseMicrosoftTranslator, vm.UseGoogleTranslator, vm.UseDeepLTranslator)
+            End If
+        Catch ex As Exception
+            caughtEx = ex
+        End Try
+        If caughtEx IsNot Nothing Then
+            Await ShowErrorAndCleanUpAsync(caughtEx, "Unhandled error", True)
+        End If
+    End Function
 
+    ''' <summary>
+    ''' Shows the add-language window (WPF). Kept apart so that AddLanguageAsync runs where WPF
+    ''' cannot load.
+    ''' </summary>
+    Private Function ShowAddLanguageWindow(vm As vmLanguageViewModel) As Boolean
+        Dim w = New wndAddLanguage(vm)
+        ' ShowDialog returns a nullable Boolean. Only an explicit True counts as accepted;
+        ' False or Nothing cancels.
+        Return w.ShowDialog() = True
+    End Function
+
+    ''' <summary>
+    ''' Adds the language chosen in the add-language window, with the window's look-up and
+    ''' translator choices, to each active project that lacks it.
+    ''' </summary>
+    Private Async Function AddLanguageAsync(newCultureInfo As MyCultureInfo, blnGlobalDBAlwaysScan As Boolean, blnTranslateWithMicrosoft As Boolean, blnTranslateWithGoogle As Boolean, blnTranslateWithDeepL As Boolean) As Task
+        Dim caughtEx As Exception = Nothing
+        Try
+            Dim dblRes = True
+            If dblRes Then
                 ' This counts the projects that still lack the language. Zero means there is
                 ' nothing to add.
                 Dim numExistingProjects = 0

@@ -50,9 +50,10 @@ Public Class vmModifiedTexts
     Public Property ShowNode As Func(Of clsLanguageGridRow, Task)
 
     ''' <summary>
-    ''' The window that uses this DataContext; set by the wndModifiedTexts constructor.
+    ''' The window that uses this DataContext; set by the wndModifiedTexts constructor. A WPF Window,
+    ''' held as Object so that the scans create this view model where WPF cannot load.
     ''' </summary>
-    Public Property win As Window
+    Public Property win As Object
 
 #End Region
 

@@ -34,7 +34,9 @@ namespace Microsoft.VisualStudio.StandIn
         public vsIDEMode Mode => vsIDEMode.vsIDEModeDesign;
         public Documents Documents => _documents;
         public Document ActiveDocument => _documents.Active;
-        public Window ActiveWindow => _documents.Active?.ActiveWindow;
+        /// <summary>The active document's window; with none open, a tool window (the one the user works in).</summary>
+        public Window ActiveWindow => _documents.Active?.ActiveWindow ?? (_toolWindow ?? (_toolWindow = new WindowImpl(this, null, "Solution Explorer", null, Constants.vsWindowKindSolutionExplorer)));
+        private Window _toolWindow;
         public EnvDTE.Windows Windows => _windows;
         public SourceControl SourceControl { get; } = new SourceControlImpl();
 

@@ -118,8 +118,13 @@ namespace Microsoft.VisualStudio.StandIn
         public bool get_IsOpen(string ViewKind = Constants.vsViewKindAny)
             => OpenDocument != null && !string.Equals(ViewKind, Constants.vsViewKindDesigner, StringComparison.OrdinalIgnoreCase);
 
-        /// <summary>Opens the file as a text document (a designer view opens the code, as there is no designer).</summary>
-        public Window Open(string ViewKind = Constants.vsViewKindPrimary) => _dte.OpenDocumentFile(FullPath, ViewKind, this);
+        /// <summary>Opens the file as a text document; the designer view of a form or user control also loads its designer.</summary>
+        public Window Open(string ViewKind = Constants.vsViewKindPrimary)
+        {
+            var window = _dte.OpenDocumentFile(FullPath, ViewKind, this);
+            return string.Equals(ViewKind, Constants.vsViewKindDesigner, StringComparison.OrdinalIgnoreCase) && DesignerHostImpl.Load(this) is DesignerHostImpl host
+                ? new WindowImpl(_dte, (DocumentImpl)window.Document, null, host, Constants.vsViewKindDesigner) : window;
+        }
 
         /// <summary>The code model of a C# or VB file, from its Roslyn syntax tree.</summary>
         public FileCodeModel FileCodeModel
@@ -158,7 +163,7 @@ namespace Microsoft.VisualStudio.StandIn
     internal static class ItemProperties
     {
         public static readonly string[] Names = { "FullPath", "FileName", "LocalPath", "CustomTool", "CustomToolNamespace", "BuildAction", "ItemType",
-            "SubType", "DependentUpon" };
+            "SubType", "DependentUpon", "IsDependentFile" };
 
         public static object Get(ProjectItemImpl item, string name)
         {
@@ -176,6 +181,8 @@ namespace Microsoft.VisualStudio.StandIn
                 case "SubType":
                 case "DependentUpon":
                     return item.Entry == null ? "" : file.GetMetadata(item.Entry, name) ?? "";
+                case "IsDependentFile":
+                    return item.Entry != null && !string.IsNullOrEmpty(file.GetMetadata(item.Entry, "DependentUpon"));
                 case "ItemType":
                     return item.Entry?.Type ?? "";
                 case "BuildAction":

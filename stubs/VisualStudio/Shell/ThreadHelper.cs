@@ -23,18 +23,54 @@ namespace Microsoft.VisualStudio.Shell
             }
         }
 
-        public static JoinableTaskFactory JoinableTaskFactory => JoinableTaskContext.Factory;
+        private static JoinableTaskFactory _factory;
+
+        public static JoinableTaskFactory JoinableTaskFactory
+        {
+            get
+            {
+                var context = JoinableTaskContext;
+                return _factory?.Context == context ? _factory : (_factory = new PumpingJoinableTaskFactory(context));
+            }
+        }
+
+        /// <summary>As in Visual Studio, a synchronous wait on the UI thread (JoinableTaskFactory.Run) keeps pumping messages.</summary>
+        private sealed class PumpingJoinableTaskFactory : JoinableTaskFactory
+        {
+            public PumpingJoinableTaskFactory(JoinableTaskContext context) : base(context) { }
+
+            protected override void WaitSynchronouslyCore(System.Threading.Tasks.Task task)
+            {
+                if (!Context.IsOnMainThread)
+                {
+                    base.WaitSynchronouslyCore(task);
+                    return;
+                }
+                while (!task.Wait(5))
+                    Application.DoEvents();
+            }
+        }
 
         /// <summary>Makes the calling thread the UI thread (the host calls this on its WinForms thread).</summary>
         public static void UseCurrentThreadAsUIThread()
         {
-            var sc = SynchronizationContext.Current;
-            if (sc == null)
-            {
-                sc = new WindowsFormsSynchronizationContext();
-                SynchronizationContext.SetSynchronizationContext(sc);
-            }
+            // Mono's WindowsFormsSynchronizationContext posts to the first UI thread of the process, even from a later
+            // one: this thread gets a context of its own, which creating forms does not replace.
+            WindowsFormsSynchronizationContext.AutoInstall = false;
+            var sc = new UIThreadSynchronizationContext();
+            SynchronizationContext.SetSynchronizationContext(sc);
             _context = new JoinableTaskContext(Thread.CurrentThread, sc);
+        }
+
+        /// <summary>Runs posted work on the thread that made it, through a control's message queue.</summary>
+        private sealed class UIThreadSynchronizationContext : SynchronizationContext
+        {
+            private readonly Control _control = new Control();
+
+            public UIThreadSynchronizationContext() => _control.CreateControl();
+            public override void Post(SendOrPostCallback d, object state) => _control.BeginInvoke(d, state);
+            public override void Send(SendOrPostCallback d, object state) => _control.Invoke(d, state);
+            public override SynchronizationContext CreateCopy() => this;
         }
 
         public static bool CheckAccess() => JoinableTaskContext.IsOnMainThread;

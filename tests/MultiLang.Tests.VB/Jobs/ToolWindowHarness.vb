@@ -63,6 +63,9 @@ Public NotInheritable Class ToolWindowHarness
         AddHandler _timer.Tick, AddressOf AnswerDialogs
         _timer.Start()
 
+        ' Each run plays a fresh Visual Studio process: the project service keeps one cache per process.
+        GetType(ProjectService).GetField("_projects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        GlobalService.oDte = Nothing ' the package takes the DTE only when it has none yet
         Host = VisualStudioHost.Open(Path.Combine(Folder, "Sample.sln"))
         ThreadHelper.JoinableTaskFactory.Run(Function() Host.LoadPackageAsync(New HarnessPackage()))
 

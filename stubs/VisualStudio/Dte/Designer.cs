@@ -1,0 +1,115 @@
+// Stand-in for Visual Studio's Windows Forms designer: the designer view of a form or user control loads its
+// InitializeComponent (VB or C#, as the designer writes it) into components sited in a container, with the
+// properties the code sets and those its .resx applies.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.ComponentModel.Design;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Resources;
+using System.Text.RegularExpressions;
+using System.Windows.Forms;
+
+namespace Microsoft.VisualStudio.StandIn
+{
+    internal sealed partial class DesignerHostImpl : Container, IDesignerHost, IExtenderListService
+    {
+        private static readonly Regex NewComponent = new Regex(@"^(?:Me|this)\.(\w+)\s*=\s*new\s+([\w.]+)\s*\(\s*\)", RegexOptions.IgnoreCase);
+        private static readonly Regex ApplyResources = new Regex(@"\.ApplyResources\(\s*(?:Me|this)(?:\.(\w+))?\s*,\s*""([^""]+)""");
+        private static readonly Regex SetText = new Regex(@"^(?:Me|this)\.(?:(\w+)\.)?(\w+)\s*=\s*""((?:[^""]|"""")*)""");
+        private static readonly Regex AddControl = new Regex(@"^(?:Me|this)\.(?:(\w+)\.)?Controls\.Add\(\s*(?:Me|this)\.(\w+)\s*\)");
+
+        public IComponent RootComponent { get; private set; }
+        public string RootComponentClassName { get; private set; }
+        public IContainer Container => this;
+        public bool Loading => false;
+        public event EventHandler LoadComplete { add { } remove { } }
+
+        /// <summary>The designer of a Form or UserControl item (SubType), or null for other items.</summary>
+        internal static DesignerHostImpl Load(ProjectItemImpl item)
+        {
+            var subType = item.Entry == null ? null : ((ProjectImpl)item.ContainingProject).File.GetMetadata(item.Entry, "SubType");
+            var rootType = subType == "Form" ? typeof(Form) : subType == "UserControl" ? typeof(UserControl) : null;
+            var designerFile = Path.ChangeExtension(item.FullPath, ".Designer" + Path.GetExtension(item.FullPath));
+            if (rootType == null || !File.Exists(designerFile))
+                return null;
+            var host = new DesignerHostImpl { RootComponentClassName = Path.GetFileNameWithoutExtension(item.FullPath) };
+            host.RootComponent = (IComponent)Activator.CreateInstance(rootType);
+            host.Add(host.RootComponent, host.RootComponentClassName);
+            var resx = Path.ChangeExtension(item.FullPath, ".resx");
+            var resources = new Dictionary<string, object>();
+            if (File.Exists(resx))
+                using (var reader = new ResXResourceReader(resx) { BasePath = Path.GetDirectoryName(resx) })
+                {
+                    foreach (DictionaryEntry e in reader)
+                        resources[(string)e.Key] = e.Value;
+                    var metadata = reader.GetMetadataEnumerator();
+                    while (metadata.MoveNext())
+                        if ((string)metadata.Key == "$this.Localizable" && metadata.Value is bool localizable)
+                            host._localization.Localizable = localizable;
+                }
+            foreach (var line in File.ReadAllLines(designerFile).Select(l => l.Trim()))
+                host.Run(line, resources);
+            return host;
+        }
+
+        private object Component(string name) => name == null ? RootComponent : Components[name];
+
+        /// <summary>One statement of InitializeComponent.</summary>
+        private void Run(string line, Dictionary<string, object> resources)
+        {
+            Match m;
+            if ((m = NewComponent.Match(line)).Success)
+            {
+                var type = typeof(Form).Assembly.GetType(m.Groups[2].Value) ?? typeof(Form).Assembly.GetType("System.Windows.Forms." + m.Groups[2].Value)
+                           ?? Type.GetType(m.Groups[2].Value);
+                if (type != null && typeof(IComponent).IsAssignableFrom(type))
+                    Add((IComponent)Activator.CreateInstance(type), m.Groups[1].Value);
+            }
+            else if ((m = ApplyResources.Match(line)).Success && Component(m.Groups[1].Success ? m.Groups[1].Value : null) is object target)
+            {
+                foreach (var r in resources.Where(r => r.Key.StartsWith(m.Groups[2].Value + ".") && r.Key.IndexOf('.', m.Groups[2].Value.Length + 1) < 0))
+                    SetProperty(target, r.Key.Substring(m.Groups[2].Value.Length + 1), r.Value);
+            }
+            else if ((m = AddControl.Match(line)).Success)
+            {
+                if (Component(m.Groups[1].Success ? m.Groups[1].Value : null) is Control parent && Components[m.Groups[2].Value] is Control child)
+                    parent.Controls.Add(child);
+            }
+            else if ((m = SetText.Match(line)).Success && Component(m.Groups[1].Success ? m.Groups[1].Value : null) is object target2)
+                SetProperty(target2, m.Groups[2].Value, m.Groups[3].Value.Replace("\"\"", "\""));
+        }
+
+        private static void SetProperty(object target, string name, object value)
+        {
+            var property = TypeDescriptor.GetProperties(target)[name];
+            if (property != null && !property.IsReadOnly && (value == null || property.PropertyType.IsInstanceOfType(value)))
+                property.SetValue(target, value);
+        }
+
+        /// <summary>Also what the components' sites answer, so TypeDescriptor finds the root's extender properties.</summary>
+        protected override object GetService(Type serviceType)
+            => serviceType == typeof(IDesignerHost) || serviceType == typeof(IContainer) || serviceType == typeof(IExtenderListService) ? this : null;
+        object IServiceProvider.GetService(Type serviceType) => GetService(serviceType);
+
+        private readonly LocalizationProvider _localization = new LocalizationProvider();
+        public IExtenderProvider[] GetExtenderProviders() => new IExtenderProvider[] { _localization };
+
+        /// <summary>The root's Localizable and Language (the designer's language; the default language is the invariant culture).</summary>
+        [ProvideProperty("Localizable", typeof(IComponent)), ProvideProperty("Language", typeof(IComponent))]
+        private sealed class LocalizationProvider : IExtenderProvider
+        {
+            internal bool Localizable;
+            private CultureInfo _language = CultureInfo.InvariantCulture;
+
+            public bool CanExtend(object extendee) => extendee is IComponent c && c.Site?.Container is DesignerHostImpl host && host.RootComponent == c;
+            public bool GetLocalizable(IComponent component) => Localizable;
+            public void SetLocalizable(IComponent component, bool value) => Localizable = value;
+            public CultureInfo GetLanguage(IComponent component) => _language;
+            public void SetLanguage(IComponent component, CultureInfo value) => _language = value ?? CultureInfo.InvariantCulture;
+        }
+    }
+}
