@@ -1,0 +1,75 @@
+Imports System.Data.SQLite
+Imports System.Globalization
+Imports MultiLang
+Imports MultiLangServices
+
+Public Class GlobalDatabaseJobTests
+
+    ' Translation Memory > Save in global database (current project): the project's texts and translations go
+    ' into the shipped (empty) global database.
+    <Fact>
+    Public Sub SavingTheProjectPutsItsTextsInTheGlobalDatabase()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), p.Languages.GetByIetfTag("de-DE"), "Grüßen", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                h.Execute(h.Window.Command_save_in_gdb_current_project)
+                Assert.Empty(Unexpected(h))
+                Assert.Equal("Grüßen", Query("SELECT d.LanguageText FROM GeneralTexts e JOIN GeneralTexts d ON d.StringID = e.StringID " &
+                                             "JOIN Languages l ON l.LanguageID = d.LanguageID WHERE e.LanguageText = 'Greet' AND l.IetfLanguageTag = 'de-DE'"))
+            End Sub)
+    End Sub
+
+    ' Translation Memory > Look in global database (current project): a text the global database knows gets its
+    ' translation in the project.
+    <Fact>
+    Public Sub LookingUpFillsMissingTranslationsFromTheGlobalDatabase()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                Dim g As IGlobalDatabase = New GdbSqlite()
+                g.Open("Data Source=" & GdbFile() & "; Version=3;")
+                Dim sid = -1, t1 = -1, t2 = -1
+                g.SaveString(sid, t1, g.AddCultureInfoToGlobalDb(New CultureInfo("en-US")), "Greet")
+                g.SaveString(sid, t2, g.AddCultureInfoToGlobalDb(New CultureInfo("de-DE")), "Grüßen")
+                g.Close()
+                h.Execute(h.Window.Command_look_in_gdb_current_project)
+                Assert.Empty(Unexpected(h))
+                Assert.Equal("Grüßen", p.TranslationStore.TranslationForIDAndLang(IdOf(p, "Greet"), "de-DE")?.Text)
+            End Sub)
+    End Sub
+
+    ''' <summary>Scans VbWinApp (original language en-US, the wizard's answer) with German added; makes it the commands' project.</summary>
+    Friend Shared Function Open(h As ToolWindowHarness) As MultiLangProject.ProjectInfoEx
+        Dim p = h.Project("VbWinApp")
+        h.Pump(p.OpenDataStoreAsync())
+        h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
+        h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+        h.Execute(h.Window.Command_select_project_scan, p)
+        h.Pump(p.Languages.AddToPdbAsync(New MyCultureInfo(New CultureInfo("de-DE")), p.TranslationStore))
+        h.Execute(h.Window.Command_select_project_scan, p)
+        h.Window.RuntimeSupportMenuOpening()
+        Return p
+    End Function
+
+    ''' <summary>The dialogs nobody answered, but for the Localizable progress window of every scan, which closes itself.</summary>
+    Friend Shared Function Unexpected(h As ToolWindowHarness) As IEnumerable(Of String)
+        Return h.UnexpectedDialogs.Where(Function(d) Not d.StartsWith("frmSetLocalizable:"))
+    End Function
+
+    Friend Shared Function IdOf(p As MultiLangProject.ProjectInfoEx, text As String) As Integer
+        Return p.TranslationStore.TranslationsForLang("en-US", MultiLangProjectDatabase.ITranslationStore.SortTranslations.stNone).First(Function(t) t.Text = text).Id
+    End Function
+
+    Friend Shared Function GdbFile() As String
+        Return SettingsService.TranslationMemorySettings.GlobalDBSQLiteFileName.ExpandPathMacros()
+    End Function
+
+    Private Shared Function Query(sql As String) As Object
+        Using c As New SQLiteConnection("Data Source=" & GdbFile() & "; Version=3;")
+            c.Open()
+            Return New SQLiteCommand(sql, c).ExecuteScalar()
+        End Using
+    End Function
+
+End Class
