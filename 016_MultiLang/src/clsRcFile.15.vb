@@ -6,6 +6,11 @@ Imports Microsoft.VisualStudio.Shell
 
 Partial Public Class clsRcFile
 
+    Private Sub ShowMissingResources(VM As vmMissingUnmanagedResources)
+        Dim DLG As New wndMissingUnmanagedResources
+        DLG.ShowWithVM(VM)
+    End Sub
+
     Private Async Function CheckMissingLanguageResourcesAsync(FileName As String) As Task
 
         Dim ResourceDetectedMap As SortedDictionary(Of String, List(Of Integer)) = New SortedDictionary(Of String, List(Of Integer))()
@@ -120,8 +125,7 @@ Partial Public Class clsRcFile
 
                     ' The dialog is created and shown on the UI thread.
                     Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
-                    Dim DLG As New wndMissingUnmanagedResources
-                    DLG.ShowWithVM(VM)
+                    ShowMissingResources(VM)
 
                     ' The project is marked changed only when the user confirms.
                     If VM.Result = System.Windows.Forms.DialogResult.OK Then

@@ -80,6 +80,22 @@ namespace Microsoft.VisualStudio.StandIn
         }
 
         public VCTools Tools => new VCTools(_file, Name);
+
+        /// <summary>The platform part of the name ("Win32" of "Debug|Win32").</summary>
+        public VCPlatformObject Platform => new VCPlatformObject(Name.Substring(Name.IndexOf('|') + 1));
+
+        /// <summary>OutDir of the configuration; Visual Studio's default when the file sets none.</summary>
+        public string OutputDirectory
+        {
+            get => _file.GetConfigurationProperty(Name, "OutDir") ?? @"$(SolutionDir)$(Configuration)\";
+            set => _file.SetConfigurationProperty(Name, "OutDir", value);
+        }
+    }
+
+    public sealed class VCPlatformObject
+    {
+        internal VCPlatformObject(string name) => Name = name;
+        public string Name { get; }
     }
 
     public sealed class VCTools

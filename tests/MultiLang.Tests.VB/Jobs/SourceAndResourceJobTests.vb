@@ -76,7 +76,7 @@ Public Class SourceAndResourceJobTests
     End Sub
 
     ' The same on CppApp: the .rc file gets the German string.
-    <Fact(Skip:="CppApp's scan stops first: clsRcFile.CheckMissingLanguageResourcesAsync names a WPF window (scan path).")>
+    <Fact(Skip:="CppApp raises 3 message boxes: no C++ code model in the stand-in DTE (MlString.cpp, twice); Mono's ResXResourceWriter.Generate on an empty file (NRE) when the scan creates Resources.resx.")>
     Public Sub StoringResourcesWritesTheRcFile()
         ToolWindowHarness.Run(
             Sub(h)

@@ -65,6 +65,10 @@ Public NotInheritable Class ToolWindowHarness
 
         ' Each run plays a fresh Visual Studio process: the project service keeps one cache per process.
         GetType(ProjectService).GetField("_projects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        ' ... and one open global database, which this run's settings point at anew.
+        Dim gdbField = GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("gdb", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+        CType(gdbField.GetValue(Nothing), IGlobalDatabase)?.Close()
+        gdbField.SetValue(Nothing, Nothing)
         GlobalService.oDte = Nothing ' the package takes the DTE only when it has none yet
         Host = VisualStudioHost.Open(Path.Combine(Folder, "Sample.sln"))
         ThreadHelper.JoinableTaskFactory.Run(Function() Host.LoadPackageAsync(New HarnessPackage()))
