@@ -59,6 +59,8 @@ Public NotInheritable Class ToolWindowHarness
         CopyFolder(FindSample(), Folder)
         ' Option pages and logs go below a fresh configuration folder.
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Folder, ".config"))
+        ' So does the user's copy of the global database.
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Folder, ".local"))
         AddHandler Application.Idle, AddressOf AnswerDialogs
         AddHandler _timer.Tick, AddressOf AnswerDialogs
         _timer.Start()
