@@ -1,0 +1,106 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports MultiLang
+
+Public Class RuntimeJobTests
+
+    ' Runtime Support > Support for Runtime Language Switching on VbWinApp, "Add Support" with every action: the
+    ' MLRuntime project joins the solution and VbWinApp references it; Form1 gets ml_UpdateControls and its handler.
+    <Fact(Skip:="The stand-in's Solution.AddFromTemplate copies only the project file, so MLRuntime.vb never arrives")>
+    Public Sub RuntimeLanguageSwitchingAddsTheRuntimeProjectAndTheHandlers()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Answer(h, "frmLanguageSwitching", Sub(f) Press(f, "btAdd", Function() Field(f, "mActionList") IsNot Nothing, Function() f.Cursor Is Cursors.Default))
+                Open(h)
+                h.Execute(h.Window.Command_runtime_language_switching)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("MLRuntime.vbproj", h.ReadFile("Sample.sln"))
+                Assert.Contains("MLRuntime", h.ReadFile("VbWinApp/VbWinApp.vbproj"))
+                Dim form1 = h.ReadFile("VbWinApp/Form1.vb")
+                Assert.Contains("Sub ml_UpdateControls", form1)
+                Assert.Contains("AddHandler MLRuntime.MLRuntime.LanguageChanged", form1)
+                Assert.True(File.Exists(Path.Combine(h.Folder, "VbWinApp", "MlRuntime", "MLRuntime.vb")))
+            End Sub)
+    End Sub
+
+    ' Runtime Support > Add language selection form, "Add Now": SelectLanguage.vb from the template and a Sub Main
+    ' that shows it join VbWinApp; the form lists the project's languages.
+    <Fact(Skip:="The stand-in's workspace doesn't pick up files added to a project after the solution opened")>
+    Public Sub AddingTheLanguageSelectionFormAddsItAndShowsItFromSubMain()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Answer(h, "frmAddLanguageSelect2", Sub(f) Press(f, "btDoIt", Function() True,
+                                               Function() CType(Field(f, "Hits"), IEnumerable(Of Object)).All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0)))
+                Open(h)
+                h.Execute(h.Window.Command_add_language_selection)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim vbproj = h.ReadFile("VbWinApp/VbWinApp.vbproj")
+                Assert.Contains("SelectLanguage.vb", vbproj)
+                Assert.Contains("modMain.vb", vbproj)
+                Assert.Contains("frmLang.LoadSettingsAndShow", h.ReadFile("VbWinApp/modMain.vb"))
+                Assert.Matches("Private SupportedCultures\(\) As String = \{ ""\w", h.ReadFile("VbWinApp/SelectLanguage.vb"))
+            End Sub)
+    End Sub
+
+    ' Tools > Remove Multi-Language support (current project), OK: the MlString module leaves VbWinApp.
+    <Fact>
+    Public Sub RemovingSupportRemovesTheMlStringModule()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Answer(h, "frmRemoveSupportAllProjects", Sub(f) Press(f, "btOK", Function() True, Function() Not f.Visible))
+                Open(h)
+                h.Pump(h.Project("VbWinApp").AddMlStringModuleAsync())
+                Assert.Contains("MlString.vb", h.ReadFile("VbWinApp/VbWinApp.vbproj"))
+                h.Execute(h.Window.Command_remove_ml_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.DoesNotContain("MlString.vb", h.ReadFile("VbWinApp/VbWinApp.vbproj"))
+            End Sub)
+    End Sub
+
+    ''' <summary>Scans VbWinApp (its original language in the store, as the new-project wizard leaves it) and opens
+    ''' the Runtime Support menu, which makes it the commands' project.</summary>
+    Private Shared Sub Open(h As ToolWindowHarness)
+        Answer(h, "frmSetLocalizable", AddressOf Activate) ' a progress window: it works once shown and closes itself
+        Dim p = h.Project("VbWinApp")
+        h.Pump(p.OpenDataStoreAsync())
+        h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
+        h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+        h.Execute(h.Window.Command_select_project_scan, p)
+        h.Window.RuntimeSupportMenuOpening()
+    End Sub
+
+    ''' <summary>h.Answer for a dialog class the test can't name (Friend).</summary>
+    Private Shared Sub Answer(h As ToolWindowHarness, formClass As String, action As Action(Of Form))
+        Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang." & formClass)
+        GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {action})
+    End Sub
+
+    ''' <summary>Brings the dialog up, presses its button once ready holds, as a user would, and closes it once done holds.</summary>
+    Private Shared Sub Press(f As Form, button As String, ready As Func(Of Boolean), done As Func(Of Boolean))
+        Activate(f)
+        Dim clicked = False, ticks = 0
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               If Not clicked AndAlso ready() Then
+                                   clicked = True
+                                   CType(f.Controls.Find(button, True)(0), Button).PerformClick()
+                               ElseIf clicked AndAlso (done() OrElse ticks > 300) Then ' gives up after 30 s
+                                   t.Dispose()
+                                   If f.Visible Then f.Close()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Raises Activated, as the window manager does when the dialog comes up (Xvfb has none).</summary>
+    Private Shared Sub Activate(f As Form)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+End Class
