@@ -67,6 +67,8 @@ namespace Microsoft.VisualStudio.StandIn
 
         private ProjectItem Added(ProjectItemImpl item)
         {
+            if (item.Entry?.Type == "Compile")
+                ((Dte)_project.DTE).Workspace?.FileAdded(_project.FullName, item.FullPath);
             ((Dte)_project.DTE).EventsImpl.ProjectItems.OnItemAdded(item);
             return item;
         }

@@ -127,11 +127,13 @@ namespace Microsoft.VisualStudio.StandIn
             File.WriteAllText(FullName, text);
         }
 
-        /// <summary>Copies a project file template to Destination as ProjectName and adds it.</summary>
+        /// <summary>Copies a project file template's folder to Destination, the project file as ProjectName (with its extension), and adds it.</summary>
         public Project AddFromTemplate(string FileName, string Destination, string ProjectName, bool Exclusive = false)
         {
             System.IO.Directory.CreateDirectory(Destination);
-            var target = Path.Combine(Destination, ProjectName + Path.GetExtension(FileName));
+            foreach (var file in System.IO.Directory.GetFiles(Path.GetDirectoryName(Path.GetFullPath(FileName))))
+                File.Copy(file, Path.Combine(Destination, Path.GetFileName(file)), true);
+            var target = Path.Combine(Destination, ProjectName);
             File.Copy(FileName, target, true);
             return AddFromFile(target);
         }

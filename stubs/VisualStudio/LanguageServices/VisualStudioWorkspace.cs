@@ -2,6 +2,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Text;
 using Microsoft.CodeAnalysis;
 using Microsoft.CodeAnalysis.Host.Mef;
@@ -33,6 +34,14 @@ namespace Microsoft.VisualStudio.LanguageServices
         {
             foreach (var id in CurrentSolution.GetDocumentIdsWithFilePath(path))
                 OnDocumentTextChanged(id, SourceText.From(text, Encoding.UTF8), PreservationMode.PreserveIdentity);
+        }
+
+        /// <summary>A code file joined a project: its document joins that project here too, as Visual Studio's workspace follows the project.</summary>
+        internal void FileAdded(string projectPath, string path)
+        {
+            foreach (var project in CurrentSolution.Projects)
+                if (string.Equals(project.FilePath, projectPath, StringComparison.OrdinalIgnoreCase) && !project.Documents.Any(d => string.Equals(d.FilePath, path, StringComparison.OrdinalIgnoreCase)))
+                    OnDocumentAdded(DocumentInfo.Create(DocumentId.CreateNewId(project.Id), Path.GetFileName(path), filePath: path, loader: new FileTextLoader(path, Encoding.UTF8)));
         }
 
         public override bool CanApplyChange(ApplyChangesKind feature)

@@ -7,7 +7,7 @@ Public Class RuntimeJobTests
 
     ' Runtime Support > Support for Runtime Language Switching on VbWinApp, "Add Support" with every action: the
     ' MLRuntime project joins the solution and VbWinApp references it; Form1 gets ml_UpdateControls and its handler.
-    <Fact(Skip:="The stand-in's Solution.AddFromTemplate copies only the project file, so MLRuntime.vb never arrives")>
+    <Fact>
     Public Sub RuntimeLanguageSwitchingAddsTheRuntimeProjectAndTheHandlers()
         ToolWindowHarness.Run(
             Sub(h)
@@ -26,7 +26,7 @@ Public Class RuntimeJobTests
 
     ' Runtime Support > Add language selection form, "Add Now": SelectLanguage.vb from the template and a Sub Main
     ' that shows it join VbWinApp; the form lists the project's languages.
-    <Fact(Skip:="The stand-in's workspace doesn't pick up files added to a project after the solution opened")>
+    <Fact>
     Public Sub AddingTheLanguageSelectionFormAddsItAndShowsItFromSubMain()
         ToolWindowHarness.Run(
             Sub(h)
