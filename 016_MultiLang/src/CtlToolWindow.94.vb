@@ -30,7 +30,7 @@ Partial Public Class ctlToolWindow
         ' and shown after the Try block ends. The other commands follow the same pattern.
         Dim exError As Exception = Nothing
         Try
-            Await DoubleScanAllProjectsAsync(enumScanRestore.NoAction, enumScanRestore.NoAction, True, False)
+            Await DoubleScanAllProjectsAsync(enumScanRestore.Rescan, enumScanRestore.Rescan, True, False)
         Catch ex As Exception
             exError = ex
         End Try
@@ -52,7 +52,7 @@ Partial Public Class ctlToolWindow
 
                 ' Runs on a thread-pool thread so the tool window's UI thread stays responsive
                 ' during the scan.
-                Await Task.Run(Function() DoubleScanAsync(Me.MenuCommandProject, enumScanRestore.NoAction, enumScanRestore.NoAction, True, False))
+                Await Task.Run(Function() DoubleScanAsync(Me.MenuCommandProject, enumScanRestore.Rescan, enumScanRestore.Rescan, True, False))
 
                 Await Me.MenuCommandProject.TranslationStore.DecrementBulkUpdateAsync()
 

@@ -1,4 +1,7 @@
 Imports System.IO
+Imports System.Reflection
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
 Imports MultiLang
 Imports TreeGridViewVirtual
 
@@ -15,12 +18,129 @@ Public Class ScanJobTests
             End Sub)
     End Sub
 
-    Private Shared Sub Scan(h As ToolWindowHarness, project As String, control As String, source As String, resource As String)
+    ' Tools menu (0.1): with no project open the select dialog picks one (first use, 0.3: the event is raised once and
+    ' the product stays a trial); opened again, the rescan dialog rescans what changed on disk.
+    <Fact>
+    Public Sub OpeningFromTheToolsMenuSelectsAProjectThenOffersARescan()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim firstUse = 0
+                AddHandler h.Window.OnFirstProjectSelected, Sub() firstUse += 1
+                Seed(h, "VbWinApp")
+                h.Answer(Of Form)(Sub(f) Press(f, If(f.GetType().Name = "frmSelectProject", DialogResult.OK, If(f.GetType().Name = "frmRescanProject", DialogResult.Yes, DialogResult.Cancel))))
+                h.Pump(h.Window.SelectedViaAddInMenuAsync())
+                WaitForProjects(h, 1)
+                Assert.Contains("Greet", GridTexts(h.Controls))
+                Edit(h, "VbWinApp/Messages.vb", "Goodbye", "See you")
+                h.Pump(h.Window.SelectedViaAddInMenuAsync())
+                Assert.Contains("See you", GridTexts(h.Source))
+                Assert.Equal(1, firstUse)
+                Assert.False(MultiLangServices.LicenseService.IsLicensed)
+            End Sub)
+    End Sub
+
+    ' Pick with an init mode (1.2): "no scan" leaves the grids empty, "from the store" restores the last scan without
+    ' scanning (a change on disk is not seen).
+    <Fact>
+    Public Sub PickingWithoutScanOrFromTheStoreDoesNotScan()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h, "VbWinApp", "Greet", "Goodbye", "Welcome to the sample")
+                Edit(h, "VbWinApp/Messages.vb", "Goodbye", "See you")
+                h.Execute(h.Window.Command_select_project_no_scan, h.Project("CsLib"))
+                Assert.DoesNotContain("The operation failed.", GridTexts(h.Source))
+                h.Execute(h.Window.Command_select_project_fromdb, h.Project("VbWinApp"))
+                Assert.Contains("Goodbye", GridTexts(h.Source))
+                Assert.Contains("Greet", GridTexts(h.Controls))
+                Assert.DoesNotContain("See you", GridTexts(h.Source))
+            End Sub)
+    End Sub
+
+    ' Several projects at once (1.3): the "select projects" entry opens frmSelectProjects; the ticked projects open.
+    <Fact>
+    Public Sub SelectingSeveralProjectsOpensThemAll()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h, "VbWinApp", "Greet", "Goodbye", "Welcome to the sample")
+                Scan(h, "CsLib", "Status:", "The operation failed.", "Something went wrong")
+                h.Answer(Of Form)(Sub(f)
+                                      If f.GetType().Name = "frmSelectProjects" Then h.Project("VbWinApp").Selected = True : h.Project("CsLib").Selected = True
+                                      Press(f, If(f.GetType().Name = "frmSelectProjects", DialogResult.OK, DialogResult.Cancel))
+                                  End Sub)
+                h.Window.ProjectListSelectedItem = GetType(ctlToolWindow).GetField("SelectProjects", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(h.Window)
+                WaitForProjects(h, 2)
+                Assert.Contains("Goodbye", GridTexts(h.Source))
+                Assert.Contains("The operation failed.", GridTexts(h.Source))
+            End Sub)
+    End Sub
+
+    ' Rescans of the current project (1.4-1.8): each sees what changed on disk in its part.
+    <Fact>
+    Public Sub RescansSeeChangedFiles()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h, "VbWinApp", "Greet", "Goodbye", "Welcome to the sample")
+                h.Pump(h.Window.RefreshMenuOpeningAsync()) ' as the Rescan menu opens: its current project
+                Edit(h, "VbWinApp/Messages.vb", "Goodbye", "See you")
+                h.Execute(h.Window.Command_rescan_source_current_project)
+                Assert.Contains("See you", GridTexts(h.Source))
+                ' (A changed text of a control or resource asks in the modified-texts window, WPF: new texts here.)
+                Edit(h, "VbWinApp/Form1.resx", "</root>", Entry("btnGreet.AccessibleName", "Greeting button"))
+                h.Execute(h.Window.Command_rescan_controls_current_project)
+                Assert.Contains("Greeting button", GridTexts(h.Controls))
+                Edit(h, "VbWinApp/My Project/Resources.resx", "</root>", Entry("HintText", "Welcome here"))
+                h.Execute(h.Window.Command_rescan_resources_current_project)
+                Assert.Contains("Welcome here", GridTexts(h.Resources))
+                Edit(h, "VbWinApp/Messages.vb", "See you", "Bye now")
+                Edit(h, "VbWinApp/Form1.resx", "</root>", Entry("lblStatus.AccessibleName", "Status line"))
+                h.Execute(h.Window.Command_full_rescan_current_project)
+                Assert.Contains("Bye now", GridTexts(h.Source))
+                Assert.Contains("Status line", GridTexts(h.Controls))
+                Edit(h, "VbWinApp/Messages.vb", "Bye now", "So long")
+                h.Execute(h.Window.Command_full_rescan_all_projects)
+                Assert.Contains("So long", GridTexts(h.Source))
+                Assert.Empty(h.UnexpectedDialogs.Where(Function(d) Not d.StartsWith("frmSetLocalizable:")))
+            End Sub)
+    End Sub
+
+    Private Shared Sub Seed(h As ToolWindowHarness, project As String)
         Dim p = h.Project(project)
         ' The original language comes from the new-project wizard (WPF): it is in the project store already.
         h.Pump(p.OpenDataStoreAsync())
         h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
         h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+    End Sub
+
+    Private Shared Sub Edit(h As ToolWindowHarness, name As String, text As String, replacement As String)
+        Dim f = Path.Combine(h.Folder, name)
+        If Not f.EndsWith(".vb") Then File.WriteAllText(f, File.ReadAllText(f).Replace(text, replacement)) : Return
+        ' Code is changed in its editor, and saved, as the user does.
+        Dim doc = h.Host.Dte.Solution.FindProjectItem(f).Open().Document
+        CType(doc.Object("TextDocument"), EnvDTE.TextDocument).ReplacePattern(text, replacement, 0, Nothing)
+        doc.Save()
+    End Sub
+
+    Private Shared Function Entry(name As String, value As String) As String
+        Return $"<data name=""{name}"" xml:space=""preserve""><value>{value}</value></data></root>"
+    End Function
+
+    Private Shared Sub Press(f As Form, result As DialogResult)
+        f.DialogResult = result
+    End Sub
+
+    ' The project combo's change runs on its own (Async Sub): wait until the projects have opened and been scanned.
+    Private Shared Sub WaitForProjects(h As ToolWindowHarness, count As Integer)
+        Dim limit = DateTime.Now.AddSeconds(120)
+        Do Until h.Window.Enabled_project_commands AndAlso CInt(GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("ActiveProjects", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing).Count) = count
+            If DateTime.Now > limit Then Throw New TimeoutException()
+            h.Pump(Task.Delay(100))
+        Loop
+        h.Pump(Task.Delay(1000))
+    End Sub
+
+    Private Shared Sub Scan(h As ToolWindowHarness, project As String, control As String, source As String, resource As String)
+        Dim p = h.Project(project)
+        Seed(h, project)
         h.Execute(h.Window.Command_select_project_scan, p)
         ' Only the Localizable progress window, which closes itself.
         Assert.Empty(h.UnexpectedDialogs.Where(Function(d) Not d.StartsWith("frmSetLocalizable:")))
