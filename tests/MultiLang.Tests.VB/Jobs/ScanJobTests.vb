@@ -103,6 +103,34 @@ Public Class ScanJobTests
             End Sub)
     End Sub
 
+    ' Rescan the active document's component (1.9) and, from the grid's context menu, the clicked row's module (1.11).
+    <Fact>
+    Public Sub RescanningOneComponentSeesItsChange()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h, "VbWinApp", "Greet", "Goodbye", "Welcome to the sample")
+                h.Host.Dte.Solution.FindProjectItem(Path.Combine(h.Folder, "VbWinApp", "Form1.vb")).Open().Activate()
+                Edit(h, "VbWinApp/Form1.resx", "</root>", Entry("btnGreet.AccessibleName", "Greeting button"))
+                h.Execute(h.Window.Command_rescan_current_component)
+                Assert.Contains("Greeting button", GridTexts(h.Controls))
+                Dim row = FindRow(h.Source.Nodes, "Goodbye")
+                Edit(h, "VbWinApp/Messages.vb", "Goodbye", "See you")
+                GetType(ctlToolWindow).GetField("MouseClickNode", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, row)
+                GetType(ctlToolWindow).GetMethod("cmiRescanThisModule_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.Window, {Nothing, EventArgs.Empty})
+                h.Pump(Task.Delay(1500)) ' the handler runs on its own (Async Sub)
+                Assert.Contains("See you", GridTexts(h.Source))
+                Assert.Empty(h.UnexpectedDialogs.Where(Function(d) Not d.StartsWith("frmSetLocalizable:")))
+            End Sub)
+    End Sub
+
+    Private Shared Function FindRow(nodes As TreeGridNodeCollection, text As String) As clsLanguageGridRow
+        For Each n As clsLanguageGridRow In nodes
+            Dim found = If(n.OriginalText = text, n, FindRow(n.Nodes, text))
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
     Private Shared Sub Seed(h As ToolWindowHarness, project As String)
         Dim p = h.Project(project)
         ' The original language comes from the new-project wizard (WPF): it is in the project store already.
