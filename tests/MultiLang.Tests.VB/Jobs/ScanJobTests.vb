@@ -123,6 +123,29 @@ Public Class ScanJobTests
             End Sub)
     End Sub
 
+    ' Rescan selected components (1.10): the selection window is WPF, so the run starts at the rescan taking its result
+    ' (the components' Selected flags, both scans): the selected form's changes are seen, the unselected module's not.
+    <Fact>
+    Public Sub RescanningSelectedComponentsScansOnlyThose()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h, "VbWinApp", "Greet", "Goodbye", "Welcome to the sample")
+                Dim p = h.Project("VbWinApp")
+                For Each foc In p.FormsAndControls
+                    foc.Selected = foc.InternalName.StartsWith("Form1")
+                Next
+                Edit(h, "VbWinApp/Form1.resx", "</root>", Entry("btnGreet.AccessibleName", "Greeting button"))
+                Edit(h, "VbWinApp/Form1.vb", "Hello from the sample", "Hello there")
+                Edit(h, "VbWinApp/Messages.vb", "Goodbye", "See you")
+                h.Pump(CType(GetType(ctlToolWindow).GetMethods(BindingFlags.NonPublic Or BindingFlags.Instance).Single(
+                    Function(m) m.Name = "RescanSelectedComponentsAsync" AndAlso m.GetParameters().Length = 3).Invoke(h.Window, {p, True, True}), Task))
+                Assert.Contains("Greeting button", GridTexts(h.Controls))
+                Assert.Contains("Hello there", GridTexts(h.Source))
+                Assert.DoesNotContain("See you", GridTexts(h.Source))
+                Assert.Empty(h.UnexpectedDialogs.Where(Function(d) Not d.StartsWith("frmSetLocalizable:")))
+            End Sub)
+    End Sub
+
     Private Shared Function FindRow(nodes As TreeGridNodeCollection, text As String) As clsLanguageGridRow
         For Each n As clsLanguageGridRow In nodes
             Dim found = If(n.OriginalText = text, n, FindRow(n.Nodes, text))

@@ -26,11 +26,29 @@ Partial Public Class ctlToolWindow
         ' on the main thread.
         Await Microsoft.VisualStudio.Shell.ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
 
+        Dim ScanControls, ScanSourceCode As Boolean
+        If SelectComponentsToRescan(MLProject, ScanControls, ScanSourceCode) Then
+            Await RescanSelectedComponentsAsync(MLProject, ScanControls, ScanSourceCode)
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Asks in its WPF window which components and which scans. Kept apart so that the rescan runs
+    ''' where WPF cannot load.
+    ''' </summary>
+    Private Function SelectComponentsToRescan(MLProject As MultiLangProject.ProjectInfoEx, ByRef ScanControls As Boolean, ByRef ScanSourceCode As Boolean) As Boolean
         Dim selectComponentsVm As New vmSelectComponents(MLProject)
         Call New wndSelectComponents(selectComponentsVm).ShowDialog()
-
+        ScanControls = selectComponentsVm.ScanControls
+        ScanSourceCode = selectComponentsVm.ScanSourceCode
         ' Nothing changes unless the dialog returned OK and at least one scan kind was chosen.
-        If selectComponentsVm.Result = System.Windows.MessageBoxResult.OK AndAlso (selectComponentsVm.ScanControls OrElse selectComponentsVm.ScanSourceCode) Then
+        Return selectComponentsVm.Result = System.Windows.MessageBoxResult.OK AndAlso (ScanControls OrElse ScanSourceCode)
+    End Function
+
+    ''' <summary>
+    ''' Rescans the project's selected components (their Selected flags), their controls and/or source code.
+    ''' </summary>
+    Private Async Function RescanSelectedComponentsAsync(MLProject As MultiLangProject.ProjectInfoEx, ScanControls As Boolean, ScanSourceCode As Boolean) As Task
             Me.CompareToResXMode = False
 
             Try
@@ -42,7 +60,7 @@ Partial Public Class ctlToolWindow
                 ' Built once before either scan runs.
                 Await MLProject.CreateNamespaceResourceMapAsync()
 
-                If selectComponentsVm.ScanControls Then
+                If ScanControls Then
                     If MLProject.WebProject Then
                         Await Me.SetTabIndexAsync(enumTabNumbers.tnControls)
                         modProgress.InitProgressBar(MLProject.FormsAndControls.WithDesignerSelectedCount, String.Format(MLString.ml_string(1637, "Scanning HTML: {0}"), MLProject.ProjectName))
@@ -108,7 +126,7 @@ Partial Public Class ctlToolWindow
                     End If
                 End If
 
-                If selectComponentsVm.ScanSourceCode Then
+                If ScanSourceCode Then
                     Await Me.ScanSourceCodeSelectedComponentsAsync(MLProject)
                 End If
 
@@ -126,7 +144,6 @@ Partial Public Class ctlToolWindow
                 ' Runs even when a scan throws, so the tool window never stays disabled.
                 Me.EnableUserInterface(True, False)
             End Try
-        End If
     End Function
 
 #End Region
