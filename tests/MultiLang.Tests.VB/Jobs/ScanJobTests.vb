@@ -27,9 +27,9 @@ Public Class ScanJobTests
                 Dim firstUse = 0
                 AddHandler h.Window.OnFirstProjectSelected, Sub() firstUse += 1
                 Seed(h, "VbWinApp")
-                h.Answer(Of Form)(Sub(f) Press(f, If(f.GetType().Name = "frmSelectProject", DialogResult.OK, If(f.GetType().Name = "frmRescanProject", DialogResult.Yes, DialogResult.Cancel))))
+                h.Answer(Of Form)(Sub(f) f.DialogResult = If(f.GetType().Name = "frmSelectProject", DialogResult.OK, If(f.GetType().Name = "frmRescanProject", DialogResult.Yes, DialogResult.Cancel)))
                 h.Pump(h.Window.SelectedViaAddInMenuAsync())
-                WaitForProjects(h, 1)
+                WaitForProjects(h, "VbWinApp")
                 Assert.Contains("Greet", GridTexts(h.Controls))
                 Edit(h, "VbWinApp/Messages.vb", "Goodbye", "See you")
                 h.Pump(h.Window.SelectedViaAddInMenuAsync())
@@ -39,7 +39,25 @@ Public Class ScanJobTests
             End Sub)
     End Sub
 
-    ' Pick with an init mode (1.2): "no scan" leaves the grids empty, "from the store" restores the last scan without
+    ' The rescan dialog's other answer: select another project instead (the select dialog), which replaces the open one.
+    <Fact>
+    Public Sub TheRescanDialogCanSwitchToAnotherProject()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h, "VbWinApp", "Greet", "Goodbye", "Welcome to the sample")
+                Seed(h, "CsLib")
+                h.Answer(Of Form)(Sub(f)
+                                      If f.GetType().Name = "frmSelectProject" Then CType(f.Controls.Find("lstProjects", True)(0), ListBox).SelectedItem = h.Project("CsLib")
+                                      f.DialogResult = If(f.GetType().Name = "frmSelectProject", DialogResult.OK, If(f.GetType().Name = "frmRescanProject", DialogResult.No, DialogResult.Cancel))
+                                  End Sub)
+                h.Pump(h.Window.SelectedViaAddInMenuAsync())
+                WaitForProjects(h, "CsLib")
+                Assert.Contains("The operation failed.", GridTexts(h.Source))
+                Assert.DoesNotContain("Goodbye", GridTexts(h.Source))
+            End Sub)
+    End Sub
+
+    ' Pick with an init mode (1.2): "no scan" shows no scanned strings, "from the store" restores the last scan without
     ' scanning (a change on disk is not seen).
     <Fact>
     Public Sub PickingWithoutScanOrFromTheStoreDoesNotScan()
@@ -65,10 +83,10 @@ Public Class ScanJobTests
                 Scan(h, "CsLib", "Status:", "The operation failed.", "Something went wrong")
                 h.Answer(Of Form)(Sub(f)
                                       If f.GetType().Name = "frmSelectProjects" Then h.Project("VbWinApp").Selected = True : h.Project("CsLib").Selected = True
-                                      Press(f, If(f.GetType().Name = "frmSelectProjects", DialogResult.OK, DialogResult.Cancel))
+                                      f.DialogResult = If(f.GetType().Name = "frmSelectProjects", DialogResult.OK, DialogResult.Cancel)
                                   End Sub)
                 h.Window.ProjectListSelectedItem = GetType(ctlToolWindow).GetField("SelectProjects", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(h.Window)
-                WaitForProjects(h, 2)
+                WaitForProjects(h, "CsLib", "VbWinApp")
                 Assert.Contains("Goodbye", GridTexts(h.Source))
                 Assert.Contains("The operation failed.", GridTexts(h.Source))
             End Sub)
@@ -175,14 +193,11 @@ Public Class ScanJobTests
         Return $"<data name=""{name}"" xml:space=""preserve""><value>{value}</value></data></root>"
     End Function
 
-    Private Shared Sub Press(f As Form, result As DialogResult)
-        f.DialogResult = result
-    End Sub
-
     ' The project combo's change runs on its own (Async Sub): wait until the projects have opened and been scanned.
-    Private Shared Sub WaitForProjects(h As ToolWindowHarness, count As Integer)
+    Private Shared Sub WaitForProjects(h As ToolWindowHarness, ParamArray names As String())
+        Dim active = CType(GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("ActiveProjects", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing), List(Of MultiLangProject.ProjectInfoEx))
         Dim limit = DateTime.Now.AddSeconds(120)
-        Do Until h.Window.Enabled_project_commands AndAlso CInt(GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("ActiveProjects", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing).Count) = count
+        Do Until h.Window.Enabled_project_commands AndAlso active.Select(Function(p) p.ProjectName).OrderBy(Function(n) n).SequenceEqual(names)
             If DateTime.Now > limit Then Throw New TimeoutException()
             h.Pump(Task.Delay(100))
         Loop
