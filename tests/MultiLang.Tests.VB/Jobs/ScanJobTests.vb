@@ -92,6 +92,18 @@ Public Class ScanJobTests
             End Sub)
     End Sub
 
+    ' Restoring needs stored scan results: a project picked "from the store" with none is scanned.
+    <Fact>
+    Public Sub PickingFromTheStoreWithNothingStoredScans()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Seed(h, "CsLib")
+                h.Execute(h.Window.Command_select_project_fromdb, h.Project("CsLib"))
+                Assert.Contains("The operation failed.", GridTexts(h.Source))
+                Assert.Contains("Status:", GridTexts(h.Controls))
+            End Sub)
+    End Sub
+
     ' Rescans of the current project (1.4-1.8): each sees what changed on disk in its part.
     <Fact>
     Public Sub RescansSeeChangedFiles()
