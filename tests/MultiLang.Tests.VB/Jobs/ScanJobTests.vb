@@ -147,7 +147,10 @@ Public Class ScanJobTests
                 Edit(h, "VbWinApp/Messages.vb", "Goodbye", "See you")
                 GetType(ctlToolWindow).GetField("MouseClickNode", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, row)
                 GetType(ctlToolWindow).GetMethod("cmiRescanThisModule_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.Window, {Nothing, EventArgs.Empty})
-                h.Pump(Task.Delay(1500)) ' the handler runs on its own (Async Sub)
+                Dim limit = DateTime.Now.AddSeconds(60) ' the handler runs on its own (Async Sub)
+                Do Until GridTexts(h.Source).Contains("See you") OrElse DateTime.Now > limit
+                    h.Pump(Task.Delay(100))
+                Loop
                 Assert.Contains("See you", GridTexts(h.Source))
                 Assert.Empty(h.UnexpectedDialogs.Where(Function(d) Not d.StartsWith("frmSetLocalizable:")))
             End Sub)
