@@ -19,8 +19,6 @@ Friend Class frmGlobalExcel
 
     Private CurrentStep As enumSteps
     Private mResponse As System.Windows.Forms.DialogResult
-    Private mChecked As stdole.StdPicture
-    Private mUnchecked As stdole.StdPicture
     Private ExlDocument As SpreadsheetDocument = Nothing
     Private ExlBookPart As WorkbookPart = Nothing
     Private ExlBook As Workbook = Nothing
@@ -797,10 +795,6 @@ Friend Class frmGlobalExcel
     ''' </summary>
     Public Async Function ShowExcelDialogAsync(IsLicensed As Boolean) As Task(Of System.Windows.Forms.DialogResult)
         Me.mResponse = System.Windows.Forms.DialogResult.Cancel
-
-        ' Load the images for the sheets
-        Me.mChecked = OLECvt.ToOLEPic(Me.ilForStWorksheet.Images(enumImages.imChecked))
-        Me.mUnchecked = OLECvt.ToOLEPic(Me.ilForStWorksheet.Images(enumImages.imUnchecked))
 
         Dim c As Integer = gdb.Languages.Count
         Me.NewFile = True
