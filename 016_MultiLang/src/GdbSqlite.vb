@@ -581,6 +581,7 @@ Partial Public Class GdbSqlite
             sqlr2.Read()
             DatabaseVersion = CInt(sqlr2.Item("NumValue"))
         End If
+        sqlr2.Close()
         If DatabaseVersion < 3 Then
             ConvertGlobalDbFormat_2_to_3(gdbn)
             ' The Words and WordMap tables start empty after this step, so the caller is told to

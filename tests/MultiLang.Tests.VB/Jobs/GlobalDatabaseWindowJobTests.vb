@@ -53,6 +53,68 @@ Public Class GlobalDatabaseWindowJobTests
             End Sub)
     End Sub
 
+    ' The window's word index button, on a database whose index was lost: every word of every text is indexed again.
+    <Fact>
+    Public Sub TheWordIndexIsBuiltAnew()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Seed()
+                Query("DELETE FROM WordMap; DELETE FROM Words")
+                Window(h, Function(f) {Sub() Activate(f), Sub() Press(f, "tbbWordIndex")}, ("frmMakeWordIndex", Function(f) {Sub() Activate(f)}))
+                h.Execute(h.Window.Command_view_global_database)
+                Assert.True(h.UnexpectedDialogs.Count = 0, String.Join(vbLf, h.UnexpectedDialogs))
+                Assert.Equal("close open schließen öffnen|4", Query("SELECT group_concat(WordText, ' ') || '|' || (SELECT count(*) FROM WordMap) FROM (SELECT WordText FROM Words ORDER BY 1)"))
+            End Sub)
+    End Sub
+
+    ' The window's alternatives button on Open/Öffnen: a German alternative added and made the preferred one.
+    <Fact>
+    Public Sub AnAlternativeTranslationBecomesThePreferredOne()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Seed()
+                Window(h, Function(f)
+                              Dim g = Grid(f, "dgvGlobal")
+                              Return {Sub() Activate(f), Sub() g.CurrentCell = g.Rows(RowOf(g, "Open")).Cells(1), Sub() Press(f, "tbbAlternative")}
+                          End Function,
+                       ("frmGlobalAlternatives", Function(f)
+                                                     Dim g = Grid(f, "tgvAlternatives")
+                                                     Dim de = 0
+                                                     Return {Sub() de = RowOf(g, "Öffnen", 1), Sub() g.CurrentCell = g.Rows(de).Cells(1), Sub() Click(f, "cmdAdd"),
+                                                             Sub() Edit(g, de + 1, 1, "Aufmachen"), Sub() Click(f, "cmdPrefer"), Sub() Click(f, "cmdClose")}
+                                                 End Function))
+                h.Execute(h.Window.Command_view_global_database)
+                Assert.True(h.UnexpectedDialogs.Count = 0, String.Join(vbLf, h.UnexpectedDialogs))
+                Assert.Equal({"Close|Schließen", "Open|(Öffnen)", "Open|Aufmachen"}, Pairs())
+            End Sub)
+    End Sub
+
+    ' The language list's context menu: a font for German (size 12), then English removed with its texts.
+    <Fact>
+    Public Sub LanguageListMenuSetsAFontAndRemovesALanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Seed()
+                Dim font As String = Nothing
+                Window(h, Function(f)
+                              Dim l = Grid(f, "dgvLanguages")
+                              Return {Sub() Activate(f), Sub() RightClick(l, 1, 1), Sub() Menu(f, "cmi_LL_ChangeFontForLanguage"),
+                                      Sub() RightClick(l, 0, 1), Sub() Menu(f, "cmi_LL_RemoveLanguage")}
+                          End Function,
+                       ("frmSelectFont", Function(f)
+                                             Dim g = Grid(f, "dgvFonts")
+                                             Return {Sub() CType(f.Controls.Find("lbFontSize", True)(0), ListBox).SelectedItem = "12",
+                                                     Sub() g.CurrentCell = g.Rows(g.RowCount - 1).Cells(0),
+                                                     Sub() font = CType(g.CurrentRow.DataBoundItem, Drawing.FontFamily).Name,
+                                                     Sub() Click(f, "btOK")}
+                                         End Function))
+                h.Execute(h.Window.Command_view_global_database)
+                Assert.True(h.UnexpectedDialogs.Count = 0, String.Join(vbLf, h.UnexpectedDialogs))
+                Assert.Equal("de-DE " & font & " 12|Schließen Öffnen", Query("SELECT group_concat(IetfLanguageTag || ' ' || PreferredFont || ' ' || PreferredSize) || '|' || " &
+                                                                          "(SELECT group_concat(LanguageText, ' ') FROM (SELECT LanguageText FROM GeneralTexts ORDER BY 1)) FROM Languages"))
+            End Sub)
+    End Sub
+
     Private Shared Sub ChangeWorkbook(file As String)
         Using d = SpreadsheetDocument.Open(file, True)
             Dim data = d.WorkbookPart.WorksheetParts.Single().Worksheet.GetFirstChild(Of X.SheetData)()
@@ -85,6 +147,13 @@ Public Class GlobalDatabaseWindowJobTests
         Return CType(GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("gdb", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).GetValue(Nothing), IGlobalDatabase)
     End Function
 
+    Private Shared Function Query(sql As String) As Object
+        Using c As New SQLiteConnection("Data Source=" & GlobalDatabaseJobTests.GdbFile() & "; Version=3;")
+            c.Open()
+            Return New SQLiteCommand(sql, c).ExecuteScalar()
+        End Using
+    End Function
+
     ''' <summary>English|German of every string, as the global database file holds them; (German) when not the preferred one.</summary>
     Private Shared Function Pairs() As String()
         Using c As New SQLiteConnection("Data Source=" & GlobalDatabaseJobTests.GdbFile() & "; Version=3;")
@@ -113,6 +182,7 @@ Public Class GlobalDatabaseWindowJobTests
                     Dim a = d.Item2(f), i = 0, busy = False
                     Dim t As New Timer With {.Interval = 100}
                     AddHandler t.Tick, Sub()
+                                           If Not f.Visible Then t.Dispose() : Return
                                            If busy OrElse Application.OpenForms.Cast(Of Form)().Last(Function(x) x.Visible) IsNot f Then Return
                                            busy = True
                                            Try
@@ -145,8 +215,8 @@ Public Class GlobalDatabaseWindowJobTests
         Return CType(f.Controls.Find(name, True)(0), DataGridView)
     End Function
 
-    Private Shared Function RowOf(g As DataGridView, text As String) As Integer
-        Return Enumerable.Range(0, g.RowCount).First(Function(r) CStr(g.Rows(r).Cells(0).FormattedValue) = text)
+    Private Shared Function RowOf(g As DataGridView, text As String, Optional col As Integer = 0) As Integer
+        Return Enumerable.Range(0, g.RowCount).First(Function(r) CStr(g.Rows(r).Cells(col).FormattedValue) = text)
     End Function
 
     ''' <summary>Types the text into the cell and leaves it, as the user does.</summary>
@@ -155,6 +225,16 @@ Public Class GlobalDatabaseWindowJobTests
         g.BeginEdit(True)
         g.EditingControl.Text = text
         g.EndEdit()
+    End Sub
+
+    ''' <summary>A right mouse button press on the cell, as before the context menu opens.</summary>
+    Private Shared Sub RightClick(g As DataGridView, row As Integer, col As Integer)
+        Dim r = g.GetCellDisplayRectangle(col, row, False)
+        Invoke(g, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, r.X + 2, r.Y + 2, 0))
+    End Sub
+
+    Private Shared Sub Menu(f As Form, item As String)
+        CType(f.GetType().GetProperty(item, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripItem).PerformClick()
     End Sub
 
     Private Shared Sub Click(f As Form, button As String)
