@@ -33,20 +33,27 @@ Friend Class frmGlobalTranslations
     End Property
 
     Private Sub AddLanguage()
+        Dim SelectedLanguage As Globalization.CultureInfo = SelectLanguageToAdd()
+        If SelectedLanguage IsNot Nothing Then AddLanguage(SelectedLanguage)
+    End Sub
+
+    ''' <summary>The add-language window (WPF), in a function of its own; Nothing when cancelled.</summary>
+    Private Function SelectLanguageToAdd() As Globalization.CultureInfo
         ' The callback lets the dialog reject a language whose tag is already in the database.
         Dim vm As New MultiLangUI.vmGlobalAddLanguage(Function(ietfTag As String) gdb.Languages.FindByIetfTag(ietfTag) IsNot Nothing)
         Dim dlg As New MultiLangUI.wndGlobalAddLanguage(vm)
+        Return If(dlg.ShowDialog(), vm.SelectedLanguage, Nothing)
+    End Function
 
-        If dlg.ShowDialog() Then
-            Dim row = gdb.AddCultureInfoToGlobalDb(vm.SelectedLanguage)
-            ' The row is marked selected before AddColumn so the new language shows at once.
-            row.Selected = True
-            AddColumn(row)
-            ' Clearing and resetting DataSource forces the binding to pick up the new row.
-            bsLanguagesRow.DataSource = Nothing
-            bsLanguagesRow.DataSource = gdb.Languages.Rows
-            InitCboLanguages()
-        End If
+    Private Sub AddLanguage(SelectedLanguage As Globalization.CultureInfo)
+        Dim row = gdb.AddCultureInfoToGlobalDb(SelectedLanguage)
+        ' The row is marked selected before AddColumn so the new language shows at once.
+        row.Selected = True
+        AddColumn(row)
+        ' Clearing and resetting DataSource forces the binding to pick up the new row.
+        bsLanguagesRow.DataSource = Nothing
+        bsLanguagesRow.DataSource = gdb.Languages.Rows
+        InitCboLanguages()
     End Sub
 
     Private Sub AddString()

@@ -115,6 +115,24 @@ Public Class GlobalDatabaseWindowJobTests
             End Sub)
     End Sub
 
+    ' Add Language: French, the add-language window's (WPF) answer, gets a column, where Open is given "Ouvrir".
+    <Fact>
+    Public Sub AnAddedLanguageGetsItsColumn()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Seed()
+                Window(h, Function(f)
+                              Dim g = Grid(f, "dgvGlobal")
+                              Return {Sub() Activate(f),
+                                      Sub() f.GetType().GetMethod("AddLanguage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(CultureInfo)}, Nothing).Invoke(f, {New CultureInfo("fr-FR")}),
+                                      Sub() Edit(g, RowOf(g, "Open"), 2, "Ouvrir")}
+                          End Function)
+                h.Execute(h.Window.Command_view_global_database)
+                Assert.True(h.UnexpectedDialogs.Count = 0, String.Join(vbLf, h.UnexpectedDialogs))
+                Assert.Equal("Ouvrir", Query("SELECT t.LanguageText FROM GeneralTexts t JOIN Languages l ON l.LanguageID = t.LanguageID WHERE l.IetfLanguageTag = 'fr-FR'"))
+            End Sub)
+    End Sub
+
     Private Shared Sub ChangeWorkbook(file As String)
         Using d = SpreadsheetDocument.Open(file, True)
             Dim data = d.WorkbookPart.WorksheetParts.Single().Worksheet.GetFirstChild(Of X.SheetData)()
