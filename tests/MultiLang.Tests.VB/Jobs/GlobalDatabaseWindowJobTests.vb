@@ -67,25 +67,49 @@ Public Class GlobalDatabaseWindowJobTests
             End Sub)
     End Sub
 
-    ' The window's alternatives button on Open/Öffnen: a German alternative added and made the preferred one.
+    ' The window's alternatives button on Open/Öffnen: a German alternative added and made the preferred one; then
+    ' the mark of several texts in the German cell opens them again, and the old text is deleted.
     <Fact>
-    Public Sub AnAlternativeTranslationBecomesThePreferredOne()
+    Public Sub AlternativeTranslationsAreAddedPreferredAndDeleted()
         ToolWindowHarness.Run(
             Sub(h)
                 Seed()
                 Window(h, Function(f)
                               Dim g = Grid(f, "dgvGlobal")
-                              Return {Sub() Activate(f), Sub() g.CurrentCell = g.Rows(RowOf(g, "Open")).Cells(1), Sub() Press(f, "tbbAlternative")}
+                              Return {Sub() Activate(f), Sub() g.CurrentCell = g.Rows(RowOf(g, "Open")).Cells(1), Sub() Press(f, "tbbAlternative"),
+                                      Sub() Mouse(g, RowOf(g, "Open"), 1, MouseButtons.Left)}
                           End Function,
                        ("frmGlobalAlternatives", Function(f)
-                                                     Dim g = Grid(f, "tgvAlternatives")
-                                                     Dim de = 0
+                                                     Dim g = Grid(f, "tgvAlternatives"), de = 0
                                                      Return {Sub() de = RowOf(g, "Öffnen", 1), Sub() g.CurrentCell = g.Rows(de).Cells(1), Sub() Click(f, "cmdAdd"),
                                                              Sub() Edit(g, de + 1, 1, "Aufmachen"), Sub() Click(f, "cmdPrefer"), Sub() Click(f, "cmdClose")}
+                                                 End Function),
+                       ("frmGlobalAlternatives", Function(f)
+                                                     Dim g = Grid(f, "tgvAlternatives")
+                                                     Return {Sub() g.CurrentCell = g.Rows(RowOf(g, "Öffnen", 1)).Cells(0), Sub() Click(f, "cmdDelete"), Sub() Click(f, "cmdClose")}
                                                  End Function))
                 h.Execute(h.Window.Command_view_global_database)
                 Assert.True(h.UnexpectedDialogs.Count = 0, String.Join(vbLf, h.UnexpectedDialogs))
-                Assert.Equal({"Close|Schließen", "Open|(Öffnen)", "Open|Aufmachen"}, Pairs())
+                Assert.Equal({"Close|Schließen", "Open|Aufmachen"}, Pairs())
+            End Sub)
+    End Sub
+
+    ' Search: "SCHL" (any case, part of a text, all languages) from the first row finds Close's German cell.
+    <Fact>
+    Public Sub SearchFindsTheTextInAnyLanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Seed()
+                Dim found = ""
+                Window(h, Function(f)
+                              Dim g = Grid(f, "dgvGlobal")
+                              Return {Sub() Activate(f), Sub() g.CurrentCell = g.Rows(0).Cells(0), Sub() Press(f, "tbbSearch"),
+                                      Sub() f.Controls.Find("cboSearch", True)(0).Text = "SCHL", Sub() Click(f, "btFindNext"),
+                                      Sub() found = CStr(g.CurrentRow.Cells(0).FormattedValue) & "|" & g.CurrentCell.ColumnIndex}
+                          End Function)
+                h.Execute(h.Window.Command_view_global_database)
+                Assert.True(h.UnexpectedDialogs.Count = 0, String.Join(vbLf, h.UnexpectedDialogs))
+                Assert.Equal("Close|1", found)
             End Sub)
     End Sub
 
@@ -98,8 +122,8 @@ Public Class GlobalDatabaseWindowJobTests
                 Dim font As String = Nothing
                 Window(h, Function(f)
                               Dim l = Grid(f, "dgvLanguages")
-                              Return {Sub() Activate(f), Sub() RightClick(l, 1, 1), Sub() Menu(f, "cmi_LL_ChangeFontForLanguage"),
-                                      Sub() RightClick(l, 0, 1), Sub() Menu(f, "cmi_LL_RemoveLanguage")}
+                              Return {Sub() Activate(f), Sub() Mouse(l, 1, 1), Sub() Menu(f, "cmi_LL_ChangeFontForLanguage"),
+                                      Sub() Mouse(l, 0, 1), Sub() Menu(f, "cmi_LL_RemoveLanguage")}
                           End Function,
                        ("frmSelectFont", Function(f)
                                              Dim g = Grid(f, "dgvFonts")
@@ -137,9 +161,7 @@ Public Class GlobalDatabaseWindowJobTests
         Using d = SpreadsheetDocument.Open(file, True)
             Dim data = d.WorkbookPart.WorksheetParts.Single().Worksheet.GetFirstChild(Of X.SheetData)()
             Assert.Equal({"en-US", "de-DE"}, data.Elements(Of X.Row)().First().Elements(Of X.Cell)().Select(Function(c) c.InnerText))
-            With data.Descendants(Of X.Cell)().Single(Function(c) c.InnerText = "Öffnen")
-                .CellValue = New X.CellValue("Aufmachen")
-            End With
+            data.Descendants(Of X.Cell)().Single(Function(c) c.InnerText = "Öffnen").CellValue = New X.CellValue("Aufmachen")
             Dim n = CUInt(data.Elements(Of X.Row)().Count() + 1)
             data.AppendChild(New X.Row(New X.Cell With {.CellReference = "A" & n, .DataType = X.CellValues.String, .CellValue = New X.CellValue("Help")},
                                        New X.Cell With {.CellReference = "B" & n, .DataType = X.CellValues.String, .CellValue = New X.CellValue("Hilfe")}) With {.RowIndex = n})
@@ -245,10 +267,10 @@ Public Class GlobalDatabaseWindowJobTests
         g.EndEdit()
     End Sub
 
-    ''' <summary>A right mouse button press on the cell, as before the context menu opens.</summary>
-    Private Shared Sub RightClick(g As DataGridView, row As Integer, col As Integer)
+    ''' <summary>A mouse button pressed near the cell's left edge (the right one opens the context menu).</summary>
+    Private Shared Sub Mouse(g As DataGridView, row As Integer, col As Integer, Optional button As MouseButtons = MouseButtons.Right)
         Dim r = g.GetCellDisplayRectangle(col, row, False)
-        Invoke(g, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, r.X + 2, r.Y + 2, 0))
+        Invoke(g, "OnMouseDown", New MouseEventArgs(button, 1, r.X + 2, r.Y + 2, 0))
     End Sub
 
     Private Shared Sub Menu(f As Form, item As String)
