@@ -560,6 +560,22 @@ Public Class clsResXUtil
 		End Try
 	End Function
 
+	''' <summary>
+	''' Writes a resx file with its headers and no resources. Generate on a writer without resources
+	''' fails under Mono, which writes the headers only with the first resource, so one is written into
+	''' memory and taken out again.
+	''' </summary>
+	Private Shared Sub WriteEmptyResx(FileName As String)
+		Dim Text As New StringWriter
+		Using Writer As New ResXResourceWriter(Text)
+			Writer.AddResource("Empty", "")
+		End Using
+		Dim Doc As XDocument = XDocument.Parse(Text.ToString())
+		Doc.Root.Elements("data").Remove()
+		Doc.Declaration = Nothing
+		Doc.Save(FileName)
+	End Sub
+
 	Friend Async Function CreateNamedResourceFile() As Task(Of clsFormOrControl)
 		Await Task.CompletedTask
 		Dim foc As clsFormOrControl = Nothing
@@ -581,9 +597,7 @@ Public Class clsResXUtil
 				Log("Creating " & ResXFileNameAbs)
 				Directory.CreateDirectory(NamedResxDirectoryIW)
 				' An existing file of this name is overwritten with an empty one.
-				Dim EmptyResxWriter As ResXResourceWriter = New ResXResourceWriter(ResXFileNameAbs)
-				EmptyResxWriter.Generate()
-				EmptyResxWriter.Close()
+				WriteEmptyResx(ResXFileNameAbs)
 				Log("Adding resource file {0} to project.", ResXFileNameAbs)
 				Dim PitNamedResourceIW As ProjectItem = mMLProject.Project.ProjectItems.AddFromFile(ResXFileNameAbs)
 				With PitNamedResourceIW
@@ -604,9 +618,7 @@ Public Class clsResXUtil
 				ResXFileNameAbs = NamedResxDirectoryAbs & "\" & ResxFileNameRel
 				Log("Creating " & ResXFileNameAbs)
 				Directory.CreateDirectory(NamedResxDirectoryAbs)
-				Dim EmptyResxWriter As ResXResourceWriter = New ResXResourceWriter(ResXFileNameAbs)
-				EmptyResxWriter.Generate()
-				EmptyResxWriter.Close()
+				WriteEmptyResx(ResXFileNameAbs)
 				Log("Adding resource file {0} to project.", ResXFileNameAbs)
 				Dim NewItem As EnvDTE.ProjectItem
 				NewItem = AddResxFileToProject(mMLProject.Project.ProjectItems, ResXFileNameAbs)

@@ -80,6 +80,7 @@ namespace Microsoft.VisualStudio.StandIn
         private readonly ProjectImpl _project;
         private readonly ProjectImpl _subProject;
         private FileCodeModelImpl _codeModel;
+        private CppFileCodeModel _cppCodeModel;
 
         public ProjectItemImpl(Dte dte, ProjectImpl project, string fullPath, ProjectImpl subProject)
         {
@@ -128,11 +129,13 @@ namespace Microsoft.VisualStudio.StandIn
                 ? new WindowImpl(_dte, (DocumentImpl)window.Document, null, host, Constants.vsViewKindDesigner) : window;
         }
 
-        /// <summary>The code model of a C# or VB file, from its Roslyn syntax tree.</summary>
+        /// <summary>The code model of a C# or VB file, from its Roslyn syntax tree; of a C++ file, from its declarations.</summary>
         public FileCodeModel FileCodeModel
         {
             get
             {
+                if (!IsFolder && _subProject == null && CppFileCodeModel.IsCpp(FullPath))
+                    return _cppCodeModel ?? (_cppCodeModel = new CppFileCodeModel(this));
                 if (IsFolder || _subProject != null || CodeModelBuilder.LanguageOf(FullPath) == null)
                     return null;
                 return _codeModel ?? (_codeModel = new FileCodeModelImpl(this));

@@ -75,18 +75,6 @@ Public Class SourceAndResourceJobTests
             End Sub)
     End Sub
 
-    ' The same on CppApp: the .rc file gets the German string.
-    <Fact(Skip:="CppApp raises 3 message boxes: no C++ code model in the stand-in DTE (MlString.cpp, twice); Mono's ResXResourceWriter.Generate on an empty file (NRE) when the scan creates Resources.resx.")>
-    Public Sub StoringResourcesWritesTheRcFile()
-        ToolWindowHarness.Run(
-            Sub(h)
-                AddLanguage(Open(h, "CppApp"), "CppApp", "de", "Goodbye", "Auf Wiedersehen")
-                h.Execute(h.Window.Command_store_resources_current_project)
-                Assert.Empty(h.UnexpectedDialogs)
-                Assert.Contains("Auf Wiedersehen", String.Join("", Directory.GetFiles(Path.Combine(h.Folder, "CppApp"), "*.rc").Select(AddressOf File.ReadAllText)))
-            End Sub)
-    End Sub
-
     ' Runtime Support > Import resources on VbWinApp after a Form1.de.resx joined the project, all ticked, Import:
     ' the German text of btnGreet goes into the project store.
     <Fact>
@@ -139,7 +127,7 @@ Public Class SourceAndResourceJobTests
 
     ''' <summary>Picks the project with "scan", its original language (the wizard's answer) seeded as en-US in the store, and
     ''' makes it the menu commands' project. The named dialog (a Friend type) gets the answer; any other is cancelled and listed.</summary>
-    Private Shared Function Open(h As ToolWindowHarness, name As String, Optional dialog As String = Nothing, Optional answer As Action(Of Form) = Nothing) As ToolWindowHarness
+    Friend Shared Function Open(h As ToolWindowHarness, name As String, Optional dialog As String = Nothing, Optional answer As Action(Of Form) = Nothing) As ToolWindowHarness
         Dim p = h.Project(name)
         h.Answer(Of Form)(Sub(f)
                               If f.GetType().Name = dialog Then
@@ -160,7 +148,7 @@ Public Class SourceAndResourceJobTests
     End Function
 
     ''' <summary>Adds the language to the project store with one translation (as the add-language and typing jobs do).</summary>
-    Private Shared Sub AddLanguage(h As ToolWindowHarness, name As String, ietf As String, original As String, translation As String)
+    Friend Shared Sub AddLanguage(h As ToolWindowHarness, name As String, ietf As String, original As String, translation As String)
         Dim p = h.Project(name)
         h.Pump(p.Languages.AddToPdbAsync(New MyCultureInfo(New CultureInfo(ietf)), p.TranslationStore))
         Dim id = p.TranslationStore.TranslationsForLang("en-US", ITranslationStore.SortTranslations.stNone).First(Function(t) t.Text = original).ID

@@ -1,0 +1,55 @@
+Imports System.IO
+Imports MultiLang
+
+' The unmanaged C++ jobs on CppApp (MFC, CppApp.rc + resource.h). Open (see SourceAndResourceJobTests) seeds en-US as the
+' original language, as the unmanaged wizard (WPF) would from the .rc file, and scans the project.
+Public Class CppJobTests
+
+    ' Runtime Support > Store resources with German added and "Goodbye" translated: CppApp.rc gets a German string table.
+    ' Project init added the MlString module, whose SupportedCultures the C++ code model found and regenerated.
+    <Fact>
+    Public Sub StoringResourcesWritesTheRcFile()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "de", "Goodbye", "Auf Wiedersehen")
+                h.Execute(h.Window.Command_store_resources_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("(?s)LANG_GERMAN.*STRINGTABLE.*IDS_GOODBYE\s+""Auf Wiedersehen""", h.ReadFile("CppApp/CppApp.rc"))
+                Assert.Contains("const wchar_t* SupportedCultures[] = { L""en-US"" } ;", h.ReadFile("CppApp/MlString.cpp"))
+                Assert.Contains("<ClCompile Include=""MlString.cpp"" />", h.ReadFile("CppApp/CppApp.vcxproj"))
+            End Sub)
+    End Sub
+
+    ' Runtime Support > Regenerate .rc/.rh string tables with the dialog caption translated: the German copy of IDD_MAIN
+    ' carries the German caption.
+    <Fact>
+    Public Sub RegeneratingTheRcStringTablesLocalizesTheDialogs()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "de", "Sample Dialog", "Beispieldialog")
+                h.Execute(h.Window.Command_unmanaged_resources_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("(?s)LANG_GERMAN.*IDD_MAIN DIALOGEX.*CAPTION ""Beispieldialog""", h.ReadFile("CppApp/CppApp.rc"))
+            End Sub)
+    End Sub
+
+    ' Runtime Support > Import resources on CppApp with German added, after a German copy of IDD_MAIN joined CppApp.rc:
+    ' its caption and button text go into the project store (string tables are not imported).
+    <Fact>
+    Public Sub ImportingResourcesReadsTheRcDialogs()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "de", "Goodbye", "Auf Wiedersehen")
+                Dim rc = Path.Combine(h.Folder, "CppApp", "CppApp.rc")
+                File.WriteAllText(rc, File.ReadAllText(rc) & "LANGUAGE LANG_GERMAN, SUBLANG_NEUTRAL" & vbCrLf &
+                                  "IDD_MAIN DIALOGEX 0, 0, 200, 60" & vbCrLf & "CAPTION ""Beispieldialog""" & vbCrLf & "BEGIN" & vbCrLf &
+                                  "    PUSHBUTTON      ""Grüßen"",IDC_GREET,7,7,50,14" & vbCrLf & "END" & vbCrLf, Text.Encoding.Unicode)
+                h.Execute(h.Window.Command_import_resources)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim store = h.ReadFile("CppApp/CppApp_ml.xml")
+                Assert.Contains("Beispieldialog", store)
+                Assert.Contains("Grüßen", store)
+            End Sub)
+    End Sub
+
+End Class
