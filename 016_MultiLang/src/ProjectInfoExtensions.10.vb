@@ -33,7 +33,7 @@ Partial Public Module ProjectInfoExtensions
                 mlHideCommentString = " '" & p.MlHideCommentString
             Case enumProgrammingLanguage.clCSharp
                 mlHideCommentString = " //" & p.MlHideCommentString
-            Case enumProgrammingLanguage.clVisualBasic
+            Case enumProgrammingLanguage.clCpp
                 mlHideCommentString = " //" & p.MlHideCommentString
         End Select
 
@@ -121,7 +121,7 @@ Partial Public Module ProjectInfoExtensions
                             Case enumProgrammingLanguage.clCSharp
                                 cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                  enumScanClasses.Yes, False, 0)
-                            Case enumProgrammingLanguage.clVisualBasic
+                            Case enumProgrammingLanguage.clCpp
                                 If p.ManagedCode Then
                                     cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                      enumScanClasses.Yes, False, 0)
@@ -172,7 +172,7 @@ Partial Public Module ProjectInfoExtensions
                                     snippet = String.Format("Private RootNamespace As String = ""{0}""", rootNameSpace)
                                 Case enumProgrammingLanguage.clCSharp
                                     snippet = String.Format("private static string RootNamespace = ""{0}"" ;", rootNameSpace)
-                                Case enumProgrammingLanguage.clVisualBasic
+                                Case enumProgrammingLanguage.clCpp
                                     If p.ManagedCode Then
                                         snippet = String.Format("private: static String^ RootNamespace = ""{0}"" ;", rootNameSpace)
                                     Else
@@ -210,7 +210,7 @@ Partial Public Module ProjectInfoExtensions
                                         cePos = RecursiveFindCodeElement("ml",
                                                                      vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
                                                                      enumScanClasses.Yes, False, 0)
-                                    Case enumProgrammingLanguage.clVisualBasic
+                                    Case enumProgrammingLanguage.clCpp
                                         If p.ManagedCode Then
                                             cePos = RecursiveFindCodeElement("ml",
                                                                      vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared,
@@ -275,7 +275,7 @@ Partial Public Module ProjectInfoExtensions
 
                                 Case enumProgrammingLanguage.clCSharp
                                     cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
-                                Case enumProgrammingLanguage.clVisualBasic
+                                Case enumProgrammingLanguage.clCpp
                                     If p.ManagedCode Then
                                         cePos = RecursiveFindCodeElement("ml", vsCMElement.vsCMElementClass, pit.FileCodeModel.CodeElements, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
                                     Else

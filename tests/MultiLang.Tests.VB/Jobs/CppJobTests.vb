@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Windows.Forms
 Imports MultiLang
 
 ' The unmanaged C++ jobs on CppApp (MFC, CppApp.rc + resource.h). Open (see SourceAndResourceJobTests) seeds en-US as the
@@ -49,6 +50,21 @@ Public Class CppJobTests
                 Dim store = h.ReadFile("CppApp/CppApp_ml.xml")
                 Assert.Contains("Beispieldialog", store)
                 Assert.Contains("Grüßen", store)
+            End Sub)
+    End Sub
+
+    ' Tools > Update supported cultures (its notice answered OK) on CppApp whose MlString.cpp lost its SupportedCultures: the
+    ' definition goes back in at the end of namespace MultiLang, with the hiding comment.
+    <Fact>
+    Public Sub UpdatingSupportedCulturesInsertsAMissingDefinitionInTheCppModule()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.Open(h, "CppApp", "MessageBoxForm", Sub(f) f.DialogResult = DialogResult.OK)
+                Dim module1 = Path.Combine(h.Folder, "CppApp", "MlString.cpp")
+                File.WriteAllLines(module1, File.ReadAllLines(module1).Where(Function(l) Not l.Contains("SupportedCultures")))
+                h.Execute(h.Window.Command_update_supported_cultures)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("(?s)namespace MultiLang\s*\{.*\n  const wchar_t\* SupportedCultures\[\] = \{ L""en-US"" \} ; //MLHIDE\s*\n\}", h.ReadFile("CppApp/MlString.cpp"))
             End Sub)
     End Sub
 
