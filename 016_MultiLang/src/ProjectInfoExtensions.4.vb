@@ -149,9 +149,9 @@ Partial Public Module ProjectInfoExtensions
       Await p.ProjectInfo.StoreContentsAsync(TempProjectInfo)
 
 
-      ' Runs only after both copies have finished.
-      Await p.TranslationStore.DecrementBulkUpdateAsync()
-      Await p.ProjectInfo.DecrementBulkUpdateAsync()
+      ' Runs only after both copies have finished: the new stores, opened in a bulk update, write their files.
+      Await TempTS.DecrementBulkUpdateAsync()
+      Await TempProjectInfo.DecrementBulkUpdateAsync()
 
       'destroy the old project info object.
       If p.TranslationStore IsNot SolutionLevelTS Then

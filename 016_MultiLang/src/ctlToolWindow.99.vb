@@ -6,7 +6,29 @@ Partial Public Class ctlToolWindow
     Inherits System.Windows.Forms.UserControl
     Implements ComponentModel.INotifyPropertyChanged
 
-    Private Async Function Execute_Command_project_properties() As Task
+    Private Function Execute_Command_project_properties() As Task
+        Return ProjectPropertiesAsync(AddressOf ShowProjectPropertiesWindow)
+    End Function
+
+    ''' <summary>
+    ''' Shows the project properties window (WPF) and returns the storage chosen there, or Nothing
+    ''' when it was cancelled. Kept apart so that ProjectPropertiesAsync runs where WPF cannot load.
+    ''' </summary>
+    Private Function ShowProjectPropertiesWindow(oPrj As MultiLangProject.ProjectInfoEx) As enumProjectStorage?
+        Dim oDlg As MultiLangProject.ProjectProperties
+        oDlg = New MultiLangProject.ProjectProperties(oPrj)
+
+        oDlg.Owner = System.Windows.Window.GetWindow(GlobalService.WPFToolWindow)
+        ' WPF ShowDialog returns a nullable Boolean. Cancel or close gives False or Nothing,
+        ' and either one skips every step.
+        If oDlg.ShowDialog Then Return oDlg.NewProjectStorage
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Applies what the project properties window (showWindow) changed in the current project.
+    ''' </summary>
+    Private Async Function ProjectPropertiesAsync(showWindow As Func(Of MultiLangProject.ProjectInfoEx, enumProjectStorage?)) As Task
 
         ' Visual Basic does not allow Await inside a Catch block, so the exception is kept here
         ' and reported after the Try ends.
@@ -29,17 +51,12 @@ Partial Public Class ctlToolWindow
             ' Reset before showing the dialog. Only the dialog setting it back to True forces the
             ' source-code conversion below without asking the user.
             oPrj.CheckNamedResources = False
-            Dim oDlg As MultiLangProject.ProjectProperties
-            oDlg = New MultiLangProject.ProjectProperties(oPrj)
-
-            oDlg.Owner = System.Windows.Window.GetWindow(GlobalService.WPFToolWindow)
-            ' WPF ShowDialog returns a nullable Boolean. Cancel or close gives False or Nothing,
-            ' and either one skips every step.
-            If oDlg.ShowDialog Then
+            Dim NewProjectStorage = showWindow(oPrj)
+            If NewProjectStorage.HasValue Then
 
                 ' The data store changes first, so the later steps read and write the new store.
-                If Not oDlg.NewProjectStorage = oPrj.ProjectStorage Then
-                    Await oPrj.ChangeDataStoreAsync(oDlg.NewProjectStorage)
+                If Not NewProjectStorage.Value = oPrj.ProjectStorage Then
+                    Await oPrj.ChangeDataStoreAsync(NewProjectStorage.Value)
                 End If
 
                 If oPrj.GenerateMultilangResx <> bGenerateMultilangResx Then

@@ -316,7 +316,7 @@ Partial Module modCodeModel
     'Creating the necessary variables .
     Dim frmName As String
     'Creating the necessary variables . resources
-    If UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal OrElse UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal Then
+    If UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal OrElse UpdateControlsMode = enumUpdateControlsMode.ImplicitLocal Then
       frmName = Path.GetFileNameWithoutExtension(foc.InternalName)
       Select Case Pi.FileCodeModel.Language
         Case CodeModelLanguageConstants.vsCMLanguageVB

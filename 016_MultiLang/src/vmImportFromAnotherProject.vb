@@ -61,7 +61,7 @@ Public Class vmImportFromAnotherProject
     Private _presentResources As Boolean = True
 
 
-    Public Property win As Window
+    Public Property win As Object ' the window (WPF); Object so that the view model loads where WPF does not
 
 
     ''' <summary>
@@ -922,7 +922,7 @@ Public Class vmImportFromAnotherProject
 
         Settings.Default.ImportFromResxFile = Me.ResourceFile
         Settings.Default.Save()
-        win.DialogResult = True
+        If win IsNot Nothing Then win.DialogResult = True
         If win IsNot Nothing Then win.Close()
     End Function
 

@@ -18,6 +18,8 @@ namespace Microsoft.VisualStudio.StandIn
         public void Close(bool SaveFirst) => throw new NotImplementedException();
         public void Create(string Destination, string Name) => throw new NotImplementedException();
         public string ProjectItemsTemplatePath(string ProjectKind) => throw new NotImplementedException();
+        public string GetProjectTemplate(string TemplateName, string Language) => throw new NotImplementedException();
+        public string GetProjectItemTemplate(string TemplateName, string Language) => throw new NotImplementedException();
     }
 
     internal sealed partial class ProjectsImpl

@@ -10,7 +10,7 @@ using EnvDTE;
 
 namespace Microsoft.VisualStudio.StandIn
 {
-    internal sealed partial class SolutionImpl : Solution
+    internal sealed partial class SolutionImpl : Solution, EnvDTE80.Solution2
     {
         internal const string SolutionFolderType = "{2150E333-8FDC-42A3-9474-1A3956D46DE8}";
         private static readonly Regex ProjectLine = new Regex(
@@ -109,6 +109,8 @@ namespace Microsoft.VisualStudio.StandIn
             File.WriteAllText(FullName, at < 0 ? text + line : text.Insert(at, line));
             return folder;
         }
+
+        Project EnvDTE80.Solution2.AddSolutionFolder(string Name) => AddSolutionFolder(Name);
 
         /// <summary>Puts a file into a solution folder (its SolutionItems section).</summary>
         internal void AddSolutionItem(ProjectImpl folder, string fullPath)

@@ -1,0 +1,166 @@
+Imports System.Globalization
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+Imports CommunityToolkit.Mvvm.Input
+Imports MultiLang
+Imports MultiLangProject
+Imports MultiLangProjectDatabase
+Imports MultiLangServices
+
+Public Class ProjectJobTests
+
+    ' Runtime Support > Store resources (all projects) with German added and btnGreet translated, all ticked, Export:
+    ' Form1.de.resx holds the translation.
+    <Fact>
+    Public Sub StoringResourcesForAllProjectsWritesTheLanguageResx()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Answer(h, "frmExportToResX", Sub(f)
+                                                  Click(f, "btCompAll")
+                                                  Click(f, "btExport")
+                                              End Sub)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h, p, "Greet", "Grüßen")
+                h.Execute(h.Window.Command_store_resources_all_projects)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("btnGreet.Text""[^>]*>\s*<value>Grüßen<", h.ReadFile("VbWinApp/Form1.de.resx"))
+            End Sub)
+    End Sub
+
+    ' Store resources on a project with alternative support: frmAlternativeRuntimeSupport, Add Support with every
+    ' action: Form1.vb gets ml_UpdateControls setting the texts from its resources, and a call to it.
+    <Fact>
+    Public Sub StoringResourcesWithAlternativeSupportAddsMlUpdateControls()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Answer(h, "frmAlternativeRuntimeSupport", Sub(f) Press(f, "btAdd", Function() Field(f, "mComponentList") IsNot Nothing, Function() f.Cursor Is Cursors.Default))
+                Dim p = Open(h, "VbWinApp")
+                p.AlternativeSupport = True
+                h.Execute(h.Window.Command_store_resources_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim form1 = h.ReadFile("VbWinApp/Form1.vb")
+                Assert.Matches("Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager\(GetType\(Form1\)\)\s+(\w+.Text = resources.GetString\(""\S+""\)\s+){3}End Sub", form1)
+                Assert.Matches("InitializeComponent\(\)\s+ml_UpdateControls\(\)", form1)
+            End Sub)
+    End Sub
+
+    ' Tools > Import from another project: CsLib's Properties/Resources.resx with a German file beside it, imported
+    ' into VbWinApp (which has German): the German text lands in VbWinApp's store.
+    <Fact>
+    Public Sub ImportingFromAnotherProjectsResxStoresItsTranslations()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h, p, "Greet", "Grüßen")
+                Dim resx = Path.Combine(h.Folder, "CsLib", "Properties", "Resources.de.resx")
+                File.WriteAllText(resx, h.ReadFile("CsLib/Properties/Resources.resx").Replace("Something went wrong", "Etwas ging schief"))
+                Dim vm As New vmImportFromAnotherProject(p) With {.AutomaticRefresh = True}
+                vm.ResourceFile = Path.Combine(h.Folder, "CsLib", "Properties", "Resources.resx")
+                h.Pump(CType(vm.ImportCommand, IAsyncRelayCommand).ExecuteAsync(Nothing))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("Etwas ging schief", h.ReadFile("VbWinApp/VbWinApp_ml.xml"))
+            End Sub)
+    End Sub
+
+    ' Tools > Project properties, storage "XML files at project and solution level" chosen: the translations move to
+    ' the solution's Sample_mlt.xml, the settings to VbWinApp_mlp.xml; VbWinApp_ml.xml leaves the project.
+    <Fact>
+    Public Sub ChangingTheDataStoreToSolutionXmlMovesTheTranslations()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h, p, "Greet", "Grüßen")
+                Properties(h, Function(x) enumProjectStorage.SolutionLevelXML)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Equal(enumProjectStorage.SolutionLevelXML, p.ProjectStorage)
+                Assert.Contains("Grüßen", h.ReadFile("Sample_mlt.xml"))
+                Assert.Contains("OriginalLanguageIetfTag", h.ReadFile("VbWinApp/VbWinApp_mlp.xml"))
+                Assert.DoesNotContain("VbWinApp_ml.xml", h.ReadFile("VbWinApp/VbWinApp.vbproj"))
+            End Sub)
+    End Sub
+
+    ' Tools > Project properties, alternative support ticked: Form1.vb gets ml_UpdateControls and its call.
+    <Fact>
+    Public Sub TurningOnAlternativeSupportInThePropertiesAddsMlUpdateControls()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h, "VbWinApp")
+                Properties(h, Function(x)
+                                  x.BeginEdit()
+                                  x.AlternativeSupport = True
+                                  h.Pump(x.EndEditAsync())
+                                  Return x.ProjectStorage
+                              End Function)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim form1 = h.ReadFile("VbWinApp/Form1.vb")
+                Assert.Matches("Sub ml_UpdateControls\(\)\s+Dim resources As System.ComponentModel.ComponentResourceManager", form1)
+                Assert.Matches("InitializeComponent\(\)\s+ml_UpdateControls\(\)", form1)
+            End Sub)
+    End Sub
+
+    ''' <summary>Scans the project, its original language en-US seeded in the store (the new-project wizard's answer),
+    ''' and makes it the menu commands' project. The scan's progress window works once shown and closes itself.</summary>
+    Private Shared Function Open(h As ToolWindowHarness, name As String) As ProjectInfoEx
+        Answer(h, "frmSetLocalizable", AddressOf Activate)
+        Dim p = h.Project(name)
+        h.Pump(p.OpenDataStoreAsync())
+        h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
+        h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+        h.Execute(h.Window.Command_select_project_scan, p)
+        h.Window.RuntimeSupportMenuOpening()
+        Return p
+    End Function
+
+    ''' <summary>Adds German to the project store with one translation (as the add-language and typing jobs do).</summary>
+    Private Shared Sub AddGerman(h As ToolWindowHarness, p As ProjectInfoEx, original As String, translation As String)
+        h.Pump(p.Languages.AddToPdbAsync(New MyCultureInfo(New CultureInfo("de")), p.TranslationStore))
+        Dim id = p.TranslationStore.TranslationsForLang("en-US", ITranslationStore.SortTranslations.stNone).First(Function(t) t.Text = original).ID
+        h.Pump(p.StoreTextAsync(id, p.Languages.GetByIetfTag("de"), translation, ITranslation.enumTranslationStatus.tsEdited))
+    End Sub
+
+    ''' <summary>Tools > Project properties, the window (WPF) played by window: it edits the project and returns the
+    ''' storage chosen (Nothing: cancelled).</summary>
+    Private Shared Sub Properties(h As ToolWindowHarness, window As Func(Of ProjectInfoEx, enumProjectStorage?))
+        h.Pump(CType(GetType(ctlToolWindow).GetMethod("ProjectPropertiesAsync", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.Window, {window}), Task))
+    End Sub
+
+    ''' <summary>h.Answer for a dialog class the test can't name (Friend).</summary>
+    Private Shared Sub Answer(h As ToolWindowHarness, formClass As String, action As Action(Of Form))
+        Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang." & formClass)
+        GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {action})
+    End Sub
+
+    ''' <summary>Brings the dialog up, presses its button once ready holds, as a user would, and closes it once done holds.</summary>
+    Private Shared Sub Press(f As Form, button As String, ready As Func(Of Boolean), done As Func(Of Boolean))
+        Activate(f)
+        Dim clicked = False, ticks = 0
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               If Not clicked AndAlso ready() Then
+                                   clicked = True
+                                   Click(f, button)
+                               ElseIf clicked AndAlso (done() OrElse ticks > 300) Then ' gives up after 30 s
+                                   t.Dispose()
+                                   If f.Visible Then f.Close()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Raises Activated, as the window manager does when the dialog comes up (Xvfb has none).</summary>
+    Private Shared Sub Activate(f As Form)
+        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub Click(f As Form, button As String)
+        CType(f.Controls.Find(button, True)(0), Button).PerformClick()
+    End Sub
+
+    Private Shared Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+End Class
