@@ -11,21 +11,23 @@ Imports MultiLangServices
 
 Public Class ProjectJobTests
 
-    ' Runtime Support > Store resources (all projects) with German added and btnGreet translated, all ticked, Export:
-    ' Form1.de.resx holds the translation.
+    ' Runtime Support > Store resources (all projects) on VbWinApp and CsLib, German added to both with one translation,
+    ' all ticked, Export: Form1.de.resx and StatusControl.de.resx hold the translations.
     <Fact>
-    Public Sub StoringResourcesForAllProjectsWritesTheLanguageResx()
+    Public Sub StoringResourcesForAllProjectsWritesTheLanguageResxOfEach()
         ToolWindowHarness.Run(
             Sub(h)
                 Answer(h, "frmExportToResX", Sub(f)
                                                   Click(f, "btCompAll")
                                                   Click(f, "btExport")
                                               End Sub)
-                Dim p = Open(h, "VbWinApp")
-                AddGerman(h, p, "Greet", "Grüßen")
+                SelectProjects(h, "en-US")
+                AddGerman(h, h.Project("VbWinApp"), "Greet", "Grüßen")
+                AddGerman(h, h.Project("CsLib"), "Status:", "Zustand:")
                 h.Execute(h.Window.Command_store_resources_all_projects)
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.Matches("btnGreet.Text""[^>]*>\s*<value>Grüßen<", h.ReadFile("VbWinApp/Form1.de.resx"))
+                Assert.Matches("lblCaption.Text""[^>]*>\s*<value>Zustand:<", h.ReadFile("CsLib/StatusControl.de.resx"))
             End Sub)
     End Sub
 
@@ -98,6 +100,77 @@ Public Class ProjectJobTests
                 Assert.Matches("Sub ml_UpdateControls\(\)\s+Dim resources As System.ComponentModel.ComponentResourceManager", form1)
                 Assert.Matches("InitializeComponent\(\)\s+ml_UpdateControls\(\)", form1)
             End Sub)
+    End Sub
+
+    ' Project list > <Select projects>, VbWinApp and CsLib ticked, original language for new projects German, OK (the
+    ' several-projects answer to the new-project wizard): both open, each store holds de-DE as original language.
+    <Fact>
+    Public Sub SelectingNewProjectsWritesTheirOriginalLanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SelectProjects(h, "de-DE")
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("OriginalLanguageIetfTag</Name>\s*<TextValue>de-DE<", h.ReadFile("VbWinApp/VbWinApp_ml.xml"))
+                Assert.Matches("OriginalLanguageIetfTag</Name>\s*<TextValue>de-DE<", h.ReadFile("CsLib/CsLib_ml.xml"))
+            End Sub)
+    End Sub
+
+    ' Generating the resource class of a shared C# project (CsLib plays one: the stand-in can't load a .shproj):
+    ' Properties/Resources.designer.cs gets a property per string of Resources.resx.
+    <Fact>
+    Public Sub GeneratingTheCSharpResourceClassWritesTheDesignerFile()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "CsLib")
+                GetType(MultiLangDteUtil.ProjectInfoBase).GetField("mSharedProject", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(p, True)
+                Dim resx = p.Project.ProjectItems.Item("Properties").ProjectItems.Item("Resources.resx")
+                p.ResXUtil.SetAndRunCustomTool(resx, False)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim code = h.ReadFile("CsLib/Properties/Resources.designer.cs")
+                Assert.Contains("namespace CsLib.Properties", code)
+                Assert.Contains("public static string ErrorText => ResourceManager.GetString(""ErrorText"", resourceCulture);", code)
+            End Sub)
+    End Sub
+
+    ' Tools > Options (Command_properties): the General page, "Show comment column" switched, OK: the page is saved.
+    <Fact>
+    Public Sub TheOptionsCommandOpensAndSavesTheGeneralPage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim shown As Boolean
+                h.Answer(Of Form)(Sub(f)
+                                      Dim page = CType(f.Controls.OfType(Of PropertyGrid)().Single().SelectedObject, GeneralOptions)
+                                      shown = page.ShowCommentColumn
+                                      page.ShowCommentColumn = Not shown
+                                      f.DialogResult = DialogResult.OK
+                                  End Sub)
+                h.Execute(h.Window.Command_properties)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains($"<ShowCommentColumn>{Not shown}</ShowCommentColumn>", h.ReadFile(".config/VisualStudioStandIn/DialogPage/MultiLangServices.GeneralOptions.xml"))
+            End Sub)
+    End Sub
+
+    ''' <summary>Project list > &lt;Select projects&gt;: VbWinApp and CsLib ticked, the original language for new projects
+    ''' chosen, OK; waits until both are open and scanned.</summary>
+    Private Shared Sub SelectProjects(h As ToolWindowHarness, language As String)
+        Answer(h, "frmSetLocalizable", AddressOf Activate)
+        Answer(h, "frmSelectProjects", Sub(f)
+                                            For Each p As ProjectInfoEx In CType(f.Controls.Find("dgvProjects", True)(0), DataGridView).DataSource
+                                                p.Selected = p.ProjectName <> "CppApp"
+                                            Next
+                                            Dim languages = CType(f.Controls.Find("cbLanguages", True)(0), ComboBox)
+                                            languages.SelectedItem = languages.Items.Cast(Of CultureInfo)().Single(Function(c) c.Name = language)
+                                            f.GetType().GetMethod("CountSelectedAndEnableOKButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Nothing)
+                                            Click(f, "btOK")
+                                        End Sub)
+        h.Window.ProjectListSelectedItem = h.Window.ProjectList.OfType(Of MultiLangDteUtil.ProjectInfoDummy).Single(Function(d) d.SelectionType = MultiLangDteUtil.ProjectInfoDummy.enumSelectionType.SelectProjects)
+        Dim limit = DateTime.Now.AddSeconds(120)
+        ' CsLib, opened last, writes its store once its scan is done.
+        Dim store = Path.Combine(h.Folder, "CsLib", "CsLib_ml.xml")
+        Do Until (File.Exists(store) AndAlso File.ReadAllText(store).Contains("OriginalLanguageIetfTag")) OrElse DateTime.Now > limit
+            h.Pump(Task.Delay(100))
+        Loop
+        h.Pump(Task.Delay(500))
     End Sub
 
     ''' <summary>Scans the project, its original language en-US seeded in the store (the new-project wizard's answer),

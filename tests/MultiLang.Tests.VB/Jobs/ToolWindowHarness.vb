@@ -91,16 +91,22 @@ Public NotInheritable Class ToolWindowHarness
     ''' <summary>The package's start (MultiLanguagePackage.InitializeAsync) without its menu commands.</summary>
     Private NotInheritable Class HarnessPackage
         Inherits AsyncPackage
+        Implements IShowOptionPage
         Protected Overrides Async Function InitializeAsync(cancellationToken As CancellationToken, progress As IProgress(Of ServiceProgressData)) As Task
             Await JoinableTaskFactory.SwitchToMainThreadAsync(cancellationToken)
             Await GlobalService.InitializeServiceAsync(Me)
             If GlobalService.oDte Is Nothing Then GlobalService.oDte = TryCast(Await GetServiceAsync(GetType(EnvDTE.DTE)), EnvDTE.DTE)
             GlobalService.MultiLangRoot = Path.GetDirectoryName(GetType(ctlToolWindow).Assembly.Location)
+            GlobalService.OptionPage = Me
             SettingsService.InitOptionsPages(Me)
             LoggingService.InitService().Log("harness package initialised")
             GlobalService.CAEvents = New CodeAnalyzerEvents()
             OnlineService.InitializeService()
         End Function
+
+        Private Sub ShowOptionPageOf(optionsPageType As Type) Implements IShowOptionPage.ShowOptionPage
+            ShowOptionPage(optionsPageType)
+        End Sub
     End Class
 
     ''' <summary>A grid as MultiLanguageViewControl.xaml makes it: the fixed columns 0-4.</summary>
