@@ -175,7 +175,7 @@ namespace Microsoft.VisualStudio.StandIn
             {
                 case "FullPath":
                 case "LocalPath":
-                    return f.Directory + Path.DirectorySeparatorChar;
+                    return f.Directory + "\\"; // as Visual Studio gives it, with a trailing backslash
                 case "FileName":
                     return Path.GetFileName(f.FullPath);
                 case "RootNamespace":

@@ -102,6 +102,32 @@ Public Class ProjectJobTests
             End Sub)
     End Sub
 
+    ' Tools > Project properties on CsLib (named resources), source code support switched to ml_string(), Yes to the
+    ' question: the named resource in StatusControl.cs becomes an ml_string call with its text.
+    <Fact>
+    Public Sub SwitchingFromNamedResourcesToMlStringConvertsTheCalls()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h, "CsLib", MultiLangCommon.enumSourceCodeSupport.NamedResources)
+                h.Answer(Of Form)(Sub(f)
+                                      If f.GetType().Name = "MessageBoxForm" Then
+                                          f.DialogResult = DialogResult.Yes
+                                      Else
+                                          h.UnexpectedDialogs.Add(f.GetType().Name & ": " & f.Text)
+                                          f.DialogResult = DialogResult.Cancel
+                                      End If
+                                  End Sub)
+                Properties(h, Function(x)
+                                  x.BeginEdit()
+                                  x.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString
+                                  h.Pump(x.EndEditAsync())
+                                  Return x.ProjectStorage
+                              End Function)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("lblCaption.Text = ml.ml_string\(\d+, ?""Something went wrong""\);", h.ReadFile("CsLib/StatusControl.cs"))
+            End Sub)
+    End Sub
+
     ' Project list > <Select projects>, VbWinApp and CsLib ticked, original language for new projects German, OK (the
     ' several-projects answer to the new-project wizard): both open, each store holds de-DE as original language.
     <Fact>
@@ -175,11 +201,12 @@ Public Class ProjectJobTests
 
     ''' <summary>Scans the project, its original language en-US seeded in the store (the new-project wizard's answer),
     ''' and makes it the menu commands' project. The scan's progress window works once shown and closes itself.</summary>
-    Private Shared Function Open(h As ToolWindowHarness, name As String) As ProjectInfoEx
+    Private Shared Function Open(h As ToolWindowHarness, name As String, Optional sourceCode As MultiLangCommon.enumSourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString) As ProjectInfoEx
         Answer(h, "frmSetLocalizable", AddressOf Activate)
         Dim p = h.Project(name)
         h.Pump(p.OpenDataStoreAsync())
         h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
+        p.SourceCodeSupport = sourceCode
         h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
         h.Execute(h.Window.Command_select_project_scan, p)
         h.Window.RuntimeSupportMenuOpening()
