@@ -114,7 +114,7 @@ Partial Public Module ProjectInfoExtensions
             Await TempProjectInfo.InitForProjectAsync(p.Project, True, sProjectXmlFilePath)
 
             'set the solution level translation store.
-            If SolutionLevelTS Is Nothing Then
+            If ProjectInfoEx.SolutionLevelTS Is Nothing Then
                'Find an existing solution info file.
                sSolutionInfoPath = Await ProjectUtil.FindSolutionItemEndsWithAsync(oDte.Solution, "_mlt.xml")
 
@@ -132,10 +132,10 @@ Partial Public Module ProjectInfoExtensions
                Await TempTS.InitForProjectAsync(p.Project, True, sSolutionInfoPath)
                ' Cached for the app domain, so other projects switching to XML reuse this store
                ' instead of creating another.
-               SolutionLevelTS = TempTS
+               ProjectInfoEx.SolutionLevelTS = TempTS
             Else
                'SolutionLevelTS already exists.
-               TempTS = SolutionLevelTS
+               TempTS = ProjectInfoEx.SolutionLevelTS
             End If
 
             'SolutionLevelTS contains the new storage info by now for the app domain.
@@ -154,7 +154,7 @@ Partial Public Module ProjectInfoExtensions
       Await TempProjectInfo.DecrementBulkUpdateAsync()
 
       'destroy the old project info object.
-      If p.TranslationStore IsNot SolutionLevelTS Then
+      If p.TranslationStore IsNot ProjectInfoEx.SolutionLevelTS Then
          p.TranslationStore.Dispose()
       End If
       p.TranslationStore = Nothing

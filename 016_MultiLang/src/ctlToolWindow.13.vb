@@ -64,7 +64,7 @@ Partial Public Class ctlToolWindow
             tgvControlsGlobal.Nodes.Clear()
             tgvSourceGlobal.Nodes.Clear()
             tgvResourcesGlobal.Nodes.Clear()
-            SolutionLevelTS = Nothing
+            ProjectInfoEx.SolutionLevelTS = Nothing
             LanguageListEnabled = False
         End If
     End Function

@@ -358,7 +358,7 @@ Friend Class frmMergeDuplicateStringIDs2
             If mSpecificProject Is Nothing Then
                 mSpecificTS = Nothing
             ElseIf mSpecificProject.ProjectStorage = enumProjectStorage.SolutionLevelXML Then
-                mSpecificTS = SolutionLevelTS
+                mSpecificTS = ProjectInfoEx.SolutionLevelTS
             Else
                 mSpecificTS = mSpecificProject.TranslationStore
             End If
@@ -457,8 +457,8 @@ Friend Class frmMergeDuplicateStringIDs2
 
             ' The solution store is scanned first, then each project not stored at solution level,
             ' so no store is scanned twice.
-            If SolutionLevelTS IsNot Nothing Then
-                Await InitializeItemsAsync(SolutionLevelTS, "Solution", CaseSensitive)
+            If ProjectInfoEx.SolutionLevelTS IsNot Nothing Then
+                Await InitializeItemsAsync(ProjectInfoEx.SolutionLevelTS, "Solution", CaseSensitive)
             End If
 
             For Each proj In ActiveProjects

@@ -41,7 +41,7 @@ namespace MultiLangProject
         /// solution level, so every later XmlPair project in the process reuses this one object
         /// instead of opening the file again.
         /// </summary>
-        private static ITranslationStore SolutionLevelTS;
+        public static ITranslationStore SolutionLevelTS;
         protected object _MLExtensionData;
         protected ITranslationStore mTranslationStore;
         protected IProjectInfo mProjectInfo;

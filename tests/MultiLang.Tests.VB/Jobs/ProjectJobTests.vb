@@ -66,6 +66,28 @@ Public Class ProjectJobTests
             End Sub)
     End Sub
 
+    ' Import from another project, matched on the original text, a German file translating "Greet" as "Hallo" where the
+    ' project already has "Grüßen": only missing translations keep the project's, all translations take the file's.
+    <Theory>
+    <InlineData(ImportFromAnotherProjectTranslations.MissingTranslations, "Grüßen")>
+    <InlineData(ImportFromAnotherProjectTranslations.AllTranslations, "Hallo")>
+    Public Sub ImportingExistingTranslationsFollowsTheScope(scope As ImportFromAnotherProjectTranslations, expected As String)
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h, p, "Greet", "Grüßen")
+                Dim folder = Directory.CreateDirectory(Path.Combine(h.Folder, "Other")).FullName
+                File.WriteAllText(Path.Combine(folder, "Strings.resx"), h.ReadFile("VbWinApp/Form1.resx"))
+                File.WriteAllText(Path.Combine(folder, "Strings.de.resx"), h.ReadFile("VbWinApp/Form1.resx").Replace("<value>Greet</value>", "<value>Hallo</value>"))
+                Dim vm As New vmImportFromAnotherProject(p) With {.MatchingOption = ImportFromAnotherProjectMatch.OriginalText, .TranslationsOption = scope, .AutomaticRefresh = True}
+                vm.ResourceFile = Path.Combine(folder, "Strings.resx")
+                h.Pump(CType(vm.ImportCommand, IAsyncRelayCommand).ExecuteAsync(Nothing))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim id = p.TranslationStore.TranslationsForLang("en-US", ITranslationStore.SortTranslations.stNone).First(Function(t) t.Text = "Greet").ID
+                Assert.Equal(expected, p.TranslationStore.TranslationForIDAndLang(id, "de").Text)
+            End Sub)
+    End Sub
+
     ' Tools > Project properties, storage "XML files at project and solution level" chosen: the translations move to
     ' the solution's Sample_mlt.xml, the settings to VbWinApp_mlp.xml; VbWinApp_ml.xml leaves the project.
     <Fact>
@@ -80,6 +102,24 @@ Public Class ProjectJobTests
                 Assert.Contains("Grüßen", h.ReadFile("Sample_mlt.xml"))
                 Assert.Contains("OriginalLanguageIetfTag", h.ReadFile("VbWinApp/VbWinApp_mlp.xml"))
                 Assert.DoesNotContain("VbWinApp_ml.xml", h.ReadFile("VbWinApp/VbWinApp.vbproj"))
+            End Sub)
+    End Sub
+
+    ' VbWinApp, then CsLib moved to the solution-level store: CsLib's string IDs that the solution store already holds
+    ' for other texts get new numbers, so each text keeps an ID of its own.
+    <Fact>
+    Public Sub MovingTwoProjectsToTheSolutionStoreRenumbersClashingIDs()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SelectProjects(h, "en-US")
+                h.Pump(h.Project("VbWinApp").ChangeDataStoreAsync(enumProjectStorage.SolutionLevelXML))
+                h.Pump(h.Project("CsLib").ChangeDataStoreAsync(enumProjectStorage.SolutionLevelXML))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim texts = h.Project("CsLib").TranslationStore.TranslationsForLang("en-US", ITranslationStore.SortTranslations.stNone)
+                Assert.Contains(texts, Function(t) t.Text = "Greet")
+                Assert.Contains(texts, Function(t) t.Text = "Status:")
+                Assert.Equal(texts.Count, texts.Select(Function(t) t.ID).Distinct().Count())
+                Assert.Contains("Status:", h.ReadFile("Sample_mlt.xml"))
             End Sub)
     End Sub
 

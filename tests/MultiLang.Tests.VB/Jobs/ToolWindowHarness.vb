@@ -67,6 +67,7 @@ Public NotInheritable Class ToolWindowHarness
 
         ' Each run plays a fresh Visual Studio process: the project service keeps one cache per process.
         GetType(ProjectService).GetField("_projects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        ProjectInfoEx.SolutionLevelTS = Nothing ' and one solution-level translation store
         ' ... and one open global database, which this run's settings point at anew.
         Dim gdbField = GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("gdb", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
         CType(gdbField.GetValue(Nothing), IGlobalDatabase)?.Close()
