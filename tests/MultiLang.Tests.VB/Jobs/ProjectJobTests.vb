@@ -48,6 +48,37 @@ Public Class ProjectJobTests
             End Sub)
     End Sub
 
+    ' The same dialog, Add Support and then Remove Support: ml_UpdateControls and its call leave Form1.vb again.
+    <Fact>
+    Public Sub RemovingAlternativeSupportTakesMlUpdateControlsOut()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim added As Boolean
+                Answer(h, "frmAlternativeRuntimeSupport", Sub(f)
+                                                               Activate(f)
+                                                               Dim buttons As New Queue(Of String)(New String() {"btAdd", "btRemove"})
+                                                               Dim t As New Timer With {.Interval = 100}
+                                                               AddHandler t.Tick, Sub()
+                                                                                      If Field(f, "mComponentList") Is Nothing OrElse f.Cursor IsNot Cursors.Default Then Return
+                                                                                      If buttons.Count = 0 Then
+                                                                                          t.Dispose()
+                                                                                          f.Close()
+                                                                                      Else
+                                                                                          If buttons.Peek() = "btRemove" Then added = h.ReadFile("VbWinApp/Form1.vb").Contains("Sub ml_UpdateControls")
+                                                                                          Click(f, buttons.Dequeue())
+                                                                                      End If
+                                                                                  End Sub
+                                                               t.Start()
+                                                           End Sub)
+                Dim p = Open(h, "VbWinApp")
+                p.AlternativeSupport = True
+                h.Execute(h.Window.Command_store_resources_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.True(added)
+                Assert.DoesNotContain("ml_UpdateControls", h.ReadFile("VbWinApp/Form1.vb"))
+            End Sub)
+    End Sub
+
     ' Tools > Import from another project: CsLib's Properties/Resources.resx with a German file beside it, imported
     ' into VbWinApp (which has German): the German text lands in VbWinApp's store.
     <Fact>
