@@ -67,6 +67,7 @@ Public NotInheritable Class ToolWindowHarness
 
         ' Each run plays a fresh Visual Studio process: the project service keeps one cache per process.
         GetType(ProjectService).GetField("_projects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        ProjectInfoEx.SolutionLevelTS = Nothing ' and one solution-level translation store
         ' ... and one open global database, which this run's settings point at anew.
         Dim gdbField = GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("gdb", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
         CType(gdbField.GetValue(Nothing), IGlobalDatabase)?.Close()
@@ -91,16 +92,22 @@ Public NotInheritable Class ToolWindowHarness
     ''' <summary>The package's start (MultiLanguagePackage.InitializeAsync) without its menu commands.</summary>
     Private NotInheritable Class HarnessPackage
         Inherits AsyncPackage
+        Implements IShowOptionPage
         Protected Overrides Async Function InitializeAsync(cancellationToken As CancellationToken, progress As IProgress(Of ServiceProgressData)) As Task
             Await JoinableTaskFactory.SwitchToMainThreadAsync(cancellationToken)
             Await GlobalService.InitializeServiceAsync(Me)
             If GlobalService.oDte Is Nothing Then GlobalService.oDte = TryCast(Await GetServiceAsync(GetType(EnvDTE.DTE)), EnvDTE.DTE)
             GlobalService.MultiLangRoot = Path.GetDirectoryName(GetType(ctlToolWindow).Assembly.Location)
+            GlobalService.OptionPage = Me
             SettingsService.InitOptionsPages(Me)
             LoggingService.InitService().Log("harness package initialised")
             GlobalService.CAEvents = New CodeAnalyzerEvents()
             OnlineService.InitializeService()
         End Function
+
+        Private Sub ShowOptionPageOf(optionsPageType As Type) Implements IShowOptionPage.ShowOptionPage
+            ShowOptionPage(optionsPageType)
+        End Sub
     End Class
 
     ''' <summary>A grid as MultiLanguageViewControl.xaml makes it: the fixed columns 0-4.</summary>
