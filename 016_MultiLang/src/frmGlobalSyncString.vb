@@ -824,15 +824,18 @@ Friend Class frmGlobalSyncString
 
                 Dim lGlobalStringID2 As New Ref(Of Integer)(mNode.StringId)
 
-                lSelectedLines = Await controlToolWindow.CheckForMultipleUse2Async( _
-                    mNode, _
-                    lSelectedLines, _
-                    ml_string(1395, "Texts from global database"), _
-                    "", _
-                    False, _
-                    False, _
-                    lGlobalStringID2, _
-                    lMultipleUsesDealtWith)
+                ' As the other callers do: only a string used in more than one place asks the user.
+                If lSelectedLines.Count > 1 Then
+                    lSelectedLines = Await controlToolWindow.CheckForMultipleUse2Async( _
+                        mNode, _
+                        lSelectedLines, _
+                        ml_string(1395, "Texts from global database"), _
+                        "", _
+                        False, _
+                        False, _
+                        lGlobalStringID2, _
+                        lMultipleUsesDealtWith)
+                End If
 
                 ' When the multiple-use check has already handled the string, the method leaves
                 ' before any global or project write.
