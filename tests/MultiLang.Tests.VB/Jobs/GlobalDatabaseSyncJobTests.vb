@@ -1,3 +1,4 @@
+Imports System.Data.SQLite
 Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
@@ -32,6 +33,25 @@ Public Class GlobalDatabaseSyncJobTests
                 Invoke(h.Window, "cmiSyncWithGlobalDatabase_Click", Nothing, EventArgs.Empty)
                 PumpUntil(h, Function() Shown.Count = 2 AndAlso Application.OpenForms.Count = 0)
                 Assert.Equal("Hallo", p.TranslationStore.TranslationForIDAndLang(id, "de-DE")?.Text)
+            End Sub)
+    End Sub
+
+    ' The same on a string the global database lacks (translations are not saved there on their own): no match to
+    ' pick; the project's texts go to the global database as a new string (Copy Now, "to Global" being preset).
+    <Fact>
+    Public Sub SynchronisingAStringTheGlobalDatabaseLacksAddsIt()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                SettingsService.TranslationMemorySettings.GlobalDBStoreAll = False
+                h.Pump(p.StoreTextAsync(GlobalDatabaseJobTests.IdOf(p, "Welcome to the sample"), p.Languages.GetByIetfTag("de-DE"), "Willkommen", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                Answer(h, New Dictionary(Of String, Action(Of Form)) From {
+                    {"frmGlobalSyncString", Sub(f) Steps(h, f, Function() Click(f, "cmdSynchronize"), Function() GdbGerman("Welcome to the sample") IsNot Nothing AndAlso Click(f, "cmdClose"))}})
+                Assert.Null(GdbGerman("Welcome to the sample"))
+                RightClick(h, "Welcome to the sample", "de-DE")
+                Invoke(h.Window, "cmiSyncWithGlobalDatabase_Click", Nothing, EventArgs.Empty)
+                PumpUntil(h, Function() Shown.Count = 1 AndAlso Application.OpenForms.Count = 0)
+                Assert.Equal("Willkommen", GdbGerman("Welcome to the sample"))
             End Sub)
     End Sub
 
@@ -105,6 +125,17 @@ Public Class GlobalDatabaseSyncJobTests
         g.SaveString(sid, t2, g.AddCultureInfoToGlobalDb(New CultureInfo("de-DE")), german)
         g.Close()
     End Sub
+
+    ''' <summary>The German text of the global string with that English text.</summary>
+    Private Shared Function GdbGerman(english As String) As Object
+        Using c As New SQLiteConnection("Data Source=" & GlobalDatabaseJobTests.GdbFile() & "; Version=3;")
+            c.Open()
+            Dim q As New SQLiteCommand("SELECT d.LanguageText FROM GeneralTexts e JOIN GeneralTexts d ON d.StringID = e.StringID " &
+                                       "JOIN Languages l ON l.LanguageID = d.LanguageID WHERE e.LanguageText = @e AND l.IetfLanguageTag LIKE 'de%'", c)
+            q.Parameters.AddWithValue("@e", english)
+            Return q.ExecuteScalar()
+        End Using
+    End Function
 
     ''' <summary>The tool window's open global database.</summary>
     Private Shared Function Gdb() As IGlobalDatabase
