@@ -247,7 +247,7 @@ namespace Microsoft.VisualStudio.StandIn
         }
     }
 
-    /// <summary>The code model of a project: the top-level elements of all its C# or VB files.</summary>
+    /// <summary>The code model of a project: the top-level elements of all its C# or VB files, or of its C++ files.</summary>
     internal sealed partial class ProjectCodeModel : CodeModel
     {
         private readonly ProjectImpl _project;
@@ -260,7 +260,8 @@ namespace Microsoft.VisualStudio.StandIn
         internal IEnumerable<FileCodeModelImpl> Files
             => _project.AllItems().Where(i => i.Entry?.Type == "Compile").Select(i => i.FileCodeModel).OfType<FileCodeModelImpl>();
 
-        public CodeElements CodeElements => new CodeElementsImpl(Files.SelectMany(f => f.Elements).ToList());
+        public CodeElements CodeElements => new CodeElementsImpl(Files.SelectMany(f => f.Elements).Cast<CodeElement>()
+            .Concat(_project.AllItems().Select(i => i.FileCodeModel).OfType<CppFileCodeModel>().SelectMany(f => f.Elements)));
     }
 
     internal sealed partial class CodeElementsImpl : CodeElements

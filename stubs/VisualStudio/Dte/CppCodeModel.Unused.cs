@@ -26,4 +26,24 @@ namespace Microsoft.VisualStudio.StandIn
         public object get_Extender(string ExtenderName) => throw new NotImplementedException();
         public string ExtenderCATID { get => throw new NotImplementedException(); }
     }
+
+    internal sealed partial class CppFunction
+    {
+        public object Parent { get => throw new NotImplementedException(); }
+        public EnvDTE.vsCMFunction FunctionKind { get => throw new NotImplementedException(); }
+        public string get_Prototype(int Flags) => throw new NotImplementedException();
+        public EnvDTE.CodeTypeRef Type { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public EnvDTE.vsCMAccess Access { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public bool IsOverloaded { get => throw new NotImplementedException(); }
+        public bool MustImplement { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public EnvDTE.CodeElements Overloads { get => throw new NotImplementedException(); }
+        public EnvDTE.CodeElements Parameters { get => throw new NotImplementedException(); }
+        public EnvDTE.CodeElements Attributes { get => throw new NotImplementedException(); }
+        public string DocComment { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public string Comment { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public bool CanOverride { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
+        public EnvDTE.CodeParameter AddParameter(string Name, object Type, object Position) => throw new NotImplementedException();
+        public EnvDTE.CodeAttribute AddAttribute(string Name, string Value, object Position) => throw new NotImplementedException();
+        public void RemoveParameter(object Element) => throw new NotImplementedException();
+    }
 }

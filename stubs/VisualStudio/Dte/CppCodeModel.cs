@@ -222,7 +222,7 @@ namespace Microsoft.VisualStudio.StandIn
                     }
                     if (paren >= 0 && !equals)
                     {
-                        result.Add(new CppElement(_file, parent, NameBefore(start, paren), vsCMElement.vsCMElementFunction, _t[start].Start, _t[close].End));
+                        result.Add(new CppFunction(_file, parent, NameBefore(start, paren), _t[start].Start, _t[close].End, IsStatic(start, paren)));
                         return close + 1;
                     }
                     j = close;   // a braced initializer
@@ -232,7 +232,7 @@ namespace Microsoft.VisualStudio.StandIn
                     if (classKey >= 0)
                         return j + 1;   // forward declaration
                     if (paren >= 0)
-                        result.Add(new CppElement(_file, parent, NameBefore(start, paren), vsCMElement.vsCMElementFunction, _t[start].Start, _t[j].End));
+                        result.Add(new CppFunction(_file, parent, NameBefore(start, paren), _t[start].Start, _t[j].End, IsStatic(start, paren)));
                     else
                         foreach (var name in VariableNames(start, j))
                             result.Add(new CppElement(_file, parent, name, vsCMElement.vsCMElementVariable, _t[start].Start, _t[j].End));
@@ -243,6 +243,8 @@ namespace Microsoft.VisualStudio.StandIn
             }
             return end;
         }
+
+        private bool IsStatic(int start, int paren) => _t.Skip(start).Take(paren - start).Any(x => x.Text == "static");
 
         /// <summary>The (last part of the) name in front of a parameter list; "operator+" for an operator.</summary>
         private string NameBefore(int start, int paren)
@@ -326,6 +328,15 @@ namespace Microsoft.VisualStudio.StandIn
     {
         public CppNamespace(CppFileCodeModel file, CppElement parent, string name, int start, int end)
             : base(file, parent, name, vsCMElement.vsCMElementNamespace, start, end) { }
+    }
+
+    /// <summary>A function (VCCodeFunction is also a CodeFunction); shared when declared static.</summary>
+    internal sealed partial class CppFunction : CppElement, CodeFunction
+    {
+        public CppFunction(CppFileCodeModel file, CppElement parent, string name, int start, int end, bool isStatic)
+            : base(file, parent, name, vsCMElement.vsCMElementFunction, start, end) => IsShared = isStatic;
+
+        public bool IsShared { get; set; }
     }
 
     internal sealed class CppClass : CppElement, VCCodeClass

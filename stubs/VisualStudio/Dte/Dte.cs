@@ -80,6 +80,8 @@ namespace Microsoft.VisualStudio.StandIn
             path = Path.GetFullPath(path);
             if (!_buffers.TryGetValue(path, out var buffer))
                 _buffers[path] = buffer = new TextBuffer(this, path);
+            else
+                buffer.ReloadIfChangedOnDisk();
             return buffer;
         }
 

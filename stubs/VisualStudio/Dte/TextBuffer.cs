@@ -12,11 +12,13 @@ namespace Microsoft.VisualStudio.StandIn
         private readonly List<WeakReference<PointImpl>> _points = new List<WeakReference<PointImpl>>();
         private string _text;
         private int[] _lineStarts;
+        private DateTime _diskTime;
 
         public TextBuffer(Dte dte, string path)
         {
             Dte = dte;
             Path = path;
+            _diskTime = File.Exists(path) ? File.GetLastWriteTimeUtc(path) : DateTime.MinValue;
             var bytes = File.Exists(path) ? File.ReadAllBytes(path) : new byte[0];
             Encoding = DetectEncoding(bytes);
             var raw = Encoding.GetString(bytes);
@@ -131,6 +133,16 @@ namespace Microsoft.VisualStudio.StandIn
             Saved = true;
         }
 
+        /// <summary>Unchanged here while the file changed on disk: takes the file's text (Visual Studio reloads such a file).</summary>
+        public void ReloadIfChangedOnDisk()
+        {
+            if (!Saved || !File.Exists(Path) || File.GetLastWriteTimeUtc(Path) == _diskTime) return;
+            _diskTime = File.GetLastWriteTimeUtc(Path);
+            var bytes = File.ReadAllBytes(Path);
+            var raw = DetectEncoding(bytes).GetString(bytes);
+            Reload(raw.Length > 0 && raw[0] == '\uFEFF' ? raw.Substring(1) : raw);
+        }
+
         public void Save(string path = null)
         {
             var content = _text.Replace("\n", Eol);
@@ -142,7 +154,10 @@ namespace Microsoft.VisualStudio.StandIn
                 fs.Write(bytes, 0, bytes.Length);
             }
             if (path == null || string.Equals(path, Path, StringComparison.OrdinalIgnoreCase))
+            {
                 Saved = true;
+                _diskTime = File.GetLastWriteTimeUtc(Path);
+            }
         }
     }
 }

@@ -1,0 +1,47 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports MultiLang
+
+' Jobs that copy the shipped templates (Templates\...) into CppApp (MFC, opened and scanned as SourceAndResourceJobTests.Open does).
+Public Class TemplateJobTests
+
+    ' Runtime Support > Add language selection form on CppApp, "Add Now": the mfc SelectLanguage.cpp/.h join the project with the
+    ' project's cultures, SelectLanguage.ini's dialog and symbols join CppApp.rc and resource.h, InitInstance shows the dialog.
+    <Fact>
+    Public Sub AddingTheLanguageSelectionToAnMfcProject()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.Open(h, "CppApp", "frmAddLanguageSelect2", AddressOf AddNow)
+                h.Execute(h.Window.Command_add_language_selection)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim vcxproj = h.ReadFile("CppApp/CppApp.vcxproj")
+                Assert.Contains("<ClCompile Include=""SelectLanguage.cpp"" />", vcxproj)
+                Assert.Contains("<ClInclude Include=""SelectLanguage.h"" />", vcxproj)
+                Assert.Contains("const wchar_t* SupportedCultures[] = { L""en-US"" } ; //MLHIDE", h.ReadFile("CppApp/SelectLanguage.cpp"))
+                Assert.Contains("class CSelectLanguage : public CDialog", h.ReadFile("CppApp/SelectLanguage.h"))
+                Assert.Matches("IDD_SELECTLANGUAGE DIALOGEX.*\s+.*\s+CAPTION ""Language""", h.ReadFile("CppApp/CppApp.rc"))
+                Assert.Matches("#define IDC_LANGUAGES\s+\d+", h.ReadFile("CppApp/resource.h"))
+                Assert.Matches("(?s)#include ""SelectLanguage.h"".*InitInstance\(\) override\s*\{\s*//.*\s+CSelectLanguage sl ;\s+sl.LoadSettingsAndShow\(\) ;", h.ReadFile("CppApp/CppApp.cpp"))
+            End Sub)
+    End Sub
+
+    ''' <summary>Presses "Add Now" once the dialog is up and closes it when every required action is done.</summary>
+    Private Shared Sub AddNow(f As Form)
+        Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
+        Dim clicked = False, ticks = 0
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               If Not clicked Then
+                                   clicked = True
+                                   CType(f.Controls.Find("btDoIt", True)(0), Button).PerformClick()
+                               ElseIf hits.All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0) OrElse ticks > 300 Then
+                                   t.Dispose()
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
+
+End Class
