@@ -26,6 +26,26 @@ Public Class TemplateJobTests
             End Sub)
     End Sub
 
+    ' Opening CppApp whose project settings select std::wstring as the string class: project init adds the MlString module
+    ' from the std template, its SupportedCultures regenerated, and includes its header.
+    <Fact>
+    Public Sub OpeningACppProjectSetToStdWstringAddsTheStdStringModule()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = h.Project("CppApp")
+                h.Pump(p.OpenDataStoreAsync())
+                h.Pump(p.ProjectInfo.SetIntegerAttributeAsync("UnmanagedStringClass", CInt(MultiLangServices.UnmanagedCodeStringType.std_wstring)))
+                h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+                SourceAndResourceJobTests.Open(h, "CppApp")
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("<ClCompile Include=""MlString.cpp"" />", h.ReadFile("CppApp/CppApp.vcxproj"))
+                Dim module1 = h.ReadFile("CppApp/MlString.cpp")
+                Assert.Contains("std::wstring ml_string(int StringID, const wchar_t* Text)", module1)
+                Assert.Contains("const wchar_t* SupportedCultures[] = { L""en-US"" } ;", module1)
+                Assert.Contains("#define ML_STRING(id, text) MultiLang::ml_string(id, text)", h.ReadFile("CppApp/MlString.h"))
+            End Sub)
+    End Sub
+
     ''' <summary>Presses "Add Now" once the dialog is up and closes it when every required action is done.</summary>
     Private Shared Sub AddNow(f As Form)
         Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
