@@ -1,0 +1,31 @@
+using System.Globalization;
+using System.Web;
+
+namespace MultiLang
+{
+  /// <summary>
+  /// Multi-Language: gives the text of a string ID in the current UI culture, read from the web site's
+  /// App_GlobalResources\MultiLang.resx (key "_" and the ID); the text written beside the ID when none is found.
+  /// ml_j1_string and ml_j2_string give it escaped for a JavaScript string in single or double quotes.
+  /// </summary>
+  public class ml
+  {
+    public static string RootNamespace = ""; //MLHIDE
+    public static string[] SupportedCultures = { }; //MLHIDE
+
+    public static string ml_string(int StringID, string Text)
+    {
+      return HttpContext.GetGlobalResourceObject("MultiLang", "_" + StringID.ToString(CultureInfo.InvariantCulture)) as string ?? Text; //MLHIDE
+    }
+
+    public static string ml_j1_string(int StringID, string Text)
+    {
+      return HttpUtility.JavaScriptStringEncode(ml_string(StringID, Text));
+    }
+
+    public static string ml_j2_string(int StringID, string Text)
+    {
+      return HttpUtility.JavaScriptStringEncode(ml_string(StringID, Text));
+    }
+  }
+}
