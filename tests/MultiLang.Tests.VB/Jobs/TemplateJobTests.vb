@@ -1,5 +1,5 @@
-Imports System.IO
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports MultiLang
 
@@ -23,6 +23,21 @@ Public Class TemplateJobTests
                 Assert.Matches("IDD_SELECTLANGUAGE DIALOGEX.*\s+.*\s+CAPTION ""Language""", h.ReadFile("CppApp/CppApp.rc"))
                 Assert.Matches("#define IDC_LANGUAGES\s+\d+", h.ReadFile("CppApp/resource.h"))
                 Assert.Matches("(?s)#include ""SelectLanguage.h"".*InitInstance\(\) override\s*\{\s*//.*\s+CSelectLanguage sl ;\s+sl.LoadSettingsAndShow\(\) ;", h.ReadFile("CppApp/CppApp.cpp"))
+            End Sub)
+    End Sub
+
+    ' The same job a second time finds the form, InitInstance and its call already present: nothing is added twice.
+    <Fact>
+    Public Sub AddingTheLanguageSelectionAgainAddsNothing()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.Open(h, "CppApp", "frmAddLanguageSelect2", AddressOf AddNow)
+                h.Execute(h.Window.Command_add_language_selection)
+                h.Execute(h.Window.Command_add_language_selection)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Single(Regex.Matches(h.ReadFile("CppApp/CppApp.cpp"), "LoadSettingsAndShow"))
+                Assert.Single(Regex.Matches(h.ReadFile("CppApp/CppApp.rc"), "IDD_SELECTLANGUAGE DIALOGEX"))
+                Assert.Single(Regex.Matches(h.ReadFile("CppApp/CppApp.vcxproj"), "SelectLanguage.cpp"))
             End Sub)
     End Sub
 
