@@ -2,9 +2,9 @@
 
 namespace MultiLang
 {
-  const wchar_t* SupportedCultures[] = { nullptr } ;
+  const wchar_t* SupportedCultures[] = { nullptr } ; //MLHIDE
 
-  ATL::CString ml_string(int StringID, const wchar_t* Text)
+  ATL::CString ml_string(int StringID, const ATL::CString& Text)
   {
     ATL::CString s;
     if (s.LoadString(StringID)) return s;

@@ -5,7 +5,7 @@
 
 namespace MultiLang
 {
-  ATL::CString ml_string(int StringID, const wchar_t* Text);
+  ATL::CString ml_string(int StringID, const ATL::CString& Text);
 }
 
-#define ML_STRING(id, text) MultiLang::ml_string(id, L##text)
+#define ML_STRING(id, text) MultiLang::ml_string(id, text)

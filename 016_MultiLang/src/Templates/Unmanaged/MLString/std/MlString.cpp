@@ -3,7 +3,7 @@
 
 namespace MultiLang
 {
-  const wchar_t* SupportedCultures[] = { nullptr } ;
+  const wchar_t* SupportedCultures[] = { nullptr } ; //MLHIDE
 
   std::wstring ml_string(int StringID, const wchar_t* Text)
   {
