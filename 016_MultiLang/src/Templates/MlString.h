@@ -2,12 +2,12 @@
 // project's MultiLang.resx resources (key "_" and the ID); the text written beside the ID when none is found.
 #pragma once
 
-using namespace System;
-using namespace System::Globalization;
-using namespace System::Resources;
-
 namespace MultiLang
 {
+  using namespace System;
+  using namespace System::Globalization;
+  using namespace System::Resources;
+
   public ref class ml
   {
   private: static String^ RootNamespace = "" ; //MLHIDE
