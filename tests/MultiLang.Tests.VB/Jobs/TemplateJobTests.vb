@@ -42,7 +42,7 @@ Public Class TemplateJobTests
     End Sub
 
     ' Opening CppApp whose project settings select std::wstring as the string class: project init adds the MlString module
-    ' from the std template, its SupportedCultures regenerated, and includes its header.
+    ' from the std template (MlString.cpp/.h, std::wstring ml_string and the ML_STRING macro), its SupportedCultures regenerated.
     <Fact>
     Public Sub OpeningACppProjectSetToStdWstringAddsTheStdStringModule()
         ToolWindowHarness.Run(
