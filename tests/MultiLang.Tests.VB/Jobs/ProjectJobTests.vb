@@ -1,4 +1,4 @@
-Imports System.Globalization
+﻿Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading.Tasks
@@ -133,6 +133,21 @@ Public Class ProjectJobTests
                 Assert.Contains("Grüßen", h.ReadFile("Sample_mlt.xml"))
                 Assert.Contains("OriginalLanguageIetfTag", h.ReadFile("VbWinApp/VbWinApp_mlp.xml"))
                 Assert.DoesNotContain("VbWinApp_ml.xml", h.ReadFile("VbWinApp/VbWinApp.vbproj"))
+            End Sub)
+    End Sub
+
+    ' The store changed to SQL Server Compact: the project's store file starts from the shipped template and holds the translations.
+    <Fact>
+    Public Sub ChangingTheDataStoreToSqlCompactMovesTheTranslations()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h, p, "Greet", "Grüßen")
+                h.Pump(p.ChangeDataStoreAsync(enumProjectStorage.SqlCompactDatabase))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Equal(enumProjectStorage.SqlCompactDatabase, p.ProjectStorage)
+                Assert.Single(IO.Directory.GetFiles(h.Folder, "VbWinApp_ml.mlsdf", IO.SearchOption.AllDirectories))
+                Assert.Contains(p.TranslationStore.TranslationsForLang("de", ITranslationStore.SortTranslations.stNone), Function(t) t.Text = "Grüßen")
             End Sub)
     End Sub
 
