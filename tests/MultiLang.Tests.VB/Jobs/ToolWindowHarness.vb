@@ -36,12 +36,12 @@ Public NotInheritable Class ToolWindowHarness
     ' Ticks in every message loop, the modal ones of dialogs and message boxes included.
     Private ReadOnly _timer As New System.Windows.Forms.Timer With {.Interval = 50}
 
-    ''' <summary>Runs body on a new STA (UI) thread with a fresh harness, and rethrows what it throws.</summary>
-    Public Shared Sub Run(body As Action(Of ToolWindowHarness))
+    ''' <summary>Runs body on a new STA (UI) thread with a fresh harness on the sample's solution, and rethrows what it throws.</summary>
+    Public Shared Sub Run(body As Action(Of ToolWindowHarness), Optional solution As String = "Sample.sln")
         Dim err As Exception = Nothing
         Dim t As New Thread(Sub()
                                 Try
-                                    Using h As New ToolWindowHarness()
+                                    Using h As New ToolWindowHarness(solution)
                                         body(h)
                                     End Using
                                 Catch ex As Exception
@@ -54,7 +54,7 @@ Public NotInheritable Class ToolWindowHarness
         If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
     End Sub
 
-    Private Sub New()
+    Private Sub New(solution As String)
         Folder = Path.Combine(Path.GetTempPath(), "mlj" & Guid.NewGuid().ToString("N").Substring(0, 8))
         CopyFolder(FindSample(), Folder)
         ' Option pages and logs go below a fresh configuration folder.
@@ -73,7 +73,7 @@ Public NotInheritable Class ToolWindowHarness
         CType(gdbField.GetValue(Nothing), IGlobalDatabase)?.Close()
         gdbField.SetValue(Nothing, Nothing)
         GlobalService.oDte = Nothing ' the package takes the DTE only when it has none yet
-        Host = VisualStudioHost.Open(Path.Combine(Folder, "Sample.sln"))
+        Host = VisualStudioHost.Open(Path.Combine(Folder, solution))
         ThreadHelper.JoinableTaskFactory.Run(Function() Host.LoadPackageAsync(New HarnessPackage()))
 
         ' As MultiLanguageViewModel's constructor and MultiLanguageViewControl's do.
