@@ -124,6 +124,14 @@ namespace Microsoft.VisualStudio.StandIn
         public void SetTabPicture(object Picture) => throw new NotImplementedException();
     }
 
+    internal sealed partial class TextWindowImpl
+    {
+        public EnvDTE.DTE DTE { get => throw new NotImplementedException(); }
+        public EnvDTE.TextSelection Selection { get => throw new NotImplementedException(); }
+        public EnvDTE.TextPane ActivePane { get => throw new NotImplementedException(); }
+        public EnvDTE.TextPanes Panes { get => throw new NotImplementedException(); }
+    }
+
     internal sealed partial class WindowsImpl
     {
         public EnvDTE.DTE Parent { get => throw new NotImplementedException(); }

@@ -223,7 +223,7 @@ namespace Microsoft.VisualStudio.StandIn
             _dte = dte;
             _doc = doc;
             Caption = caption ?? doc?.Name;
-            Object = content;
+            Object = content ?? (doc != null && kind == null ? new TextWindowImpl(this) : null);
             ObjectKind = kind ?? Constants.vsViewKindTextView;
         }
 
@@ -231,7 +231,7 @@ namespace Microsoft.VisualStudio.StandIn
         public Document Document => _doc;
         public ProjectItem ProjectItem => _doc?.ProjectItem;
         public Project Project => _doc?.ProjectItem?.ContainingProject;
-        /// <summary>No designer or text window object: Nothing for documents.</summary>
+        /// <summary>A document's text view gives its TextWindow, the designer view its designer host.</summary>
         public object Object { get; }
         public string ObjectKind { get; }
         public string Kind => _doc != null ? "Document" : "Tool";
@@ -241,6 +241,14 @@ namespace Microsoft.VisualStudio.StandIn
         public void Activate() => _doc?.Activate();
 
         public void Close(vsSaveChanges SaveChanges = vsSaveChanges.vsSaveChangesNo) => _doc?.Close(SaveChanges);
+    }
+
+    /// <summary>The text view of a document window.</summary>
+    internal sealed partial class TextWindowImpl : TextWindow
+    {
+        public TextWindowImpl(WindowImpl window) => Parent = window;
+
+        public Window Parent { get; }
     }
 
     internal sealed partial class WindowsImpl : EnvDTE.Windows

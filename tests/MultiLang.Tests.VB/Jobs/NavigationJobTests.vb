@@ -1,0 +1,118 @@
+Imports System.Reflection
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+Imports MultiLang
+Imports TreeGridViewVirtual
+
+Public Class NavigationJobTests
+
+    ' The caret on "Hello from the sample" in Form1.vb, Go to line: the source grid selects that string's row.
+    <Fact>
+    Public Sub GoingToTheLineAtTheCaretSelectsItsRow()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                Dim doc = h.Host.Dte.Solution.FindProjectItem(IO.Path.Combine(h.Folder, "VbWinApp", "Form1.vb")).Open().Document
+                CType(doc.Object("TextDocument"), EnvDTE.TextDocument).Selection.MoveToLineAndOffset(4, 30)
+                h.Execute(h.Window.Command_goto_line)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("Hello from the sample", SelectedTexts(h.Source))
+            End Sub)
+    End Sub
+
+    ' Arrow down onto "Goodbye" in the source grid: Messages.vb is the active document with the string selected.
+    <Fact>
+    Public Sub MovingToASourceRowShowsItInTheEditor()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                ClickRow(h.Source, "Goodbye")
+                PumpUntil(h, Function() h.Host.Dte.ActiveDocument IsNot Nothing)
+                Assert.Equal("Messages.vb", h.Host.Dte.ActiveDocument.Name)
+                Assert.Equal("""Goodbye""", CType(h.Host.Dte.ActiveDocument.Object("TextDocument"), EnvDTE.TextDocument).Selection.Text)
+            End Sub)
+    End Sub
+
+    ' Search for "Greet" in the source code: "Greeting" is found; find next: "Greeted {0} times"; find previous: "Greeting" again.
+    <Fact>
+    Public Sub SearchingFindsNextAndPreviousMatches()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)("frmSearch") =
+                    Sub(f)
+                        Find(Of ComboBox)(f, "cboSearchText").Text = "Greet"
+                        Find(Of RadioButton)(f, "optSourceCode").Checked = True
+                        Find(Of RadioButton)(f, "optPartialString").Checked = True
+                        Find(Of Button)(f, "btSearch").PerformClick()
+                    End Sub
+                h.Execute(h.Window.Command_search)
+                Assert.Contains("Greeting", SelectedTexts(h.Source))
+                h.Execute(h.Window.Command_search_next)
+                Assert.Contains("Greeted {0} times", SelectedTexts(h.Source))
+                h.Execute(h.Window.Command_search_prev)
+                Assert.Contains("Greeting", SelectedTexts(h.Source))
+                Assert.Empty(h.UnexpectedDialogs)
+            End Sub)
+    End Sub
+
+    ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
+    ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
+    Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
+        Dim answers As New Dictionary(Of String, Action(Of Form))
+        h.Answer(Of Form)(
+            Sub(f)
+                If answers.ContainsKey(f.Name) Then
+                    answers(f.Name)(f)
+                Else
+                    If f.Name <> "frmSetLocalizable" Then h.UnexpectedDialogs.Add(f.GetType().Name & ": " & f.Text)
+                    f.DialogResult = DialogResult.Cancel
+                End If
+            End Sub)
+        Dim p = h.Project("VbWinApp")
+        h.Pump(p.OpenDataStoreAsync())
+        h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
+        h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+        h.Execute(h.Window.Command_select_project_scan, p)
+        Assert.Empty(h.UnexpectedDialogs)
+        Return answers
+    End Function
+
+    ''' <summary>The texts of the selected rows' cells.</summary>
+    Private Shared Function SelectedTexts(g As TreeGridView) As List(Of String)
+        Return g.SelectedRows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
+    End Function
+
+    Private Shared Function RowOf(g As TreeGridView, text As String) As DataGridViewRow
+        Return g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = text))
+    End Function
+
+    ''' <summary>Clicks on the row with that text, in its name cell and then its row header (Mono's header click sets no
+    ''' current cell), in the grid laid out as in the tool window.</summary>
+    Private Shared Sub ClickRow(g As TreeGridView, text As String)
+        g.Size = New Drawing.Size(1000, 600)
+        g.ExpandAll()
+        g.PerformLayout()
+        For Each column In {1, -1}
+            Dim r = g.GetCellDisplayRectangle(column, RowOf(g, text).Index, False)
+            Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0)
+            For Each m In {"OnMouseDown", "OnMouseUp"}
+                GetType(DataGridView).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Pumps until the condition holds (grid and menu handlers are Async Subs) or a dialog went unanswered.</summary>
+    Private Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))
+        Dim limit = DateTime.Now.AddSeconds(60)
+        Do Until condition() OrElse h.UnexpectedDialogs.Count > 0 OrElse DateTime.Now > limit
+            h.Pump(Task.Delay(100))
+        Loop
+        Assert.Empty(h.UnexpectedDialogs)
+        Assert.True(condition())
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+End Class
