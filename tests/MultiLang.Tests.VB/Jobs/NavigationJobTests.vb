@@ -51,6 +51,51 @@ Public Class NavigationJobTests
                 Assert.Contains("Greeted {0} times", SelectedTexts(h.Source))
                 h.Execute(h.Window.Command_search_prev)
                 Assert.Contains("Greeting", SelectedTexts(h.Source))
+                ' Typing "goodb" in the grid (incremental search, whose window is WPF) selects "Goodbye".
+                h.Pump(h.Window.IncrementalSearchAsync("goodb"))
+                Assert.Contains("Goodbye", SelectedTexts(h.Source))
+                Assert.Empty(h.UnexpectedDialogs)
+            End Sub)
+    End Sub
+
+    ' Filter with "^Good" (hide, prompted), the match confirmed: Messages.vb's "Goodbye" line gets the MLHIDE comment.
+    <Fact>
+    Public Sub FilteringWithARegularExpressionHidesTheMatches()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim answers = Open(h)
+                answers("frmHideByRegEx") =
+                    Sub(f)
+                        Find(Of ComboBox)(f, "cboRegEx").Text = "^Good"
+                        Find(Of RadioButton)(f, "optHide").Checked = True
+                        Find(Of RadioButton)(f, "optString").Checked = True
+                        Find(Of CheckBox)(f, "chkFullString").Checked = False
+                        Find(Of CheckBox)(f, "chkPrompted").Checked = True
+                        Find(Of Button)(f, "cmdOK").PerformClick()
+                    End Sub
+                answers("frmConfirmAction") = Sub(f) Find(Of Button)(f, "cmdYes").PerformClick()
+                answers("frmHidingTextsInfo") = Sub(f) f.Close()
+                h.Execute(h.Window.Command_filter_with_regex)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("Return ""Goodbye"".*MLHIDE", h.ReadFile("VbWinApp/Messages.vb"))
+                Assert.DoesNotContain("MLHIDE", h.ReadFile("VbWinApp/Form1.vb"))
+            End Sub)
+    End Sub
+
+    ' Collapse all in the source grid hides "Goodbye", expand one level shows more rows, expand all shows it again.
+    <Fact>
+    Public Sub CollapsingAndExpandingTheSourceTree()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                h.Window.UITabIndex = 1
+                h.Execute(h.Window.Command_collapse_all_items)
+                Dim collapsed = h.Source.Rows.Count
+                Assert.DoesNotContain("Goodbye", Texts(h.Source))
+                h.Execute(h.Window.Command_expand_one_level)
+                Assert.True(h.Source.Rows.Count > collapsed)
+                h.Execute(h.Window.Command_expand_all_items)
+                Assert.Contains("Goodbye", Texts(h.Source))
                 Assert.Empty(h.UnexpectedDialogs)
             End Sub)
     End Sub
@@ -80,6 +125,10 @@ Public Class NavigationJobTests
     ''' <summary>The texts of the selected rows' cells.</summary>
     Private Shared Function SelectedTexts(g As TreeGridView) As List(Of String)
         Return g.SelectedRows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
+    End Function
+
+    Private Shared Function Texts(g As TreeGridView) As List(Of String)
+        Return g.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
     End Function
 
     Private Shared Function RowOf(g As TreeGridView, text As String) As DataGridViewRow
