@@ -30,4 +30,14 @@ namespace Microsoft.VisualStudio.StandIn
         public void RemoveService(Type serviceType) => throw new NotImplementedException();
         public void RemoveService(Type serviceType, bool promote) => throw new NotImplementedException();
     }
+
+    internal sealed partial class SelectionServiceImpl
+    {
+        public object PrimarySelection => throw new NotImplementedException();
+        public int SelectionCount => throw new NotImplementedException();
+        public event EventHandler SelectionChanged { add => throw new NotImplementedException(); remove => throw new NotImplementedException(); }
+        public event EventHandler SelectionChanging { add => throw new NotImplementedException(); remove => throw new NotImplementedException(); }
+        public System.Collections.ICollection GetSelectedComponents() => throw new NotImplementedException();
+        public void SetSelectedComponents(System.Collections.ICollection components, SelectionTypes selectionType) => throw new NotImplementedException();
+    }
 }

@@ -92,9 +92,11 @@ namespace Microsoft.VisualStudio.StandIn
 
         /// <summary>Also what the components' sites answer, so TypeDescriptor finds the root's extender properties.</summary>
         protected override object GetService(Type serviceType)
-            => serviceType == typeof(IDesignerHost) || serviceType == typeof(IContainer) || serviceType == typeof(IExtenderListService) ? this : null;
+            => serviceType == typeof(IDesignerHost) || serviceType == typeof(IContainer) || serviceType == typeof(IExtenderListService) ? this
+             : serviceType == typeof(ISelectionService) ? _selection : (object)null;
         object IServiceProvider.GetService(Type serviceType) => GetService(serviceType);
 
+        private readonly SelectionServiceImpl _selection = new SelectionServiceImpl();
         private readonly LocalizationProvider _localization = new LocalizationProvider();
         public IExtenderProvider[] GetExtenderProviders() => new IExtenderProvider[] { _localization };
 
@@ -111,5 +113,14 @@ namespace Microsoft.VisualStudio.StandIn
             public CultureInfo GetLanguage(IComponent component) => _language;
             public void SetLanguage(IComponent component, CultureInfo value) => _language = value ?? CultureInfo.InvariantCulture;
         }
+    }
+
+    /// <summary>The components selected in the designer.</summary>
+    internal sealed partial class SelectionServiceImpl : ISelectionService
+    {
+        private ICollection _selected = new object[0];
+
+        public bool GetComponentSelected(object component) => _selected.Cast<object>().Contains(component);
+        public void SetSelectedComponents(ICollection components) => _selected = components ?? new object[0];
     }
 }

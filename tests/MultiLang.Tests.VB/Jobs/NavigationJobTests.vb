@@ -2,6 +2,8 @@ Imports System.Reflection
 Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports MultiLang
+Imports MultiLangCommon
+Imports MultiLangProjectDatabase
 Imports TreeGridViewVirtual
 
 Public Class NavigationJobTests
@@ -100,6 +102,31 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' German added; "Greet" has an out-of-date German text, "Ready" one with a line break. From the top of the controls
+    ' grid: next missing translation (also in German only) is "Sample Form", next out of date "Greet", next line-break conflict "Ready".
+    <Fact>
+    Public Sub JumpingToTheNextProblem()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                h.Pump(CType(Invoke(h.Window, "AddLanguageAsync", New MyCultureInfo(New Globalization.CultureInfo("de-DE")), False, False, False, False), Task))
+                Dim store = h.Project("VbWinApp").TranslationStore
+                Const OutOfDate = ITranslation.enumTranslationStatus.tsOutOfDate
+                For Each t In {({"Greet", "Grüßen"}), ({"Ready", "Bereit" & vbCrLf})}
+                    h.Pump(store.AddTranslationAsync(NodeOf(h.Controls, t(0)).StringId, "de-DE", t(1), OutOfDate, New Ref(Of String)(Nothing), New Ref(Of ITranslationStore.AddTranslationStatus)(Nothing), New Ref(Of ITranslation.enumTranslationStatus)(Nothing)))
+                Next
+                For Each jump In {({"cmiGotoNextMissingTranslation_Click", "Sample Form"}), ({"cmiLanguageGoToNextMissingTranslation_Click", "Sample Form"}),
+                                  ({"cmiGotoNextOutOfDate_Click", "Greet"}), ({"cmiGotoNextLineBreakConflict_Click", "Bereit" & vbCrLf})}
+                    h.Controls.ClearSelection()
+                    h.Controls.CurrentCell = h.Controls.Rows(0).Cells(1)
+                    SetField(h.Window, "MouseClickGrid", h.Controls)
+                    SetField(h.Window, "MouseClickIetfTag", "de-DE")
+                    Invoke(h.Window, jump(0), Nothing, EventArgs.Empty)
+                    PumpUntil(h, Function() SelectedTexts(h.Controls).Contains(jump(1)))
+                Next
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
@@ -131,7 +158,12 @@ Public Class NavigationJobTests
         Return g.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
     End Function
 
+    Private Shared Function NodeOf(g As TreeGridView, text As String) As clsLanguageGridRow
+        Return CType(g.GetNodeForVirtualIndex(RowOf(g, text).Index), clsLanguageGridRow)
+    End Function
+
     Private Shared Function RowOf(g As TreeGridView, text As String) As DataGridViewRow
+        g.ExpandAll()
         Return g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = text))
     End Function
 
@@ -158,6 +190,14 @@ Public Class NavigationJobTests
         Loop
         Assert.Empty(h.UnexpectedDialogs)
         Assert.True(condition())
+    End Sub
+
+    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
+        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
+    End Function
+
+    Private Shared Sub SetField(o As Object, name As String, value As Object)
+        o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(o, value)
     End Sub
 
     Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
