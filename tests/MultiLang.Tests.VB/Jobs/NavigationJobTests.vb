@@ -127,6 +127,31 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' Toggle hidden mode shows (then hides) hidden texts in the grids; show no / all languages hides and shows the language
+    ' columns; unticking English (United States) in the column menu hides its column.
+    <Fact>
+    Public Sub ChangingTheGridDisplayOptions()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                Dim shown = h.Source.ShowHiddenNodes
+                h.Execute(h.Window.Command_toggle_hidden_mode)
+                Assert.Equal(Not shown, h.Source.ShowHiddenNodes)
+                Assert.Equal(Not shown, h.Controls.ShowHiddenNodes)
+                h.Execute(h.Window.Command_toggle_hidden_mode)
+                Assert.Equal(shown, h.Resources.ShowHiddenNodes)
+                Dim columns = {h.Controls, h.Source, h.Resources}.SelectMany(Function(g) g.Columns.OfType(Of clsDgvLanguageTextColumn)()).ToList()
+                Assert.Equal(3, columns.Count)
+                h.Execute(h.Window.Command_show_no_languages)
+                Assert.All(columns, Sub(c) Assert.False(c.Visible))
+                h.Execute(h.Window.Command_show_all_languages)
+                Assert.All(columns, Sub(c) Assert.True(c.Visible))
+                h.Window.LanguageColumnsMenuItems.Single(Function(m) m.IsCheckable AndAlso m.Header = New Globalization.CultureInfo("en-US").DisplayName).IsChecked = False
+                Assert.All(columns, Sub(c) Assert.False(c.Visible))
+                Assert.Empty(h.UnexpectedDialogs)
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
