@@ -245,10 +245,10 @@ Partial Public Class ctlToolWindow
                             If (ParserInfo.RoslynNodeText <> args.Node.ToString) Then
                                 NodeChanged = True
                             End If
-                            ' New, Replaced and Update re-enable the row with the analyzer's
-                            ' string id. The cached text becomes the new node string, so the
+                            ' New, Replaced, Update and the code fixes' MLStringInserted and
+                            ' ResourceInserted re-enable the row with the analyzer's string id. The cached text becomes the new node string, so the
                             ' next event compares against it.
-                            If (args.EventType = AnalyzerEventType.New OrElse args.EventType = AnalyzerEventType.Replaced OrElse args.EventType = AnalyzerEventType.Update) Then
+                            If (args.EventType = AnalyzerEventType.New OrElse args.EventType = AnalyzerEventType.Replaced OrElse args.EventType = AnalyzerEventType.Update OrElse args.EventType = AnalyzerEventType.MLStringInserted OrElse args.EventType = AnalyzerEventType.ResourceInserted) Then
                                 SourceNode.StringId = args.StringID
                                 SourceNode.Enabled = True
                                 SourceNode.IsHiddenString = False
@@ -256,7 +256,7 @@ Partial Public Class ctlToolWindow
                             ElseIf (args.EventType = AnalyzerEventType.TooLong) Then
                                 SourceNode.Enabled = False
                                 SourceNode.IsHiddenString = True
-                            ElseIf (args.EventType = AnalyzerEventType.Ignore) Then
+                            ElseIf (args.EventType = AnalyzerEventType.Ignore OrElse args.EventType = AnalyzerEventType.Hide) Then
                                 SourceNode.Enabled = False
                                 SourceNode.IsHidden = True
                             ElseIf (args.EventType = AnalyzerEventType.NoAdd) Then

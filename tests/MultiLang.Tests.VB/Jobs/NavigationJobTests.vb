@@ -152,6 +152,21 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' The MLHIDE code fix on "Goodbye" in Messages.vb raises its event (as its HideOperation does): the source row is hidden.
+    <Fact>
+    Public Sub ACodeFixKeepsTheGridInSync()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                Assert.False(NodeOf(h.Source, "Goodbye").IsHidden)
+                Dim file = IO.Path.Combine(h.Folder, "VbWinApp", "Messages.vb")
+                Dim doc = h.Host.Workspace.CurrentSolution.Projects.SelectMany(Function(p) p.Documents).Single(Function(d) d.FilePath = file)
+                Dim literal = doc.GetSyntaxRootAsync().Result.DescendantNodes().First(Function(n) n.ToString() = """Goodbye""")
+                MultiLangServices.GlobalService.CAEvents.RaiseStringHiddenEvent(doc.Project.FilePath, file, literal, literal.ToString(), MultiLangServices.AnalyzerEventType.Hide)
+                PumpUntil(h, Function() NodeOf(h.Source, "Goodbye").IsHidden)
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
