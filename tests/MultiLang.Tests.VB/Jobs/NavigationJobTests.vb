@@ -167,14 +167,35 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' The MlString module's SupportedCultures emptied (edited by hand); Runtime Support > update supported cultures (a test
+    ' function; its notice answered OK): the module lists the project's language again.
+    <Fact>
+    Public Sub RegeneratingSupportedCulturesWritesThemIntoTheMlStringModule()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)("MessageBoxForm") = Sub(f) f.DialogResult = DialogResult.OK
+                Dim file = IO.Path.Combine(h.Folder, "VbWinApp", "MlString.vb")
+                Dim doc = h.Host.Workspace.CurrentSolution.Projects.SelectMany(Function(p) p.Documents).Single(Function(d) d.FilePath = file)
+                Dim text = doc.GetTextAsync().Result.ToString()
+                Assert.Contains("SupportedCultures() As String = {""en-US""}", text)
+                h.Host.Workspace.TryApplyChanges(doc.WithText(Microsoft.CodeAnalysis.Text.SourceText.From(text.Replace("{""en-US""}", "{}"))).Project.Solution)
+                Assert.DoesNotContain("en-US", h.ReadFile("VbWinApp/MlString.vb"))
+                h.Window.RuntimeSupportMenuOpening()
+                h.Execute(h.Window.Command_update_supported_cultures)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("SupportedCultures() As String = {""en-US""}", h.ReadFile("VbWinApp/MlString.vb"))
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
         Dim answers As New Dictionary(Of String, Action(Of Form))
         h.Answer(Of Form)(
             Sub(f)
-                If answers.ContainsKey(f.Name) Then
-                    answers(f.Name)(f)
+                Dim key = If(answers.ContainsKey(f.Name), f.Name, f.GetType().Name)
+                If answers.ContainsKey(key) Then
+                    answers(key)(f)
                 Else
                     If f.Name <> "frmSetLocalizable" Then h.UnexpectedDialogs.Add(f.GetType().Name & ": " & f.Text)
                     f.DialogResult = DialogResult.Cancel
