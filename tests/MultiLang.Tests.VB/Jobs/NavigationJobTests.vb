@@ -109,7 +109,7 @@ Public Class NavigationJobTests
         ToolWindowHarness.Run(
             Sub(h)
                 Open(h)
-                h.Pump(CType(Invoke(h.Window, "AddLanguageAsync", New MyCultureInfo(New Globalization.CultureInfo("de-DE")), False, False, False, False), Task))
+                AddGerman(h)
                 Dim store = h.Project("VbWinApp").TranslationStore
                 Const OutOfDate = ITranslation.enumTranslationStatus.tsOutOfDate
                 For Each t In {({"Greet", "Grüßen"}), ({"Ready", "Bereit" & vbCrLf})}
@@ -187,6 +187,20 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' German added; its column's "Original language": the project store's original language is German.
+    <Fact>
+    Public Sub MakingALanguageTheOriginalLanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                AddGerman(h)
+                SetField(h.Window, "MouseClickIetfTag", "de-DE")
+                Invoke(h.Window, "cmiLanguageOriginal_Click", Nothing, EventArgs.Empty)
+                PumpUntil(h, Function() Text.RegularExpressions.Regex.IsMatch(h.ReadFile("VbWinApp/VbWinApp_ml.xml"), "<Name>OriginalLanguageIetfTag</Name>\s*<TextValue>de-DE<"))
+                Assert.Equal("de-DE", h.Project("VbWinApp").OriginalIetfTag)
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
@@ -209,6 +223,11 @@ Public Class NavigationJobTests
         Assert.Empty(h.UnexpectedDialogs)
         Return answers
     End Function
+
+    ''' <summary>+/- > Add Language, the window (WPF) accepted with German and nothing else ticked.</summary>
+    Private Shared Sub AddGerman(h As ToolWindowHarness)
+        h.Pump(CType(Invoke(h.Window, "AddLanguageAsync", New MyCultureInfo(New Globalization.CultureInfo("de-DE")), False, False, False, False), Task))
+    End Sub
 
     ''' <summary>The texts of the selected rows' cells.</summary>
     Private Shared Function SelectedTexts(g As TreeGridView) As List(Of String)
