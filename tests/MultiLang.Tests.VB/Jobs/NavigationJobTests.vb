@@ -201,6 +201,33 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' German added; its column's "Set font", the last font in the list at 14 points: the German columns use it, and a new
+    ' German language object reads it back from the user's settings.
+    <Fact>
+    Public Sub SettingTheFontForALanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim chosen As String = Nothing
+                Open(h)("frmSelectFont") =
+                    Sub(f)
+                        Dim fonts = Find(Of DataGridView)(f, "dgvFonts")
+                        fonts.CurrentCell = fonts.Rows(fonts.Rows.Count - 1).Cells(0)
+                        chosen = CType(fonts.CurrentRow.DataBoundItem, Drawing.FontFamily).Name
+                        Find(Of ListBox)(f, "lbFontSize").SelectedItem = "14"
+                        Find(Of Button)(f, "btOK").PerformClick()
+                    End Sub
+                AddGerman(h)
+                SetField(h.Window, "MouseClickLang", h.Project("VbWinApp").Languages.GetByIetfTag("de-DE"))
+                Invoke(h.Window, "cmiSetFontForLanguage_Click", Nothing, EventArgs.Empty)
+                Dim german = {h.Controls, h.Source, h.Resources}.SelectMany(Function(g) g.Columns.OfType(Of clsDgvLanguageTextColumn)()).Where(Function(c) c.LanguageIetfTag = "de-DE").ToList()
+                PumpUntil(h, Function() chosen IsNot Nothing AndAlso german.All(Function(c) c.Font?.Name = chosen))
+                Assert.Equal(3, german.Count)
+                Dim stored = New MyCultureInfo(New Globalization.CultureInfo("de-DE")).Font
+                Assert.Equal(chosen, stored.Name)
+                Assert.Equal(14, stored.Size)
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
