@@ -228,6 +228,26 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' Tools > change language, German chosen in the (WinForms) window: the add-in's UI language is German, also when the
+    ' settings are read again.
+    <Fact>
+    Public Sub ChangingTheAddInsOwnLanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)("SelectLanguage") =
+                    Sub(f)
+                        Find(Of ListBox)(f, "lstLanguages").SelectedItem = New Globalization.CultureInfo("de").NativeName
+                        Find(Of Button)(f, "btOK").PerformClick()
+                    End Sub
+                h.Execute(h.Window.Command_change_language)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Equal("de", MultiLangServices.SettingsService.HiddenSettings.UiCultureName)
+                Dim reread As New MultiLangServices.HiddenOptions()
+                reread.LoadSettingsFromStorage()
+                Assert.Equal("de", reread.UiCultureName)
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
