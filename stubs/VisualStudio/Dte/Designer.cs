@@ -26,7 +26,10 @@ namespace Microsoft.VisualStudio.StandIn
         public string RootComponentClassName { get; private set; }
         public IContainer Container => this;
         public bool Loading => false;
-        public event EventHandler LoadComplete { add { } remove { } }
+        /// <summary>Raised when the designer has loaded again, here after a change of its language.</summary>
+        public event EventHandler LoadComplete;
+
+        public DesignerHostImpl() => _localization = new LocalizationProvider(this);
 
         /// <summary>The designer of a Form or UserControl item (SubType), or null for other items.</summary>
         internal static DesignerHostImpl Load(ProjectItemImpl item)
@@ -97,7 +100,7 @@ namespace Microsoft.VisualStudio.StandIn
         object IServiceProvider.GetService(Type serviceType) => GetService(serviceType);
 
         private readonly SelectionServiceImpl _selection = new SelectionServiceImpl();
-        private readonly LocalizationProvider _localization = new LocalizationProvider();
+        private readonly LocalizationProvider _localization;
         public IExtenderProvider[] GetExtenderProviders() => new IExtenderProvider[] { _localization };
 
         /// <summary>The root's Localizable and Language (the designer's language; the default language is the invariant culture).</summary>
@@ -106,12 +109,19 @@ namespace Microsoft.VisualStudio.StandIn
         {
             internal bool Localizable;
             private CultureInfo _language = CultureInfo.InvariantCulture;
+            private readonly DesignerHostImpl _host;
+
+            public LocalizationProvider(DesignerHostImpl host) => _host = host;
 
             public bool CanExtend(object extendee) => extendee is IComponent c && c.Site?.Container is DesignerHostImpl host && host.RootComponent == c;
             public bool GetLocalizable(IComponent component) => Localizable;
             public void SetLocalizable(IComponent component, bool value) => Localizable = value;
             public CultureInfo GetLanguage(IComponent component) => _language;
-            public void SetLanguage(IComponent component, CultureInfo value) => _language = value ?? CultureInfo.InvariantCulture;
+            public void SetLanguage(IComponent component, CultureInfo value)
+            {
+                _language = value ?? CultureInfo.InvariantCulture;
+                _host.LoadComplete?.Invoke(_host, EventArgs.Empty);
+            }
         }
     }
 

@@ -86,13 +86,23 @@ namespace Microsoft.VisualStudio.StandIn
         /// <summary>"TextDocument" or "" gives the text document.</summary>
         public object Object(string ModelKind = "") => _dte.TextDocumentOf(Buffer);
 
-        public void Activate()
+        public void Activate() => Activate(_window);
+
+        /// <summary>Makes this the active document with that view of it (text or designer) in front.</summary>
+        internal void Activate(WindowImpl window)
         {
             var before = _dte.DocumentList.Active;
+            var lost = before?._front ?? before?._window;
             _dte.DocumentList.Active = this;
-            if (before != this)
-                _dte.EventsImpl.OnWindowActivated(_window, before?.ActiveWindow);
+            _front = window;
+            if (window != lost)
+                _dte.EventsImpl.OnWindowActivated(window, lost);
         }
+
+        private WindowImpl _front;
+
+        /// <summary>The designer view, while the document is open.</summary>
+        internal WindowImpl Designer { get; set; }
 
         public vsSaveStatus Save(string FileName = "")
         {
@@ -238,7 +248,7 @@ namespace Microsoft.VisualStudio.StandIn
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
 
-        public void Activate() => _doc?.Activate();
+        public void Activate() => _doc?.Activate(this);
 
         public void Close(vsSaveChanges SaveChanges = vsSaveChanges.vsSaveChangesNo) => _doc?.Close(SaveChanges);
     }

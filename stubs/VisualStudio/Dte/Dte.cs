@@ -97,7 +97,8 @@ namespace Microsoft.VisualStudio.StandIn
         internal Window OpenDocumentFile(string path, string viewKind, ProjectItemImpl item = null)
         {
             var doc = _documents.Find(path) ?? _documents.Open(BufferOf(path), item ?? SolutionImpl.FindItem(path));
-            doc.Activate();
+            if (!string.Equals(viewKind, Constants.vsViewKindDesigner, StringComparison.OrdinalIgnoreCase))
+                doc.Activate(); // the designer view is activated by ProjectItem.Open
             return doc.ActiveWindow;
         }
 

@@ -116,16 +116,22 @@ namespace Microsoft.VisualStudio.StandIn
         internal DocumentImpl OpenDocument => _dte.DocumentList.Find(FullPath);
         public Document Document => OpenDocument;
 
-        /// <summary>Open as text; a designer is never open here.</summary>
+        /// <summary>Open as text, or in the designer.</summary>
         public bool get_IsOpen(string ViewKind = Constants.vsViewKindAny)
-            => OpenDocument != null && !string.Equals(ViewKind, Constants.vsViewKindDesigner, StringComparison.OrdinalIgnoreCase);
+            => OpenDocument != null && (!string.Equals(ViewKind, Constants.vsViewKindDesigner, StringComparison.OrdinalIgnoreCase) || OpenDocument.Designer != null);
 
-        /// <summary>Opens the file as a text document; the designer view of a form or user control also loads its designer.</summary>
+        /// <summary>Opens the file as a text document; the designer view of a form or user control also loads its designer,
+        /// once while the document is open.</summary>
         public Window Open(string ViewKind = Constants.vsViewKindPrimary)
         {
             var window = _dte.OpenDocumentFile(FullPath, ViewKind, this);
-            return string.Equals(ViewKind, Constants.vsViewKindDesigner, StringComparison.OrdinalIgnoreCase) && DesignerHostImpl.Load(this) is DesignerHostImpl host
-                ? new WindowImpl(_dte, (DocumentImpl)window.Document, null, host, Constants.vsViewKindDesigner) : window;
+            if (!string.Equals(ViewKind, Constants.vsViewKindDesigner, StringComparison.OrdinalIgnoreCase))
+                return window;
+            var doc = (DocumentImpl)window.Document;
+            if (doc.Designer == null && DesignerHostImpl.Load(this) is DesignerHostImpl host)
+                doc.Designer = new WindowImpl(_dte, doc, null, host, Constants.vsViewKindDesigner);
+            doc.Activate((WindowImpl)(doc.Designer ?? window));
+            return doc.Designer ?? window;
         }
 
         /// <summary>The code model of a C# or VB file, from its Roslyn syntax tree.</summary>

@@ -22,15 +22,14 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
-    ' Arrow down onto "Goodbye" in the source grid: Messages.vb is the active document with the string selected.
+    ' A click on the row of "Goodbye" in the source grid: Messages.vb is the active document with the string selected.
     <Fact>
     Public Sub MovingToASourceRowShowsItInTheEditor()
         ToolWindowHarness.Run(
             Sub(h)
                 Open(h)
                 ClickRow(h.Source, "Goodbye")
-                PumpUntil(h, Function() h.Host.Dte.ActiveDocument IsNot Nothing)
-                Assert.Equal("Messages.vb", h.Host.Dte.ActiveDocument.Name)
+                PumpUntil(h, Function() h.Host.Dte.ActiveDocument?.Name = "Messages.vb")
                 Assert.Equal("""Goodbye""", CType(h.Host.Dte.ActiveDocument.Object("TextDocument"), EnvDTE.TextDocument).Selection.Text)
             End Sub)
     End Sub
@@ -248,6 +247,27 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' German added, Form1 open in the designer: picking German in the language list switches the designer to German;
+    ' "back to neutral" returns it to the default language.
+    <Fact>
+    Public Sub PreviewingADesignerInAnotherLanguageAndBack()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                AddGerman(h)
+                ' Opened in the designer (which becomes the active window).
+                Dim designer = h.Host.Dte.Solution.FindProjectItem(IO.Path.Combine(h.Folder, "VbWinApp", "Form1.vb")).Open(EnvDTE.Constants.vsViewKindDesigner)
+                Dim root = CType(designer.Object, System.ComponentModel.Design.IDesignerHost).RootComponent
+                Dim language = Function() CType(System.ComponentModel.TypeDescriptor.GetProperties(root)("Language").GetValue(root), Globalization.CultureInfo)
+                PumpUntil(h, Function() h.Window.LanguageListEnabled)
+                h.Window.LanguageListSelected = h.Window.LanguageListItems.Single(Function(l) l.IetfTag = "de-DE")
+                PumpUntil(h, Function() language().Name = "de-DE")
+                h.Execute(h.Window.Command_back_to_neutral)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Equal(Globalization.CultureInfo.InvariantCulture, language())
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
@@ -294,19 +314,20 @@ Public Class NavigationJobTests
         Return g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = text))
     End Function
 
-    ''' <summary>Clicks on the row with that text, in its name cell and then its row header (Mono's header click sets no
-    ''' current cell), in the grid laid out as in the tool window.</summary>
+    ''' <summary>Selects the row with that text as a click on its row header does in .NET (current cell and row selection),
+    ''' in the grid laid out as in the tool window. Mono's header click sets no current cell: a click on the name cell, then
+    ''' the row selected.</summary>
     Private Shared Sub ClickRow(g As TreeGridView, text As String)
         g.Size = New Drawing.Size(1000, 600)
-        g.ExpandAll()
         g.PerformLayout()
-        For Each column In {1, -1}
-            Dim r = g.GetCellDisplayRectangle(column, RowOf(g, text).Index, False)
-            Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0)
-            For Each m In {"OnMouseDown", "OnMouseUp"}
-                GetType(DataGridView).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
-            Next
+        g.CurrentCell = Nothing
+        Dim row = RowOf(g, text)
+        Dim r = g.GetCellDisplayRectangle(1, row.Index, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + 2, r.Y + 2, 0)
+        For Each m In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
         Next
+        row.Selected = True
     End Sub
 
     ''' <summary>Pumps until the condition holds (grid and menu handlers are Async Subs) or a dialog went unanswered.</summary>
