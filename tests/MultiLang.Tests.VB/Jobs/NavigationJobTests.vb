@@ -268,6 +268,42 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
+    ' Where there is nothing to go to, a message says so and nothing changes: the caret on a line without a string
+    ' (go to line), a search without a match, a filter with a broken regular expression.
+    <Fact>
+    Public Sub NothingToGoToIsToldAndChangesNothing()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim answers = Open(h)
+                Dim doc = h.Host.Dte.Solution.FindProjectItem(IO.Path.Combine(h.Folder, "VbWinApp", "Form1.vb")).Open().Document
+                CType(doc.Object("TextDocument"), EnvDTE.TextDocument).Selection.MoveToLineAndOffset(1, 5)
+                h.Source.ClearSelection()
+                h.Execute(h.Window.Command_goto_line)
+                Assert.Single(h.UnexpectedDialogs, Function(d) d.StartsWith("MessageBoxForm:"))
+                Assert.Empty(h.Source.SelectedRows)
+                answers("frmSearch") =
+                    Sub(f)
+                        Find(Of ComboBox)(f, "cboSearchText").Text = "Nowhere"
+                        Find(Of RadioButton)(f, "optBoth").Checked = True
+                        Find(Of Button)(f, "btSearch").PerformClick()
+                    End Sub
+                h.Execute(h.Window.Command_search)
+                Assert.Equal(2, h.UnexpectedDialogs.Count)
+                Assert.Empty(h.Source.SelectedRows)
+                answers("frmHideByRegEx") =
+                    Sub(f)
+                        Find(Of ComboBox)(f, "cboRegEx").Text = "(Good"
+                        Find(Of RadioButton)(f, "optHide").Checked = True
+                        Find(Of CheckBox)(f, "chkFullString").Checked = False
+                        Find(Of Button)(f, "cmdOK").PerformClick()
+                    End Sub
+                h.Execute(h.Window.Command_filter_with_regex)
+                Assert.Equal(3, h.UnexpectedDialogs.Count)
+                Assert.All(h.UnexpectedDialogs, Sub(d) Assert.StartsWith("MessageBoxForm:", d))
+                Assert.DoesNotContain("MLHIDE", h.ReadFile("VbWinApp/Messages.vb"))
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. Gives
     ''' the answers to dialogs by form name; any other is cancelled and listed, the Localizable progress window unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness) As Dictionary(Of String, Action(Of Form))
