@@ -40,4 +40,13 @@ namespace Microsoft.VisualStudio.StandIn
         public System.Collections.ICollection GetSelectedComponents() => throw new NotImplementedException();
         public void SetSelectedComponents(System.Collections.ICollection components, SelectionTypes selectionType) => throw new NotImplementedException();
     }
+
+    internal sealed partial class ComponentChangeServiceImpl
+    {
+        public event ComponentEventHandler ComponentAdded { add => throw new NotImplementedException(); remove => throw new NotImplementedException(); }
+        public event ComponentEventHandler ComponentAdding { add => throw new NotImplementedException(); remove => throw new NotImplementedException(); }
+        public event ComponentEventHandler ComponentRemoved { add => throw new NotImplementedException(); remove => throw new NotImplementedException(); }
+        public event ComponentEventHandler ComponentRemoving { add => throw new NotImplementedException(); remove => throw new NotImplementedException(); }
+        public event ComponentRenameEventHandler ComponentRename { add => throw new NotImplementedException(); remove => throw new NotImplementedException(); }
+    }
 }

@@ -96,10 +96,11 @@ namespace Microsoft.VisualStudio.StandIn
         /// <summary>Also what the components' sites answer, so TypeDescriptor finds the root's extender properties.</summary>
         protected override object GetService(Type serviceType)
             => serviceType == typeof(IDesignerHost) || serviceType == typeof(IContainer) || serviceType == typeof(IExtenderListService) ? this
-             : serviceType == typeof(ISelectionService) ? _selection : (object)null;
+             : serviceType == typeof(ISelectionService) ? _selection : serviceType == typeof(IComponentChangeService) ? _changes : (object)null;
         object IServiceProvider.GetService(Type serviceType) => GetService(serviceType);
 
         private readonly SelectionServiceImpl _selection = new SelectionServiceImpl();
+        private readonly ComponentChangeServiceImpl _changes = new ComponentChangeServiceImpl();
         private readonly LocalizationProvider _localization;
         public IExtenderProvider[] GetExtenderProviders() => new IExtenderProvider[] { _localization };
 
@@ -132,5 +133,18 @@ namespace Microsoft.VisualStudio.StandIn
 
         public bool GetComponentSelected(object component) => _selected.Cast<object>().Contains(component);
         public void SetSelectedComponents(ICollection components) => _selected = components ?? new object[0];
+    }
+
+    /// <summary>Tells of changes made to the designer's components (property descriptors of sited components call it).</summary>
+    internal sealed partial class ComponentChangeServiceImpl : IComponentChangeService
+    {
+        public event ComponentChangingEventHandler ComponentChanging;
+        public event ComponentChangedEventHandler ComponentChanged;
+
+        public void OnComponentChanging(object component, MemberDescriptor member)
+            => ComponentChanging?.Invoke(this, new ComponentChangingEventArgs(component, member));
+
+        public void OnComponentChanged(object component, MemberDescriptor member, object oldValue, object newValue)
+            => ComponentChanged?.Invoke(this, new ComponentChangedEventArgs(component, member, oldValue, newValue));
     }
 }

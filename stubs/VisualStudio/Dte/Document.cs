@@ -73,7 +73,7 @@ namespace Microsoft.VisualStudio.StandIn
         public string Kind => "{8E7B96A8-E33D-11D0-A6D5-00C04FB67F6A}";
         public ProjectItem ProjectItem => ProjectItemImpl;
         public Window ActiveWindow => IsClosed ? null : _window;
-        public EnvDTE.Windows Windows => new WindowsImpl(_dte, IsClosed ? new Window[0] : new Window[] { _window });
+        public EnvDTE.Windows Windows => new WindowsImpl(_dte, IsClosed ? new Window[0] : Designer == null ? new Window[] { _window } : new Window[] { _window, Designer });
         public bool ReadOnly { get => false; set { } }
 
         /// <summary>Setting it only marks the document (as in Visual Studio); Save writes it.</summary>

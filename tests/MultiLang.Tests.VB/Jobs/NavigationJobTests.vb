@@ -23,14 +23,20 @@ Public Class NavigationJobTests
     End Sub
 
     ' A click on the row of "Goodbye" in the source grid: Messages.vb is the active document with the string selected.
+    ' A click on the row of "Greet" in the controls grid: the Form1 designer selects btnGreet.
     <Fact>
-    Public Sub MovingToASourceRowShowsItInTheEditor()
+    Public Sub MovingToARowShowsItInTheEditorOrDesigner()
         ToolWindowHarness.Run(
             Sub(h)
                 Open(h)
                 ClickRow(h.Source, "Goodbye")
                 PumpUntil(h, Function() h.Host.Dte.ActiveDocument?.Name = "Messages.vb")
                 Assert.Equal("""Goodbye""", CType(h.Host.Dte.ActiveDocument.Object("TextDocument"), EnvDTE.TextDocument).Selection.Text)
+                ClickRow(h.Controls, "Greet")
+                Dim designer = Function() CType(h.Host.Dte.Solution.FindProjectItem(IO.Path.Combine(h.Folder, "VbWinApp", "Form1.vb")).Document?.Windows.Cast(Of EnvDTE.Window)().
+                    Select(Function(w) w.Object).OfType(Of System.ComponentModel.Design.IDesignerHost)().FirstOrDefault(), System.ComponentModel.Design.IDesignerHost)
+                PumpUntil(h, Function() designer() IsNot Nothing AndAlso CType(designer().GetService(GetType(System.ComponentModel.Design.ISelectionService)), System.ComponentModel.Design.ISelectionService).
+                    GetComponentSelected(designer().Container.Components("btnGreet")))
             End Sub)
     End Sub
 
