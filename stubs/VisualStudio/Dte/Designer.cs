@@ -26,7 +26,7 @@ namespace Microsoft.VisualStudio.StandIn
         public string RootComponentClassName { get; private set; }
         public IContainer Container => this;
         public bool Loading => false;
-        /// <summary>Raised when the designer has loaded again, here after a change of its language.</summary>
+        /// <summary>Raised when the designer has loaded again (after a change of its language).</summary>
         public event EventHandler LoadComplete;
 
         public DesignerHostImpl() => _localization = new LocalizationProvider(this);
@@ -39,24 +39,51 @@ namespace Microsoft.VisualStudio.StandIn
             var designerFile = Path.ChangeExtension(item.FullPath, ".Designer" + Path.GetExtension(item.FullPath));
             if (rootType == null || !File.Exists(designerFile))
                 return null;
-            var host = new DesignerHostImpl { RootComponentClassName = Path.GetFileNameWithoutExtension(item.FullPath) };
+            var host = new DesignerHostImpl
+            {
+                RootComponentClassName = Path.GetFileNameWithoutExtension(item.FullPath),
+                _resx = Path.ChangeExtension(item.FullPath, ".resx"),
+                _lines = File.ReadAllLines(designerFile).Select(l => l.Trim()).ToArray()
+            };
             host.RootComponent = (IComponent)Activator.CreateInstance(rootType);
             host.Add(host.RootComponent, host.RootComponentClassName);
-            var resx = Path.ChangeExtension(item.FullPath, ".resx");
+            var resources = host.Resources(CultureInfo.InvariantCulture);
+            foreach (var line in host._lines)
+                host.Run(line, resources);
+            return host;
+        }
+
+        private string _resx;
+        private string[] _lines;
+
+        /// <summary>The .resx values in that language: the default file's, overlaid by those of the language's files
+        /// (neutral, then specific), as the designer loads a form in a language.</summary>
+        private Dictionary<string, object> Resources(CultureInfo language)
+        {
+            var cultures = new List<CultureInfo>();
+            for (var c = language; !c.Equals(CultureInfo.InvariantCulture); c = c.Parent)
+                cultures.Insert(0, c);
             var resources = new Dictionary<string, object>();
-            if (File.Exists(resx))
-                using (var reader = new ResXResourceReader(resx) { BasePath = Path.GetDirectoryName(resx) })
+            foreach (var file in new[] { _resx }.Concat(cultures.Select(c => Path.ChangeExtension(_resx, c.Name + ".resx"))).Where(File.Exists))
+                using (var reader = new ResXResourceReader(file) { BasePath = Path.GetDirectoryName(file) })
                 {
                     foreach (DictionaryEntry e in reader)
                         resources[(string)e.Key] = e.Value;
                     var metadata = reader.GetMetadataEnumerator();
                     while (metadata.MoveNext())
                         if ((string)metadata.Key == "$this.Localizable" && metadata.Value is bool localizable)
-                            host._localization.Localizable = localizable;
+                            _localization.Localizable = localizable;
                 }
-            foreach (var line in File.ReadAllLines(designerFile).Select(l => l.Trim()))
-                host.Run(line, resources);
-            return host;
+            return resources;
+        }
+
+        /// <summary>Loads the form again in that language: its resources applied anew.</summary>
+        private void Reload(CultureInfo language)
+        {
+            var resources = Resources(language);
+            foreach (var line in _lines.Where(l => ApplyResources.IsMatch(l)))
+                Run(line, resources);
+            LoadComplete?.Invoke(this, EventArgs.Empty);
         }
 
         private object Component(string name) => name == null ? RootComponent : Components[name];
@@ -121,7 +148,7 @@ namespace Microsoft.VisualStudio.StandIn
             public void SetLanguage(IComponent component, CultureInfo value)
             {
                 _language = value ?? CultureInfo.InvariantCulture;
-                _host.LoadComplete?.Invoke(_host, EventArgs.Empty);
+                _host.Reload(_language);
             }
         }
     }

@@ -253,24 +253,34 @@ Public Class NavigationJobTests
             End Sub)
     End Sub
 
-    ' German added, Form1 open in the designer: picking German in the language list switches the designer to German;
-    ' "back to neutral" returns it to the default language.
+    ' German added and "Greet" translated (typed in its German cell), Form1 open in the designer: picking German in the
+    ' language list shows the designer in German; "back to neutral" returns it to the default language.
     <Fact>
     Public Sub PreviewingADesignerInAnotherLanguageAndBack()
         ToolWindowHarness.Run(
             Sub(h)
                 Open(h)
                 AddGerman(h)
+                Dim col = h.Controls.Columns.OfType(Of clsDgvLanguageTextColumn)().Single(Function(c) c.LanguageIetfTag = "de-DE")
+                h.Controls.CurrentCell = RowOf(h.Controls, "Greet").Cells(col.Index)
+                Assert.True(h.Controls.BeginEdit(False))
+                h.Controls.EditingControl.Text = "Grüßen"
+                h.Controls.EndEdit()
+                PumpUntil(h, Function() IO.File.Exists(IO.Path.Combine(h.Folder, "VbWinApp", "Form1.de-DE.resx")))
                 ' Opened in the designer (which becomes the active window).
                 Dim designer = h.Host.Dte.Solution.FindProjectItem(IO.Path.Combine(h.Folder, "VbWinApp", "Form1.vb")).Open(EnvDTE.Constants.vsViewKindDesigner)
                 Dim root = CType(designer.Object, System.ComponentModel.Design.IDesignerHost).RootComponent
                 Dim language = Function() CType(System.ComponentModel.TypeDescriptor.GetProperties(root)("Language").GetValue(root), Globalization.CultureInfo)
+                Dim greet = CType(root, Control).Controls("btnGreet")
+                Assert.Equal("Greet", greet.Text)
                 PumpUntil(h, Function() h.Window.LanguageListEnabled)
                 h.Window.LanguageListSelected = h.Window.LanguageListItems.Single(Function(l) l.IetfTag = "de-DE")
                 PumpUntil(h, Function() language().Name = "de-DE")
+                Assert.Equal("Grüßen", greet.Text)
                 h.Execute(h.Window.Command_back_to_neutral)
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.Equal(Globalization.CultureInfo.InvariantCulture, language())
+                Assert.Equal("Greet", greet.Text)
             End Sub)
     End Sub
 
