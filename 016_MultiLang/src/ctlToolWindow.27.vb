@@ -19,6 +19,34 @@ Partial Public Class ctlToolWindow
     Inherits UserControl
     Implements INotifyPropertyChanged
 
+    ''' <summary>
+    ''' The usage window (WPF) for a comment, kept apart so that UpdateCommentAsync loads where WPF cannot.
+    ''' </summary>
+    Private Async Function ShowCommentUsageAsync(Node As clsLanguageGridRow, AllNodesWithStringId As List(Of clsLanguageGridRow), NewComment As String,
+                                                 NeedUpdate As List(Of clsLanguageGridRow), RefCancel As Ref(Of Boolean)) As Task(Of enumMultipleUsage)
+        Dim MultipleUsageForm As New wndMultipleUsage
+
+        Try
+
+            ' The flag is reset in Finally, so it is cleared even if the dialog throws.
+            _InModalDialog = True
+
+            Return Await MultipleUsageForm.ShowMultipleUsage(Node,
+            AllNodesWithStringId, False, False,
+            MLString.ml_string(1103, "Comment"),
+            NewComment,
+            AddressOf UsageForm_NodeClickedAsync,
+            NeedUpdate,
+            RefCancel)
+
+        Finally
+
+            MultipleUsageForm = Nothing
+            _InModalDialog = False
+
+        End Try
+    End Function
+
     Private Async Function UpdateCommentAsync(Node As clsLanguageGridRow, NewComment As String) As Task(Of List(Of clsLanguageGridRow))
 
         Dim RefCancel = New Ref(Of Boolean)(False)
@@ -52,27 +80,7 @@ Partial Public Class ctlToolWindow
                   JoinableTaskFactory.
                   SwitchToMainThreadAsync()
 
-            Dim MultipleUsageForm As New wndMultipleUsage
-
-            Try
-
-                ' The flag is reset in Finally, so it is cleared even if the dialog throws.
-                _InModalDialog = True
-
-                MultipleResult = Await MultipleUsageForm.ShowMultipleUsage(Node,
-                AllNodesWithStringId, False, False,
-                MLString.ml_string(1103, "Comment"),
-                NewComment,
-                AddressOf UsageForm_NodeClickedAsync,
-                NeedUpdate,
-                RefCancel)
-
-            Finally
-
-                MultipleUsageForm = Nothing
-                _InModalDialog = False
-
-            End Try
+            MultipleResult = Await ShowCommentUsageAsync(Node, AllNodesWithStringId, NewComment, NeedUpdate, RefCancel)
 
         End If
 

@@ -59,7 +59,7 @@ Partial Public Class ctlToolWindow
             ElseIf sender Is cmiEdited Then
                 TranslationStatus = ITranslation.enumTranslationStatus.tsEdited
             ElseIf sender Is cmiGlobalDatabase Then
-                TranslationStatus = ITranslation.enumTranslationStatus.tsImportedLocalization
+                TranslationStatus = ITranslation.enumTranslationStatus.tsGlobalDatabase
             ElseIf sender Is cmiSpreadsheetImport Then
                 TranslationStatus = ITranslation.enumTranslationStatus.tsExcelImport
             ElseIf sender Is cmiOutOfDate Then
