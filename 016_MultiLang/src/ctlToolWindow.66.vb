@@ -120,7 +120,7 @@ Partial Public Class ctlToolWindow
                 ' IsNewString stays False and the global scan is skipped.
                 If ProjectInfo.OriginalLanguageDefined Then
                     Dim originalLanguage As MyCultureInfo = Await ProjectInfo.OriginalLanguageAsync
-                    Await ProjectInfo.StoreTextAsync(stringId, originalLanguage, NewStringText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsUnknown)
+                    Await ProjectInfo.StoreTextAsync(stringId, originalLanguage, NewStringText, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText)
                     IsNewString = True
                 End If
 
