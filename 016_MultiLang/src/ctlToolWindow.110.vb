@@ -90,6 +90,7 @@ Partial Public Class ctlToolWindow
                 ' file keeps its layout.
                 newSyntaxRoot = Formatter.Format(newSyntaxRoot, Formatter.Annotation, GlobalService.VSWorkspace, Nothing, Nothing)
                 Dim changedOK = Await GlobalService.TryApplyChangesAsync(document.WithSyntaxRoot(newSyntaxRoot))
+                Await MLProject.CheckForUsingResourceNamespaceAsync(prjFile)
             Else
                 Dim objSourceParser = New clsSourceParser(prjFile.ProgLang, prjFile.MLProject.MlHideCommentString)
                 Using MyTarget = New TextViewWrapper(prjItem, False)

@@ -174,7 +174,7 @@ Partial Public Class ctlToolWindow
                             modNewGridsUtil.AnyPotentialNamedResourceNodes_WPF(oPrj) Then
                             eResp = Await ErrorMessageService.ShowMessageAsync(ml_string(3655, "Do you want to replace ml_string() functions with named resources?"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         End If
-                    ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.NamedResources Then
+                    ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.MLString Then
                         If modNewGridsUtil.AnyNamedResourceNodes(oPrj) OrElse
                             modNewGridsUtil.AnyNamedResourceNodes_WPF(oPrj) Then
                             eResp = Await ErrorMessageService.ShowMessageAsync(ml_string(3656, "Do you want to replace named resources with calls to the ml_string() function?"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
@@ -194,7 +194,7 @@ Partial Public Class ctlToolWindow
                                modNewGridsUtil.AnyPotentialNamedResourceNodes_WPF(oPrj) Then
                                 Await ConvertToNamedResources_WPF(oPrj)
                             End If
-                        ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.NamedResources Then
+                        ElseIf oPrj.SourceCodeSupport = enumSourceCodeSupport.MLString Then
                             'change from named resources to numbered resources
 
                             If modNewGridsUtil.AnyNamedResourceNodes(oPrj) Then

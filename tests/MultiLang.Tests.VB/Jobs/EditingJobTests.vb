@@ -186,7 +186,7 @@ Public Class EditingJobTests
     End Sub
 
     ' Project Properties (WPF) switched to named resources: ConvertToNamedResourcesAsync, which the properties handler
-    ' calls, turns the localized "Goodbye" into My.Resources' Goodbye in Messages.vb and Resources.resx. Then Delete
+    ' calls, turns the localized "Goodbye" into Resources.Goodbye (with its Imports) and a Goodbye in Resources.resx. Then Delete
     ' resource on WelcomeText, which no code uses, takes it out of Resources.resx.
     <Fact>
     Public Sub ConvertingToNamedResourcesAndDeletingAnUnusedOne()
@@ -198,7 +198,7 @@ Public Class EditingJobTests
                 PumpUntil(h, Function() h.ReadFile("VbWinApp/Messages.vb").Contains("ml_string("))
                 h.Pump(CType(Invoke(h.Window, "ConvertToNamedResourcesAsync", p), Task))
                 Assert.Empty(h.UnexpectedDialogs)
-                Assert.Contains("Return Resources.Goodbye", h.ReadFile("VbWinApp/Messages.vb"))
+                Assert.Matches("Imports VbWinApp.My.Resources(.|\n)*Return Resources.Goodbye", h.ReadFile("VbWinApp/Messages.vb"))
                 Assert.Matches("name=""Goodbye""[^>]*>\s*<value>Goodbye<", resx())
                 Menu(h, "cmiDeleteResource", h.Resources, "Welcome to the sample", 2)
                 PumpUntil(h, Function() Not resx().Contains("WelcomeText"))
