@@ -187,7 +187,7 @@ Public Class EditingJobTests
 
     ' Project Properties (WPF) switched to named resources: ConvertToNamedResourcesAsync, which the properties handler
     ' calls, turns the localized "Goodbye" into Resources.Goodbye (with its Imports) and a Goodbye in Resources.resx. Then Delete
-    ' resource on WelcomeText, which no code uses, takes it out of Resources.resx.
+    ' resource on WelcomeText, which no code uses, takes it out of Resources.resx; Goodbye, used in code, can't be deleted.
     <Fact>
     Public Sub ConvertingToNamedResourcesAndDeletingAnUnusedOne()
         ToolWindowHarness.Run(
@@ -203,6 +203,9 @@ Public Class EditingJobTests
                 Menu(h, "cmiDeleteResource", h.Resources, "Welcome to the sample", 2)
                 PumpUntil(h, Function() Not resx().Contains("WelcomeText"))
                 Assert.Contains("Goodbye", resx())
+                ' Goodbye is used by Messages.vb: the menu offers no Delete for it.
+                RightClick(h, h.Resources, "Goodbye", 2)
+                Assert.False(CType(GetField(h.Window, "cmiDeleteResource"), ToolStripItem).Enabled)
             End Sub)
     End Sub
 
