@@ -186,8 +186,9 @@ Public Class EditingJobTests
     End Sub
 
     ' Project Properties (WPF) switched to named resources: ConvertToNamedResourcesAsync, which the properties handler
-    ' calls, turns the localized "Goodbye" into Resources.Goodbye (with its Imports) and a Goodbye in Resources.resx. Then Delete
-    ' resource on WelcomeText, which no code uses, takes it out of Resources.resx; Goodbye, used in code, can't be deleted.
+    ' calls, turns the localized "Goodbye" into Resources.Goodbye (with its Imports), a Goodbye in Resources.resx and in
+    ' its Designer.vb. Then Delete resource on WelcomeText, which no code uses, takes it out of Resources.resx; Goodbye,
+    ' used in code, can't be deleted.
     <Fact>
     Public Sub ConvertingToNamedResourcesAndDeletingAnUnusedOne()
         ToolWindowHarness.Run(
@@ -200,6 +201,8 @@ Public Class EditingJobTests
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.Matches("Imports VbWinApp.My.Resources(.|\n)*Return Resources.Goodbye", h.ReadFile("VbWinApp/Messages.vb"))
                 Assert.Matches("name=""Goodbye""[^>]*>\s*<value>Goodbye<", resx())
+                ' Its custom tool gives the strongly typed class the new property.
+                Assert.Contains("Goodbye", h.ReadFile("VbWinApp/My Project/Resources.Designer.vb"))
                 Menu(h, "cmiDeleteResource", h.Resources, "Welcome to the sample", 2)
                 PumpUntil(h, Function() Not resx().Contains("WelcomeText"))
                 Assert.Contains("Goodbye", resx())
