@@ -131,7 +131,7 @@ Public Class EditingJobTests
     End Sub
 
     ' Source grid: Hide individual string (double brackets: (("Goodbye"))), Hide line (MLHIDE) on "Greeted {0} times", then
-    ' Show that text everywhere, Select it everywhere (ml_string), Hide all non-selected.
+    ' Show that text everywhere, Select it everywhere (ml_string), Hide all non-selected, Deselect it everywhere.
     <Fact>
     Public Sub HidingShowingAndSelectingSourceStrings()
         ToolWindowHarness.Run(
@@ -148,6 +148,8 @@ Public Class EditingJobTests
                 PumpUntil(h, Function() form1().Contains("""Greeted {0} times"")"))
                 Menu(h, "cmiHideAllNonSelected", h.Source, "Greeted {0} times", 2)
                 PumpUntil(h, Function() Hidden(form1(), "Greeting"))
+                Menu(h, "cmiCBDeselectText", h.Source, "Greeted {0} times", 1)
+                PumpUntil(h, Function() form1().Contains("String.Format(""Greeted {0} times"""))
             End Sub)
     End Sub
 
