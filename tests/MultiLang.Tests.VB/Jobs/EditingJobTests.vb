@@ -172,18 +172,18 @@ Public Class EditingJobTests
     Public Sub DeselectingHidingShowingAndSelectingAPropertyEverywhere()
         ToolWindowHarness.Run(
             Sub(h)
-                Open(h, "VbWinApp", "frmHidingTextsInfo", Sub(f As Form) f.Close())
-                Dim texts = Function() h.Controls.Nodes.Cast(Of TreeGridNode)().SelectMany(AddressOf All).OfType(Of clsLanguageGridRow)().
-                    Where(Function(n) n.AssociatedObject?.GetType().Name = "ControlsNodeInfo" AndAlso n.AssociatedObject.SimpleName = "Text").ToList()
-                Assert.True(texts().Count >= 2)
+                Dim p = Open(h, "VbWinApp", "frmHidingTextsInfo", Sub(f As Form) f.Close())
+                ' The Text properties of Form1 and its two controls, as the project store holds them.
+                Dim texts = Function() p.ProjectInfo.PropertiesForComponent("Form1.vb").Where(Function(x) x.Name.EndsWith(".Text")).ToList()
+                Assert.Equal(3, texts().Count)
                 Menu(h, "cmiCBDeselectProperty", h.Controls, "Greet", 1)
-                PumpUntil(h, Function() texts().All(Function(n) Not ModEnabled(n)))
+                PumpUntil(h, Function() texts().All(Function(x) Not x.Selected))
                 Menu(h, "cmiSMHideProperty", h.Controls, "Greet", 0)
-                PumpUntil(h, Function() texts().All(Function(n) n.IsHidden))
+                PumpUntil(h, Function() texts().All(Function(x) x.Hidden))
                 Menu(h, "cmiSMShowProperty", h.Controls, "Greet", 0)
-                PumpUntil(h, Function() texts().All(Function(n) Not n.IsHidden))
+                PumpUntil(h, Function() texts().All(Function(x) Not x.Hidden))
                 Menu(h, "cmiCBSelectProperty", h.Controls, "Greet", 1)
-                PumpUntil(h, Function() texts().All(Function(n) ModEnabled(n)))
+                PumpUntil(h, Function() texts().All(Function(x) x.Selected))
             End Sub)
     End Sub
 
@@ -307,14 +307,6 @@ Public Class EditingJobTests
     Private Shared Function Node(g As TreeGridView, text As String) As clsLanguageGridRow
         If Not Has(g, text) Then Return Nothing
         Return CType(g.GetNodeForVirtualIndex(Row(g, text).Index), clsLanguageGridRow)
-    End Function
-
-    Private Shared Function All(n As TreeGridNode) As IEnumerable(Of TreeGridNode)
-        Return {n}.Concat(n.Nodes.Cast(Of TreeGridNode)().SelectMany(AddressOf All))
-    End Function
-
-    Private Shared Function ModEnabled(n As clsLanguageGridRow) As Boolean
-        Return (n.NodeType And enumNodeType.ntMaskEnabled) <> 0
     End Function
 
     Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
