@@ -719,9 +719,9 @@ namespace MultiLangCodeParser
                                     // it is declared as String.
                                     if (curOrigType.ConvertedType.Equals((ISymbol)Model.Compilation.GetTypeByMetadataName(typeof(string).FullName)))
                                     {
-                                        // The map is keyed by the containing namespace of the
+                                        // The map is keyed by the containing type of the
                                         // referenced member, then by the member's name.
-                                        var fieldNamespace = curOrigSymInfo.Symbol.ContainingNamespace.ToString();
+                                        var fieldNamespace = curOrigSymInfo.Symbol.ContainingSymbol.ToString();
                                         var fieldName = curOrigSymInfo.Symbol.Name;
 
                                         if (NamespaceResourceMap.ContainsKey(fieldNamespace))

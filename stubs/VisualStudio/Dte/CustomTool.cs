@@ -35,6 +35,8 @@ namespace Microsoft.VisualStudio.StandIn
             if (project.File.GetMetadata(entry, "LastGenOutput") == null)
                 project.File.SetMetadata(entry, "LastGenOutput", output);
             ((Dte)item.DTE).FileWritten(path, File.ReadAllText(path));
+            // The workspace follows the generated file, as Visual Studio's does.
+            ((Dte)item.DTE).Workspace?.BufferChanged(path, File.ReadAllText(path));
             item.ProjectItems.AddFromFile(path);
         }
 

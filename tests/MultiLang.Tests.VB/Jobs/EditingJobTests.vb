@@ -214,6 +214,24 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
+    ' And back (Project Properties set to ml_string): ConvertToMlStringAsync gives ml_string(ID, "Goodbye") again and
+    ' takes Goodbye out of Resources.resx.
+    <Fact>
+    Public Sub ConvertingNamedResourcesBackToMlString()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                Menu(h, "cmiCBSelectText", h.Source, "Goodbye", 1)
+                PumpUntil(h, Function() h.ReadFile("VbWinApp/Messages.vb").Contains("ml_string("))
+                h.Pump(CType(Invoke(h.Window, "ConvertToNamedResourcesAsync", p), Task))
+                Assert.Contains("Return Resources.Goodbye", h.ReadFile("VbWinApp/Messages.vb"))
+                h.Pump(CType(Invoke(h.Window, "ConvertToMlStringAsync", p), Task))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("Return ml_string\(\d+, ?""Goodbye""\)", h.ReadFile("VbWinApp/Messages.vb"))
+                Assert.DoesNotContain("Goodbye", h.ReadFile("VbWinApp/My Project/Resources.resx"))
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks the project with a scan. A dialog
     ''' of that type gets the answer; any other is cancelled and listed.</summary>
     Private Shared Function Open(h As ToolWindowHarness, name As String, Optional dialog As String = Nothing, Optional answer As Action(Of Form) = Nothing) As ProjectInfoEx
