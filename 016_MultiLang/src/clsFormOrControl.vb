@@ -169,10 +169,9 @@ Public Class clsFormOrControl
 
     Public ReadOnly Property HasDesigner As Boolean
         Get
-            ' Only WPF resource dictionaries, Razor pages and ASP.NET Core cshtml files count
-            ' as having no designer. Every other type does.
+            ' Only plain code files and ASP.NET Core resource files count as having no designer.
+            ' Every other type does, web pages included (their local resx is named after them).
             Return CBool(Not (mUiType = enumFormOrControl.NoneOfThem Or
-                              mUiType = enumFormOrControl.WebPage Or
                               mUiType = enumFormOrControl.AspCoreResourceFile))
         End Get
     End Property

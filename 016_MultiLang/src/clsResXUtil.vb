@@ -547,8 +547,12 @@ Public Class clsResXUtil
 			Next
 
 			Log("About to call ResourceWriter.Generate.")
-			resWriter.Generate()
-			resWriter.Close()
+			If TranslationOriginal.Count = 0 Then
+				WriteEmptyResx(ResXFileNameAbs)
+			Else
+				resWriter.Generate()
+				resWriter.Close()
+			End If
 
 			' The file counts as WPF if the project has at least one WPF form or control.
 			Dim IsWpf As Boolean = mMLProject.FormsAndControls.WpfCount > 0
