@@ -46,6 +46,24 @@ Public Class WebJobTests
             End Sub, "Web.sln")
     End Sub
 
+    ' Runtime Support > Add language selection on WebApp: SelectLanguage.ascx and its C# code-behind come from the web
+    ' template and join the project; the string class lists the project's languages.
+    <Fact>
+    Public Sub AddingTheLanguageSelectionAddsTheUserControl()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.Open(h, "WebApp", "MessageBoxForm", Sub(f) f.DialogResult = DialogResult.OK) ' "added to project"
+                h.Execute(h.Window.Command_add_language_selection)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("<asp:DropDownList ID=""lstLanguages""", h.ReadFile("WebApp/SelectLanguage.ascx"))
+                Assert.Contains("class SelectLanguage", h.ReadFile("WebApp/SelectLanguage.ascx.cs"))
+                Dim csproj = h.ReadFile("WebApp/WebApp.csproj")
+                Assert.Contains("SelectLanguage.ascx""", csproj)
+                Assert.Contains("SelectLanguage.ascx.cs""", csproj)
+                Assert.Contains("SupportedCultures = { ""en-US""", h.ReadFile("WebApp/MlString.cs")) ' the list the control shows
+            End Sub, "Web.sln")
+    End Sub
+
     ''' <summary>Scans WebApp (its original language in the store, as the new-project wizard leaves it).</summary>
     Private Shared Sub Open(h As ToolWindowHarness)
         Dim p = h.Project("WebApp")
