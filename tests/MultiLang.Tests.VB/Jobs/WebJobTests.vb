@@ -2,19 +2,26 @@ Imports System.IO
 Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports MultiLang
+Imports MultiLangProjectDatabase
 Imports TreeGridViewVirtual
 
 Public Class WebJobTests
 
-    ' Pick the web application with "scan": the .aspx page's texts (controls' Text attributes) fill the controls grid.
+    ' Pick the web application with "scan": the .aspx page's texts (its controls' Text attributes) fill the controls grid;
+    ' Rescan > Controls (the HTML scan of a web project) sees a text changed in the page.
     <Fact>
     Public Sub ScanningAWebProjectListsThePageTexts()
         ToolWindowHarness.Run(
             Sub(h)
-                Open(h)
-                Dim texts = GridTexts(h.Controls)
-                Assert.Contains("Welcome to the web sample", texts)
-                Assert.Contains("Send", texts)
+                SourceAndResourceJobTests.Open(h, "WebApp")
+                Assert.Contains("Welcome to the web sample", GridTexts(h.Controls))
+                Assert.Contains("Send", GridTexts(h.Controls))
+                Dim page = Path.Combine(h.Folder, "WebApp", "Default.aspx")
+                File.WriteAllText(page, File.ReadAllText(page).Replace("Text=""Send""", "Text=""Submit"""))
+                h.Execute(h.Window.Command_rescan_controls_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("Submit", GridTexts(h.Controls))
+                Assert.DoesNotContain("Send", GridTexts(h.Controls))
             End Sub, "Web.sln")
     End Sub
 
@@ -23,20 +30,20 @@ Public Class WebJobTests
     Public Sub LocalizingAPageTextAddsItsResourceKey()
         ToolWindowHarness.Run(
             Sub(h)
-                Localize(SourceAndResourceJobTests.Open(h, "WebApp"), "Welcome to the web sample", Function() h.ReadFile("WebApp/Default.aspx").Contains("meta:"))
+                Localize(SourceAndResourceJobTests.Open(h, "WebApp"), "Welcome to the web sample")
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.Contains("<asp:Label ID=""lblWelcome"" runat=""server"" Text=""Welcome to the web sample"" meta:resourcekey=", h.ReadFile("WebApp/Default.aspx"))
                 Assert.Contains("Welcome to the web sample", h.ReadFile("WebApp/App_Data/WebApp_ml.xml"))
             End Sub, "Web.sln")
     End Sub
 
-    ' Runtime Support > Store resources on WebApp with the label localized, German added and the label translated: the page's local resources
-    ' (App_LocalResources\Default.aspx.resx and .de.resx) hold its texts and join the project.
+    ' Runtime Support > Store resources on WebApp with the label localized, German added and the label translated: the
+    ' page's local resources (App_LocalResources\Default.aspx.resx and .de.resx) hold its texts and join the project.
     <Fact>
     Public Sub StoringResourcesWritesThePageLocalResx()
         ToolWindowHarness.Run(
             Sub(h)
-                Localize(SourceAndResourceJobTests.Open(h, "WebApp"), "Welcome to the web sample", Function() h.ReadFile("WebApp/Default.aspx").Contains("meta:"))
+                Localize(SourceAndResourceJobTests.Open(h, "WebApp"), "Welcome to the web sample")
                 SourceAndResourceJobTests.AddLanguage(h, "WebApp", "de", "Welcome to the web sample", "Willkommen")
                 h.Execute(h.Window.Command_store_resources_current_project)
                 Assert.Empty(h.UnexpectedDialogs)
@@ -64,25 +71,32 @@ Public Class WebJobTests
             End Sub, "Web.sln")
     End Sub
 
-    ''' <summary>Scans WebApp (its original language in the store, as the new-project wizard leaves it).</summary>
-    Private Shared Sub Open(h As ToolWindowHarness)
-        Dim p = h.Project("WebApp")
-        h.Pump(p.OpenDataStoreAsync())
-        h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
-        h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
-        h.Execute(h.Window.Command_select_project_scan, p)
-        Console.WriteLine(String.Join(Environment.NewLine, h.UnexpectedDialogs))
-        Assert.Empty(h.UnexpectedDialogs)
+    ' Tools > Upgrade ASP.NET 1.1 project: a page text localized in the store (as a 1.1 project's store holds it: page,
+    ' control property, string ID) but without a meta:resourcekey in the page gets its resource key inserted.
+    <Fact>
+    Public Sub UpgradingAnAsp11ProjectInsertsTheResourceKeys()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = SourceAndResourceJobTests.Open(h, "WebApp").Project("WebApp")
+                h.Pump(p.TranslationStore.NewStringIDAsync(1))
+                h.Pump(p.StoreTextAsync(1, p.Languages.GetByIetfTag("en-US"), "Welcome to the web sample", ITranslation.enumTranslationStatus.tsOriginalText))
+                h.Pump(p.ProjectInfo.AddPropertyAsync("Default.aspx", "lblWelcome.Text", 1, True, "lblWelcome.Text", False))
+                h.Execute(h.Window.Command_rescan_controls_current_project)
+                h.Execute(h.Window.Command_upgrade_asp_1p1_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("<asp:Label ID=""lblWelcome"" runat=""server"" Text=""Welcome to the web sample"" meta:resourcekey=""lblWelcomeResource1""/>", h.ReadFile("WebApp/Default.aspx"))
+                Assert.Contains("<asp:Button ID=""btnSend"" runat=""server"" Text=""Send"" />", h.ReadFile("WebApp/Default.aspx"))
+            End Sub, "Web.sln")
     End Sub
 
     ''' <summary>Selects the controls grid's row showing text and presses Space on it, as a user would.</summary>
-    Private Shared Sub Localize(h As ToolWindowHarness, text As String, done As Func(Of Boolean))
+    Private Shared Sub Localize(h As ToolWindowHarness, text As String)
         Dim g = h.Controls
         g.ExpandAll()
         g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = text)).Cells(1)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)})
-        Dim limit = DateTime.Now.AddSeconds(60) ' the key handler runs on its own (Async Sub)
-        Do Until done() OrElse DateTime.Now > limit
+        Dim limit = DateTime.Now.AddSeconds(60) ' the key handler runs on its own (Async Sub) with the tool window disabled
+        Do Until h.Window.Enabled_UI OrElse DateTime.Now > limit
             h.Pump(Task.Delay(100))
         Loop
     End Sub
