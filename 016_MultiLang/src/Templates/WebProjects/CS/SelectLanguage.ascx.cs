@@ -7,11 +7,14 @@ using System.Web.UI.WebControls;
 /// <summary>
 /// Multi-Language: a list of the supported languages (MultiLang.ml.SupportedCultures); the choice is kept in a cookie.
 /// ApplyCulture, called from a page's InitializeCulture, sets it for the whole request; the control itself sets it
-/// for the rest of the request it is on.
+/// for the rest of the request it is on. The list is found by its ID, so the control also builds in a web application,
+/// which has no generated field for it.
 /// </summary>
 public partial class SelectLanguage : System.Web.UI.UserControl
 {
   private const string CookieName = "MultiLangCulture"; //MLHIDE
+
+  private DropDownList Languages { get { return (DropDownList)FindControl("lstLanguages"); } } //MLHIDE
 
   public static void ApplyCulture()
   {
@@ -28,18 +31,18 @@ public partial class SelectLanguage : System.Web.UI.UserControl
     base.OnInit(e);
     ApplyCulture();
     foreach (string Name in MultiLang.ml.SupportedCultures)
-      lstLanguages.Items.Add(new ListItem(new CultureInfo(Name).NativeName, Name));
+      Languages.Items.Add(new ListItem(new CultureInfo(Name).NativeName, Name));
     if (!IsPostBack)
     {
-      ListItem Item = lstLanguages.Items.FindByValue(CultureInfo.CurrentUICulture.Name);
+      ListItem Item = Languages.Items.FindByValue(CultureInfo.CurrentUICulture.Name);
       if (Item != null) Item.Selected = true;
     }
-    lstLanguages.SelectedIndexChanged += lstLanguages_SelectedIndexChanged;
+    Languages.SelectedIndexChanged += lstLanguages_SelectedIndexChanged;
   }
 
   private void lstLanguages_SelectedIndexChanged(object sender, EventArgs e)
   {
-    Response.Cookies.Add(new HttpCookie(CookieName, lstLanguages.SelectedValue) { Expires = DateTime.Now.AddYears(1) });
+    Response.Cookies.Add(new HttpCookie(CookieName, Languages.SelectedValue) { Expires = DateTime.Now.AddYears(1) });
     Response.Redirect(Request.RawUrl);
   }
 }
