@@ -37,6 +37,21 @@ Public Class WebJobTests
             End Sub, "Web.sln")
     End Sub
 
+    ' Space again on the localized text takes it back: the resource key leaves the page (open in the editor since the
+    ' first Space showed the text there, so changed unsaved, as in Visual Studio), the property its string ID.
+    <Fact>
+    Public Sub UnlocalizingAPageTextRemovesItsResourceKey()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Localize(SourceAndResourceJobTests.Open(h, "WebApp"), "Welcome to the web sample")
+                Localize(h, "Welcome to the web sample")
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim doc = CType(h.Host.Dte.Solution.FindProjectItem(Path.Combine(h.Folder, "WebApp", "Default.aspx")).Document.Object("TextDocument"), EnvDTE.TextDocument)
+                Assert.Contains("<asp:Label ID=""lblWelcome"" runat=""server"" Text=""Welcome to the web sample""/>", doc.StartPoint.CreateEditPoint().GetText(doc.EndPoint))
+                Assert.Equal(-1, h.Project("WebApp").ProjectInfo.FindProperty("Default.aspx", "lblWelcome.Text").StringID)
+            End Sub, "Web.sln")
+    End Sub
+
     ' Runtime Support > Store resources on WebApp with the label localized, German added and the label translated: the
     ' page's local resources (App_LocalResources\Default.aspx.resx and .de.resx) hold its texts and join the project.
     <Fact>
