@@ -747,7 +747,8 @@ Public Class clsResXUtil
 		' For web projects with embedded designers, since the internal name also equals the ResXFileName,
 		' there is no need to create hard links.
 		For Each foc In mMLProject.FormsAndControls.WithDesigner
-
+			' Global resource files belong to no page.
+			If foc.UiType = enumFormOrControl.GlobalResourceFile Then Continue For
 
 			ResxDirectoryAbs = Path.GetDirectoryName(foc.MainPit.FileNames(0)) & "\App_LocalResources"
 

@@ -118,8 +118,9 @@ Partial Public Class ctlToolWindow
             Dim IsWpfItem As Boolean
 
             IsWpfItem = IsWPF(fmc.UiType)
-            ' WPF items are skipped, so IsWpfItem is False in the rest of this loop.
-            If IsWpfItem Then Continue For
+            ' WPF items are skipped, so IsWpfItem is False in the rest of this loop. So are a web project's
+            ' global resource files: they belong to no page (StoreDirtyNamedResourcesAsync writes them).
+            If IsWpfItem OrElse (WebProject AndAlso fmc.UiType = enumFormOrControl.GlobalResourceFile) Then Continue For
 
             'Deleting Resources
             If fmc.AnyDeletedResources Then

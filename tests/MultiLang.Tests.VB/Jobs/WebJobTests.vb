@@ -52,6 +52,19 @@ Public Class WebJobTests
             End Sub, "Web.sln")
     End Sub
 
+    ' Space on a plain HTML text of the page: it becomes an expression reading a named resource of the project's resx
+    ' (the default way for plain HTML), which holds the text.
+    <Fact>
+    Public Sub LocalizingPlainHtmlTextReadsItFromANamedResource()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Localize(SourceAndResourceJobTests.Open(h, "WebApp"), "Plain page text")
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("<p><%=WebApp.Properties.Resources.Plain_page_text%></p>", h.ReadFile("WebApp/Default.aspx"))
+                Assert.Matches("Plain_page_text""[^>]*>\s*<value>Plain page text<", h.ReadFile("WebApp/Properties/Resources.resx"))
+            End Sub, "Web.sln")
+    End Sub
+
     ' Runtime Support > Store resources on WebApp with the label localized, German added and the label translated: the
     ' page's local resources (App_LocalResources\Default.aspx.resx and .de.resx) hold its texts and join the project.
     <Fact>

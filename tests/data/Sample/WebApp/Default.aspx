@@ -8,6 +8,7 @@
     <form id="form1" runat="server">
         <asp:Label ID="lblWelcome" runat="server" Text="Welcome to the web sample" />
         <asp:Button ID="btnSend" runat="server" Text="Send" />
+        <p>Plain page text</p>
     </form>
 </body>
 </html>
