@@ -61,6 +61,8 @@ Partial Public Class ctlToolWindow
         Catch ex2 As Exception
             caughtEx = ex2
         End Try
+        ShowProjectsList()
+        EnableUserInterface(True, False)
         ' Await is not allowed inside a Catch block in Visual Basic, so the exception is kept in
         ' caughtEx and reported after End Try.
         If caughtEx IsNot Nothing Then

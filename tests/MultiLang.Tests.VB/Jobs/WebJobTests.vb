@@ -114,6 +114,7 @@ Public Class WebJobTests
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.Contains("<asp:Label ID=""lblWelcome"" runat=""server"" Text=""Welcome to the web sample"" meta:resourcekey=""lblWelcomeResource1""/>", h.ReadFile("WebApp/Default.aspx"))
                 Assert.Contains("<asp:Button ID=""btnSend"" runat=""server"" Text=""Send"" />", h.ReadFile("WebApp/Default.aspx"))
+                Assert.True(h.Window.Enabled_UI) ' the tool window is usable again
             End Sub, "Web.sln")
     End Sub
 
