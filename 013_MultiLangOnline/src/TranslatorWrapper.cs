@@ -9,7 +9,8 @@ namespace MultiLangOnline
 
     /// <summary>
     /// What the three online translators share: the status, the language lists the service reports
-    /// and the translation calls. A wrapper without a key in the options reports the service not available.
+    /// and the translation calls. A wrapper without a key in the options reports the option not selected, so the tool window
+    /// checks it again once the options change.
     /// </summary>
     public abstract class TranslatorWrapper : ITranslatorService
     {
@@ -32,7 +33,7 @@ namespace MultiLangOnline
         {
             if (string.IsNullOrEmpty(Key))
             {
-                Status = enumTranslatorStatus.tsServiceNotAvailable;
+                Status = enumTranslatorStatus.tsOptionNotSelected;
                 return false;
             }
             Connect(Key);

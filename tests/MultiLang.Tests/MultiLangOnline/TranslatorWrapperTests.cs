@@ -56,7 +56,7 @@ namespace MultiLang.Tests.MultiLangOnline
             SettingsService.GeneralSettings = new GeneralOptions();
             var ts = Wrapper(name);
             Assert.False(await ts.GetLanguages());
-            Assert.Equal(enumTranslatorStatus.tsServiceNotAvailable, ts.Status);
+            Assert.Equal(enumTranslatorStatus.tsOptionNotSelected, ts.Status);
             Assert.Equal(string.Empty, await ts.TranslateSingleText("Save", new CultureInfo("en"), new CultureInfo("fr")));
         }
 

@@ -1,0 +1,122 @@
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+Imports Microsoft.VisualStudio.Shell
+Imports MultiLang
+Imports MultiLangOnline
+Imports MultiLangServices
+Imports TranslatorStandIn
+
+' The online translators answer from the local stand-in (stubs/Translator); "Greet" (VbWinApp's button) is "Grüßen" in its list.
+Public Class OnlineTranslationJobTests
+
+    ' Translate > Microsoft Translator (current project), All ticked, OK: the texts come back translated into the project
+    ' store and the German resx.
+    <Fact>
+    Public Sub MicrosoftTranslatorTranslatesTheProject()
+        Using server As New TranslatorServer()
+            MicrosoftTranslatorWrapper.Address = server.Address
+            ToolWindowHarness.Run(
+                Sub(h)
+                    SettingsService.GeneralSettings.AzureServicesKey = "key"
+                    Dim p = GlobalDatabaseJobTests.Open(h)
+                    h.Pump(OnlineService.MTWrapper.GetLanguages())   ' as the translator check does (TestMicrosoftTranslator)
+                    p.InitMicrosoftTranslatorSupport()
+                    h.Answer(Of Form)(Sub(f) Press(h, f, "frmMicrosoftTranslator", "btLangAll", "btOK"))
+                    h.Execute(h.Window.Command_microsoft_translator_current_project)
+                    Assert.Empty(GlobalDatabaseJobTests.Unexpected(h))
+                    Assert.Equal("Grüßen", German(p))
+                    Assert.Contains("<value>Grüßen</value>", h.ReadFile("VbWinApp/Form1.de-DE.resx"))
+                End Sub)
+        End Using
+    End Sub
+
+    ' The German column's DeepL Translator (context menu): that column is translated.
+    <Fact>
+    Public Sub DeepLTranslatesALanguageColumn()
+        Using server As New TranslatorServer()
+            DeepLTranslatorWrapper.Address = server.Address
+            ToolWindowHarness.Run(
+                Sub(h)
+                    SettingsService.GeneralSettings.DeepLAuthenticationKey = "key"
+                    Dim p = GlobalDatabaseJobTests.Open(h)
+                    h.Window.GetType().GetField("MouseClickIetfTag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, "de-DE")
+                    Invoke(h.Window, "cmiLanguageDeepLTranslator_Click", Nothing, EventArgs.Empty)
+                    PumpUntil(h, Function() German(p) IsNot Nothing)
+                    Assert.Equal("Grüßen", German(p))
+                End Sub)
+        End Using
+    End Sub
+
+    ' Add Language (the window's result: German, "translate with Google" ticked): the new language comes translated.
+    <Fact>
+    Public Sub AddingALanguageTranslatesItWithGoogle()
+        Using server As New TranslatorServer()
+            GoogleTranslatorWrapper.Address = server.Address & "/language/translate/"
+            ToolWindowHarness.Run(
+                Sub(h)
+                    SettingsService.GeneralSettings.GoogleApiKey = "key"
+                    Dim p = h.Project("VbWinApp")
+                    h.Pump(p.OpenDataStoreAsync())
+                    h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
+                    h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+                    h.Execute(h.Window.Command_select_project_scan, p)
+                    h.Pump(CType(Invoke(h.Window, "AddLanguageAsync", New MyCultureInfo(New CultureInfo("de-DE")), False, False, True, False), Task))
+                    Assert.Empty(GlobalDatabaseJobTests.Unexpected(h))
+                    Assert.Equal("Grüßen", German(p))
+                End Sub)
+        End Using
+    End Sub
+
+    ' Tools > Options > General, the Azure key entered, OK: the translator is checked again and is available for German.
+    <Fact>
+    Public Sub EnteringAKeyInTheOptionsMakesTheTranslatorAvailable()
+        Using server As New TranslatorServer()
+            MicrosoftTranslatorWrapper.Address = server.Address
+            ToolWindowHarness.Run(
+                Sub(h)
+                    Dim p = GlobalDatabaseJobTests.Open(h)
+                    Dim de = p.Languages.GetByIetfTag("de-DE")
+                    Assert.False(de.MicrosoftTranslatorSupport)
+                    h.Answer(Of Form)(Sub(f)
+                                          CType(f.Controls.OfType(Of PropertyGrid)().Single().SelectedObject, GeneralOptions).AzureServicesKey = "key"
+                                          f.Controls.OfType(Of Button)().Single().PerformClick()
+                                      End Sub)
+                    CType(GlobalService.ServiceProvider, Package).ShowOptionPage(GetType(GeneralOptions))
+                    PumpUntil(h, Function() de.MicrosoftTranslatorSupport)
+                    Assert.Equal(enumTranslatorStatus.tsServiceAvailable, OnlineService.MTWrapper.Status)
+                End Sub)
+        End Using
+    End Sub
+
+    Private Shared Function German(p As MultiLangProject.ProjectInfoEx) As String
+        Return p.TranslationStore.TranslationForIDAndLang(GlobalDatabaseJobTests.IdOf(p, "Greet"), "de-DE")?.Text
+    End Function
+
+    ''' <summary>Presses the buttons on the named form as a user would; any other is cancelled and listed, as the harness does.</summary>
+    Private Shared Sub Press(h As ToolWindowHarness, f As Form, form As String, ParamArray buttons As String())
+        If f.GetType().Name = form Then
+            For Each b In buttons : CType(f.Controls.Find(b, True)(0), Button).PerformClick() : Next
+            If f.DialogResult = DialogResult.None Then h.UnexpectedDialogs.Add(form & " stays open: " & f.Controls.Find("lblStatus", True)(0).Text) : f.DialogResult = DialogResult.Cancel
+        Else
+            h.UnexpectedDialogs.Add(f.GetType().Name & ": " & f.Text)
+            f.DialogResult = DialogResult.Cancel
+        End If
+    End Sub
+
+    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
+        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
+    End Function
+
+    ''' <summary>Pumps until the condition holds (a menu handler or the translator check runs on its own) or a dialog went unanswered.</summary>
+    Private Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))
+        Dim limit = DateTime.Now.AddSeconds(60)
+        Do Until condition() OrElse GlobalDatabaseJobTests.Unexpected(h).Any() OrElse DateTime.Now > limit
+            h.Pump(Task.Delay(100))
+        Loop
+        Assert.Empty(GlobalDatabaseJobTests.Unexpected(h))
+        Assert.True(condition())
+    End Sub
+
+End Class
