@@ -11,10 +11,12 @@ Imports TranslatorStandIn
 ' The online translators answer from the local stand-in (stubs/Translator); "Greet" (VbWinApp's button) is "Grüßen" in its list.
 Public Class OnlineTranslationJobTests
 
-    ' Translate > Microsoft Translator (current project), All ticked, OK: the texts come back translated into the project
-    ' store and the German resx.
-    <Fact>
-    Public Sub MicrosoftTranslatorTranslatesTheProject()
+    ' Translate > Microsoft Translator (current project / all projects), All ticked, OK: the texts come back translated
+    ' into the project store and the German resx.
+    <Theory>
+    <InlineData("current_project")>
+    <InlineData("all_projects")>
+    Public Sub MicrosoftTranslatorTranslatesTheProject(scope As String)
         Using server As New TranslatorServer()
             MicrosoftTranslatorWrapper.Address = server.Address
             ToolWindowHarness.Run(
@@ -24,7 +26,7 @@ Public Class OnlineTranslationJobTests
                     h.Pump(OnlineService.MTWrapper.GetLanguages())   ' as the translator check does (TestMicrosoftTranslator)
                     p.InitMicrosoftTranslatorSupport()
                     h.Answer(Of Form)(Sub(f) Press(h, f, "frmMicrosoftTranslator", "btLangAll", "btOK"))
-                    h.Execute(h.Window.Command_microsoft_translator_current_project)
+                    h.Execute(CType(CallByName(h.Window, "Command_microsoft_translator_" & scope, CallType.Get), System.Windows.Input.ICommand))
                     Assert.Empty(GlobalDatabaseJobTests.Unexpected(h))
                     Assert.Equal("Grüßen", German(p))
                     Assert.Contains("<value>Grüßen</value>", h.ReadFile("VbWinApp/Form1.de-DE.resx"))
