@@ -34,7 +34,7 @@ Public Class OnlineTranslationJobTests
         End Using
     End Sub
 
-    ' The German column's DeepL Translator (context menu): that column is translated.
+    ' The German column's DeepL Translator (context menu): that column is translated; a translation already there stays.
     <Fact>
     Public Sub DeepLTranslatesALanguageColumn()
         Using server As New TranslatorServer()
@@ -43,10 +43,13 @@ Public Class OnlineTranslationJobTests
                 Sub(h)
                     SettingsService.GeneralSettings.DeepLAuthenticationKey = "key"
                     Dim p = GlobalDatabaseJobTests.Open(h)
+                    h.Pump(p.StoreTextAsync(GlobalDatabaseJobTests.IdOf(p, "Ready"), p.Languages.GetByIetfTag("de-DE"), "Fertig", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
                     h.Window.GetType().GetField("MouseClickIetfTag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, "de-DE")
                     Invoke(h.Window, "cmiLanguageDeepLTranslator_Click", Nothing, EventArgs.Empty)
-                    PumpUntil(h, Function() German(p) IsNot Nothing)
+                    Dim resx = IO.Path.Combine(h.Folder, "VbWinApp", "Form1.de-DE.resx")
+                    PumpUntil(h, Function() IO.File.Exists(resx) AndAlso IO.File.ReadAllText(resx).Contains("<value>Grüßen</value>"))   ' stored last
                     Assert.Equal("Grüßen", German(p))
+                    Assert.Equal("Fertig", German(p, "Ready"))
                 End Sub)
         End Using
     End Sub
@@ -92,8 +95,8 @@ Public Class OnlineTranslationJobTests
         End Using
     End Sub
 
-    Private Shared Function German(p As MultiLangProject.ProjectInfoEx) As String
-        Return p.TranslationStore.TranslationForIDAndLang(GlobalDatabaseJobTests.IdOf(p, "Greet"), "de-DE")?.Text
+    Private Shared Function German(p As MultiLangProject.ProjectInfoEx, Optional text As String = "Greet") As String
+        Return p.TranslationStore.TranslationForIDAndLang(GlobalDatabaseJobTests.IdOf(p, text), "de-DE")?.Text
     End Function
 
     ''' <summary>Presses the buttons on the named form as a user would; any other is cancelled and listed, as the harness does.</summary>
