@@ -1,0 +1,12 @@
+using Windows.UI.Xaml.Controls;
+
+namespace StoreApp
+{
+    public sealed partial class MainPage : Page
+    {
+        public MainPage()
+        {
+            this.InitializeComponent();
+        }
+    }
+}
