@@ -1,4 +1,6 @@
 Imports System.IO
+Imports System.Reflection
+Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports MultiLang
 Imports TreeGridViewVirtual
@@ -37,11 +39,37 @@ Public Class StoreAppJobTests
             End Sub, "Store.sln")
     End Sub
 
-    ''' <summary>Picks StoreApp with "scan" and makes it the menu commands' project; any dialog is cancelled and listed.</summary>
-    Private Shared Function Open(h As ToolWindowHarness) As ToolWindowHarness
+    ' The German column's Remove language, Yes: Strings\de\Resources.resw leaves the project and the disk.
+    <Fact>
+    Public Sub RemovingALanguageDeletesItsResw()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "frmRemoveLanguage", Sub(f) f.DialogResult = DialogResult.Yes).Project("StoreApp")
+                Dim w = h.Window.GetType()
+                w.GetField("MouseClickIetfTag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, "de")
+                w.GetField("MouseClickLang", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, p.Languages.GetByIetfTag("de"))
+                w.GetMethod("cmiRemoveLanguage_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.Window, {Nothing, EventArgs.Empty})
+                Dim resw = Path.Combine(h.Folder, "StoreApp", "Strings", "de", "Resources.resw")
+                Dim limit = DateTime.Now.AddSeconds(60) ' the menu handler runs on its own (Async Sub)
+                Do While File.Exists(resw) AndAlso h.UnexpectedDialogs.Count = 0 AndAlso DateTime.Now < limit
+                    h.Pump(Task.Delay(100))
+                Loop
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.False(File.Exists(resw))
+                Assert.DoesNotContain("Strings\de\Resources.resw", h.ReadFile("StoreApp/StoreApp.csproj"))
+            End Sub, "Store.sln")
+    End Sub
+
+    ''' <summary>Picks StoreApp with "scan" and makes it the menu commands' project; the named dialog gets the answer, any
+    ''' other is cancelled and listed.</summary>
+    Private Shared Function Open(h As ToolWindowHarness, Optional dialog As String = Nothing, Optional answer As Action(Of Form) = Nothing) As ToolWindowHarness
         h.Answer(Of Form)(Sub(f)
-                              h.UnexpectedDialogs.Add(f.GetType().Name & ": " & f.Text)
-                              f.DialogResult = DialogResult.Cancel
+                              If f.GetType().Name = dialog Then
+                                  answer(f)
+                              Else
+                                  h.UnexpectedDialogs.Add(f.GetType().Name & ": " & f.Text)
+                                  f.DialogResult = DialogResult.Cancel
+                              End If
                           End Sub)
         h.Execute(h.Window.Command_select_project_scan, h.Project("StoreApp"))
         h.Window.RuntimeSupportMenuOpening()
