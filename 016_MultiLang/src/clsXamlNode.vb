@@ -156,7 +156,7 @@ Friend Class clsXamlNode
 
         Dim IsStoreAppResourceInScanLookedUp As Boolean = False
 
-        If Not IsStoreAppResourceInScanLookedUp AndAlso MLProject.WindowsStoreApp AndAlso ResourcesForWindowsStoreScan IsNot Nothing AndAlso ResourcesForWindowsStoreScan.ContainsKey(UidName) Then
+        If Not IsStoreAppResourceInScanLookedUp AndAlso MLProject.WindowsStoreApp AndAlso ResourcesForWindowsStoreScan IsNot Nothing AndAlso UidName.HasContent AndAlso ResourcesForWindowsStoreScan.ContainsKey(UidName) Then
             ' Entries are keyed by Uid with (property name, value) pairs; if a property occurs
             ' twice for one Uid, the first pair is used.
             Dim ResourceItem = ResourcesForWindowsStoreScan(UidName).FirstOrDefault(Function(x) x.Item1 = PropertyName)

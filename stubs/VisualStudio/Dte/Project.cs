@@ -275,7 +275,16 @@ namespace Microsoft.VisualStudio.StandIn
         public ReferencesImpl(ProjectImpl project) => _project = project;
 
         private List<ReferenceImpl> List => _project.File.OtherItems("Reference").Concat(_project.File.OtherItems("ProjectReference"))
-            .Select(e => new ReferenceImpl(_project, e)).ToList();
+            .Concat(PlatformReferences()).Select(e => new ReferenceImpl(_project, e)).ToList();
+
+        /// <summary>A Universal Windows (UAP) project references its platform: the metadata in UapPlatform.</summary>
+        private IEnumerable<XElement> PlatformReferences()
+        {
+            var dir = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(typeof(ReferenceImpl).Assembly.Location), "UapPlatform");
+            if (_project.File?.GetProperty("TargetPlatformIdentifier") != "UAP" || !Directory.Exists(dir))
+                return Enumerable.Empty<XElement>();
+            return Directory.GetFiles(dir).Select(f => new XElement("Reference", new XAttribute("Include", System.IO.Path.GetFileNameWithoutExtension(f)), new XElement("HintPath", f)));
+        }
 
         public int Count => List.Count;
         public Project ContainingProject => _project;

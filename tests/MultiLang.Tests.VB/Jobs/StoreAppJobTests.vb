@@ -20,6 +20,8 @@ Public Class StoreAppJobTests
                 Assert.Equal("en-US", p.OriginalIetfTag)
                 Assert.True(p.Languages.ExistsByIetfTag("de"))
                 Assert.Contains("Hello from the store", GridTexts(h.Resources))
+                Assert.Contains("Hello from the store", GridTexts(h.Controls)) ' the x:Uid text
+                Assert.Contains("Press me", GridTexts(h.Controls))
                 Assert.Contains("Hallo aus dem Store", h.ReadFile("StoreApp/StoreApp_ml.xml"))
                 Assert.Matches("SupportedCultures = { ""(en-US|de)"", ""(en-US|de)"" }", h.ReadFile("StoreApp/MlString.cs"))
             End Sub, "Store.sln")
