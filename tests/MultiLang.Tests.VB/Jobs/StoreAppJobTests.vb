@@ -41,6 +41,27 @@ Public Class StoreAppJobTests
             End Sub, "Store.sln")
     End Sub
 
+    ' Space on the button's text in the controls grid localizes it: the element gets an x:Uid, and the page's named
+    ' resources (Strings\en-US\Resources.resw) hold the text under the Uid and property.
+    <Fact>
+    Public Sub LocalizingAPageTextGivesItAnUidAndAResource()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim g = Open(h).Controls
+                g.ExpandAll()
+                g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = "Press me")).Cells(1)
+                GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)})
+                Dim limit = DateTime.Now.AddSeconds(60) ' the key handler runs on its own (Async Sub) with the tool window disabled
+                Do Until h.Window.Enabled_UI OrElse DateTime.Now > limit
+                    h.Pump(Task.Delay(100))
+                Loop
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim uid = Text.RegularExpressions.Regex.Match(h.ReadFile("StoreApp/MainPage.xaml"), "<Button x:Name=""btnOk"" Content=""Press me"" x:Uid=""(\w+)""").Groups(1).Value
+                Assert.NotEmpty(uid)
+                Assert.Matches(uid & ".Content""[^>]*>\s*<value>Press me<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
+            End Sub, "Store.sln")
+    End Sub
+
     ' The German column's Remove language, Yes: Strings\de\Resources.resw leaves the project and the disk.
     <Fact>
     Public Sub RemovingALanguageDeletesItsResw()
