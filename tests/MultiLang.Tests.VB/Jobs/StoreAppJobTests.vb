@@ -47,18 +47,33 @@ Public Class StoreAppJobTests
     Public Sub LocalizingAPageTextGivesItAnUidAndAResource()
         ToolWindowHarness.Run(
             Sub(h)
-                Dim g = Open(h).Controls
-                g.ExpandAll()
-                g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = "Press me")).Cells(1)
-                GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)})
-                Dim limit = DateTime.Now.AddSeconds(60) ' the key handler runs on its own (Async Sub) with the tool window disabled
-                Do Until h.Window.Enabled_UI OrElse DateTime.Now > limit
-                    h.Pump(Task.Delay(100))
-                Loop
+                Press(Open(h), "Press me", Sub(g) GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)}))
                 Assert.Empty(h.UnexpectedDialogs)
                 Dim uid = Text.RegularExpressions.Regex.Match(h.ReadFile("StoreApp/MainPage.xaml"), "<Button x:Name=""btnOk"" Content=""Press me"" x:Uid=""(\w+)""").Groups(1).Value
                 Assert.NotEmpty(uid)
                 Assert.Matches(uid & ".Content""[^>]*>\s*<value>Press me<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
+            End Sub, "Store.sln")
+    End Sub
+
+    ' Typing a new original text for the localized button text: the page's markup and its .resw get it.
+    <Fact>
+    Public Sub TypingANewOriginalTextWritesItIntoThePage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Press(Open(h), "Press me", Sub(g) GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)}))
+                Press(h, "Press me", Sub(g)
+                                         g.CurrentCell = g.CurrentRow.Cells(g.Columns.OfType(Of clsDgvLanguageTextColumn)().Single(Function(c) c.LanguageIetfTag = "en-US").Index)
+                                         Assert.True(g.BeginEdit(False))
+                                         g.EditingControl.Text = "Push me"
+                                         g.EndEdit()
+                                     End Sub)
+                Dim limit = DateTime.Now.AddSeconds(30)
+                Do Until h.ReadFile("StoreApp/MainPage.xaml").Contains("Push me") OrElse DateTime.Now > limit
+                    h.Pump(Task.Delay(100))
+                Loop
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("Content=""Push me""", h.ReadFile("StoreApp/MainPage.xaml"))
+                Assert.Matches(".Content""[^>]*>\s*<value>Push me<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
             End Sub, "Store.sln")
     End Sub
 
@@ -98,6 +113,19 @@ Public Class StoreAppJobTests
         h.Window.RuntimeSupportMenuOpening()
         Return h
     End Function
+
+    ''' <summary>Selects the controls grid row showing text and acts on the grid, as a user would; pumps while the tool window
+    ''' is disabled (a key handler runs on its own, an Async Sub).</summary>
+    Private Shared Sub Press(h As ToolWindowHarness, text As String, act As Action(Of TreeGridView))
+        Dim g = h.Controls
+        g.ExpandAll()
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = text)).Cells(1)
+        act(g)
+        Dim limit = DateTime.Now.AddSeconds(60)
+        Do Until h.Window.Enabled_UI OrElse DateTime.Now > limit
+            h.Pump(Task.Delay(100))
+        Loop
+    End Sub
 
     Private Shared Function GridTexts(g As TreeGridView) As List(Of String)
         g.ExpandAll()
