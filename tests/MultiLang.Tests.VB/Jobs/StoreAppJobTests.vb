@@ -77,6 +77,27 @@ Public Class StoreAppJobTests
             End Sub, "Store.sln")
     End Sub
 
+    ' Space on a source string of the store app: it becomes ml.GetString of a named resource, which the .resw holds.
+    <Fact>
+    Public Sub LocalizingASourceStringReadsItFromTheResw()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h)
+                Dim g = h.Source
+                g.ExpandAll()
+                g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = "Welcome to the store")).Cells(1)
+                GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)})
+                Dim limit = DateTime.Now.AddSeconds(60)
+                Do Until h.ReadFile("StoreApp/MainPage.xaml.cs").Contains("ml.GetString") OrElse DateTime.Now > limit
+                    h.Pump(Task.Delay(100))
+                Loop
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim name = Text.RegularExpressions.Regex.Match(h.ReadFile("StoreApp/MainPage.xaml.cs"), "return ml\.GetString\(""(\w+)""\);").Groups(1).Value
+                Assert.NotEmpty(name)
+                Assert.Matches(name & """[^>]*>\s*<value>Welcome to the store<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
+            End Sub, "Store.sln")
+    End Sub
+
     ' The German column's Remove language, Yes: Strings\de\Resources.resw leaves the project and the disk.
     <Fact>
     Public Sub RemovingALanguageDeletesItsResw()

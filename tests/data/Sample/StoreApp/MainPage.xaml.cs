@@ -8,5 +8,10 @@ namespace StoreApp
         {
             this.InitializeComponent();
         }
+
+        public string Greeting()
+        {
+            return "Welcome to the store";
+        }
     }
 }
