@@ -188,6 +188,7 @@ namespace Microsoft.VisualStudio.StandIn
                     {
                         case "winexe": return (int)prjOutputType.prjOutputTypeWinExe;
                         case "exe": return (int)prjOutputType.prjOutputTypeExe;
+                        case "appcontainerexe": return 3; // a Windows Store app (VSLangProj110 prjOutputTypeEx_AppContainerExe)
                         default: return (int)prjOutputType.prjOutputTypeLibrary;
                     }
                 case "StartupObject":

@@ -98,6 +98,22 @@ Public Class StoreAppJobTests
             End Sub, "Store.sln")
     End Sub
 
+    ' Runtime Support > Add language selection, "Add Now": the SelectLanguage page (with the app's cultures) joins the
+    ' project, and OnLaunched navigates to it with the start page and its arguments.
+    <Fact>
+    Public Sub AddingTheLanguageSelectionPage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h, "frmAddLanguageSelect2", AddressOf AddNow)
+                h.Execute(h.Window.Command_add_language_selection)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("<Page x:Class=""MultiLang.SelectLanguage""", h.ReadFile("StoreApp/SelectLanguage.xaml"))
+                Assert.Matches("SupportedCultures = { ""(en-US|de)"", ""(en-US|de)"" }", h.ReadFile("StoreApp/SelectLanguage.xaml.cs"))
+                Assert.Contains("SelectLanguage.xaml.cs""", h.ReadFile("StoreApp/StoreApp.csproj"))
+                Assert.Matches("MultiLang.SelectLanguageParameters\s+sl = new MultiLang.SelectLanguageParameters { MainPageType = typeof\(MainPage\), Arguments = e.Arguments } ;\s+rootFrame.Navigate\(typeof\(MultiLang.SelectLanguage\), sl\);", h.ReadFile("StoreApp/App.xaml.cs"))
+            End Sub, "Store.sln")
+    End Sub
+
     ' The German column's Remove language, Yes: Strings\de\Resources.resw leaves the project and the disk.
     <Fact>
     Public Sub RemovingALanguageDeletesItsResw()
@@ -146,6 +162,24 @@ Public Class StoreAppJobTests
         Do Until h.Window.Enabled_UI OrElse DateTime.Now > limit
             h.Pump(Task.Delay(100))
         Loop
+    End Sub
+
+    ''' <summary>Clicks "Add Now" in the language-selection dialog and closes it once every needed step has a result.</summary>
+    Private Shared Sub AddNow(f As Form)
+        Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
+        Dim clicked = False, ticks = 0
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               If Not clicked Then
+                                   clicked = True
+                                   CType(f.Controls.Find("btDoIt", True)(0), Button).PerformClick()
+                               ElseIf hits.All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0) OrElse ticks > 300 Then
+                                   t.Dispose()
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
     End Sub
 
     Private Shared Function GridTexts(g As TreeGridView) As List(Of String)
