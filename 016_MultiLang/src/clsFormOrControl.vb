@@ -380,10 +380,11 @@ Public Class clsFormOrControl
     Public Sub SetDirtyLanguage(IetfTag As String)
         Dim IsReallyDirty As Boolean = True
 
-        ' Razor pages and ASP.NET Core cshtml files skip both checks below, so they are always
-        ' marked dirty.
+        ' Razor pages, ASP.NET Core cshtml files and global (named) resource files skip both checks
+        ' below, so they are always marked dirty.
         If Not mUiType = enumFormOrControl.WebPage AndAlso
-                Not mUiType = enumFormOrControl.AspCoreResourceFile Then
+                Not mUiType = enumFormOrControl.AspCoreResourceFile AndAlso
+                Not mUiType = enumFormOrControl.GlobalResourceFile Then
             ' Both checks below can only clear the flag. Either one is enough to skip saving
             ' for this tag.
             If mMLProject.ManagedCode AndAlso

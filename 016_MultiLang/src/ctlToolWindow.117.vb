@@ -92,13 +92,33 @@ Partial Public Class ctlToolWindow
         End If
     End Function
 
-    Private Async Function RemoveOldStyleXamlLocalizationAsync(MLProject As ProjectInfoEx) As Task
+    Private Function RemoveOldStyleXamlLocalizationAsync(MLProject As ProjectInfoEx) As Task
+        Return RemoveOldStyleXamlLocalizationAsync(MLProject, AddressOf QueryUpdateOldXamlLocalization)
+    End Function
+
+    ' The WPF window stays out of the Async state machine, so that it loads where WPF is missing.
+    Private Function QueryUpdateOldXamlLocalization(ComponentList As IEnumerable(Of String)) As Boolean?
+        Dim ViewModel As New vmUpdateOldXamlLocalization
+        Dim UpdateOldXamlLocalization = New wndUpdateOldXamlLocalization(ViewModel)
+        For Each FileName In ComponentList
+            ViewModel.ComponentList.Add(FileName)
+        Next
+        ' Owning the dialog by the tool window's window keeps it modal over the tool
+        ' window.
+        UpdateOldXamlLocalization.Owner = System.Windows.Window.GetWindow(GlobalService.WPFToolWindow)
+        Return UpdateOldXamlLocalization.ShowDialog
+    End Function
+
+    ''' <summary>
+    ''' Query gets the XAML files with old-style localization and answers whether to migrate them.
+    ''' </summary>
+    Private Async Function RemoveOldStyleXamlLocalizationAsync(MLProject As ProjectInfoEx, Query As Func(Of IEnumerable(Of String), Boolean?)) As Task
         ' The idea here is to replace the old-style localization with new-style localization
         Dim NodesWithOldStyleXamlLocalization = MLProject.RootNodeControls.
-            [Where](Function(x) TryCast(x, clsXamlNode)?.
+            [Where](Function(x) If(TryCast(x, clsXamlNode)?.
             LocalizationMethod = clsXamlNode.XamlLocalizationMethod.XStatic OrElse
             TryCast(x, clsXamlNode)?.
-            LocalizationMethod = clsXamlNode.XamlLocalizationMethod.Binding)
+            LocalizationMethod = clsXamlNode.XamlLocalizationMethod.Binding, False))
 
         If (NodesWithOldStyleXamlLocalization.Count = 0) Then
             ' No need to show the window as it will be empty
@@ -107,17 +127,7 @@ Partial Public Class ctlToolWindow
             Dim HashOfComponent = NodesWithOldStyleXamlLocalization.Where(Function(x) IsTranslatable(x.NodeType) AndAlso x.MLProject Is MLProject).Select(Function(x) x.ComponentName).ToHashSet
             ' The dialog is a WPF window, so it must be created and shown on the UI thread.
             Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
-            Dim ViewModel As New vmUpdateOldXamlLocalization
-            Dim UpdateOldXamlLocalization = New wndUpdateOldXamlLocalization(ViewModel)
-            For Each FileName In HashOfComponent
-                ViewModel.ComponentList.Add(FileName)
-            Next
-            ' Owning the dialog by the tool window's window keeps it modal over the tool
-            ' window.
-            UpdateOldXamlLocalization.Owner = System.Windows.Window.GetWindow(GlobalService.WPFToolWindow)
-            Dim Result As Boolean? = UpdateOldXamlLocalization.ShowDialog
-            UpdateOldXamlLocalization = Nothing
-            ViewModel = Nothing
+            Dim Result As Boolean? = Query(HashOfComponent)
             ' A Nothing result, from closing the dialog without confirming, counts as False,
             ' so nothing is migrated.
             If (Result) Then
@@ -128,7 +138,7 @@ Partial Public Class ctlToolWindow
                         Dim ResourceName As String = Nothing
                         ' Uses the existing resource name for the string id, or creates one.
                         ' The same name goes on the node and on the XAML property row.
-                        ResourceName = Await MLProject.GetOrFabricateResourceNameAsync(NodeWithOldStyleXamlLocalization.StringId, Me.Text, Nothing)
+                        ResourceName = Await MLProject.GetOrFabricateResourceNameAsync(NodeWithOldStyleXamlLocalization.StringId, NodeWithOldStyleXamlLocalization.OriginalText, Nothing)
                         XamlNode.ResourceName = ResourceName
                         Dim XamlControlPropertyRow = Await GetPropertyRowAsync(MLProject, NodeWithOldStyleXamlLocalization.ComponentName, NodeWithOldStyleXamlLocalization.FullName)
                         Await MLProject.ProjectInfo.SetResourceNameAsync(XamlControlPropertyRow, ResourceName)

@@ -486,11 +486,16 @@ Module modGlobal
     Friend Function IsColor(s As String) As Boolean
         Try
             ' Any exception from the converter counts as not a colour.
-            Dim V = System.Windows.Media.ColorConverter.ConvertFromString(s)
+            Dim V = ConvertColor(s)
             Return True
         Catch ex As Exception
             Return False
         End Try
+    End Function
+
+    ' Apart, so that where WPF cannot load (Mono) IsColor catches it as "not a colour".
+    Private Function ConvertColor(s As String) As Object
+        Return System.Windows.Media.ColorConverter.ConvertFromString(s)
     End Function
 
     Friend Function IsLetterOrDigitOrUnderscore(c As Char) As Boolean

@@ -351,7 +351,13 @@ namespace Microsoft.VisualStudio.StandIn
                     return System.IO.Path.Combine(p.File.Directory, ((string)p.ConfigurationManager.ActiveConfiguration.Properties.Item("OutputPath").Value).Replace('\\', System.IO.Path.DirectorySeparatorChar),
                         (string)p.Properties.Item("AssemblyName").Value + ((int)p.Properties.Item("OutputType").Value == (int)prjOutputType.prjOutputTypeLibrary ? ".dll" : ".exe"));
                 var runtime = System.IO.Path.Combine(System.Runtime.InteropServices.RuntimeEnvironment.GetRuntimeDirectory(), Name + ".dll");
-                return System.IO.File.Exists(runtime) ? runtime : "";
+                if (System.IO.File.Exists(runtime))
+                    return runtime;
+                var version = _project.File?.GetProperty("TargetFrameworkVersion");
+                var root = typeof(ReferenceImpl).Assembly.GetCustomAttributes(typeof(System.Reflection.AssemblyMetadataAttribute), false)
+                    .Cast<System.Reflection.AssemblyMetadataAttribute>().FirstOrDefault(a => a.Key == "TargetFrameworkRootPath")?.Value;
+                var reference = string.IsNullOrEmpty(version) || string.IsNullOrEmpty(root) ? "" : System.IO.Path.Combine(root, ".NETFramework", version, Name + ".dll");
+                return System.IO.File.Exists(reference) ? reference : "";
             }
         }
 

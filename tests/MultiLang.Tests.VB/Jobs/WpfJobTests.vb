@@ -1,0 +1,106 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+Imports MultiLang
+Imports TreeGridViewVirtual
+
+' The WPF jobs on a user's WPF project (tests/data/Sample/WpfApp, solution Wpf.sln): the product reads and edits its
+' XAML, code and resx through the DTE.
+Public Class WpfJobTests
+
+    ' Scan (1.4, XAML part): the window's texts are rows of the controls grid.
+    <Fact>
+    Public Sub ScanningAWpfProjectReadsItsXaml()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h)
+                Dim texts = GridTexts(h.Controls)
+                Assert.Contains("Main window", texts)
+                Assert.Contains("Press me", texts)
+                Assert.Contains("Hello from WPF", texts)
+            End Sub, "Wpf.sln")
+    End Sub
+
+    ' Localize a XAML text (3.3, Space on its row): the attribute becomes the markup extension {m:Lang name} and the
+    ' text goes into the project's named resources.
+    <Fact>
+    Public Sub SpaceOnAXamlTextLocalizesIt()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h)
+                Press(h, h.Controls, "Press me", Keys.Space, Function() h.ReadFile("WpfApp/My Project/Resources.resx").Contains("Press_me"))
+                Assert.Contains("<Button x:Name=""btnOk"" Content=""{m:Lang Press_me}"" />", h.ReadFile("WpfApp/MainWindow.xaml"))
+                Assert.Contains("xmlns:m=""clr-namespace:MultiLanguageMarkup""", h.ReadFile("WpfApp/MainWindow.xaml"))
+                Assert.Contains("<data name=""Press_me""><value>Press me</value></data>", h.ReadFile("WpfApp/My Project/Resources.resx"))
+            End Sub, "Wpf.sln")
+    End Sub
+
+    ' Migrate old-style XAML localization (1.13): a text bound to a numbered resource ({x:Static ml:MultiLang._N}) becomes
+    ' {m:Lang name} of the named resources. The scan asks first (WPF window): the run starts at the migration taking
+    ' its answer, after a controls rescan of the old-style XAML.
+    <Fact>
+    Public Sub OldStyleXamlLocalizationIsMigrated()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h)
+                Dim p = h.Project("WpfApp")
+                Dim id = NewString(h, "Press me")
+                Edit(h, "Content=""Press me""", $"Content=""{{x:Static ml:MultiLang._{id}}}""")
+                Edit(h, "<Window ", "<Window xmlns:ml=""clr-namespace:WpfApp.ml_resources"" ")
+                h.Pump(h.Window.RefreshMenuOpeningAsync())
+                h.Execute(h.Window.Command_rescan_controls_current_project)
+                Dim asked As New List(Of String)
+                Dim query As Func(Of IEnumerable(Of String), Boolean?) = Function(files)
+                                                                               asked.AddRange(files)
+                                                                               Return True
+                                                                           End Function
+                h.Pump(CType(GetType(ctlToolWindow).GetMethods(BindingFlags.NonPublic Or BindingFlags.Instance).Single(
+                    Function(m) m.Name = "RemoveOldStyleXamlLocalizationAsync" AndAlso m.GetParameters().Length = 2).Invoke(h.Window, {p, query}), Task))
+                Assert.Equal({"MainWindow.xaml"}, asked)
+                Assert.Contains("<Button x:Name=""btnOk"" Content=""{m:Lang Press_me}"" />", h.ReadFile("WpfApp/MainWindow.xaml"))
+            End Sub, "Wpf.sln")
+    End Sub
+
+    ''' <summary>A new string of the project store in the original language; its ID.</summary>
+    Private Shared Function NewString(h As ToolWindowHarness, text As String) As Integer
+        Dim p = h.Project("WpfApp")
+        Dim t = p.TranslationStore.NewStringIDAsync(String.Empty)
+        h.Pump(t)
+        h.Pump(p.StoreTextAsync(t.Result, p.Languages.GetByIetfTag("en-US"), text, MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsOriginalText))
+        Return t.Result
+    End Function
+
+    Private Shared Sub Edit(h As ToolWindowHarness, text As String, replacement As String)
+        Dim f = Path.Combine(h.Folder, "WpfApp", "MainWindow.xaml")
+        File.WriteAllText(f, File.ReadAllText(f).Replace(text, replacement))
+    End Sub
+
+    ''' <summary>Selects the grid row showing text and presses the key on it, as a user would; pumps until done holds.</summary>
+    Private Shared Sub Press(h As ToolWindowHarness, g As TreeGridView, text As String, key As Keys, done As Func(Of Boolean))
+        g.ExpandAll()
+        g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = text)).Cells(1)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(key)})
+        Dim limit = DateTime.Now.AddSeconds(60)
+        Do Until done() OrElse DateTime.Now > limit
+            h.Pump(Task.Delay(100))
+        Loop
+    End Sub
+
+    Private Shared Sub Scan(h As ToolWindowHarness)
+        Dim p = h.Project("WpfApp")
+        ' The original language comes from the new-project wizard (WPF): it is in the project store already.
+        h.Pump(p.OpenDataStoreAsync())
+        h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))
+        h.Pump(p.ProjectInfo.DecrementBulkUpdateAsync())
+        h.Execute(h.Window.Command_select_project_scan, p)
+        Assert.Empty(h.UnexpectedDialogs)
+    End Sub
+
+    Private Shared Function GridTexts(g As TreeGridView) As List(Of String)
+        g.ExpandAll()
+        Return g.Rows.Cast(Of DataGridViewRow)().SelectMany(
+            Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
+    End Function
+
+End Class

@@ -1,0 +1,7 @@
+Class MainWindow
+
+    Private Sub btnOk_Click(sender As Object, e As RoutedEventArgs) Handles btnOk.Click
+        MessageBox.Show("Button pressed")
+    End Sub
+
+End Class
