@@ -602,8 +602,8 @@ Partial Friend Class frmAddLanguageSelect2
                                 Me.mXamlParser.AddStartupHandler(Me.AppDefnPit, Me.mMLProject, Me.WpfClassName, Me.WpfStartupName)
 
                                 ' Later inserts for the WPF and store-app items go into the App
-                                ' code-behind file.
-                                Me.SubMainCodeElWrap = New TextViewWrapper(Me.AppCodePit, False)
+                                ' code-behind file, through the wrapper that opened it (it saves it).
+                                If Me.SubMainCodeElWrap Is Nothing Then Me.SubMainCodeElWrap = New TextViewWrapper(Me.AppCodePit, False)
                                 Dim cc As CodeClass
                                 cc = modCodeModel.RecursiveFindCodeElementEx(Me.WpfClassName, EnvDTE.vsCMElement.vsCMElementClass, Me.AppCodePit.FileCodeModel.CodeElements)
 

@@ -88,8 +88,9 @@ namespace Microsoft.VisualStudio.StandIn
                         result.Add(new CodeOtherImpl(f, parent, v, v.Identifier.Text, vsCMElement.vsCMElementEvent));
                     break;
                 case CS.FieldDeclarationSyntax fd:
+                    // A field declaring one variable spans the whole declaration, modifiers and type included.
                     foreach (var v in fd.Declaration.Variables)
-                        result.Add(new CodeVariableImpl(f, parent, v, v.Identifier.Text, fd.Declaration.Type.ToString(), fd));
+                        result.Add(new CodeVariableImpl(f, parent, fd.Declaration.Variables.Count == 1 ? fd : (SyntaxNode)v, v.Identifier.Text, fd.Declaration.Type.ToString(), fd));
                     break;
                 case CS.EnumMemberDeclarationSyntax em:
                     result.Add(new CodeVariableImpl(f, parent, n, em.Identifier.Text, parent?.Name, n));
@@ -154,7 +155,7 @@ namespace Microsoft.VisualStudio.StandIn
                 case VB.FieldDeclarationSyntax fd:
                     foreach (var d in fd.Declarators)
                         foreach (var name in d.Names)
-                            result.Add(new CodeVariableImpl(f, parent, name, name.Identifier.Text,
+                            result.Add(new CodeVariableImpl(f, parent, fd.Declarators.Count == 1 && d.Names.Count == 1 ? fd : (SyntaxNode)name, name.Identifier.Text,
                                 (d.AsClause as VB.SimpleAsClauseSyntax)?.Type.ToString() ?? (d.AsClause as VB.AsNewClauseSyntax)?.NewExpression.ToString().Substring(3).Trim() ?? "Object", fd));
                     break;
                 case VB.EnumMemberDeclarationSyntax em:

@@ -62,6 +62,45 @@ Public Class WpfJobTests
             End Sub, "Wpf.sln")
     End Sub
 
+    ' Add the language-selection window (7.3, WPF): the window from the WPF templates joins the project and the
+    ' application's Startup handler shows it.
+    <Fact>
+    Public Sub AddingTheLanguageSelectionWindowToAWpfProject()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h)
+                Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang.frmAddLanguageSelect2")
+                GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {New Action(Of Form)(AddressOf AddNow)})
+                h.Window.RuntimeSupportMenuOpening()
+                h.Execute(h.Window.Command_add_language_selection)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim vbproj = h.ReadFile("WpfApp/WpfApp.vbproj")
+                Assert.Contains("<Page Include=""SelectLanguage.xaml"" />", vbproj)
+                Assert.Contains("<Compile Include=""SelectLanguage.xaml.vb"">", vbproj)
+                Assert.Contains("Private SupportedCultures() As String = { ""en-US"" } 'MLHIDE", h.ReadFile("WpfApp/SelectLanguage.xaml.vb"))
+                Assert.Contains("Startup=""Application_Startup""", h.ReadFile("WpfApp/Application.xaml"))
+                Assert.Matches("Private Sub Application_Startup \(.*\)\s+'.*\s+.*\s+.*\s+Dim sl As New MultiLang.SelectLanguage\s+sl.LoadSettingsAndShow", h.ReadFile("WpfApp/Application.xaml.vb"))
+            End Sub, "Wpf.sln")
+    End Sub
+
+    ''' <summary>Presses "Do it" in frmAddLanguageSelect2 and closes it once every required step is done (30 s at most).</summary>
+    Private Shared Sub AddNow(f As Form)
+        Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
+        Dim clicked = False, ticks = 0
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               If Not clicked Then
+                                   clicked = True
+                                   CType(f.Controls.Find("btDoIt", True)(0), Button).PerformClick()
+                               ElseIf hits.All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0) OrElse ticks > 300 Then
+                                   t.Dispose()
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
+
     ''' <summary>A new string of the project store in the original language; its ID.</summary>
     Private Shared Function NewString(h As ToolWindowHarness, text As String) As Integer
         Dim p = h.Project("WpfApp")
