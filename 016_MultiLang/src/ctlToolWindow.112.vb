@@ -21,11 +21,11 @@ Partial Public Class ctlToolWindow
             componentNode = TryCast(row, clsXamlNode)
             If componentNode IsNot Nothing Then
                 Dim resourceName As String = Nothing
-                resourceName = Await MLProject.GetOrFabricateResourceNameAsync(row.StringId, Me.Text, Nothing)
+                resourceName = Await MLProject.GetOrFabricateResourceNameAsync(row.StringId, row.OriginalText, Nothing)
 
                 componentNode.ResourceName = resourceName
 
-                Dim propertyRowEx As IControlProperty = GetPropertyRowAsync(MLProject, row.ComponentName, row.FullName)
+                Dim propertyRowEx As IControlProperty = Await GetPropertyRowAsync(MLProject, row.ComponentName, row.FullName)
                 Await MLProject.ProjectInfo.SetResourceNameAsync(propertyRowEx, resourceName)
             End If
         Next

@@ -43,13 +43,7 @@ Public Class WpfJobTests
     Public Sub OldStyleXamlLocalizationIsMigrated()
         ToolWindowHarness.Run(
             Sub(h)
-                Scan(h)
-                Dim p = h.Project("WpfApp")
-                Dim id = NewString(h, "Press me")
-                Edit(h, "Content=""Press me""", $"Content=""{{x:Static ml:MultiLang._{id}}}""")
-                Edit(h, "<Window ", "<Window xmlns:ml=""clr-namespace:WpfApp.ml_resources"" ")
-                h.Pump(h.Window.RefreshMenuOpeningAsync())
-                h.Execute(h.Window.Command_rescan_controls_current_project)
+                Dim p = ScanOldStyle(h)
                 Dim asked As New List(Of String)
                 Dim query As Func(Of IEnumerable(Of String), Boolean?) = Function(files)
                                                                                asked.AddRange(files)
@@ -83,6 +77,23 @@ Public Class WpfJobTests
             End Sub, "Wpf.sln")
     End Sub
 
+    ' Tools > Update supported cultures (2.7, its notice answered OK) on the WPF project: the markup extension module
+    ' MLExtension.vb gets the project's root namespace, by which it finds Resources.resx.
+    <Fact>
+    Public Sub UpdatingSupportedCulturesWritesTheRootNamespaceIntoTheMarkupExtension()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h)
+                h.Answer(Of Form)(Sub(f) f.DialogResult = If(f.GetType().Name = "MessageBoxForm", DialogResult.OK, DialogResult.Cancel))
+                ' (Opening the project wrote it already: the module as the template gives it.)
+                Edit(h, "WpfApp/MLExtension.vb", "Public Const RootNamespace As string = ""WpfApp""", "Public Shared RootNamespace As String = """"")
+                h.Pump(h.Window.RefreshMenuOpeningAsync())
+                h.Execute(h.Window.Command_update_supported_cultures)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("Public Const RootNamespace As string = ""WpfApp""", h.ReadFile("WpfApp/MLExtension.vb"))
+            End Sub, "Wpf.sln")
+    End Sub
+
     ''' <summary>Presses "Do it" in frmAddLanguageSelect2 and closes it once every required step is done (30 s at most).</summary>
     Private Shared Sub AddNow(f As Form)
         Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
@@ -101,6 +112,40 @@ Public Class WpfJobTests
         t.Start()
     End Sub
 
+    ' Project properties (3.17, WPF part; the window is WPF: the run starts at the method taking its result), source code
+    ' support switched from ml_string() to named resources, Yes to the question: the XAML text bound to its numbered
+    ' resource becomes {m:Lang name}, and the text a named resource.
+    <Fact>
+    Public Sub SwitchingToNamedResourcesConvertsTheNumberedXamlResources()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ScanOldStyle(h)
+                h.Answer(Of Form)(Sub(f) f.DialogResult = If(f.GetType().Name = "MessageBoxForm", DialogResult.Yes, DialogResult.Cancel))
+                Dim window As Func(Of MultiLangProject.ProjectInfoEx, MultiLangServices.enumProjectStorage?) =
+                    Function(x)
+                        x.BeginEdit()
+                        x.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.NamedResources
+                        h.Pump(x.EndEditAsync())
+                        Return x.ProjectStorage
+                    End Function
+                h.Pump(CType(GetType(ctlToolWindow).GetMethod("ProjectPropertiesAsync", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.Window, {window}), Task))
+                Assert.Contains("<Button x:Name=""btnOk"" Content=""{m:Lang Press_me}"" />", h.ReadFile("WpfApp/MainWindow.xaml"))
+                Assert.Contains("<data name=""Press_me""><value>Press me</value></data>", h.ReadFile("WpfApp/My Project/Resources.resx"))
+            End Sub, "Wpf.sln")
+    End Sub
+
+    ''' <summary>Scans WpfApp, then binds the button's text to a numbered resource the old way and rescans its controls
+    ''' (a full scan would ask about migrating them, in a WPF window).</summary>
+    Private Shared Function ScanOldStyle(h As ToolWindowHarness) As MultiLangProject.ProjectInfoEx
+        Scan(h)
+        Dim id = NewString(h, "Press me")
+        Edit(h, "Content=""Press me""", $"Content=""{{x:Static ml:MultiLang._{id}}}""")
+        Edit(h, "<Window ", "<Window xmlns:ml=""clr-namespace:WpfApp.ml_resources"" ")
+        h.Pump(h.Window.RefreshMenuOpeningAsync())
+        h.Execute(h.Window.Command_rescan_controls_current_project)
+        Return h.Project("WpfApp")
+    End Function
+
     ''' <summary>A new string of the project store in the original language; its ID.</summary>
     Private Shared Function NewString(h As ToolWindowHarness, text As String) As Integer
         Dim p = h.Project("WpfApp")
@@ -113,6 +158,14 @@ Public Class WpfJobTests
     Private Shared Sub Edit(h As ToolWindowHarness, text As String, replacement As String)
         Dim f = Path.Combine(h.Folder, "WpfApp", "MainWindow.xaml")
         File.WriteAllText(f, File.ReadAllText(f).Replace(text, replacement))
+    End Sub
+
+    ''' <summary>Code is changed in its editor, and saved, as the user does.</summary>
+    Private Shared Sub Edit(h As ToolWindowHarness, name As String, text As String, replacement As String)
+        Dim doc = h.Host.Dte.Solution.FindProjectItem(Path.Combine(h.Folder, name)).Open().Document
+        CType(doc.Object("TextDocument"), EnvDTE.TextDocument).ReplacePattern(text, replacement, 0, Nothing)
+        doc.Save()
+        Assert.Contains(replacement, h.ReadFile(name))
     End Sub
 
     ''' <summary>Selects the grid row showing text and presses the key on it, as a user would; pumps until done holds.</summary>
