@@ -9,16 +9,20 @@ Imports TreeGridViewVirtual
 ' XAML, code and resx through the DTE.
 Public Class WpfJobTests
 
-    ' Scan (1.4, XAML part): the window's texts are rows of the controls grid.
+    ' Scan (1.4, XAML part): the window's texts are rows of the controls grid, a text already localized with the markup
+    ' extension ({m:Lang name}) shows its named resource's text.
     <Fact>
     Public Sub ScanningAWpfProjectReadsItsXaml()
         ToolWindowHarness.Run(
             Sub(h)
+                Edit(h, "</StackPanel>", "<Label Content=""{m:Lang GreetingText}"" /></StackPanel>")
+                Edit(h, "<Window ", "<Window xmlns:m=""clr-namespace:MultiLanguageMarkup"" ")
                 Scan(h)
                 Dim texts = GridTexts(h.Controls)
                 Assert.Contains("Main window", texts)
                 Assert.Contains("Press me", texts)
                 Assert.Contains("Hello from WPF", texts)
+                Assert.Contains("Good day from WPF", texts)
             End Sub, "Wpf.sln")
     End Sub
 
@@ -33,6 +37,18 @@ Public Class WpfJobTests
                 Assert.Contains("<Button x:Name=""btnOk"" Content=""{m:Lang Press_me}"" />", h.ReadFile("WpfApp/MainWindow.xaml"))
                 Assert.Contains("xmlns:m=""clr-namespace:MultiLanguageMarkup""", h.ReadFile("WpfApp/MainWindow.xaml"))
                 Assert.Contains("<data name=""Press_me""><value>Press me</value></data>", h.ReadFile("WpfApp/My Project/Resources.resx"))
+            End Sub, "Wpf.sln")
+    End Sub
+
+    ' With the WPF option "generate x:Uid" on, a localized XAML element also gets an x:Uid.
+    <Fact>
+    Public Sub LocalizingAXamlTextCanGiveTheElementAnUid()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h)
+                MultiLangServices.SettingsService.WPFProjectSettings.WpfGenerateUid = True
+                Press(h, h.Controls, "Press me", Keys.Space, Function() h.ReadFile("WpfApp/MainWindow.xaml").Contains("x:Uid"))
+                Assert.Contains("<Button x:Name=""btnOk"" Content=""{m:Lang Press_me}"" x:Uid=""ML_0000"" />", h.ReadFile("WpfApp/MainWindow.xaml"))
             End Sub, "Wpf.sln")
     End Sub
 
