@@ -547,8 +547,12 @@ Public Class clsResXUtil
 			Next
 
 			Log("About to call ResourceWriter.Generate.")
-			resWriter.Generate()
-			resWriter.Close()
+			If TranslationOriginal.Count = 0 Then
+				WriteEmptyResx(ResXFileNameAbs)
+			Else
+				resWriter.Generate()
+				resWriter.Close()
+			End If
 
 			' The file counts as WPF if the project has at least one WPF form or control.
 			Dim IsWpf As Boolean = mMLProject.FormsAndControls.WpfCount > 0
@@ -743,7 +747,8 @@ Public Class clsResXUtil
 		' For web projects with embedded designers, since the internal name also equals the ResXFileName,
 		' there is no need to create hard links.
 		For Each foc In mMLProject.FormsAndControls.WithDesigner
-
+			' Global resource files belong to no page.
+			If foc.UiType = enumFormOrControl.GlobalResourceFile Then Continue For
 
 			ResxDirectoryAbs = Path.GetDirectoryName(foc.MainPit.FileNames(0)) & "\App_LocalResources"
 

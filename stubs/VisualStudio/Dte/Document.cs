@@ -73,7 +73,7 @@ namespace Microsoft.VisualStudio.StandIn
         public string Kind => "{8E7B96A8-E33D-11D0-A6D5-00C04FB67F6A}";
         public ProjectItem ProjectItem => ProjectItemImpl;
         public Window ActiveWindow => IsClosed ? null : _window;
-        public EnvDTE.Windows Windows => new WindowsImpl(_dte, IsClosed ? new Window[0] : new Window[] { _window });
+        public EnvDTE.Windows Windows => new WindowsImpl(_dte, IsClosed ? new Window[0] : Designer == null ? new Window[] { _window } : new Window[] { _window, Designer });
         public bool ReadOnly { get => false; set { } }
 
         /// <summary>Setting it only marks the document (as in Visual Studio); Save writes it.</summary>
@@ -86,13 +86,23 @@ namespace Microsoft.VisualStudio.StandIn
         /// <summary>"TextDocument" or "" gives the text document.</summary>
         public object Object(string ModelKind = "") => _dte.TextDocumentOf(Buffer);
 
-        public void Activate()
+        public void Activate() => Activate(_window);
+
+        /// <summary>Makes this the active document with that view of it (text or designer) in front.</summary>
+        internal void Activate(WindowImpl window)
         {
             var before = _dte.DocumentList.Active;
+            var lost = before?._front ?? before?._window;
             _dte.DocumentList.Active = this;
-            if (before != this)
-                _dte.EventsImpl.OnWindowActivated(_window, before?.ActiveWindow);
+            _front = window;
+            if (window != lost)
+                _dte.EventsImpl.OnWindowActivated(window, lost);
         }
+
+        private WindowImpl _front;
+
+        /// <summary>The designer view, while the document is open.</summary>
+        internal WindowImpl Designer { get; set; }
 
         public vsSaveStatus Save(string FileName = "")
         {
@@ -223,7 +233,7 @@ namespace Microsoft.VisualStudio.StandIn
             _dte = dte;
             _doc = doc;
             Caption = caption ?? doc?.Name;
-            Object = content;
+            Object = content ?? (doc != null && kind == null ? new TextWindowImpl(this) : null);
             ObjectKind = kind ?? Constants.vsViewKindTextView;
         }
 
@@ -231,16 +241,24 @@ namespace Microsoft.VisualStudio.StandIn
         public Document Document => _doc;
         public ProjectItem ProjectItem => _doc?.ProjectItem;
         public Project Project => _doc?.ProjectItem?.ContainingProject;
-        /// <summary>No designer or text window object: Nothing for documents.</summary>
+        /// <summary>A document's text view gives its TextWindow, the designer view its designer host.</summary>
         public object Object { get; }
         public string ObjectKind { get; }
         public string Kind => _doc != null ? "Document" : "Tool";
         public string Caption { get; set; }
         public bool Visible { get; set; } = true;
 
-        public void Activate() => _doc?.Activate();
+        public void Activate() => _doc?.Activate(this);
 
         public void Close(vsSaveChanges SaveChanges = vsSaveChanges.vsSaveChangesNo) => _doc?.Close(SaveChanges);
+    }
+
+    /// <summary>The text view of a document window.</summary>
+    internal sealed partial class TextWindowImpl : TextWindow
+    {
+        public TextWindowImpl(WindowImpl window) => Parent = window;
+
+        public Window Parent { get; }
     }
 
     internal sealed partial class WindowsImpl : EnvDTE.Windows
