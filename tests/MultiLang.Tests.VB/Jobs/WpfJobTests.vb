@@ -110,24 +110,6 @@ Public Class WpfJobTests
             End Sub, "Wpf.sln")
     End Sub
 
-    ''' <summary>Presses "Do it" in frmAddLanguageSelect2 and closes it once every required step is done (30 s at most).</summary>
-    Private Shared Sub AddNow(f As Form)
-        Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
-        Dim clicked = False, ticks = 0
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               ticks += 1
-                               If Not clicked Then
-                                   clicked = True
-                                   CType(f.Controls.Find("btDoIt", True)(0), Button).PerformClick()
-                               ElseIf hits.All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0) OrElse ticks > 300 Then
-                                   t.Dispose()
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
-
     ' Project properties (3.17, WPF part; the window is WPF: the run starts at the method taking its result), source code
     ' support switched from ml_string() to named resources, Yes to the question: the XAML text bound to its numbered
     ' resource becomes {m:Lang name}, and the text a named resource.
@@ -161,6 +143,24 @@ Public Class WpfJobTests
         h.Execute(h.Window.Command_rescan_controls_current_project)
         Return h.Project("WpfApp")
     End Function
+
+    ''' <summary>Presses "Do it" in frmAddLanguageSelect2 and closes it once every required step is done (30 s at most).</summary>
+    Private Shared Sub AddNow(f As Form)
+        Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
+        Dim clicked = False, ticks = 0
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               If Not clicked Then
+                                   clicked = True
+                                   CType(f.Controls.Find("btDoIt", True)(0), Button).PerformClick()
+                               ElseIf hits.All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0) OrElse ticks > 300 Then
+                                   t.Dispose()
+                                   f.Close()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
 
     ''' <summary>A new string of the project store in the original language; its ID.</summary>
     Private Shared Function NewString(h As ToolWindowHarness, text As String) As Integer
