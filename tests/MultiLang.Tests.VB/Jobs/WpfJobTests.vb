@@ -53,13 +53,14 @@ Public Class WpfJobTests
     End Sub
 
     ' Migrate old-style XAML localization (1.13): a text bound to a numbered resource ({x:Static ml:MultiLang._N}) becomes
-    ' {m:Lang name} of the named resources. The scan asks first (WPF window): the run starts at the migration taking
-    ' its answer, after a controls rescan of the old-style XAML.
+    ' {m:Lang name} of the named resources, and the window's code loses its ml_UpdateControls. The scan asks first (WPF
+    ' window): the run starts at the migration taking its answer, after a controls rescan of the old-style XAML.
     <Fact>
     Public Sub OldStyleXamlLocalizationIsMigrated()
         ToolWindowHarness.Run(
             Sub(h)
                 Dim p = ScanOldStyle(h)
+                Edit(h, "WpfApp/MainWindow.xaml.vb", "End Class", "    Private Sub ml_UpdateControls()" & vbCrLf & "    End Sub" & vbCrLf & vbCrLf & "End Class")
                 Dim asked As New List(Of String)
                 Dim query As Func(Of IEnumerable(Of String), Boolean?) = Function(files)
                                                                                asked.AddRange(files)
@@ -69,6 +70,7 @@ Public Class WpfJobTests
                     Function(m) m.Name = "RemoveOldStyleXamlLocalizationAsync" AndAlso m.GetParameters().Length = 2).Invoke(h.Window, {p, query}), Task))
                 Assert.Equal({"MainWindow.xaml"}, asked)
                 Assert.Contains("<Button x:Name=""btnOk"" Content=""{m:Lang Press_me}"" />", h.ReadFile("WpfApp/MainWindow.xaml"))
+                Assert.DoesNotContain("ml_UpdateControls", h.ReadFile("WpfApp/MainWindow.xaml.vb"))
             End Sub, "Wpf.sln")
     End Sub
 

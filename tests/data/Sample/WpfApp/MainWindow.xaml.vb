@@ -1,4 +1,5 @@
 Class MainWindow
+    Inherits System.Windows.Window
 
     Private Sub btnOk_Click(sender As Object, e As RoutedEventArgs) Handles btnOk.Click
         MessageBox.Show("Button pressed")
