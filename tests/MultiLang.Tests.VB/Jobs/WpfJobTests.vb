@@ -95,6 +95,25 @@ Public Class WpfJobTests
             End Sub, "Wpf.sln")
     End Sub
 
+    ' The same on a C# WPF project (tests/data/Sample/CsWpfApp): the C# templates, the window and the markup extension
+    ' module, this one with the project's root namespace.
+    <Fact>
+    Public Sub AddingTheLanguageSelectionWindowToACSharpWpfProject()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h, "CsWpfApp")
+                Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang.frmAddLanguageSelect2")
+                GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {New Action(Of Form)(AddressOf AddNow)})
+                h.Window.RuntimeSupportMenuOpening()
+                h.Execute(h.Window.Command_add_language_selection)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("<Compile Include=""SelectLanguage.xaml.cs"">", h.ReadFile("CsWpfApp/CsWpfApp.csproj"))
+                Assert.Contains("private static string[] SupportedCultures = { ""en-US"" } ; //MLHIDE", h.ReadFile("CsWpfApp/SelectLanguage.xaml.cs"))
+                Assert.Matches("private void Application_Startup \(.*\)\s+\{\s+//.*\s+.*\s+.*\s+MultiLang.SelectLanguage sl = new MultiLang.SelectLanguage\(\) ;\s+sl.LoadSettingsAndShow\(\) ;", h.ReadFile("CsWpfApp/App.xaml.cs"))
+                Assert.Contains("public const string RootNamespace = ""CsWpfApp"";", h.ReadFile("CsWpfApp/MLExtension.cs"))
+            End Sub, "Wpf.sln")
+    End Sub
+
     ' Tools > Update supported cultures (2.7, its notice answered OK) on the WPF project: the markup extension module
     ' MLExtension.vb gets the project's root namespace, by which it finds Resources.resx.
     <Fact>
@@ -197,8 +216,8 @@ Public Class WpfJobTests
         Loop
     End Sub
 
-    Private Shared Sub Scan(h As ToolWindowHarness)
-        Dim p = h.Project("WpfApp")
+    Private Shared Sub Scan(h As ToolWindowHarness, Optional project As String = "WpfApp")
+        Dim p = h.Project(project)
         ' The original language comes from the new-project wizard (WPF): it is in the project store already.
         h.Pump(p.OpenDataStoreAsync())
         h.Pump(p.ProjectInfo.SetStringAttributeAsync("OriginalLanguageIetfTag", "en-US"))

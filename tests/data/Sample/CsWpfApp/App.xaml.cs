@@ -1,0 +1,8 @@
+using System.Windows;
+
+namespace CsWpfApp
+{
+    public partial class App : Application
+    {
+    }
+}
