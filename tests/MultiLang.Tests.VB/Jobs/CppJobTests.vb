@@ -21,6 +21,18 @@ Public Class CppJobTests
             End Sub)
     End Sub
 
+    ' Opening CppApp, whose CppApp.cpp uses the precompiled header stdafx.h (found by evaluating the project file): project
+    ' init adds the MlString module and includes MlString.h in the precompiled header.
+    <Fact>
+    Public Sub OpeningACppProjectWithAPrecompiledHeaderIncludesMlStringHInIt()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.Open(h, "CppApp")
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("#include <afxwin.h>\s*#include ""MlString.h""\s*$", h.ReadFile("CppApp/stdafx.h"))
+            End Sub)
+    End Sub
+
     ' Runtime Support > Regenerate .rc/.rh string tables with the dialog caption translated: the German copy of IDD_MAIN
     ' carries the German caption.
     <Fact>
