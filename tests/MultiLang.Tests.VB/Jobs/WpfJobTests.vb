@@ -40,6 +40,18 @@ Public Class WpfJobTests
             End Sub, "Wpf.sln")
     End Sub
 
+    ' Space again on the localized XAML text takes the markup extension back out: the attribute holds the text again.
+    <Fact>
+    Public Sub SpaceOnALocalizedXamlTextRestoresTheText()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Scan(h)
+                Press(h, h.Controls, "Press me", Keys.Space, Function() h.ReadFile("WpfApp/MainWindow.xaml").Contains("{m:Lang Press_me}"))
+                Press(h, h.Controls, "Press me", Keys.Space, Function() Not h.ReadFile("WpfApp/MainWindow.xaml").Contains("{m:Lang Press_me}"))
+                Assert.Contains("<Button x:Name=""btnOk"" Content=""Press me"" />", h.ReadFile("WpfApp/MainWindow.xaml"))
+            End Sub, "Wpf.sln")
+    End Sub
+
     ' With the WPF option "generate x:Uid" on, a localized XAML element also gets an x:Uid.
     <Fact>
     Public Sub LocalizingAXamlTextCanGiveTheElementAnUid()
