@@ -8,6 +8,7 @@ Imports MultiLang
 Imports MultiLangProject
 Imports MultiLangProjectDatabase
 Imports TreeGridViewVirtual
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class EditingJobTests
 
@@ -325,24 +326,6 @@ Public Class EditingJobTests
     Private Shared Function Node(g As TreeGridView, text As String) As clsLanguageGridRow
         If Not Has(g, text) Then Return Nothing
         Return CType(g.GetNodeForVirtualIndex(Row(g, text).Index), clsLanguageGridRow)
-    End Function
-
-    Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
-
-    ''' <summary>Pumps until the condition holds (a menu or grid handler is an Async Sub) or a dialog went unanswered.</summary>
-    Private Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))
-        Dim limit = DateTime.Now.AddSeconds(60)
-        Do Until condition() OrElse h.UnexpectedDialogs.Count > 0 OrElse DateTime.Now > limit
-            h.Pump(Task.Delay(100))
-        Loop
-        Assert.Empty(h.UnexpectedDialogs)
-        Assert.True(condition())
-    End Sub
-
-    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
-        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
     End Function
 
     Private Shared Function GetField(o As Object, name As String) As Object

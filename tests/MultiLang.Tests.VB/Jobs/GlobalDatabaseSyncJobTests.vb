@@ -8,6 +8,7 @@ Imports Microsoft.VisualStudio.Shell
 Imports MultiLang
 Imports MultiLangServices
 Imports TreeGridViewVirtual
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class GlobalDatabaseSyncJobTests
 
@@ -195,20 +196,6 @@ Public Class GlobalDatabaseSyncJobTests
     Private Shared Function Click(f As Form, button As String) As Boolean
         CType(f.Controls.Find(button, True)(0), Button).PerformClick()
         Return True
-    End Function
-
-    ''' <summary>Pumps until the condition holds (the menu handlers are Async Subs) or a dialog went unanswered.</summary>
-    Private Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))
-        Dim limit = DateTime.Now.AddSeconds(60)
-        Do Until condition() OrElse h.UnexpectedDialogs.Count > 0 OrElse DateTime.Now > limit
-            h.Pump(Task.Delay(100))
-        Loop
-        Assert.Empty(h.UnexpectedDialogs)
-        Assert.True(condition())
-    End Sub
-
-    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
-        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
     End Function
 
 End Class

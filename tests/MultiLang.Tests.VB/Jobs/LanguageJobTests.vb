@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports MultiLang
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class LanguageJobTests
 
@@ -112,24 +113,6 @@ Public Class LanguageJobTests
 
     Private Shared Function Store(h As ToolWindowHarness) As String
         Return h.ReadFile("VbWinApp/VbWinApp_ml.xml")
-    End Function
-
-    ''' <summary>Pumps until the condition holds (a menu or grid handler is an Async Sub) or a dialog went unanswered.</summary>
-    Private Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))
-        Dim limit = DateTime.Now.AddSeconds(60)
-        Do Until condition() OrElse h.UnexpectedDialogs.Count > 0 OrElse DateTime.Now > limit
-            h.Pump(Task.Delay(100))
-        Loop
-        Assert.Empty(h.UnexpectedDialogs)
-        Assert.True(condition())
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
-
-    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
-        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
     End Function
 
     Private Shared Sub SetField(o As Object, name As String, value As Object)

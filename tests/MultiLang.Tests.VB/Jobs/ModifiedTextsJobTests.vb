@@ -6,6 +6,7 @@ Imports MultiLang
 Imports MultiLangCommon
 Imports MultiLangProject
 Imports MultiLangProjectDatabase
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class ModifiedTextsJobTests
 
@@ -51,9 +52,5 @@ Public Class ModifiedTextsJobTests
                 Assert.Contains("<value>Say hello<", written)
             End Sub)
     End Sub
-
-    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
-        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
-    End Function
 
 End Class

@@ -5,6 +5,7 @@ Imports MultiLang
 Imports MultiLangCommon
 Imports MultiLangProjectDatabase
 Imports TreeGridViewVirtual
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class NavigationJobTests
 
@@ -382,26 +383,8 @@ Public Class NavigationJobTests
         row.Selected = True
     End Sub
 
-    ''' <summary>Pumps until the condition holds (grid and menu handlers are Async Subs) or a dialog went unanswered.</summary>
-    Private Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))
-        Dim limit = DateTime.Now.AddSeconds(60)
-        Do Until condition() OrElse h.UnexpectedDialogs.Count > 0 OrElse DateTime.Now > limit
-            h.Pump(Task.Delay(100))
-        Loop
-        Assert.Empty(h.UnexpectedDialogs)
-        Assert.True(condition())
-    End Sub
-
-    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
-        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
-    End Function
-
     Private Shared Sub SetField(o As Object, name As String, value As Object)
         o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(o, value)
     End Sub
-
-    Private Shared Function Find(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True)(0), T)
-    End Function
 
 End Class

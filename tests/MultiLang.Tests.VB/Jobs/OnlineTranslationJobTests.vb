@@ -7,6 +7,7 @@ Imports MultiLang
 Imports MultiLangOnline
 Imports MultiLangServices
 Imports TranslatorStandIn
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 ' The online translators answer from the local stand-in (stubs/Translator); "Greet" (VbWinApp's button) is "Grüßen" in its list.
 Public Class OnlineTranslationJobTests
@@ -109,10 +110,6 @@ Public Class OnlineTranslationJobTests
             f.DialogResult = DialogResult.Cancel
         End If
     End Sub
-
-    Private Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
-        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, args)
-    End Function
 
     ''' <summary>Pumps until the condition holds (a menu handler or the translator check runs on its own) or a dialog went unanswered.</summary>
     Private Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))

@@ -182,6 +182,25 @@ Public NotInheritable Class ToolWindowHarness
         Return Path.Combine(d.FullName, "tests", "data", "Sample")
     End Function
 
+    ''' <summary>Pumps until the condition holds (grid and menu handlers are Async Subs) or a dialog went unanswered.</summary>
+    Public Shared Sub PumpUntil(h As ToolWindowHarness, condition As Func(Of Boolean))
+        Dim limit = DateTime.Now.AddSeconds(60)
+        Do Until condition() OrElse h.UnexpectedDialogs.Count > 0 OrElse DateTime.Now > limit
+            h.Pump(Task.Delay(100))
+        Loop
+        Assert.Empty(h.UnexpectedDialogs)
+        Assert.True(condition())
+    End Sub
+
+    ''' <summary>Calls a non-public instance method of o (a handler of the tool window or a dialog).</summary>
+    Public Shared Function Invoke(o As Object, name As String, ParamArray args As Object()) As Object
+        Return o.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, args)
+    End Function
+
+    Public Shared Function Find(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
     Private Shared Sub CopyFolder(from As String, [to] As String)
         Directory.CreateDirectory([to])
         For Each f In Directory.GetFiles(from)
