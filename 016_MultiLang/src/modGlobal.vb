@@ -40,6 +40,8 @@ Module modGlobal
     Friend oDte As DTE
     Friend oDte2 As DTE2
 
+    Friend SolutionLevelTS As ITranslationStore
+
     Friend AddInSettings As clsAddInSettings
     Friend GeneralSettings As GeneralOptions
     Friend TranslationMemorySettings As TranslationMemoryOptions
