@@ -67,12 +67,7 @@ Public Class StoreAppJobTests
                                          g.EditingControl.Text = "Push me"
                                          g.EndEdit()
                                      End Sub)
-                Dim limit = DateTime.Now.AddSeconds(30)
-                Do Until h.ReadFile("StoreApp/MainPage.xaml").Contains("Push me") OrElse DateTime.Now > limit
-                    h.Pump(Task.Delay(100))
-                Loop
-                Assert.Empty(h.UnexpectedDialogs)
-                Assert.Contains("Content=""Push me""", h.ReadFile("StoreApp/MainPage.xaml"))
+                ToolWindowHarness.PumpUntil(h, Function() h.ReadFile("StoreApp/MainPage.xaml").Contains("Content=""Push me"""))
                 Assert.Matches(".Content""[^>]*>\s*<value>Push me<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
             End Sub, "Store.sln")
     End Sub
@@ -87,11 +82,7 @@ Public Class StoreAppJobTests
                 g.ExpandAll()
                 g.CurrentCell = g.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = "Welcome to the store")).Cells(1)
                 GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)})
-                Dim limit = DateTime.Now.AddSeconds(60)
-                Do Until h.ReadFile("StoreApp/MainPage.xaml.cs").Contains("ml.GetString") OrElse DateTime.Now > limit
-                    h.Pump(Task.Delay(100))
-                Loop
-                Assert.Empty(h.UnexpectedDialogs)
+                ToolWindowHarness.PumpUntil(h, Function() h.ReadFile("StoreApp/MainPage.xaml.cs").Contains("ml.GetString"))
                 Dim name = Text.RegularExpressions.Regex.Match(h.ReadFile("StoreApp/MainPage.xaml.cs"), "return ml\.GetString\(""(\w+)""\);").Groups(1).Value
                 Assert.NotEmpty(name)
                 Assert.Matches(name & """[^>]*>\s*<value>Welcome to the store<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
@@ -104,7 +95,7 @@ Public Class StoreAppJobTests
     Public Sub AddingTheLanguageSelectionPage()
         ToolWindowHarness.Run(
             Sub(h)
-                Open(h, "frmAddLanguageSelect2", AddressOf AddNow)
+                Open(h, "frmAddLanguageSelect2", AddressOf TemplateJobTests.AddNow)
                 h.Execute(h.Window.Command_add_language_selection)
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.Contains("<Page x:Class=""MultiLang.SelectLanguage""", h.ReadFile("StoreApp/SelectLanguage.xaml"))
@@ -123,14 +114,8 @@ Public Class StoreAppJobTests
                 Dim w = h.Window.GetType()
                 w.GetField("MouseClickIetfTag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, "de")
                 w.GetField("MouseClickLang", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(h.Window, p.Languages.GetByIetfTag("de"))
-                w.GetMethod("cmiRemoveLanguage_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.Window, {Nothing, EventArgs.Empty})
-                Dim resw = Path.Combine(h.Folder, "StoreApp", "Strings", "de", "Resources.resw")
-                Dim limit = DateTime.Now.AddSeconds(60) ' the menu handler runs on its own (Async Sub)
-                Do While File.Exists(resw) AndAlso h.UnexpectedDialogs.Count = 0 AndAlso DateTime.Now < limit
-                    h.Pump(Task.Delay(100))
-                Loop
-                Assert.Empty(h.UnexpectedDialogs)
-                Assert.False(File.Exists(resw))
+                ToolWindowHarness.Invoke(h.Window, "cmiRemoveLanguage_Click", Nothing, EventArgs.Empty)
+                ToolWindowHarness.PumpUntil(h, Function() Not File.Exists(Path.Combine(h.Folder, "StoreApp", "Strings", "de", "Resources.resw")))
                 Assert.DoesNotContain("Strings\de\Resources.resw", h.ReadFile("StoreApp/StoreApp.csproj"))
             End Sub, "Store.sln")
     End Sub
@@ -162,24 +147,6 @@ Public Class StoreAppJobTests
         Do Until h.Window.Enabled_UI OrElse DateTime.Now > limit
             h.Pump(Task.Delay(100))
         Loop
-    End Sub
-
-    ''' <summary>Clicks "Add Now" in the language-selection dialog and closes it once every needed step has a result.</summary>
-    Private Shared Sub AddNow(f As Form)
-        Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
-        Dim clicked = False, ticks = 0
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               ticks += 1
-                               If Not clicked Then
-                                   clicked = True
-                                   CType(f.Controls.Find("btDoIt", True)(0), Button).PerformClick()
-                               ElseIf hits.All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0) OrElse ticks > 300 Then
-                                   t.Dispose()
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
     End Sub
 
     Private Shared Function GridTexts(g As TreeGridView) As List(Of String)

@@ -62,7 +62,7 @@ Public Class TemplateJobTests
     End Sub
 
     ''' <summary>Presses "Add Now" once the dialog is up and closes it when every required action is done.</summary>
-    Private Shared Sub AddNow(f As Form)
+    Friend Shared Sub AddNow(f As Form)
         Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
         Dim clicked = False, ticks = 0
         Dim t As New Timer With {.Interval = 100}
