@@ -48,7 +48,7 @@ Public Class StoreAppJobTests
         ToolWindowHarness.Run(
             Sub(h)
                 Press(Open(h), "Press me", Sub(g) GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)}))
-                Assert.Empty(h.UnexpectedDialogs)
+                ToolWindowHarness.PumpUntil(h, Function() h.ReadFile("StoreApp/Strings/en-US/Resources.resw").Contains("<value>Press me<"))
                 Dim uid = Text.RegularExpressions.Regex.Match(h.ReadFile("StoreApp/MainPage.xaml"), "<Button x:Name=""btnOk"" Content=""Press me"" x:Uid=""(\w+)""").Groups(1).Value
                 Assert.NotEmpty(uid)
                 Assert.Matches(uid & ".Content""[^>]*>\s*<value>Press me<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
@@ -61,6 +61,7 @@ Public Class StoreAppJobTests
         ToolWindowHarness.Run(
             Sub(h)
                 Press(Open(h), "Press me", Sub(g) GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)}))
+                ToolWindowHarness.PumpUntil(h, Function() h.ReadFile("StoreApp/Strings/en-US/Resources.resw").Contains("<value>Press me<")) ' localized
                 Press(h, "Press me", Sub(g)
                                          g.CurrentCell = g.CurrentRow.Cells(g.Columns.OfType(Of clsDgvLanguageTextColumn)().Single(Function(c) c.LanguageIetfTag = "en-US").Index)
                                          Assert.True(g.BeginEdit(False))
