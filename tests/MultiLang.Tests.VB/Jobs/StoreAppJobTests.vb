@@ -61,15 +61,15 @@ Public Class StoreAppJobTests
         ToolWindowHarness.Run(
             Sub(h)
                 Press(Open(h), "Press me", Sub(g) GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Space)}))
-                ToolWindowHarness.PumpUntil(h, Function() h.ReadFile("StoreApp/Strings/en-US/Resources.resw").Contains("<value>Press me<")) ' localized
+                ToolWindowHarness.PumpUntil(h, Function() h.Window.Enabled_UI AndAlso h.ReadFile("StoreApp/Strings/en-US/Resources.resw").Contains("<value>Press me<")) ' localized, the handler done
                 Press(h, "Press me", Sub(g)
                                          g.CurrentCell = g.CurrentRow.Cells(g.Columns.OfType(Of clsDgvLanguageTextColumn)().Single(Function(c) c.LanguageIetfTag = "en-US").Index)
                                          Assert.True(g.BeginEdit(False))
                                          g.EditingControl.Text = "Push me"
                                          g.EndEdit()
                                      End Sub)
-                ToolWindowHarness.PumpUntil(h, Function() h.ReadFile("StoreApp/MainPage.xaml").Contains("Content=""Push me"""))
-                Assert.Matches(".Content""[^>]*>\s*<value>Push me<", h.ReadFile("StoreApp/Strings/en-US/Resources.resw"))
+                ToolWindowHarness.PumpUntil(h, Function() h.ReadFile("StoreApp/MainPage.xaml").Contains("Content=""Push me""") AndAlso
+                    Text.RegularExpressions.Regex.IsMatch(h.ReadFile("StoreApp/Strings/en-US/Resources.resw"), ".Content""[^>]*>\s*<value>Push me<"))
             End Sub, "Store.sln")
     End Sub
 
