@@ -134,7 +134,7 @@ Public Class NavigationJobTests
     End Sub
 
     ' Toggle hidden mode shows (then hides) hidden texts in the grids; show no / all languages hides and shows the language
-    ' columns; unticking English (United States) in the column menu hides its column.
+    ' columns; unticking English (United States) in the column menu hides its column, ticking it shows it again.
     <Fact>
     Public Sub ChangingTheGridDisplayOptions()
         ToolWindowHarness.Run(
@@ -152,8 +152,11 @@ Public Class NavigationJobTests
                 Assert.All(columns, Sub(c) Assert.False(c.Visible))
                 h.Execute(h.Window.Command_show_all_languages)
                 Assert.All(columns, Sub(c) Assert.True(c.Visible))
-                h.Window.LanguageColumnsMenuItems.Single(Function(m) m.IsCheckable AndAlso m.Header = New Globalization.CultureInfo("en-US").DisplayName).IsChecked = False
+                Dim english = h.Window.LanguageColumnsMenuItems.Single(Function(m) m.IsCheckable AndAlso m.Header = New Globalization.CultureInfo("en-US").DisplayName)
+                english.IsChecked = False
                 Assert.All(columns, Sub(c) Assert.False(c.Visible))
+                english.IsChecked = True ' the choice is kept for the user: ticked again, it shows the column again
+                Assert.All(columns, Sub(c) Assert.True(c.Visible))
                 Assert.Empty(h.UnexpectedDialogs)
             End Sub)
     End Sub
