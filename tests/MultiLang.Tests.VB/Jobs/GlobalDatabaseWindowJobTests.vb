@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 Imports DocumentFormat.OpenXml.Packaging
 Imports X = DocumentFormat.OpenXml.Spreadsheet
 Imports MultiLang
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class GlobalDatabaseWindowJobTests
 
@@ -275,10 +276,6 @@ Public Class GlobalDatabaseWindowJobTests
 
     Private Shared Sub Menu(f As Form, item As String)
         CType(f.GetType().GetProperty(item, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripItem).PerformClick()
-    End Sub
-
-    Private Shared Sub Click(f As Form, button As String)
-        CType(f.Controls.Find(button, True)(0), Button).PerformClick()
     End Sub
 
     ''' <summary>A click on the toolbar button of that name.</summary>

@@ -8,6 +8,7 @@ Imports MultiLang
 Imports MultiLangProject
 Imports MultiLangProjectDatabase
 Imports MultiLangServices
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class ProjectJobTests
 
@@ -311,42 +312,5 @@ Public Class ProjectJobTests
     Private Shared Sub Properties(h As ToolWindowHarness, window As Func(Of ProjectInfoEx, enumProjectStorage?))
         h.Pump(CType(GetType(ctlToolWindow).GetMethod("ProjectPropertiesAsync", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(h.Window, {window}), Task))
     End Sub
-
-    ''' <summary>h.Answer for a dialog class the test can't name (Friend).</summary>
-    Private Shared Sub Answer(h As ToolWindowHarness, formClass As String, action As Action(Of Form))
-        Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang." & formClass)
-        GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {action})
-    End Sub
-
-    ''' <summary>Brings the dialog up, presses its button once ready holds, as a user would, and closes it once done holds.</summary>
-    Private Shared Sub Press(f As Form, button As String, ready As Func(Of Boolean), done As Func(Of Boolean))
-        Activate(f)
-        Dim clicked = False, ticks = 0
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               ticks += 1
-                               If Not clicked AndAlso ready() Then
-                                   clicked = True
-                                   Click(f, button)
-                               ElseIf clicked AndAlso (done() OrElse ticks > 300) Then ' gives up after 30 s
-                                   t.Dispose()
-                                   If f.Visible Then f.Close()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
-
-    ''' <summary>Raises Activated, as the window manager does when the dialog comes up (Xvfb has none).</summary>
-    Private Shared Sub Activate(f As Form)
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {EventArgs.Empty})
-    End Sub
-
-    Private Shared Sub Click(f As Form, button As String)
-        CType(f.Controls.Find(button, True)(0), Button).PerformClick()
-    End Sub
-
-    Private Shared Function Field(o As Object, name As String) As Object
-        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
-    End Function
 
 End Class

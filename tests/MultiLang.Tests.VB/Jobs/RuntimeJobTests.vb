@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports MultiLang
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class RuntimeJobTests
 
@@ -69,38 +70,5 @@ Public Class RuntimeJobTests
         h.Execute(h.Window.Command_select_project_scan, p)
         h.Window.RuntimeSupportMenuOpening()
     End Sub
-
-    ''' <summary>h.Answer for a dialog class the test can't name (Friend).</summary>
-    Private Shared Sub Answer(h As ToolWindowHarness, formClass As String, action As Action(Of Form))
-        Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang." & formClass)
-        GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {action})
-    End Sub
-
-    ''' <summary>Brings the dialog up, presses its button once ready holds, as a user would, and closes it once done holds.</summary>
-    Private Shared Sub Press(f As Form, button As String, ready As Func(Of Boolean), done As Func(Of Boolean))
-        Activate(f)
-        Dim clicked = False, ticks = 0
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               ticks += 1
-                               If Not clicked AndAlso ready() Then
-                                   clicked = True
-                                   CType(f.Controls.Find(button, True)(0), Button).PerformClick()
-                               ElseIf clicked AndAlso (done() OrElse ticks > 300) Then ' gives up after 30 s
-                                   t.Dispose()
-                                   If f.Visible Then f.Close()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
-
-    ''' <summary>Raises Activated, as the window manager does when the dialog comes up (Xvfb has none).</summary>
-    Private Shared Sub Activate(f As Form)
-        GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {EventArgs.Empty})
-    End Sub
-
-    Private Shared Function Field(o As Object, name As String) As Object
-        Return o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
-    End Function
 
 End Class

@@ -6,6 +6,7 @@ Imports System.Windows.Forms
 Imports MultiLang
 Imports MultiLangProjectDatabase
 Imports TreeGridViewVirtual
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class SourceAndResourceJobTests
 
@@ -170,10 +171,6 @@ Public Class SourceAndResourceJobTests
         Do Until done() OrElse DateTime.Now > limit
             h.Pump(Task.Delay(100))
         Loop
-    End Sub
-
-    Private Shared Sub Click(f As Form, button As String)
-        CType(f.Controls.Find(button, True)(0), Button).PerformClick()
     End Sub
 
 End Class

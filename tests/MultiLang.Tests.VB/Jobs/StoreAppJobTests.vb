@@ -4,6 +4,7 @@ Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports MultiLang
 Imports TreeGridViewVirtual
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class StoreAppJobTests
 
@@ -149,10 +150,5 @@ Public Class StoreAppJobTests
             h.Pump(Task.Delay(100))
         Loop
     End Sub
-
-    Private Shared Function GridTexts(g As TreeGridView) As List(Of String)
-        g.ExpandAll()
-        Return g.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
-    End Function
 
 End Class

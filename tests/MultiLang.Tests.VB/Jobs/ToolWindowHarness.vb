@@ -201,6 +201,48 @@ Public NotInheritable Class ToolWindowHarness
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
+    ''' <summary>h.Answer for a dialog class the test can't name (Friend).</summary>
+    Public Shared Sub Answer(h As ToolWindowHarness, formClass As String, action As Action(Of Form))
+        Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang." & formClass)
+        GetType(ToolWindowHarness).GetMethods().Single(Function(m) m.Name = "Answer" AndAlso m.IsGenericMethodDefinition).MakeGenericMethod(t).Invoke(h, New Object() {action})
+    End Sub
+
+    ''' <summary>Brings the dialog up, presses its button once ready holds, as a user would, and closes it once done holds.</summary>
+    Public Shared Sub Press(f As Form, button As String, ready As Func(Of Boolean), done As Func(Of Boolean))
+        Activate(f)
+        Dim clicked = False, ticks = 0
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               ticks += 1
+                               If Not clicked AndAlso ready() Then
+                                   clicked = True
+                                   Click(f, button)
+                               ElseIf clicked AndAlso (done() OrElse ticks > 300) Then ' gives up after 30 s
+                                   t.Dispose()
+                                   If f.Visible Then f.Close()
+                               End If
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Raises Activated, as the window manager does when the dialog comes up (Xvfb has none).</summary>
+    Public Shared Sub Activate(f As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, New Object() {EventArgs.Empty})
+    End Sub
+
+    Public Shared Function Field(o As Object, name As String) As Object
+        Return o.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
+    End Function
+
+    Public Shared Sub Click(f As Form, button As String)
+        CType(f.Controls.Find(button, True)(0), Button).PerformClick()
+    End Sub
+
+    Public Shared Function GridTexts(g As TreeGridView) As List(Of String)
+        g.ExpandAll()
+        Return g.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
+    End Function
+
     Private Shared Sub CopyFolder(from As String, [to] As String)
         Directory.CreateDirectory([to])
         For Each f In Directory.GetFiles(from)

@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 Imports MultiLang
 Imports MultiLangProjectDatabase
 Imports TreeGridViewVirtual
+Imports MultiLang.Tests.VB.ToolWindowHarness
 
 Public Class WebJobTests
 
@@ -129,10 +130,5 @@ Public Class WebJobTests
             h.Pump(Task.Delay(100))
         Loop
     End Sub
-
-    Private Shared Function GridTexts(g As TreeGridView) As List(Of String)
-        g.ExpandAll()
-        Return g.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) Convert.ToString(c.Value))).ToList()
-    End Function
 
 End Class

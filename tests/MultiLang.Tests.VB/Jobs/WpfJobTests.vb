@@ -93,8 +93,7 @@ Public Class WpfJobTests
         ToolWindowHarness.Run(
             Sub(h)
                 Scan(h)
-                Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang.frmAddLanguageSelect2")
-                GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {New Action(Of Form)(AddressOf AddNow)})
+                ToolWindowHarness.Answer(h, "frmAddLanguageSelect2", AddressOf TemplateJobTests.AddNow)
                 h.Window.RuntimeSupportMenuOpening()
                 h.Execute(h.Window.Command_add_language_selection)
                 Assert.Empty(h.UnexpectedDialogs)
@@ -114,8 +113,7 @@ Public Class WpfJobTests
         ToolWindowHarness.Run(
             Sub(h)
                 Scan(h, "CsWpfApp")
-                Dim t = GetType(ctlToolWindow).Assembly.GetType("MultiLang.frmAddLanguageSelect2")
-                GetType(ToolWindowHarness).GetMethod("Answer").MakeGenericMethod(t).Invoke(h, New Object() {New Action(Of Form)(AddressOf AddNow)})
+                ToolWindowHarness.Answer(h, "frmAddLanguageSelect2", AddressOf TemplateJobTests.AddNow)
                 h.Window.RuntimeSupportMenuOpening()
                 h.Execute(h.Window.Command_add_language_selection)
                 Assert.Empty(h.UnexpectedDialogs)
@@ -176,24 +174,6 @@ Public Class WpfJobTests
         h.Execute(h.Window.Command_rescan_controls_current_project)
         Return h.Project("WpfApp")
     End Function
-
-    ''' <summary>Presses "Do it" in frmAddLanguageSelect2 and closes it once every required step is done (30 s at most).</summary>
-    Private Shared Sub AddNow(f As Form)
-        Dim hits = CType(f.GetType().GetField("Hits", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), IEnumerable(Of Object))
-        Dim clicked = False, ticks = 0
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               ticks += 1
-                               If Not clicked Then
-                                   clicked = True
-                                   CType(f.Controls.Find("btDoIt", True)(0), Button).PerformClick()
-                               ElseIf hits.All(Function(i) CInt(i.InitialState) <> 1 OrElse CInt(i.FinalState) <> 0) OrElse ticks > 300 Then
-                                   t.Dispose()
-                                   f.Close()
-                               End If
-                           End Sub
-        t.Start()
-    End Sub
 
     ''' <summary>A new string of the project store in the original language; its ID.</summary>
     Private Shared Function NewString(h As ToolWindowHarness, text As String) As Integer
