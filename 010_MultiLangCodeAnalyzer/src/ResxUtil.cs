@@ -21,6 +21,7 @@ namespace MultiLangCodeAnalyzer
         {
             int numStringsInEnum = 0;
 
+            Directory.CreateDirectory(Path.GetDirectoryName(resourceFilePath));
             using (ResXResourceWriter writer = new ResXResourceWriter(resourceFilePath))
             {
                 if (File.Exists(resourceFilePath))

@@ -92,18 +92,33 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
                 .Select(t => (CodeFixProvider)Activator.CreateInstance(t, true)).ToList();
             await (JoinableTask)assembly.GetType("MultiLangCodeAnalyzer.AnalyzerGlobal").GetProperty("JT").GetValue(null);
             foreach (var project in new[] { "CsLib/CsLib.csproj", "VbWinApp/VbWinApp.vbproj" })
-            {
-                var info = Info(Path.Combine(dir, project));
-                await info.OpenDataStoreAsync();
-                await info.TranslationStore.AddLanguageAsync("en-US", 1033, "English", 1);
-                info.OriginalIetfTag = "en-US";
-                // The ml_string fix works in projects that have their MlString module (the templates it comes from are not here).
-                var module = Path.Combine(info.BaseDirectory, info.MlStringModuleName());
-                File.WriteAllText(module, "");
-                info.Project.ProjectItems.AddFromFile(module);
-            }
+                await PrepareAsync(Path.Combine(dir, project));
             _dir = dir;
             AppDomain.CurrentDomain.ProcessExit += (s, e) => Directory.Delete(dir, true);
+        }
+
+        static async Task PrepareAsync(string projectFile)
+        {
+            var info = Info(projectFile);
+            await info.OpenDataStoreAsync();
+            await info.TranslationStore.AddLanguageAsync("en-US", 1033, "English", 1);
+            info.OriginalIetfTag = "en-US";
+            // The ml_string fix works in projects that have their MlString module (the templates it comes from are not here).
+            var module = Path.Combine(info.BaseDirectory, info.MlStringModuleName());
+            File.WriteAllText(module, "");
+            info.Project.ProjectItems.AddFromFile(module);
+        }
+
+        // Adds a new project file with this text to the solution, once the project service has taken it in.
+        static async Task<string> AddProjectAsync(string dir, string project, string text)
+        {
+            var file = Path.Combine(dir, project);
+            Directory.CreateDirectory(Path.GetDirectoryName(file));
+            File.WriteAllText(file, text);
+            _host.Dte.Solution.AddFromFile(file);
+            for (int i = 0; i < 100 && Info(file) == null; i++)
+                await Task.Delay(50);
+            return file;
         }
 
         static ProjectInfoEx Info(string projectFile) => ProjectService.GetProjectInfo(projectFile);
@@ -201,20 +216,25 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
         });
 
         // The string becomes the resource's property; the resource goes into the project's resource file and the
-        // project store links its name to an ID that holds the original text.
+        // project store links its name to an ID that holds the original text. A new SDK-style project has no
+        // Properties folder yet: the fix makes it.
         [Theory]
-        [InlineData("C#", "Localize with resource", "Properties.Resources.Save_file")]
-        [InlineData("Visual Basic", "Localize with a resource", "My.Resources.Resources.Save_file")]
-        public void LocalizeWithNamedResource(string language, string title, string property) => OnSample(async dir =>
+        [InlineData("C#", "Localize with resource", "Properties.Resources.Save_file", null)]
+        [InlineData("Visual Basic", "Localize with a resource", "My.Resources.Resources.Save_file", null)]
+        [InlineData("C#", "Localize with resource", "Properties.Resources.Save_file", "NewLib/NewLib.csproj")]
+        public void LocalizeWithNamedResource(string language, string title, string property, string newProject) => OnSample(async dir =>
         {
-            var info = Info(ProjectFile(language));
+            var projectFile = newProject == null ? ProjectFile(language) : await AddProjectAsync(dir, newProject, "<Project Sdk=\"Microsoft.NET.Sdk\">\r\n</Project>\r\n");
+            if (newProject != null)
+                await PrepareAsync(projectFile);
+            var info = Info(projectFile);
             var inserted = new TaskCompletionSource<AnalzerEventArgs>();
             CodeAnalyzerEvents.AnalyzerEventHandler handler = (sender, e) => inserted.TrySetResult(e);
             GlobalService.CAEvents.CodeAnalyzerEvent += handler;
             info.SourceCodeSupport = enumSourceCodeSupport.NamedResources;
             try
             {
-                var text = await ApplyAsync(language, Code(language), title);
+                var text = await ApplyAsync(language, Code(language), title, projectFile);
 
                 Assert.Equal(Lines(Code(language).Replace("\"Save file\"", property)), Lines(text));
                 Assert.Equal("Save file", Resx(Path.Combine(info.BaseDirectory, info.NamedResxDirectoryRel, info.FileForNamedResources))["Save_file"]);
@@ -235,12 +255,7 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
         [Fact]
         public void LocalizeWithStringLocalizer() => OnSample(async dir =>
         {
-            var web = Path.Combine(dir, "WebApp", "WebApp.csproj");
-            Directory.CreateDirectory(Path.GetDirectoryName(web));
-            File.WriteAllText(web, "<Project Sdk=\"Microsoft.NET.Sdk.Web\">\r\n</Project>\r\n");
-            _host.Dte.Solution.AddFromFile(web);
-            for (int i = 0; i < 100 && Info(web) == null; i++)
-                await Task.Delay(50);
+            var web = await AddProjectAsync(dir, "WebApp/WebApp.csproj", "<Project Sdk=\"Microsoft.NET.Sdk.Web\">\r\n</Project>\r\n");
             // What MSBuild finds in the project file's Sdk attribute; there is no MSBuild evaluation under Mono.
             typeof(ProjectInfoBase).GetField("mAspNetCore", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(Info(web), true);
             const string code = "namespace Microsoft.Extensions.Localization { public interface IStringLocalizer<T> { string this[string name] { get; } } }\r\n"
