@@ -25,7 +25,7 @@ namespace MultiLangOnline
 
         protected override void Connect(string key)
         {
-            _client = _client ?? new Translator(key, new TranslatorOptions { ServerUrl = Address });
+            _client = new Translator(key, new TranslatorOptions { ServerUrl = Address });
         }
 
         protected override async Task LoadLanguages()

@@ -26,8 +26,8 @@ namespace MultiLangOnline
 
         protected override void Connect(string key)
         {
-            _client = _client ?? (HasCredentialsFile ? new TranslationClientBuilder { CredentialsPath = key, BaseUri = Address }
-                                                     : new TranslationClientBuilder { ApiKey = key, BaseUri = Address }).Build();
+            _client = (HasCredentialsFile ? new TranslationClientBuilder { CredentialsPath = key, BaseUri = Address }
+                                          : new TranslationClientBuilder { ApiKey = key, BaseUri = Address }).Build();
         }
 
         protected override async Task LoadLanguages()

@@ -29,7 +29,6 @@ namespace MultiLangOnline
 
         protected override void Connect(string key)
         {
-            if (_client != null) return;
             _client = new HttpClient { BaseAddress = new Uri(Address.TrimEnd('/') + "/") };
             _client.DefaultRequestHeaders.Add("Ocp-Apim-Subscription-Key", key);
             if (!string.IsNullOrEmpty(SettingsService.GeneralSettings.AzureServicesRegion))

@@ -16,6 +16,7 @@ namespace MultiLangOnline
     {
         protected List<string> SourceCodes = new List<string>();
         protected List<string> TargetCodes = new List<string>();
+        private string ConnectedKey;                             // the key the service's client was made with
 
         public abstract string Name { get; }
         public abstract enumOnlineTranslator ID { get; }
@@ -24,7 +25,7 @@ namespace MultiLangOnline
         public abstract int MaxCharactersInRequest { get; }
 
         protected abstract string Key { get; }                  // key (or credentials file) from the options
-        protected abstract void Connect(string key);            // creates the service's client once
+        protected abstract void Connect(string key);            // creates the service's client
         protected abstract Task LoadLanguages();                // fills SourceCodes and TargetCodes
         protected abstract Task<IEnumerable<string>> Translate(List<string> texts, string from, string to);
 
@@ -36,7 +37,7 @@ namespace MultiLangOnline
                 Status = enumTranslatorStatus.tsOptionNotSelected;
                 return false;
             }
-            Connect(Key);
+            if (Key != ConnectedKey) Connect(ConnectedKey = Key);
             return true;
         }
 

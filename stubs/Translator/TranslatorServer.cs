@@ -1,7 +1,8 @@
 // Stand-in for the online translation services: an HTTP server on 127.0.0.1 that answers Microsoft Translator's
 // v3 protocol (/languages, /translate), Google Translate's v2 REST protocol as Google's client calls it
 // (/language/translate/v2/...) and DeepL's (/v2/languages,
-// /v2/translate), translating with WordList. A request without a key is refused as the services refuse it.
+// /v2/translate), translating with WordList. A request without a key, or with another key than Key when that is set,
+// is refused as the services refuse it.
 using System;
 using System.Collections.Specialized;
 using System.IO;
@@ -33,6 +34,9 @@ namespace TranslatorStandIn
             _listener.BeginGetContext(OnRequest, null);
         }
 
+        /// <summary>The only key the server takes, when set; else it takes any.</summary>
+        public string Key { get; set; }
+
         public void Dispose() { _listener.Close(); }
 
         private void OnRequest(IAsyncResult result)
@@ -54,7 +58,9 @@ namespace TranslatorStandIn
             context.Response.Close();
         }
 
-        private static JToken Answer(HttpListenerRequest request, string body, ref int status)
+        private bool Refused(string key) { return string.IsNullOrEmpty(key) || Key != null && key != Key; }
+
+        private JToken Answer(HttpListenerRequest request, string body, ref int status)
         {
             string path = request.Url.AbsolutePath.TrimEnd('/');
             NameValueCollection query = request.QueryString;
@@ -63,7 +69,7 @@ namespace TranslatorStandIn
 
             if (path.StartsWith("/language/translate/v2"))   // Google Translate v2
             {
-                if (request.Headers["Authorization"]?.StartsWith("Bearer ") != true && string.IsNullOrEmpty(query["key"])) { status = 401; return new JObject(); }
+                if (request.Headers["Authorization"]?.StartsWith("Bearer ") != true && Refused(query["key"])) { status = 401; return new JObject(); }
                 if (path.EndsWith("/languages"))
                     return new JObject { ["data"] = new JObject { ["languages"] = new JArray(WordList.Languages.Select(l => new JObject { ["language"] = l })) } };
                 var json = JObject.Parse(body);   // q, source, target, format
@@ -78,7 +84,7 @@ namespace TranslatorStandIn
 
             if (path == "/languages" || path == "/translate")   // Microsoft Translator v3
             {
-                if (string.IsNullOrEmpty(request.Headers["Ocp-Apim-Subscription-Key"])) { status = 401; return new JObject(); }
+                if (Refused(request.Headers["Ocp-Apim-Subscription-Key"])) { status = 401; return new JObject(); }
                 if (path == "/languages")
                     return new JObject { ["translation"] = new JObject(WordList.Languages.Select(l => new JProperty(l, new JObject { ["name"] = l, ["nativeName"] = l, ["dir"] = "ltr" }))) };
                 return new JArray(JArray.Parse(body).Select(t => new JObject
@@ -89,7 +95,7 @@ namespace TranslatorStandIn
 
             if (path.StartsWith("/v2/"))   // DeepL
             {
-                if (request.Headers["Authorization"]?.StartsWith("DeepL-Auth-Key ") != true) { status = 403; return new JObject(); }
+                if (request.Headers["Authorization"]?.StartsWith("DeepL-Auth-Key ") != true || Refused(request.Headers["Authorization"].Substring(15))) { status = 403; return new JObject(); }
                 if (path == "/v2/languages")
                     return new JArray(WordList.Languages.SelectMany(l => query["type"] == "target" && l == "en" ? new[] { "EN-GB", "EN-US" } : new[] { l.ToUpperInvariant() })
                                                         .Select(l => new JObject { ["language"] = l, ["name"] = l, ["supports_formality"] = false }));

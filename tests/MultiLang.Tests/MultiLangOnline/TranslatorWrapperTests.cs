@@ -47,6 +47,28 @@ namespace MultiLang.Tests.MultiLangOnline
             }
         }
 
+        // A key corrected in the options is used from the next call on.
+        [Theory]
+        [InlineData("Microsoft")]
+        [InlineData("GoogleApiKey")]
+        [InlineData("DeepL")]
+        public async System.Threading.Tasks.Task ACorrectedKeyIsUsed(string name)
+        {
+            using (var server = new TranslatorServer { Key = "key" })
+            {
+                MicrosoftTranslatorWrapper.Address = DeepLTranslatorWrapper.Address = server.Address;
+                GoogleTranslatorWrapper.Address = server.Address + "/language/translate/";
+                var options = SettingsService.GeneralSettings = new GeneralOptions { AzureServicesKey = "wrong", DeepLAuthenticationKey = "wrong", GoogleApiKey = "wrong" };
+                var ts = Wrapper(name);
+                await Assert.ThrowsAnyAsync<System.Exception>(ts.GetLanguages);
+                Assert.Equal(enumTranslatorStatus.tsServiceNotAvailable, ts.Status);
+
+                options.AzureServicesKey = options.DeepLAuthenticationKey = options.GoogleApiKey = "key";
+                Assert.True(await ts.GetLanguages());
+                Assert.Equal(enumTranslatorStatus.tsServiceAvailable, ts.Status);
+            }
+        }
+
         [Theory]
         [InlineData("Microsoft")]
         [InlineData("Google")]
