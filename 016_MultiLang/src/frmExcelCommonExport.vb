@@ -310,8 +310,9 @@ Friend Class frmExcelCommonExport
         ExcelFormats.Add(New clsOpenXmlStructuredFormat)
         ExcelFormats.Add(DefaultFormatMultiple)
         ' Binding raises SelectedValueChanged, which sets ExcelFormat and the enabled state of
-        ' cbExportNonSelected before the explicit selection below.
-        cboFormat.DataSource = ExcelFormats
+        ' cbExportNonSelected before the explicit selection below. An array, whose element type
+        ' Mono reads "Name" through (of a list it takes the first format's type).
+        cboFormat.DataSource = ExcelFormats.ToArray()
         cboFormat.DisplayMember = "Name"
         cboFormat.SelectedItem = DefaultFormatSingle
 

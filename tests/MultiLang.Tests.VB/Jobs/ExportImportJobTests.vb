@@ -96,7 +96,6 @@ Public Class ExportImportJobTests
             Dim c = f.Controls.Find(fields(i), True).FirstOrDefault()
             If TypeOf c Is ComboBox Then
                 Dim cbo = CType(c, ComboBox)
-                cbo.DisplayMember = "" ' Mono reads "Name" of every format through the first format's type
                 cbo.SelectedItem = cbo.Items.Cast(Of Object)().First(Function(x) x.GetType().Name = fields(i + 1))
             ElseIf c IsNot Nothing Then
                 CObj(c).FileName = fields(i + 1)
