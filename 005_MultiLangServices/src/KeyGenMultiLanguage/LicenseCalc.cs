@@ -53,7 +53,7 @@ namespace KeyGenMultiLanguage
         {
             int mLicenseCount = 0;
             Double d = 0;
-            d = ((lKey ^ lXOR) / mlQuersumme) / 100;
+            d = ((lKey ^ lXOR) / (Double)mlQuersumme) / 100;
             // Only a whole count from 1 to 255 is accepted. Anything else decodes as 0.
             if (Convert.ToInt32(d) == d && d <= LIC_COUNTMAX && d > 0)
             {

@@ -23,6 +23,22 @@ namespace MultiLang.Tests.MultiLangServices
             Assert.Equal(owner, LicenseService.LicenseOwner);
         }
 
+        // Only a whole count is accepted: random keys are refused (before, about one in a hundred decoded as a count).
+        [Fact]
+        public void RandomKeysAreRefused()
+        {
+            var random = new System.Random(1);
+            int accepted = 0;
+            for (int i = 0; i < 1000; i++)
+            {
+                LicenseService.CalcLicenseCount("John Smith", $"{random.Next(65536):00000}-{random.Next(65536):00000}");
+                if (LicenseService.IsLicensed)
+                    accepted++;
+            }
+
+            Assert.Equal(0, accepted);
+        }
+
         [Fact]
         public void ThreeWrongKeysUseUpTheChances()
         {
