@@ -61,7 +61,6 @@ Partial Public Class ctlToolWindow
         Dim OldStringID As Integer
         Dim vbCodeBuffer As MyCodeBuffer
         Dim Pi As ProjectInfoEx
-        Dim NewAttribFinder As wndUseStringLocalizerInClass
         Dim SuppportMode As enumSourceCodeSupport
         Dim r As clsLanguageGridRow
         Dim rn As String
@@ -98,8 +97,7 @@ Partial Public Class ctlToolWindow
                 Else
                     ' Switches to the main thread before the window object is created.
                     Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
-                    NewAttribFinder = New wndUseStringLocalizerInClass
-                    SuppportMode = NewAttribFinder.QuerySupportMode(SourceNode.ClassName)
+                    SuppportMode = QuerySupportModeInClass(SourceNode.ClassName)
                     Pi.SuppportModeInClass.Add(SourceNode.ClassName, SuppportMode)
                 End If
             End If
@@ -303,7 +301,7 @@ Partial Public Class ctlToolWindow
                     'stringid could be -1
 
                     Select Case SuppportMode
-                        Case enumSourceCodeSupport.None
+                        Case enumSourceCodeSupport.MLString
                             Await QuickInsertAttribEncodingAsync(ParserInfo, NewStringID, ViewWrapper)
                         Case enumSourceCodeSupport.NamedResources
                             If NewStringID = -1 Then
@@ -324,13 +322,13 @@ Partial Public Class ctlToolWindow
                         ' trailing "Attribute" (9 characters) is stripped and added back. For
                         ' example, both Description and DescriptionAttribute give
                         ' DescriptionAttribute, which becomes ml_DescriptionAttribute when the
-                        ' project-wide mode is NoSupport and ma_DescriptionAttribute in any other
+                        ' project-wide mode is MLString and ma_DescriptionAttribute in any other
                         ' mode.
                         If SearchText.StartsWith("ml_") OrElse SearchText.StartsWith("ma_") Then
                         Else
                             If SearchText.EndsWith("Attribute") Then SearchText = SearchText.Substring(0, SearchText.Length - 9)
                             rn = SearchText & "Attribute"
-                            If Pi.SourceCodeSupport = enumSourceCodeSupport.None Then
+                            If Pi.SourceCodeSupport = enumSourceCodeSupport.MLString Then
                                 SearchText = "ml_" & rn
                             Else
                                 SearchText = "ma_" & rn
@@ -360,7 +358,7 @@ Partial Public Class ctlToolWindow
 
             Else
                 Select Case SuppportMode
-                    Case enumSourceCodeSupport.None
+                    Case enumSourceCodeSupport.MLString
                         ' Unmanaged projects refer to the string through a C++ define named after
                         ' the resource.
                         If NewStringID <> -1 Then

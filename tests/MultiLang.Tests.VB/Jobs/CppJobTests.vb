@@ -21,6 +21,23 @@ Public Class CppJobTests
             End Sub)
     End Sub
 
+    ' Source grid, Space on a string of CppApp.cpp: it becomes ML_STRING with the string's define (CppApp.rc and resource.h
+    ' get it); Space again restores the literal.
+    <Fact>
+    Public Sub SpaceOnACppSourceStringLocalizesItAndBack()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim cpp = Path.Combine(h.Folder, "CppApp", "CppApp.cpp")
+                File.WriteAllText(cpp, File.ReadAllText(cpp).Replace("AfxMessageBox(text);", "AfxMessageBox(_T(""Cleaning cycle finished""));"))
+                SourceAndResourceJobTests.Open(h, "CppApp")
+                SourceAndResourceJobTests.Press(h, h.Source, "Cleaning cycle finished", Keys.Space, Function() h.ReadFile("CppApp/CppApp.cpp").Contains("ML_STRING("))
+                Assert.Matches("AfxMessageBox\(ML_STRING\(IDS_\d+, _T\(""Cleaning cycle finished""\)\)\);", h.ReadFile("CppApp/CppApp.cpp"))
+                SourceAndResourceJobTests.Press(h, h.Source, "Cleaning cycle finished", Keys.Space, Function() Not h.ReadFile("CppApp/CppApp.cpp").Contains("ML_STRING("))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("AfxMessageBox(_T(""Cleaning cycle finished""));", h.ReadFile("CppApp/CppApp.cpp"))
+            End Sub)
+    End Sub
+
     ' Opening CppApp, whose CppApp.cpp uses the precompiled header stdafx.h (found by evaluating the project file): project
     ' init adds the MlString module and includes MlString.h in the precompiled header.
     <Fact>
