@@ -25,6 +25,7 @@ Partial Public Class clsRcFile
             ' Only files where LanguageInFile finds the new language's tag are rewritten; all
             ' other files are left untouched.
             If LanguageInFile(File, NewMci.IetfTag) Then
+                Await RemoveLanguageFromFileAsync(File, NewMci.IetfTag)
                 Await ChangeOriginalLanguageInFileAsync(File, OldMci, NewMci)
             End If
         Next

@@ -38,6 +38,24 @@ Public Class CppJobTests
             End Sub)
     End Sub
 
+    ' Original language on the added Portuguese (Brazil), whose block a store wrote into CppApp.rc: the English block becomes
+    ' the Portuguese (Brazil) one, and after the next store the file holds one block per language.
+    <Fact>
+    Public Sub MakingAnAddedLanguageTheOriginalKeepsOneRcBlockPerLanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "pt-BR", "Goodbye", "Adeus")
+                h.Execute(h.Window.Command_store_resources_current_project)
+                NavigationJobTests.SetField(h.Window, "MouseClickIetfTag", "pt-BR")
+                ToolWindowHarness.Invoke(h.Window, "cmiLanguageOriginal_Click", Nothing, EventArgs.Empty)
+                ToolWindowHarness.PumpUntil(h, Function() h.Project("CppApp").OriginalIetfTag = "pt-BR")
+                h.Execute(h.Window.Command_store_resources_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Equal({"LANG_PORTUGUESE, SUBLANG_PORTUGUESE_BRAZILIAN", "LANG_ENGLISH, SUBLANG_ENGLISH_US"},
+                             Text.RegularExpressions.Regex.Matches(h.ReadFile("CppApp/CppApp.rc"), "LANGUAGE (\w+, \w+)").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value))
+            End Sub)
+    End Sub
+
     ' Opening CppApp, whose CppApp.cpp uses the precompiled header stdafx.h (found by evaluating the project file): project
     ' init adds the MlString module and includes MlString.h in the precompiled header.
     <Fact>

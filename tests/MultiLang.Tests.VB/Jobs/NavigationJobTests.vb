@@ -386,7 +386,7 @@ Public Class NavigationJobTests
         row.Selected = True
     End Sub
 
-    Private Shared Sub SetField(o As Object, name As String, value As Object)
+    Friend Shared Sub SetField(o As Object, name As String, value As Object)
         o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(o, value)
     End Sub
 
