@@ -21,6 +21,41 @@ Public Class CppJobTests
             End Sub)
     End Sub
 
+    ' Source grid, Space on a string of CppApp.cpp: it becomes ML_STRING with the string's define (CppApp.rc and resource.h
+    ' get it); Space again restores the literal.
+    <Fact>
+    Public Sub SpaceOnACppSourceStringLocalizesItAndBack()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim cpp = Path.Combine(h.Folder, "CppApp", "CppApp.cpp")
+                File.WriteAllText(cpp, File.ReadAllText(cpp).Replace("AfxMessageBox(text);", "AfxMessageBox(_T(""Cleaning cycle finished""));"))
+                SourceAndResourceJobTests.Open(h, "CppApp")
+                SourceAndResourceJobTests.Press(h, h.Source, "Cleaning cycle finished", Keys.Space, Function() h.ReadFile("CppApp/CppApp.cpp").Contains("ML_STRING("))
+                Assert.Matches("AfxMessageBox\(ML_STRING\(IDS_\d+, _T\(""Cleaning cycle finished""\)\)\);", h.ReadFile("CppApp/CppApp.cpp"))
+                SourceAndResourceJobTests.Press(h, h.Source, "Cleaning cycle finished", Keys.Space, Function() Not h.ReadFile("CppApp/CppApp.cpp").Contains("ML_STRING("))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("AfxMessageBox(_T(""Cleaning cycle finished""));", h.ReadFile("CppApp/CppApp.cpp"))
+            End Sub)
+    End Sub
+
+    ' Original language on the added Portuguese (Brazil), whose block a store wrote into CppApp.rc: the English block becomes
+    ' the Portuguese (Brazil) one, and after the next store the file holds one block per language.
+    <Fact>
+    Public Sub MakingAnAddedLanguageTheOriginalKeepsOneRcBlockPerLanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "pt-BR", "Goodbye", "Adeus")
+                h.Execute(h.Window.Command_store_resources_current_project)
+                NavigationJobTests.SetField(h.Window, "MouseClickIetfTag", "pt-BR")
+                ToolWindowHarness.Invoke(h.Window, "cmiLanguageOriginal_Click", Nothing, EventArgs.Empty)
+                ToolWindowHarness.PumpUntil(h, Function() h.Project("CppApp").OriginalIetfTag = "pt-BR")
+                h.Execute(h.Window.Command_store_resources_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Equal({"LANG_PORTUGUESE, SUBLANG_PORTUGUESE_BRAZILIAN", "LANG_ENGLISH, SUBLANG_ENGLISH_US"},
+                             Text.RegularExpressions.Regex.Matches(h.ReadFile("CppApp/CppApp.rc"), "LANGUAGE (\w+, \w+)").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value))
+            End Sub)
+    End Sub
+
     ' Opening CppApp, whose CppApp.cpp uses the precompiled header stdafx.h (found by evaluating the project file): project
     ' init adds the MlString module and includes MlString.h in the precompiled header.
     <Fact>
