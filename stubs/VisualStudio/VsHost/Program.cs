@@ -35,15 +35,18 @@ namespace VsHost
                 + ", online translators " + (MultiLangOnline.OnlineService.MTWrapper != null ? "created" : "missing"));
 
             Console.WriteLine("Running the View command");
+            // Checked before the command runs: without WPF its handler reports the failure in a message box nobody can close.
+            if (Type.GetType("System.Windows.Window, PresentationFramework, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35") == null)
+            {
+                Console.WriteLine("The tool window's content (MultiLanguageViewControl) is WPF, and WPF is not available here: the window cannot show. End.");
+                return 0;
+            }
             if (!host.RunCommand(package, ViewCommandSet, ViewCommandId))
             {
                 Console.WriteLine("The package registered no View command.");
                 return 1;
             }
-            if (Type.GetType("System.Windows.Window, PresentationFramework, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35") == null)
-                Console.WriteLine("The tool window's content (MultiLanguageViewControl) is WPF, and WPF is not available here: the window cannot show. End.");
-            else
-                Console.WriteLine("Tool window " + (package.FindToolWindow(typeof(MultiLanguageView), 0, false)?.Caption ?? "not created") + ". End.");
+            Console.WriteLine("Tool window " + (package.FindToolWindow(typeof(MultiLanguageView), 0, false)?.Caption ?? "not created") + ". End.");
             return 0;
         }
 
