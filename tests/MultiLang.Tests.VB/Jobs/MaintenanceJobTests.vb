@@ -75,7 +75,8 @@ Public Class MaintenanceJobTests
             End Sub)
     End Sub
 
-    ' Tools > About: the version, and for the refused (trial) licence "Unlicensed version" with the License button.
+    ' Tools > About: the version the package declares (InstalledProductRegistration's 7.02.0.0110, shown without its
+    ' build part), and for the refused (trial) licence "Unlicensed version" with the License button.
     <Fact>
     Public Sub AboutShowsTheVersionAndTheTrialLicence()
         ToolWindowHarness.Run(
@@ -90,7 +91,7 @@ Public Class MaintenanceJobTests
                                   End Sub)
                 h.Execute(h.Window.Command_about)
                 Assert.Empty(h.UnexpectedDialogs)
-                Assert.Matches("^Version \d", texts("lblVersion"))
+                Assert.Equal("Version 7.02.0110", texts("lblVersion"))
                 Assert.Equal("Unlicensed version", texts("lblLicensedUser"))
                 Assert.Equal("License", texts("btLicenseDialog"))
             End Sub)
