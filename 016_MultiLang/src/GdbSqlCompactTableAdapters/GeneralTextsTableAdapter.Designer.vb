@@ -553,7 +553,7 @@ Namespace GdbSqlCompactTableAdapters
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0"),  _
          Global.System.ComponentModel.Design.HelpKeywordAttribute("vs.data.TableAdapter"),  _
          Global.System.ComponentModel.DataObjectMethodAttribute(Global.System.ComponentModel.DataObjectMethodType.Fill, false)>  _
-        Public Overloads Overridable Function FillByStringIDAndLanguageIDAndText(ByVal dataTable As GdbSqlCompact.GeneralTextsDataTable, ByVal StringID As Integer, ByVal LanguageID As Integer, ByVal LanguageText As String) As Integer
+        Public Overloads Overridable Function FillByStringIDAndLanguageIDAndText(ByVal dataTable As GdbSqlCompact.GeneralTextsDataTable, ByVal LanguageText As String, ByVal StringID As Integer, ByVal LanguageID As Integer) As Integer
             Me.Adapter.SelectCommand = Me.CommandCollection(7)
             Me.Adapter.SelectCommand.Parameters(0).Value = CType(StringID,Integer)
             Me.Adapter.SelectCommand.Parameters(1).Value = CType(LanguageID,Integer)
@@ -573,7 +573,7 @@ Namespace GdbSqlCompactTableAdapters
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0"),  _
          Global.System.ComponentModel.Design.HelpKeywordAttribute("vs.data.TableAdapter"),  _
          Global.System.ComponentModel.DataObjectMethodAttribute(Global.System.ComponentModel.DataObjectMethodType.[Select], false)>  _
-        Public Overloads Overridable Function GetDataByStringIDAndLanguageIDAndText(ByVal StringID As Integer, ByVal LanguageID As Integer, ByVal LanguageText As String) As GdbSqlCompact.GeneralTextsDataTable
+        Public Overloads Overridable Function GetDataByStringIDAndLanguageIDAndText(ByVal LanguageText As String, ByVal StringID As Integer, ByVal LanguageID As Integer) As GdbSqlCompact.GeneralTextsDataTable
             Me.Adapter.SelectCommand = Me.CommandCollection(7)
             Me.Adapter.SelectCommand.Parameters(0).Value = CType(StringID,Integer)
             Me.Adapter.SelectCommand.Parameters(1).Value = CType(LanguageID,Integer)
@@ -630,7 +630,7 @@ Namespace GdbSqlCompactTableAdapters
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0"),  _
          Global.System.ComponentModel.Design.HelpKeywordAttribute("vs.data.TableAdapter")>  _
-        Public Overloads Overridable Function GetCountForStringIDAndLanguageID(ByVal LanguageID As Integer, ByVal StringID As Integer) As Object
+        Public Overloads Overridable Function GetCountForStringIDAndLanguageID(ByVal LanguageID As Integer, ByVal StringID As Integer) As Global.System.Nullable(Of Integer)
             Dim command As Global.System.Data.SqlServerCe.SqlCeCommand = Me.CommandCollection(10)
             command.Parameters(0).Value = CType(LanguageID,Integer)
             command.Parameters(1).Value = CType(StringID,Integer)
@@ -649,16 +649,16 @@ Namespace GdbSqlCompactTableAdapters
             End Try
             If ((returnValue Is Nothing)  _
                         OrElse (returnValue.GetType Is GetType(Global.System.DBNull))) Then
-                Return Nothing
+                Return New Global.System.Nullable(Of Integer)()
             Else
-                Return returnValue
+                Return New Global.System.Nullable(Of Integer)(CType(returnValue,Integer))
             End If
         End Function
         
         <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "4.0.0.0"),  _
          Global.System.ComponentModel.Design.HelpKeywordAttribute("vs.data.TableAdapter")>  _
-        Public Overloads Overridable Function GetMaxTextID() As Object
+        Public Overloads Overridable Function GetMaxTextID() As Global.System.Nullable(Of Integer)
             Dim command As Global.System.Data.SqlServerCe.SqlCeCommand = Me.CommandCollection(11)
             Dim previousConnectionState As Global.System.Data.ConnectionState = command.Connection.State
             If ((command.Connection.State And Global.System.Data.ConnectionState.Open)  _
@@ -675,9 +675,9 @@ Namespace GdbSqlCompactTableAdapters
             End Try
             If ((returnValue Is Nothing)  _
                         OrElse (returnValue.GetType Is GetType(Global.System.DBNull))) Then
-                Return Nothing
+                Return New Global.System.Nullable(Of Integer)()
             Else
-                Return returnValue
+                Return New Global.System.Nullable(Of Integer)(CType(returnValue,Integer))
             End If
         End Function
         

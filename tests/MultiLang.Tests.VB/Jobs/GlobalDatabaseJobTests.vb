@@ -15,8 +15,25 @@ Public Class GlobalDatabaseJobTests
                 h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), p.Languages.GetByIetfTag("de-DE"), "Grüßen", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
                 h.Execute(h.Window.Command_save_in_gdb_current_project)
                 Assert.Empty(Unexpected(h))
-                Assert.Equal("Grüßen", Query("SELECT d.LanguageText FROM GeneralTexts e JOIN GeneralTexts d ON d.StringID = e.StringID " &
-                                             "JOIN Languages l ON l.LanguageID = d.LanguageID WHERE e.LanguageText = 'Greet' AND l.IetfLanguageTag = 'de-DE'"))
+                Assert.Equal("Grüßen", Query(GermanOfGreet))
+            End Sub)
+    End Sub
+
+    ' Tools > Options > Translation Memory: the user picks the SQL Server Compact engine (with no database file of his
+    ' own, the shipped empty one was copied for him) and applies it; Save in global database (current project) puts the texts there.
+    <Fact>
+    Public Sub SavingTheProjectPutsItsTextsInTheSqlCompactGlobalDatabase()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                h.UnexpectedDialogs.Clear()
+                h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), p.Languages.GetByIetfTag("de-DE"), "Grüßen", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                SettingsService.TranslationMemorySettings.GlobalDBConnectionMode = enumGbdConnectionMode.SQLServerCompact
+                ToolWindowHarness.Invoke(h.Window, "TranslationMemorySettingsChangedAsync") ' as the page's OK does
+                ToolWindowHarness.PumpUntil(h, Function() TypeOf GlobalDatabaseSyncJobTests.Gdb() Is GdbSqlCompact)
+                h.Execute(h.Window.Command_save_in_gdb_current_project)
+                Assert.Empty(Unexpected(h))
+                Assert.Equal("Grüßen", Query(GermanOfGreet, SettingsService.TranslationMemorySettings.GlobalDBSQLCompactFileName.ExpandPathMacros()))
             End Sub)
     End Sub
 
@@ -65,8 +82,12 @@ Public Class GlobalDatabaseJobTests
         Return SettingsService.TranslationMemorySettings.GlobalDBSQLiteFileName.ExpandPathMacros()
     End Function
 
-    Private Shared Function Query(sql As String) As Object
-        Using c As New SQLiteConnection("Data Source=" & GdbFile() & "; Version=3;")
+    Private Const GermanOfGreet = "SELECT d.LanguageText FROM GeneralTexts e JOIN GeneralTexts d ON d.StringID = e.StringID " &
+                                  "JOIN Languages l ON l.LanguageID = d.LanguageID WHERE e.LanguageText = 'Greet' AND l.IetfLanguageTag = 'de-DE'"
+
+    ''' <summary>The answer from the global database file: the SQLite one, or the given one (an .sdf is an SQLite file here).</summary>
+    Private Shared Function Query(sql As String, Optional file As String = Nothing) As Object
+        Using c As New SQLiteConnection("Data Source=" & If(file, GdbFile()) & "; Version=3;")
             c.Open()
             Return New SQLiteCommand(sql, c).ExecuteScalar()
         End Using

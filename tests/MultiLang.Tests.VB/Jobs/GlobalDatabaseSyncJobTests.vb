@@ -139,7 +139,7 @@ Public Class GlobalDatabaseSyncJobTests
     End Function
 
     ''' <summary>The tool window's open global database.</summary>
-    Private Shared Function Gdb() As IGlobalDatabase
+    Friend Shared Function Gdb() As IGlobalDatabase
         Return CType(GetType(ctlToolWindow).Assembly.GetType("MultiLang.modGlobal").GetField("gdb", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing), IGlobalDatabase)
     End Function
 
