@@ -515,7 +515,7 @@ Friend Class frmGlobalExcel
                                             ' ID of the row just written, so this must run after
                                             ' GeneralTexts_Update.
                                             TextID2 = gdb.GeneralTexts_GetMaxTextID()
-                                            gdb.AddWordIndex(RepString, Lang.LanguageID, LangItem.CultureInfo, TextID2)
+                                            gdb.AddWordIndex(RepString, Lang.NeutralID, LangItem.CultureInfo, TextID2)
                                         Else
                                             ' This string already exists. All we need to do at this point is update the
                                             ' accelerator location

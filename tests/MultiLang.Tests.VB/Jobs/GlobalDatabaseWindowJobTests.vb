@@ -51,6 +51,9 @@ Public Class GlobalDatabaseWindowJobTests
                 h.Execute(h.Window.Command_view_global_database)
                 Assert.True(h.UnexpectedDialogs.Count = 0, String.Join(vbLf, h.UnexpectedDialogs))
                 Assert.Equal({"Close|Schließen", "Help|Hilfe", "Open|(Aufmachen)", "Open|Öffnen"}, Pairs())
+                ' The imported texts are in the word index under their neutral language, where the translation memory looks.
+                Assert.Equal("7 aufmachen|9 help|7 hilfe", Query("SELECT group_concat(NeutralLanguageID || ' ' || WordText, '|') FROM (SELECT * FROM Words " &
+                                                                 "WHERE WordText IN ('aufmachen', 'help', 'hilfe') ORDER BY WordText)"))
             End Sub)
     End Sub
 
