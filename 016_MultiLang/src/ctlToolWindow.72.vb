@@ -242,6 +242,8 @@ Partial Public Class ctlToolWindow
 
             End If
 
+            Await StoreDirtyResourcesForDirtyNodesAsync(UpdatedNodes)
+
         Catch ex As Exception
             ExceptionForAsync = ex
 

@@ -85,6 +85,20 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
+    ' German "Willkommen" for "Welcome to the sample"; Copy to current text on its German cell makes it the current text,
+    ' in Resources.resx too.
+    <Fact>
+    Public Sub CopyingATranslationToTheCurrentText()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h)
+                h.Pump(p.StoreTextAsync(Node(h.Resources, "Welcome to the sample").StringId, p.Languages.GetByIetfTag("de-DE"), "Willkommen", ITranslation.enumTranslationStatus.tsEdited))
+                Menu(h, "cmiCopyToCurrentText")
+                PumpUntil(h, Function() h.ReadFile("VbWinApp/My Project/Resources.resx").Contains("<value>Willkommen</value>"))
+            End Sub)
+    End Sub
+
     ' Advanced copy on "Welcome to the sample": from the current text to German, the whole project: every resource and
     ' control text gets its German copy.
     <Fact>
