@@ -643,7 +643,7 @@ Module modNewGridsUtil
 	Friend Sub GetNonHiddenNonEnabledNodes(Nodes As TreeGridNodeCollection, FoundNodes As List(Of clsLanguageGridRow))
 
 		For Each Node As clsLanguageGridRow In Nodes
-			If Not Node.IsHidden AndAlso Not Node.IsHiddenBlock AndAlso IsTranslatableDisabled(Node.NodeType) Then
+			If Not Node.IsHidden AndAlso Not Node.IsHiddenBlock AndAlso Not Node.IsHiddenString AndAlso IsTranslatableDisabled(Node.NodeType) Then
 				FoundNodes.Add(Node)
 			End If
 
@@ -657,7 +657,7 @@ Module modNewGridsUtil
 	Friend Sub GetNonHiddenNonEnabledWithTextNodes(Nodes As TreeGridNodeCollection, FoundNodes As List(Of clsLanguageGridRow), WithText As String)
 
 		For Each Node As clsLanguageGridRow In Nodes
-			If Not Node.IsHidden AndAlso Not Node.IsHiddenBlock AndAlso IsTranslatableDisabled(Node.NodeType) AndAlso Node.OriginalText = WithText Then
+			If Not Node.IsHidden AndAlso Not Node.IsHiddenBlock AndAlso Not Node.IsHiddenString AndAlso IsTranslatableDisabled(Node.NodeType) AndAlso Node.OriginalText = WithText Then
 				FoundNodes.Add(Node)
 			End If
 

@@ -182,6 +182,24 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
+    ' "Greeting" hidden by double brackets in Form1.vb, not hidden in Messages.vb: Select text everywhere, then Select all
+    ' non-hidden, put the other strings into ml_string() and leave (("Greeting")) as it is.
+    <Fact>
+    Public Sub StringsHiddenByDoubleBracketsStayHiddenWhenSelectingEverywhere()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim form1 = IO.Path.Combine(h.Folder, "VbWinApp/Form1.vb"), messages = IO.Path.Combine(h.Folder, "VbWinApp/Messages.vb")
+                IO.File.WriteAllText(form1, IO.File.ReadAllText(form1).Replace("""Greeting""", "((""Greeting""))"))
+                IO.File.WriteAllText(messages, IO.File.ReadAllText(messages).Replace("Public Count", "Public Title As String = ""Greeting""" & vbCrLf & "    Public Count"))
+                Open(h, "VbWinApp", "frmHidingTextsInfo", Sub(f As Form) f.Close())
+                Menu(h, "cmiCBSelectText", h.Source, "Greeting", 1)
+                PumpUntil(h, Function() h.ReadFile("VbWinApp/Messages.vb").Contains("""Greeting"")"))
+                Menu(h, "cmiSelectAllNonHidden", h.Source, "Goodbye", 2)
+                PumpUntil(h, Function() h.ReadFile("VbWinApp/Messages.vb").Contains("""Goodbye"")"))
+                Assert.Contains("((""Greeting""))", h.ReadFile("VbWinApp/Form1.vb"))
+            End Sub)
+    End Sub
+
     ' Controls grid, btnGreet's Text: Deselect property "Text" everywhere, Hide it everywhere, Show it, Select it again.
     <Fact>
     Public Sub DeselectingHidingShowingAndSelectingAPropertyEverywhere()
