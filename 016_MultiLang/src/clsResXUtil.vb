@@ -697,7 +697,7 @@ Public Class clsResXUtil
 				Exit Function
 			End If
 
-			Using resWriter As New ResXResourceWriter(ResXFileNameAbs)
+			Dim resWriter As New ResXResourceWriter(ResXFileNameAbs)
 
 				Dim TranstionsForCurrentLanguage As ICollection(Of ITranslation)
 				Dim ResxName As String
@@ -725,9 +725,12 @@ Public Class clsResXUtil
 				End If
 
 				Log("About to call ResourceWriter.Generate.")
-				resWriter.Generate()
-				resWriter.Close()
-			End Using
+				If TranstionsForCurrentLanguage.Count = 0 Then
+					WriteEmptyResx(ResXFileNameAbs)
+				Else
+					resWriter.Generate()
+					resWriter.Close()
+				End If
 
 			' Dirty is cleared only if the file was written. A skipped checkout or an error
 			' leaves it set.
@@ -1011,6 +1014,7 @@ Public Class clsResXUtil
 				resWriter = Nothing
 				Try
 					resWriter = New ResXResourceWriter(ResXFileName)
+					Dim EntryCount As Integer = 0
 					Dim UntranslatedTextInCode As HashSet(Of String) = New HashSet(Of String)(StringComparer.InvariantCultureIgnoreCase)
 
 					Dim ExportedControlResources As HashSet(Of String) = New HashSet(Of String)(StringComparer.InvariantCultureIgnoreCase)
@@ -1042,6 +1046,7 @@ Public Class clsResXUtil
 										TranslationNode.Comment = sid.Comment
 
 										resWriter.AddResource(TranslationNode)
+										EntryCount += 1
 									Catch ex As Exception
 										AddError(String.Format(MLString.ml_string(510, "Error exporting resource string. Name={0}. Text={1}"), Prop.ResourceName, Translated))
 									End Try
@@ -1083,13 +1088,16 @@ Public Class clsResXUtil
 											Dim StrValue As String
 											StrValue = MetaDataEnumerator.Value
 											resWriter.AddMetadata(ResourceName, StrValue)
+											EntryCount += 1
 										ElseIf TypeOf MetaDataEnumerator.Value Is Byte() Then
 											' This can happen if an image is stored in the resx file and deleted inside of design mode.
 											Dim ByteValue As Byte()
 											ByteValue = MetaDataEnumerator.Value
 											resWriter.AddMetadata(ResourceName, ByteValue)
+											EntryCount += 1
 										Else
 											resWriter.AddMetadata(ResourceName, MetaDataEnumerator.Value)
+											EntryCount += 1
 										End If
 										UntranslatedTextInCode.Add(ResourceName)
 									Catch ex As Exception
@@ -1149,14 +1157,19 @@ Public Class clsResXUtil
 											DataNode = New ResXDataNode(DataNode.Name, New ResXFileRef(FileNameOnly, DataNode.FileRef.TypeName))
 										End If
 										resWriter.AddResource(DataNode)
+										EntryCount += 1
 									End If
 								End While
 							End If
 							ResourceReader.Close()
 						End Using
 					End If
-					resWriter.Generate()
-					resWriter.Close()
+					If EntryCount = 0 Then
+						WriteEmptyResx(ResXFileName)
+					Else
+						resWriter.Generate()
+						resWriter.Close()
+					End If
 					resWriter = Nothing
 				Catch ex As Exception
 					ShowErrorDialog(ex, "Error exporting to ResX file")

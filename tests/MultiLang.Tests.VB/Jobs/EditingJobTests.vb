@@ -82,6 +82,11 @@ Public Class EditingJobTests
                 PumpUntil(h, Function() status() = ITranslation.enumTranslationStatus.tsGlobalDatabase)
                 Menu(h, "cmiRemoveTranslation")
                 PumpUntil(h, Function() status() Is Nothing)
+                ' German has no translation left: its resx files are written with no entries, and no error is shown (the one
+                ' message is the trial's).
+                Dim german = Function(f As String) Not IO.File.Exists(IO.Path.Combine(h.Folder, f)) OrElse h.ReadFile(f).Contains("Welcome to the sample")
+                PumpUntil(h, Function() Not german("VbWinApp/MultiLang.de-DE.resx") AndAlso Not german("VbWinApp/My Project/Resources.de-DE.resx"))
+                Assert.Single(messages)
             End Sub)
     End Sub
 
