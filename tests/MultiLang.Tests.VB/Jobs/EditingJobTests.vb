@@ -82,6 +82,25 @@ Public Class EditingJobTests
                 PumpUntil(h, Function() status() = ITranslation.enumTranslationStatus.tsGlobalDatabase)
                 Menu(h, "cmiRemoveTranslation")
                 PumpUntil(h, Function() status() Is Nothing)
+                ' German has no translation left: its resx files are written with no entries, and no error is shown (the one
+                ' message is the trial's).
+                Dim german = Function(f As String) Not IO.File.Exists(IO.Path.Combine(h.Folder, f)) OrElse h.ReadFile(f).Contains("Welcome to the sample")
+                PumpUntil(h, Function() Not german("VbWinApp/MultiLang.de-DE.resx") AndAlso Not german("VbWinApp/My Project/Resources.de-DE.resx"))
+                Assert.Single(messages)
+            End Sub)
+    End Sub
+
+    ' German "Willkommen" for "Welcome to the sample"; Copy to current text on its German cell makes it the current text,
+    ' in Resources.resx too.
+    <Fact>
+    Public Sub CopyingATranslationToTheCurrentText()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h)
+                h.Pump(p.StoreTextAsync(Node(h.Resources, "Welcome to the sample").StringId, p.Languages.GetByIetfTag("de-DE"), "Willkommen", ITranslation.enumTranslationStatus.tsEdited))
+                Menu(h, "cmiCopyToCurrentText")
+                PumpUntil(h, Function() h.ReadFile("VbWinApp/My Project/Resources.resx").Contains("<value>Willkommen</value>"))
             End Sub)
     End Sub
 
@@ -165,6 +184,24 @@ Public Class EditingJobTests
                 Menu(h, "cmiSelectAllNonHidden", h.Source, "Greeting", 2)
                 PumpUntil(h, Function() h.ReadFile("VbWinApp/Form1.vb").Contains("""Greeting"")") AndAlso h.ReadFile("VbWinApp/Form1.vb").Contains("""Hello from the sample"")"))
                 Assert.DoesNotContain("ml_string", h.ReadFile("VbWinApp/Messages.vb"))
+            End Sub)
+    End Sub
+
+    ' "Greeting" hidden by double brackets in Form1.vb, not hidden in Messages.vb: Select text everywhere, then Select all
+    ' non-hidden, put the other strings into ml_string() and leave (("Greeting")) as it is.
+    <Fact>
+    Public Sub StringsHiddenByDoubleBracketsStayHiddenWhenSelectingEverywhere()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim form1 = IO.Path.Combine(h.Folder, "VbWinApp/Form1.vb"), messages = IO.Path.Combine(h.Folder, "VbWinApp/Messages.vb")
+                IO.File.WriteAllText(form1, IO.File.ReadAllText(form1).Replace("""Greeting""", "((""Greeting""))"))
+                IO.File.WriteAllText(messages, IO.File.ReadAllText(messages).Replace("Public Count", "Public Title As String = ""Greeting""" & vbCrLf & "    Public Count"))
+                Open(h, "VbWinApp", "frmHidingTextsInfo", Sub(f As Form) f.Close())
+                Menu(h, "cmiCBSelectText", h.Source, "Greeting", 1)
+                PumpUntil(h, Function() h.ReadFile("VbWinApp/Messages.vb").Contains("""Greeting"")"))
+                Menu(h, "cmiSelectAllNonHidden", h.Source, "Goodbye", 2)
+                PumpUntil(h, Function() h.ReadFile("VbWinApp/Messages.vb").Contains("""Goodbye"")"))
+                Assert.Contains("((""Greeting""))", h.ReadFile("VbWinApp/Form1.vb"))
             End Sub)
     End Sub
 
