@@ -16,6 +16,11 @@ namespace Microsoft.VisualStudio.StandIn
         internal const string VBKind = "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}";
         internal const string CSharpKind = "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}";
         internal const string VCKind = "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}";
+        /// <summary>The SDK-style project types of the .sln, which the DTE reports as the language's kind (Visual Studio 15.8 on).</summary>
+        private static readonly Dictionary<string, string> SdkKinds = new Dictionary<string, string>
+        {
+            ["{9A19103F-16F7-4668-BE54-9A1E7A4F7556}"] = CSharpKind, ["{778DAE3C-4631-46EA-AA77-85C1314464D9}"] = VBKind,
+        };
 
         private readonly Dte _dte;
         private readonly string _typeGuid;
@@ -43,7 +48,7 @@ namespace Microsoft.VisualStudio.StandIn
         internal ProjectImpl ParentFolder { get; set; }
         internal bool IsFolder => _typeGuid == SolutionImpl.SolutionFolderType;
         /// <summary>The project type GUIDs, the flavours of ProjectTypeGuids first, as the hierarchy gives them.</summary>
-        internal string TypeGuids => File?.GetProperty("ProjectTypeGuids") is string g && g.Length > 0 ? g.ToUpperInvariant() : Kind;
+        internal string TypeGuids => File?.GetProperty("ProjectTypeGuids") is string g && g.Length > 0 ? g.ToUpperInvariant() : IsFolder ? Kind : _typeGuid;
         internal bool IsSdk => File?.IsSdk == true;
         internal string Language => _typeGuid == VBKind || FullName.EndsWith(".vbproj", StringComparison.OrdinalIgnoreCase)
             ? CodeModelLanguageConstants.vsCMLanguageVB
@@ -54,7 +59,7 @@ namespace Microsoft.VisualStudio.StandIn
         public string FullName { get; }
         public string FileName => FullName;
         public string UniqueName => IsFolder ? Name : _dte.SolutionImpl.MakeRelative(FullName);
-        public string Kind => IsFolder ? Constants.vsProjectKindSolutionItems : _typeGuid;
+        public string Kind => IsFolder ? Constants.vsProjectKindSolutionItems : SdkKinds.TryGetValue(_typeGuid, out var kind) ? kind : _typeGuid;
         public bool Saved { get => true; set { } }
         public bool IsDirty { get => false; set { } }
         /// <summary>WPF projects (WPF flavour GUID or UseWPF) carry the WPF project extender.</summary>

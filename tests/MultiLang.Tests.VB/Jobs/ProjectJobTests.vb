@@ -228,6 +228,17 @@ Public Class ProjectJobTests
             End Sub)
     End Sub
 
+    ' The same with en-US: the SDK-style C# project CsLib gets its MlString module from the C# template, listing en-US.
+    <Fact>
+    Public Sub SelectingANewCSharpProjectAddsItsMlStringModule()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SelectProjects(h, "en-US")
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("SupportedCultures = { ""en-US""", h.ReadFile("CsLib/MlString.cs"))
+            End Sub)
+    End Sub
+
     ' Generating the resource class of a shared C# project (CsLib plays one: the stand-in can't load a .shproj):
     ' Properties/Resources.designer.cs gets a property per string of Resources.resx.
     <Fact>

@@ -87,6 +87,8 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             SettingsService.CppMfcSettings = new CppMfcOptions();
             _host = VisualStudioHost.Open(Path.Combine(dir, "Sample.sln"));
             GlobalService.CAEvents = new CodeAnalyzerEvents();
+            // The ml_string fix adds the project's MlString module from the templates beside the program.
+            GlobalService.MultiLangRoot = Path.GetDirectoryName(typeof(CodeAnalyzerEvents).Assembly.Location);
             var assembly = typeof(Localize_or_Hide_CS_Analyzer).Assembly;
             _providers = assembly.GetTypes().Where(t => t.GetCustomAttributes(typeof(ExportCodeFixProviderAttribute), false).Any())
                 .Select(t => (CodeFixProvider)Activator.CreateInstance(t, true)).ToList();
@@ -97,10 +99,6 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
                 await info.OpenDataStoreAsync();
                 await info.TranslationStore.AddLanguageAsync("en-US", 1033, "English", 1);
                 info.OriginalIetfTag = "en-US";
-                // The ml_string fix works in projects that have their MlString module (the templates it comes from are not here).
-                var module = Path.Combine(info.BaseDirectory, info.MlStringModuleName());
-                File.WriteAllText(module, "");
-                info.Project.ProjectItems.AddFromFile(module);
             }
             _dir = dir;
             AppDomain.CurrentDomain.ProcessExit += (s, e) => Directory.Delete(dir, true);
@@ -181,7 +179,7 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
         }
 
         // The string becomes ml_string(ID, text); the next free ID gets the text in the project store and in
-        // MultiLang.resx (as "_ID"), which the fix adds to the project.
+        // MultiLang.resx (as "_ID"), which the fix adds to the project, as it adds the project's MlString module.
         [Theory]
         [InlineData("C#", "using MultiLang;\r\n", "ml.ml_string({0}, \"Save file\")")]
         [InlineData("Visual Basic", "", "ml_string({0}, \"Save file\")")]
@@ -195,6 +193,7 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             Assert.Equal(Lines(header + Code(language).Replace("\"Save file\"", string.Format(call, id))), Lines(text));
             Assert.Equal("Save file", Resx(Path.Combine(info.MultiLangResxDirectory, "MultiLang.resx"))["_" + id]);
             Assert.NotNull(ProjectUtil.FindProjectItemRecursive(info.Project.ProjectItems, "MultiLang.resx"));
+            Assert.NotNull(ProjectUtil.FindProjectItemRecursive(info.Project.ProjectItems, info.MlStringModuleName()));
             for (int i = 0; i < 100 && info.TranslationStore.TranslationForIDAndLang(id, "en-US") == null; i++)
                 await Task.Delay(50);
             Assert.Equal("Save file", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
