@@ -258,8 +258,8 @@ namespace MultiLangDteUtil
             if (File.Exists(prj.FullName))
             {
                 // A fresh ProjectCollection is used, so this evaluation does not share state with
-                // the global collection. Where the file cannot be evaluated (no MSBuild for it, as
-                // under Mono), p stays null as for a web site.
+                // the global collection. Where the file cannot be evaluated (targets missing, as the VB
+                // ones are under Mono), p stays null as for a web site.
                 try
                 {
                     p = new Microsoft.Build.Evaluation.Project(prj.FullName, null, null, new ProjectCollection());

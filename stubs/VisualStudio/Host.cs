@@ -32,6 +32,9 @@ namespace Microsoft.VisualStudio.StandIn
         public static VisualStudioHost Open(string solutionPath)
         {
             ThreadHelper.UseCurrentThreadAsUIThread();
+            // Visual Studio gives MSBuild its SDK resolver: here the SDKs' props and targets beside the stand-in.
+            if (Environment.GetEnvironmentVariable("MSBuildSDKsPath") == null)
+                Environment.SetEnvironmentVariable("MSBuildSDKsPath", Path.Combine(Path.GetDirectoryName(typeof(VisualStudioHost).Assembly.Location), "Sdks"));
             var dte = new Dte(solutionPath);
             var workspace = new VisualStudioWorkspace();
             dte.Workspace = workspace;
