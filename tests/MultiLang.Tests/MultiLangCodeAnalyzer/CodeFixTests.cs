@@ -229,19 +229,15 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             }
         });
 
-        // In ASP.NET Core projects (here one added to the solution, which the project service takes in), a string in a
-        // class with an IStringLocalizer<T> field becomes that localizer's indexer.
+        // In ASP.NET Core projects (here the sample's, added to the solution, which the project service takes in), a string
+        // in a class with an IStringLocalizer<T> field becomes that localizer's indexer.
         [Fact]
         public void LocalizeWithStringLocalizer() => OnSample(async dir =>
         {
-            var web = Path.Combine(dir, "WebApp", "WebApp.csproj");
-            Directory.CreateDirectory(Path.GetDirectoryName(web));
-            File.WriteAllText(web, "<Project Sdk=\"Microsoft.NET.Sdk.Web\">\r\n</Project>\r\n");
+            var web = Path.Combine(dir, "CoreWebApp", "CoreWebApp.csproj");
             _host.Dte.Solution.AddFromFile(web);
             for (int i = 0; i < 100 && Info(web) == null; i++)
                 await Task.Delay(50);
-            // What MSBuild finds in the project file's Sdk attribute; there is no MSBuild evaluation under Mono.
-            typeof(ProjectInfoBase).GetField("mAspNetCore", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(Info(web), true);
             const string code = "namespace Microsoft.Extensions.Localization { public interface IStringLocalizer<T> { string this[string name] { get; } } }\r\n"
                 + "class C\r\n{\r\n    Microsoft.Extensions.Localization.IStringLocalizer<C> _loc;\r\n    string M() => \"Save file\";\r\n}\r\n";
 
