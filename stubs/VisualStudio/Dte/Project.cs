@@ -283,13 +283,28 @@ namespace Microsoft.VisualStudio.StandIn
         private List<ReferenceImpl> List => _project.File.OtherItems("Reference").Concat(_project.File.OtherItems("ProjectReference"))
             .Concat(PlatformReferences()).Select(e => new ReferenceImpl(_project, e)).ToList();
 
-        /// <summary>A Universal Windows (UAP) project references its platform: the metadata in UapPlatform.</summary>
+        /// <summary>A Universal Windows (UAP) project references its platform: the metadata in UapPlatform; an ASP.NET Core
+        /// project (the Web SDK) its shared framework: the reference assemblies of the .NET SDK's ASP.NET Core targeting pack.</summary>
         private IEnumerable<XElement> PlatformReferences()
         {
-            var dir = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(typeof(ReferenceImpl).Assembly.Location), "UapPlatform");
-            if (_project.File?.GetProperty("TargetPlatformIdentifier") != "UAP" || !Directory.Exists(dir))
+            var web = _project.File?.Sdk == "Microsoft.NET.Sdk.Web";
+            var dir = web ? AspNetCoreReferences() : System.IO.Path.Combine(System.IO.Path.GetDirectoryName(typeof(ReferenceImpl).Assembly.Location), "UapPlatform");
+            if (!web && _project.File?.GetProperty("TargetPlatformIdentifier") != "UAP" || dir == null || !Directory.Exists(dir))
                 return Enumerable.Empty<XElement>();
-            return Directory.GetFiles(dir).Select(f => new XElement("Reference", new XAttribute("Include", System.IO.Path.GetFileNameWithoutExtension(f)), new XElement("HintPath", f)));
+            return Directory.GetFiles(dir, "*.dll").Select(f => new XElement("Reference", new XAttribute("Include", System.IO.Path.GetFileNameWithoutExtension(f)), new XElement("HintPath", f)));
+        }
+
+        /// <summary>The ref folder of the newest ASP.NET Core targeting pack in the packs of the .NET SDK that built the stand-in.</summary>
+        private static string AspNetCoreReferences()
+        {
+            var packs = typeof(ReferenceImpl).Assembly.GetCustomAttributes(typeof(System.Reflection.AssemblyMetadataAttribute), false)
+                .Cast<System.Reflection.AssemblyMetadataAttribute>().FirstOrDefault(a => a.Key == "NetCoreTargetingPackRoot")?.Value;
+            var pack = System.IO.Path.Combine(packs ?? "", "Microsoft.AspNetCore.App.Ref");
+            if (!Directory.Exists(pack))
+                return null;
+            var newest = Directory.GetDirectories(pack).OrderBy(d => Version.TryParse(System.IO.Path.GetFileName(d), out var v) ? v : new Version()).LastOrDefault();
+            var refs = newest == null ? null : System.IO.Path.Combine(newest, "ref");
+            return Directory.Exists(refs) ? Directory.GetDirectories(refs).FirstOrDefault() : null;
         }
 
         public int Count => List.Count;
