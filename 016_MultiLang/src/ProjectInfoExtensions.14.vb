@@ -72,12 +72,8 @@ Partial Public Module ProjectInfoExtensions
             ' create the resx file in the file system
             '-------------------------------------------------------------------------------
             Directory.CreateDirectory(Path.GetDirectoryName(resxFilename2))
-            ' The folder is created first because the writer fails on a missing directory;
-            ' Generate writes an empty resx.
-            Using w = New System.Resources.ResXResourceWriter(resxFilename2)
-                w.Generate()
-                w.Close()
-            End Using
+            ' The folder is created first because the writer fails on a missing directory.
+            clsResXUtil.WriteEmptyResx(resxFilename2)
             ' add the resx file to the project
             '-------------------------------------------------------------------------------
             Dim oResPI = ResXUtil(p).AddResxFileToProject(p.Project.ProjectItems, resxFilename2)

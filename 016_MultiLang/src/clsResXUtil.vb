@@ -569,7 +569,7 @@ Public Class clsResXUtil
 	''' fails under Mono, which writes the headers only with the first resource, so one is written into
 	''' memory and taken out again.
 	''' </summary>
-	Private Shared Sub WriteEmptyResx(FileName As String)
+	Friend Shared Sub WriteEmptyResx(FileName As String)
 		Dim Text As New StringWriter
 		Using Writer As New ResXResourceWriter(Text)
 			Writer.AddResource("Empty", "")
