@@ -299,7 +299,7 @@ Public Class ProjectJobTests
 
     ''' <summary>Scans the project, its original language en-US seeded in the store (the new-project wizard's answer),
     ''' and makes it the menu commands' project. The scan's progress window works once shown and closes itself.</summary>
-    Private Shared Function Open(h As ToolWindowHarness, name As String, Optional sourceCode As MultiLangCommon.enumSourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString) As ProjectInfoEx
+    Friend Shared Function Open(h As ToolWindowHarness, name As String, Optional sourceCode As MultiLangCommon.enumSourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString) As ProjectInfoEx
         Answer(h, "frmSetLocalizable", AddressOf Activate)
         Dim p = h.Project(name)
         h.Pump(p.OpenDataStoreAsync())

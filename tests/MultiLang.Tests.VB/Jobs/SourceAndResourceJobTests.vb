@@ -157,7 +157,7 @@ Public Class SourceAndResourceJobTests
     End Sub
 
     ''' <summary>Selects the grid row showing text and presses the key on it, as a user would; pumps until done holds.</summary>
-    Private Shared Sub Press(h As ToolWindowHarness, g As TreeGridView, text As String, key As Keys, done As Func(Of Boolean))
+    Friend Shared Sub Press(h As ToolWindowHarness, g As TreeGridView, text As String, key As Keys, done As Func(Of Boolean))
         Dim row As DataGridViewRow = Nothing
         Dim limit = DateTime.Now.AddSeconds(60)
         Do While row Is Nothing AndAlso DateTime.Now < limit

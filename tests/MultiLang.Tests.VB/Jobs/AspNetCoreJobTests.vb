@@ -1,0 +1,72 @@
+Imports System.Windows.Forms
+Imports MultiLangCommon
+Imports MultiLang.Tests.VB.ToolWindowHarness
+
+' The ASP.NET Core jobs on a user's ASP.NET Core project (tests/data/Sample/CoreWebApp, solution AspNetCore.sln): the
+' product knows it by its project file's Sdk (Microsoft.NET.Sdk.Web) and localizes it with IStringLocalizer, the mode the
+' project is opened in here.
+Public Class AspNetCoreJobTests
+
+    ' Pick the project with "scan": the Razor view's texts and the controller's string fill the source grid.
+    <Fact>
+    Public Sub ScanningListsTheViewAndSourceTexts()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim texts = GridTexts(h.Source)
+                Assert.Contains("Our products", texts)
+                Assert.Contains("Prices include tax.", texts)
+                Assert.Contains("Welcome to the shop", texts)
+            End Sub, "AspNetCore.sln")
+    End Sub
+
+    ' Space on a text of the view: the view injects an IViewLocalizer and reads the text from it; the view's resx in the
+    ' project's resource directory joins the project.
+    <Fact>
+    Public Sub LocalizingARazorTextReadsItFromTheViewLocalizer()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                SourceAndResourceJobTests.Press(h, h.Source, "Our products", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Views/Home/Index.cshtml").Contains("Localizer["))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim view = h.ReadFile("CoreWebApp/Views/Home/Index.cshtml")
+                Assert.Contains("@inject IViewLocalizer Localizer", view)
+                Assert.Contains("<h1>@Localizer[""Our products""]</h1>", view)
+                Assert.Contains("Resources\Views\Home\Index.resx", h.ReadFile("CoreWebApp/CoreWebApp.csproj"))
+            End Sub, "AspNetCore.sln")
+    End Sub
+
+    ' Space on the controller's string: it becomes the indexer of the controller's IStringLocalizer field (the one it has);
+    ' the controller's resx in the resource directory joins the project.
+    <Fact>
+    Public Sub LocalizingASourceStringReadsItFromTheStringLocalizer()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                SourceAndResourceJobTests.Press(h, h.Source, "Welcome to the shop", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Controllers/HomeController.cs").Contains("_localizer["))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim code = h.ReadFile("CoreWebApp/Controllers/HomeController.cs")
+                Assert.Contains("ViewData[""Message""] = _localizer[""Welcome to the shop""];", code)
+                Assert.Single(Text.RegularExpressions.Regex.Matches(code, "IStringLocalizer<HomeController> _localizer;"))
+                Assert.Contains("Resources\Controllers\HomeController.resx", h.ReadFile("CoreWebApp/CoreWebApp.csproj"))
+            End Sub, "AspNetCore.sln")
+    End Sub
+
+    ' Runtime Support > Store resources with the controller's string localized, German added and the string translated:
+    ' the controller's German resx in the resource directory holds the translation and joins the project.
+    <Fact>
+    Public Sub StoringResourcesWritesTheClassResxOfTheLanguage()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                SourceAndResourceJobTests.Press(h, h.Source, "Welcome to the shop", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Controllers/HomeController.cs").Contains("_localizer["))
+                SourceAndResourceJobTests.AddLanguage(h, "CoreWebApp", "de", "Welcome to the shop", "Willkommen im Laden")
+                h.Execute(h.Window.Command_store_resources_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Matches("<data name=""Welcome to the shop""[^>]*>\s*<value>Willkommen im Laden<", h.ReadFile("CoreWebApp/Resources/Controllers/HomeController.de.resx"))
+                Assert.Contains("Resources\Controllers\HomeController.de.resx", h.ReadFile("CoreWebApp/CoreWebApp.csproj"))
+            End Sub, "AspNetCore.sln")
+    End Sub
+
+End Class
