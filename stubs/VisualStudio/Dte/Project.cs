@@ -16,6 +16,11 @@ namespace Microsoft.VisualStudio.StandIn
         internal const string VBKind = "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}";
         internal const string CSharpKind = "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}";
         internal const string VCKind = "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}";
+        /// <summary>The SDK-style project types of the .sln, which the DTE reports as the language's kind (Visual Studio 15.8 on).</summary>
+        private static readonly Dictionary<string, string> SdkKinds = new Dictionary<string, string>
+        {
+            ["{9A19103F-16F7-4668-BE54-9A1E7A4F7556}"] = CSharpKind, ["{778DAE3C-4631-46EA-AA77-85C1314464D9}"] = VBKind,
+        };
 
         private readonly Dte _dte;
         private readonly string _typeGuid;
@@ -43,7 +48,7 @@ namespace Microsoft.VisualStudio.StandIn
         internal ProjectImpl ParentFolder { get; set; }
         internal bool IsFolder => _typeGuid == SolutionImpl.SolutionFolderType;
         /// <summary>The project type GUIDs, the flavours of ProjectTypeGuids first, as the hierarchy gives them.</summary>
-        internal string TypeGuids => File?.GetProperty("ProjectTypeGuids") is string g && g.Length > 0 ? g.ToUpperInvariant() : Kind;
+        internal string TypeGuids => File?.GetProperty("ProjectTypeGuids") is string g && g.Length > 0 ? g.ToUpperInvariant() : IsFolder ? Kind : _typeGuid;
         internal bool IsSdk => File?.IsSdk == true;
         internal string Language => _typeGuid == VBKind || FullName.EndsWith(".vbproj", StringComparison.OrdinalIgnoreCase)
             ? CodeModelLanguageConstants.vsCMLanguageVB
@@ -54,7 +59,7 @@ namespace Microsoft.VisualStudio.StandIn
         public string FullName { get; }
         public string FileName => FullName;
         public string UniqueName => IsFolder ? Name : _dte.SolutionImpl.MakeRelative(FullName);
-        public string Kind => IsFolder ? Constants.vsProjectKindSolutionItems : _typeGuid;
+        public string Kind => IsFolder ? Constants.vsProjectKindSolutionItems : SdkKinds.TryGetValue(_typeGuid, out var kind) ? kind : _typeGuid;
         public bool Saved { get => true; set { } }
         public bool IsDirty { get => false; set { } }
         /// <summary>WPF projects (WPF flavour GUID or UseWPF) carry the WPF project extender.</summary>
@@ -278,13 +283,28 @@ namespace Microsoft.VisualStudio.StandIn
         private List<ReferenceImpl> List => _project.File.OtherItems("Reference").Concat(_project.File.OtherItems("ProjectReference"))
             .Concat(PlatformReferences()).Select(e => new ReferenceImpl(_project, e)).ToList();
 
-        /// <summary>A Universal Windows (UAP) project references its platform: the metadata in UapPlatform.</summary>
+        /// <summary>A Universal Windows (UAP) project references its platform: the metadata in UapPlatform; an ASP.NET Core
+        /// project (the Web SDK) its shared framework: the reference assemblies of the .NET SDK's ASP.NET Core targeting pack.</summary>
         private IEnumerable<XElement> PlatformReferences()
         {
-            var dir = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(typeof(ReferenceImpl).Assembly.Location), "UapPlatform");
-            if (_project.File?.GetProperty("TargetPlatformIdentifier") != "UAP" || !Directory.Exists(dir))
+            var web = _project.File?.Sdk == "Microsoft.NET.Sdk.Web";
+            var dir = web ? AspNetCoreReferences() : System.IO.Path.Combine(System.IO.Path.GetDirectoryName(typeof(ReferenceImpl).Assembly.Location), "UapPlatform");
+            if (!web && _project.File?.GetProperty("TargetPlatformIdentifier") != "UAP" || dir == null || !Directory.Exists(dir))
                 return Enumerable.Empty<XElement>();
-            return Directory.GetFiles(dir).Select(f => new XElement("Reference", new XAttribute("Include", System.IO.Path.GetFileNameWithoutExtension(f)), new XElement("HintPath", f)));
+            return Directory.GetFiles(dir, "*.dll").Select(f => new XElement("Reference", new XAttribute("Include", System.IO.Path.GetFileNameWithoutExtension(f)), new XElement("HintPath", f)));
+        }
+
+        /// <summary>The ref folder of the newest ASP.NET Core targeting pack in the packs of the .NET SDK that built the stand-in.</summary>
+        private static string AspNetCoreReferences()
+        {
+            var packs = typeof(ReferenceImpl).Assembly.GetCustomAttributes(typeof(System.Reflection.AssemblyMetadataAttribute), false)
+                .Cast<System.Reflection.AssemblyMetadataAttribute>().FirstOrDefault(a => a.Key == "NetCoreTargetingPackRoot")?.Value;
+            var pack = System.IO.Path.Combine(packs ?? "", "Microsoft.AspNetCore.App.Ref");
+            if (!Directory.Exists(pack))
+                return null;
+            var newest = Directory.GetDirectories(pack).OrderBy(d => Version.TryParse(System.IO.Path.GetFileName(d), out var v) ? v : new Version()).LastOrDefault();
+            var refs = newest == null ? null : System.IO.Path.Combine(newest, "ref");
+            return Directory.Exists(refs) ? Directory.GetDirectories(refs).FirstOrDefault() : null;
         }
 
         public int Count => List.Count;

@@ -228,6 +228,17 @@ Public Class ProjectJobTests
             End Sub)
     End Sub
 
+    ' The same with en-US: the SDK-style C# project CsLib gets its MlString module from the C# template, listing en-US.
+    <Fact>
+    Public Sub SelectingANewCSharpProjectAddsItsMlStringModule()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SelectProjects(h, "en-US")
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("SupportedCultures = { ""en-US""", h.ReadFile("CsLib/MlString.cs"))
+            End Sub)
+    End Sub
+
     ' Generating the resource class of a shared C# project (CsLib plays one: the stand-in can't load a .shproj):
     ' Properties/Resources.designer.cs gets a property per string of Resources.resx.
     <Fact>
@@ -288,7 +299,7 @@ Public Class ProjectJobTests
 
     ''' <summary>Scans the project, its original language en-US seeded in the store (the new-project wizard's answer),
     ''' and makes it the menu commands' project. The scan's progress window works once shown and closes itself.</summary>
-    Private Shared Function Open(h As ToolWindowHarness, name As String, Optional sourceCode As MultiLangCommon.enumSourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString) As ProjectInfoEx
+    Friend Shared Function Open(h As ToolWindowHarness, name As String, Optional sourceCode As MultiLangCommon.enumSourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString) As ProjectInfoEx
         Answer(h, "frmSetLocalizable", AddressOf Activate)
         Dim p = h.Project(name)
         h.Pump(p.OpenDataStoreAsync())

@@ -87,6 +87,8 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             SettingsService.CppMfcSettings = new CppMfcOptions();
             _host = VisualStudioHost.Open(Path.Combine(dir, "Sample.sln"));
             GlobalService.CAEvents = new CodeAnalyzerEvents();
+            // The ml_string fix adds the project's MlString module from the templates beside the program.
+            GlobalService.MultiLangRoot = Path.GetDirectoryName(typeof(CodeAnalyzerEvents).Assembly.Location);
             var assembly = typeof(Localize_or_Hide_CS_Analyzer).Assembly;
             _providers = assembly.GetTypes().Where(t => t.GetCustomAttributes(typeof(ExportCodeFixProviderAttribute), false).Any())
                 .Select(t => (CodeFixProvider)Activator.CreateInstance(t, true)).ToList();
@@ -103,18 +105,17 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             await info.OpenDataStoreAsync();
             await info.TranslationStore.AddLanguageAsync("en-US", 1033, "English", 1);
             info.OriginalIetfTag = "en-US";
-            // The ml_string fix works in projects that have their MlString module (the templates it comes from are not here).
-            var module = Path.Combine(info.BaseDirectory, info.MlStringModuleName());
-            File.WriteAllText(module, "");
-            info.Project.ProjectItems.AddFromFile(module);
         }
 
-        // Adds a new project file with this text to the solution, once the project service has taken it in.
-        static async Task<string> AddProjectAsync(string dir, string project, string text)
+        // Adds a project file (a new one with this text) to the solution, once the project service has taken it in.
+        static async Task<string> AddProjectAsync(string dir, string project, string text = null)
         {
             var file = Path.Combine(dir, project);
-            Directory.CreateDirectory(Path.GetDirectoryName(file));
-            File.WriteAllText(file, text);
+            if (text != null)
+            {
+                Directory.CreateDirectory(Path.GetDirectoryName(file));
+                File.WriteAllText(file, text);
+            }
             _host.Dte.Solution.AddFromFile(file);
             for (int i = 0; i < 100 && Info(file) == null; i++)
                 await Task.Delay(50);
@@ -196,7 +197,7 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
         }
 
         // The string becomes ml_string(ID, text); the next free ID gets the text in the project store and in
-        // MultiLang.resx (as "_ID"), which the fix adds to the project.
+        // MultiLang.resx (as "_ID"), which the fix adds to the project, as it adds the project's MlString module.
         [Theory]
         [InlineData("C#", "using MultiLang;\r\n", "ml.ml_string({0}, \"Save file\")")]
         [InlineData("Visual Basic", "", "ml_string({0}, \"Save file\")")]
@@ -210,6 +211,7 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             Assert.Equal(Lines(header + Code(language).Replace("\"Save file\"", string.Format(call, id))), Lines(text));
             Assert.Equal("Save file", Resx(Path.Combine(info.MultiLangResxDirectory, "MultiLang.resx"))["_" + id]);
             Assert.NotNull(ProjectUtil.FindProjectItemRecursive(info.Project.ProjectItems, "MultiLang.resx"));
+            Assert.NotNull(ProjectUtil.FindProjectItemRecursive(info.Project.ProjectItems, info.MlStringModuleName()));
             for (int i = 0; i < 100 && info.TranslationStore.TranslationForIDAndLang(id, "en-US") == null; i++)
                 await Task.Delay(50);
             Assert.Equal("Save file", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
@@ -250,14 +252,12 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             }
         });
 
-        // In ASP.NET Core projects (here one added to the solution, which the project service takes in), a string in a
-        // class with an IStringLocalizer<T> field becomes that localizer's indexer.
+        // In ASP.NET Core projects (here the sample's, added to the solution, which the project service takes in), a string
+        // in a class with an IStringLocalizer<T> field becomes that localizer's indexer.
         [Fact]
         public void LocalizeWithStringLocalizer() => OnSample(async dir =>
         {
-            var web = await AddProjectAsync(dir, "WebApp/WebApp.csproj", "<Project Sdk=\"Microsoft.NET.Sdk.Web\">\r\n</Project>\r\n");
-            // What MSBuild finds in the project file's Sdk attribute; there is no MSBuild evaluation under Mono.
-            typeof(ProjectInfoBase).GetField("mAspNetCore", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(Info(web), true);
+            var web = await AddProjectAsync(dir, "CoreWebApp/CoreWebApp.csproj");
             const string code = "namespace Microsoft.Extensions.Localization { public interface IStringLocalizer<T> { string this[string name] { get; } } }\r\n"
                 + "class C\r\n{\r\n    Microsoft.Extensions.Localization.IStringLocalizer<C> _loc;\r\n    string M() => \"Save file\";\r\n}\r\n";
 
