@@ -699,38 +699,38 @@ Public Class clsResXUtil
 
 			Dim resWriter As New ResXResourceWriter(ResXFileNameAbs)
 
-				Dim TranstionsForCurrentLanguage As ICollection(Of ITranslation)
-				Dim ResxName As String
-				Dim ResxNode As ResXDataNode
+			Dim TranstionsForCurrentLanguage As ICollection(Of ITranslation)
+			Dim ResxName As String
+			Dim ResxNode As ResXDataNode
 
-				TranstionsForCurrentLanguage = mMLProject.TranslationStore.TranslationsForLang(mci.IetfTag, ITranslationStore.SortTranslations.stNone)
-				' A language without translations still gets a file on disk, but it is not
-				' added to the project.
-				If TranstionsForCurrentLanguage.Count > 0 Then
-					For Each tEng As ITranslation In TranstionsForCurrentLanguage
-						' With the .Net resx format, resource names are case sensitive, so we need to rename them.
-						StringID = tEng.ID
-						Translation = tEng.Text
-						ResxName = "_" & Convert.ToString(StringID)
-						If String.IsNullOrEmpty(Translation) Then
-							Translation = " "
-						End If
-						ResxNode = New ResXDataNode(ResxName, Translation)
-						' The comment holds the translation status as a number.
-						ResxNode.Comment = CInt(tEng.Status).ToString
-						resWriter.AddResource(ResxNode)
-					Next
-					'; After adding all resources to the resx file, add it to the project.
-					Await AddGlobalResxToProjectAsync(ResxPitArray, False, ResXFileNameAbs, False)
-				End If
+			TranstionsForCurrentLanguage = mMLProject.TranslationStore.TranslationsForLang(mci.IetfTag, ITranslationStore.SortTranslations.stNone)
+			' A language without translations still gets a file on disk, but it is not
+			' added to the project.
+			If TranstionsForCurrentLanguage.Count > 0 Then
+				For Each tEng As ITranslation In TranstionsForCurrentLanguage
+					' With the .Net resx format, resource names are case sensitive, so we need to rename them.
+					StringID = tEng.ID
+					Translation = tEng.Text
+					ResxName = "_" & Convert.ToString(StringID)
+					If String.IsNullOrEmpty(Translation) Then
+						Translation = " "
+					End If
+					ResxNode = New ResXDataNode(ResxName, Translation)
+					' The comment holds the translation status as a number.
+					ResxNode.Comment = CInt(tEng.Status).ToString
+					resWriter.AddResource(ResxNode)
+				Next
+				'; After adding all resources to the resx file, add it to the project.
+				Await AddGlobalResxToProjectAsync(ResxPitArray, False, ResXFileNameAbs, False)
+			End If
 
-				Log("About to call ResourceWriter.Generate.")
-				If TranstionsForCurrentLanguage.Count = 0 Then
-					WriteEmptyResx(ResXFileNameAbs)
-				Else
-					resWriter.Generate()
-					resWriter.Close()
-				End If
+			Log("About to call ResourceWriter.Generate.")
+			If TranstionsForCurrentLanguage.Count = 0 Then
+				WriteEmptyResx(ResXFileNameAbs)
+			Else
+				resWriter.Generate()
+				resWriter.Close()
+			End If
 
 			' Dirty is cleared only if the file was written. A skipped checkout or an error
 			' leaves it set.
