@@ -109,7 +109,8 @@ namespace MultiLangCodeParser
 
             if (string.IsNullOrEmpty(LocalizerName))
             {
-                await this._RoslynUtilCS.CheckForUsingNamespaceAsync("Microsoft.Extensions.Localization", RoslynDoc, RoslynEditor);
+                if (await this._RoslynUtilCS.CheckForUsingNamespaceAsync("Microsoft.Extensions.Localization", RoslynDoc, RoslynEditor) == NamespaceUpdateStatus.Failed)
+                    RoslynEditor.ReplaceNode(Root, (Node, Generator) => _RoslynUtilCS.AddFirstUsingNamespace("Microsoft.Extensions.Localization", Node));
 
                 // The last segment of the qualified name becomes the type argument, e.g.
                 // "App.Web.HomeController" gives "HomeController".
