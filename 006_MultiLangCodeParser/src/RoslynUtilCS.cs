@@ -168,9 +168,9 @@ namespace MultiLangCodeParser
         {
             SeparatedSyntaxList<ParameterSyntax> pslist = CSharp.SyntaxFactory.SeparatedList<ParameterSyntax> ( ).Add ( LocalizerParameter ( className ) ) ;
 
-            // Produces className(IStringLocalizer<className> localizer) { _localizer = localizer;
-            // }. No modifiers are added.
-            return CSharp.SyntaxFactory.ConstructorDeclaration ( className ).WithParameterList ( CSharp.SyntaxFactory.ParameterList ( pslist ) ).WithBody ( CSharp.SyntaxFactory.Block ( LocalizerAsignment ( ) ) ) ;
+            // Produces public className(IStringLocalizer<className> localizer) { _localizer = localizer;
+            // }.
+            return CSharp.SyntaxFactory.ConstructorDeclaration ( className ).AddModifiers ( CSharp.SyntaxFactory.Token ( SyntaxKind.PublicKeyword ) ).WithParameterList ( CSharp.SyntaxFactory.ParameterList ( pslist ) ).WithBody ( CSharp.SyntaxFactory.Block ( LocalizerAsignment ( ) ) ) ;
         }
 
         public async System.Threading.Tasks.Task<NamespaceUpdateStatus> CheckForUsingNamespaceAsync ( string namespaceName , Microsoft.CodeAnalysis.Document RoslynDoc , DocumentEditor RoslynEditor )
