@@ -53,6 +53,23 @@ Public Class AspNetCoreJobTests
             End Sub, "AspNetCore.sln")
     End Sub
 
+    ' Space on the string of a plain class with no using directive, answered "Localizer" (the per-class question is WPF,
+    ' so its answer stands in the class's support mode): the class gets the using, the field and a public constructor.
+    <Fact>
+    Public Sub LocalizingAPlainClassStringGivesItAnInjectableLocalizer()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                ProjectInfoExtensions.SuppportModeInClass(p)("CoreWebApp.Models.StockReport") = enumSourceCodeSupport.StringLocalizer
+                SourceAndResourceJobTests.Press(h, h.Source, "Stock on hand", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Models/StockReport.cs").Contains("_localizer["))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim code = h.ReadFile("CoreWebApp/Models/StockReport.cs")
+                Assert.Contains("using Microsoft.Extensions.Localization;", code)
+                Assert.Contains("return _localizer[""Stock on hand""];", code)
+                Assert.Contains("public StockReport(IStringLocalizer<StockReport> localizer)", code)
+            End Sub, "AspNetCore.sln")
+    End Sub
+
     ' Runtime Support > Store resources with the controller's string localized, German added and the string translated:
     ' the controller's German resx in the resource directory holds the translation and joins the project.
     <Fact>

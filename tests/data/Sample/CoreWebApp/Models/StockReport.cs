@@ -1,0 +1,10 @@
+namespace CoreWebApp.Models
+{
+    public class StockReport
+    {
+        public string Title()
+        {
+            return "Stock on hand";
+        }
+    }
+}
