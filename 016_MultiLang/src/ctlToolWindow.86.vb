@@ -226,7 +226,7 @@ Partial Public Class ctlToolWindow
                                 ' batch starts at 80.
                                 If (totalLen + node.TextForOnlineTranslation.Length > 1000 OrElse
                                     PendingNodes.Count >= 128) Then
-                                    Await ProcessPendingOnlineTranslationsAsync(PendingNodes, TranslatorWrapper, OriginalLang, ToLanguage, dirtyNodes)
+                                    If Not Await ProcessPendingOnlineTranslationsAsync(PendingNodes, TranslatorWrapper, OriginalLang, ToLanguage, dirtyNodes) Then Exit Function
                                     PendingNodes.Clear()
                                     totalLen = 0
                                 End If
@@ -240,7 +240,7 @@ Partial Public Class ctlToolWindow
 
                     ' Sends the last partial batch for this language.
                     If PendingNodes.Count > 0 Then
-                        Await ProcessPendingOnlineTranslationsAsync(PendingNodes, TranslatorWrapper, OriginalLang, ToLanguage, dirtyNodes)
+                        If Not Await ProcessPendingOnlineTranslationsAsync(PendingNodes, TranslatorWrapper, OriginalLang, ToLanguage, dirtyNodes) Then Exit Function
                         PendingNodes.Clear()
                         totalLen = 0
                     End If
@@ -257,23 +257,34 @@ Partial Public Class ctlToolWindow
 
     ''' <summary>
     ''' Sends one batch of texts to the translator and saves each result. Results are matched to
-    ''' PendingNodes by position.
+    ''' PendingNodes by position. When the translator fails, nothing is saved, its status is shown and
+    ''' False is returned.
     ''' </summary>
     Private Async Function ProcessPendingOnlineTranslationsAsync(PendingNodes As List(Of clsLanguageGridRow),
                                                                  ts As MultiLangOnline.ITranslatorService,
                                                                  FromLanguage As MyCultureInfo,
                                                                  ToLanguage As MyCultureInfo,
-                                                                 dirtyNodes As List(Of clsLanguageGridRow)) As Task
+                                                                 dirtyNodes As List(Of clsLanguageGridRow)) As Task(Of Boolean)
         Dim TranslatableStrings As New List(Of String)
         Dim TranslatedStrings As New List(Of String)
         For iPendingNode = 0 To PendingNodes.Count - 1
             TranslatableStrings.Add(PendingNodes(iPendingNode).TextForOnlineTranslation)
         Next
 
-        Dim TranslationSucceeded = Await ts.ProcessTranslations(TranslatableStrings,
+        Dim TranslationSucceeded = False
+        Try
+            TranslationSucceeded = Await ts.ProcessTranslations(TranslatableStrings,
                                                                           TranslatedStrings,
                                                                           FromLanguage.CultureInfo,
                                                                           ToLanguage.CultureInfo)
+        Catch ex As Exception
+            ' A refused key or an unreachable service, as the translator check reports it.
+            ts.Status = MultiLangOnline.enumTranslatorStatus.tsServiceNotAvailable
+        End Try
+        If Not TranslationSucceeded Then
+            Await ErrorMessageService.ShowMessageAsync(OnlineTranslationStatusText(ts.Status))
+            Return False
+        End If
 
         For iRow = 0 To PendingNodes.Count - 1
             Await SaveOnlineTranslationAsync(iRow, PendingNodes(iRow),
@@ -281,6 +292,7 @@ Partial Public Class ctlToolWindow
                                                    ToLanguage,
                                                    dirtyNodes)
         Next
+        Return True
     End Function
 
 #End Region

@@ -35,6 +35,36 @@ Public Class OnlineTranslationJobTests
         End Using
     End Sub
 
+    ' Translate > Microsoft Translator (current project) into two languages with a key the service refuses, or with the key
+    ' emptied in the options: no error, the translator's status is told once, and nothing is stored.
+    <Theory>
+    <InlineData("wrong", "Service not available")>
+    <InlineData("", "Option not selected")>
+    Public Sub ARefusedKeyIsToldOnceAndNothingIsStored(key As String, status As String)
+        Using server As New TranslatorServer With {.Key = "key"}
+            MicrosoftTranslatorWrapper.Address = server.Address
+            ToolWindowHarness.Run(
+                Sub(h)
+                    SettingsService.GeneralSettings.AzureServicesKey = "key"
+                    Dim p = GlobalDatabaseJobTests.Open(h)
+                    h.Pump(p.Languages.AddToPdbAsync(New MyCultureInfo(New CultureInfo("fr-FR")), p.TranslationStore))   ' two languages to translate
+                    h.Pump(OnlineService.MTWrapper.GetLanguages())
+                    p.InitMicrosoftTranslatorSupport()
+                    SettingsService.GeneralSettings.AzureServicesKey = key
+                    Dim messages As New List(Of String)
+                    h.Answer(Of Form)(Sub(f)
+                                          If f.GetType().Name <> "MessageBoxForm" Then Press(h, f, "frmMicrosoftTranslator", "btLangAll", "btOK") : Return
+                                          messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                          f.DialogResult = DialogResult.OK
+                                      End Sub)
+                    h.Execute(h.Window.Command_microsoft_translator_current_project)
+                    Assert.Empty(GlobalDatabaseJobTests.Unexpected(h))
+                    Assert.Equal({status}, messages)
+                    Assert.Null(German(p))
+                End Sub)
+        End Using
+    End Sub
+
     ' The German column's DeepL Translator (context menu): that column is translated; a translation already there stays.
     <Fact>
     Public Sub DeepLTranslatesALanguageColumn()
