@@ -90,6 +90,23 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
+    ' German, then Italian added (the grid's columns rebuilt): "Willkommen" typed in the German cell of "Welcome to the
+    ' sample", then Copy from current text there: each reaches MultiLang.de-DE.resx at once, without storing by hand.
+    <Fact>
+    Public Sub EditsInTheFirstOfTwoAddedLanguagesReachItsResx()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h, "VbWinApp")
+                AddGerman(h)
+                h.Pump(CType(Invoke(h.Window, "AddLanguageAsync", New MyCultureInfo(New CultureInfo("it-IT")), False, False, False, False), Task))
+                Dim resx = Function(text As String) IO.File.Exists(IO.Path.Combine(h.Folder, "VbWinApp/MultiLang.de-DE.resx")) AndAlso h.ReadFile("VbWinApp/MultiLang.de-DE.resx").Contains("<value>" & text & "</value>")
+                Type(h, "Welcome to the sample", German(h.Resources), "Willkommen", Keys.None)
+                PumpUntil(h, Function() resx("Willkommen"))
+                Menu(h, "cmiCopyFromCurrentText")
+                PumpUntil(h, Function() resx("Welcome to the sample"))
+            End Sub)
+    End Sub
+
     ' German "Willkommen" for "Welcome to the sample"; Copy to current text on its German cell makes it the current text,
     ' in Resources.resx too.
     <Fact>
