@@ -248,7 +248,12 @@ Partial Public Class ctlToolWindow
                                         End If
                                     Next
                                     If NewState Then
-                                        Await ProjectInfoExtensions.CheckForUsingResourceNamespaceAsync(Project, FileInfo)
+                                        ' The using goes in at the top of the view, so its nodes move down by the lines added.
+                                        Dim UsingLinesAdded As Integer = Await ProjectInfoExtensions.CheckForUsingResourceNamespaceAsync(Project, FileInfo)
+                                        For Each RazorNode In FindComponentInSourceTreeByRelativeName(Project, FileInfo.RelativePath).Nodes.OfType(Of clsRazorNode)()
+                                            RazorNode.SetPositions(New System.Web.Razor.Text.SourceLocation(RazorNode.OuterPos.AbsoluteIndex, RazorNode.OuterPos.LineIndex + UsingLinesAdded, RazorNode.OuterPos.CharacterIndex),
+                                                                   New System.Web.Razor.Text.SourceLocation(RazorNode.OuterEnd.AbsoluteIndex, RazorNode.OuterEnd.LineIndex + UsingLinesAdded, RazorNode.OuterEnd.CharacterIndex))
+                                        Next
                                     End If
                                 End If
 
