@@ -620,6 +620,7 @@ Partial Friend Class clsRazorParser : Implements IDisposable
         If String.Compare(rb.Content, "model", True) = 0 Then
           mModelLine = True
         ElseIf String.Compare(rb.Content, "inject", True) = 0 Then
+          mModelLine = True
           ' The inject directive's type and name are read from the following span. If the type
           ' ends with IViewLocalizer, the variable name becomes the localizer identifier searched
           ' for in later code spans.
