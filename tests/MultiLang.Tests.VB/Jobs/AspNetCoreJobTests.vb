@@ -69,4 +69,35 @@ Public Class AspNetCoreJobTests
             End Sub, "AspNetCore.sln")
     End Sub
 
+    ' Space on a view text, a click on its row, Space again: the click shows the text where it now stands (the view's nodes
+    ' moved with every line the localizing added) and the second Space gives the literal back in the view.
+    <Fact>
+    Public Sub LocalizingAViewTextAndBackGivesTheLiteral()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                SourceAndResourceJobTests.Press(h, h.Source, "Our products", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Views/Home/Index.cshtml").Contains("Localizer["))
+                NavigationJobTests.ClickRow(h.Source, "Our products")
+                PumpUntil(h, Function() CType(h.Host.Dte.ActiveDocument?.Object("TextDocument"), EnvDTE.TextDocument)?.Selection.Text = "@Localizer[""Our products""]")
+                h.Host.Dte.ActiveDocument.Close() ' the view is saved by the next Space again, as when it isn't open
+                SourceAndResourceJobTests.Press(h, h.Source, "Our products", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Views/Home/Index.cshtml").Contains("<h1>Our products</h1>"))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("<h1>Our products</h1>", h.ReadFile("CoreWebApp/Views/Home/Index.cshtml"))
+            End Sub, "AspNetCore.sln")
+    End Sub
+
+    ' Rescan of the view (what its row's Rescan This Module runs) after a view text is localized: the @inject line the
+    ' program put in the view is a directive, not a text to localize.
+    <Fact>
+    Public Sub RescanningAViewDoesNotListTheInjectLine()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                SourceAndResourceJobTests.Press(h, h.Source, "Our products", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Views/Home/Index.cshtml").Contains("Localizer["))
+                h.Pump(CType(ToolWindowHarness.Invoke(h.Window, "RescanSourceSingleComponentAsync", ScanJobTests.FindRow(h.Source.Nodes, "Our products").File), Task))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.DoesNotContain(GridTexts(h.Source), Function(t) t.Contains("IViewLocalizer"))
+            End Sub, "AspNetCore.sln")
+    End Sub
+
 End Class

@@ -373,7 +373,7 @@ Public Class NavigationJobTests
     ''' <summary>Selects the row with that text as a click on its row header does in .NET (current cell and row selection),
     ''' in the grid laid out as in the tool window. Mono's header click sets no current cell: a click on the name cell, then
     ''' the row selected.</summary>
-    Private Shared Sub ClickRow(g As TreeGridView, text As String)
+    Friend Shared Sub ClickRow(g As TreeGridView, text As String)
         g.Size = New Drawing.Size(1000, 600)
         g.PerformLayout()
         g.CurrentCell = Nothing
