@@ -460,7 +460,7 @@ Public Class clsFormOrControl
     ''' <remarks></remarks>
     Public Sub SwitchToAspCoreResourceFile(ClassName As String)
         ' The check runs only in debug builds. In release builds any UI type is switched.
-        Debug.Assert(mUiType = enumFormOrControl.WebPage)
+        Debug.Assert(mUiType = enumFormOrControl.GlobalResourceFile)
         mUiType = enumFormOrControl.AspCoreResourceFile
         ' Needs a non-null main file.
         mMainFile.FullClassName = ClassName

@@ -103,15 +103,15 @@ Public Class AspNetCoreJobTests
             End Sub, "AspNetCore.sln")
     End Sub
 
-    ' Rescan of the view (what its row's Rescan This Module runs) after a view text is localized: the @inject line the
-    ' program put in the view is a directive, not a text to localize.
+    ' Rescan source after a view text is localized: the @inject line the program put in the view is a directive, not a
+    ' text to localize; the view's resx found in the resource directory is taken as the view's own without an error.
     <Fact>
     Public Sub RescanningAViewDoesNotListTheInjectLine()
         ToolWindowHarness.Run(
             Sub(h)
                 ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
                 SourceAndResourceJobTests.Press(h, h.Source, "Our products", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Views/Home/Index.cshtml").Contains("Localizer["))
-                h.Pump(CType(ToolWindowHarness.Invoke(h.Window, "RescanSourceSingleComponentAsync", ScanJobTests.FindRow(h.Source.Nodes, "Our products").File), Task))
+                h.Execute(h.Window.Command_rescan_source_current_project)
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.DoesNotContain(GridTexts(h.Source), Function(t) t.Contains("IViewLocalizer"))
             End Sub, "AspNetCore.sln")

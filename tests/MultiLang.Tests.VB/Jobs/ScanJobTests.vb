@@ -179,7 +179,7 @@ Public Class ScanJobTests
             End Sub)
     End Sub
 
-    Friend Shared Function FindRow(nodes As TreeGridNodeCollection, text As String) As clsLanguageGridRow
+    Private Shared Function FindRow(nodes As TreeGridNodeCollection, text As String) As clsLanguageGridRow
         For Each n As clsLanguageGridRow In nodes
             Dim found = If(n.OriginalText = text, n, FindRow(n.Nodes, text))
             If found IsNot Nothing Then Return found
