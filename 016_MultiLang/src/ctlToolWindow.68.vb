@@ -207,23 +207,7 @@ Partial Public Class ctlToolWindow
                                         ' inject from being added to this file.
                                         FileInfo.RazorLocalizer = "Localizer"
 
-                                        Dim ComponentRow As clsLanguageGridRow = FindComponentInSourceTreeByRelativeName(Project, FileInfo.RelativePath)
-                                        For Each GridRow As clsLanguageGridRow In ComponentRow.Nodes
-                                            Dim SourceNode As clsSourceNode = TryCast(GridRow, clsSourceNode)
-                                            Dim RazorNode As clsRazorNode = TryCast(GridRow, clsRazorNode)
-                                            If SourceNode IsNot Nothing Then
-                                                SourceNode.LineNumber += LinesAdded
-                                            End If
-                                            If RazorNode IsNot Nothing Then
-                                                Dim OuterPos As System.Web.Razor.Text.SourceLocation = RazorNode.OuterPos
-                                                Dim OuterEnd As System.Web.Razor.Text.SourceLocation = RazorNode.OuterEnd
-                                                ' Only the line index moves; AbsoluteIndex and
-                                                ' CharacterIndex keep their old values.
-                                                OuterPos = New System.Web.Razor.Text.SourceLocation(OuterPos.AbsoluteIndex, OuterPos.LineIndex + LinesAdded, OuterPos.CharacterIndex)
-                                                OuterEnd = New System.Web.Razor.Text.SourceLocation(OuterEnd.AbsoluteIndex, OuterEnd.LineIndex + LinesAdded, OuterEnd.CharacterIndex)
-                                                RazorNode.SetPositions(OuterPos, OuterEnd)
-                                            End If
-                                        Next
+                                        MoveNodesDown(Project, FileInfo, LinesAdded)
                                     End If
                                 End If
 
@@ -249,11 +233,7 @@ Partial Public Class ctlToolWindow
                                     Next
                                     If NewState Then
                                         ' The using goes in at the top of the view, so its nodes move down by the lines added.
-                                        Dim UsingLinesAdded As Integer = Await ProjectInfoExtensions.CheckForUsingResourceNamespaceAsync(Project, FileInfo)
-                                        For Each RazorNode In FindComponentInSourceTreeByRelativeName(Project, FileInfo.RelativePath).Nodes.OfType(Of clsRazorNode)()
-                                            RazorNode.SetPositions(New System.Web.Razor.Text.SourceLocation(RazorNode.OuterPos.AbsoluteIndex, RazorNode.OuterPos.LineIndex + UsingLinesAdded, RazorNode.OuterPos.CharacterIndex),
-                                                                   New System.Web.Razor.Text.SourceLocation(RazorNode.OuterEnd.AbsoluteIndex, RazorNode.OuterEnd.LineIndex + UsingLinesAdded, RazorNode.OuterEnd.CharacterIndex))
-                                        Next
+                                        MoveNodesDown(Project, FileInfo, Await ProjectInfoExtensions.CheckForUsingResourceNamespaceAsync(Project, FileInfo))
                                     End If
                                 End If
 
@@ -286,5 +266,28 @@ Partial Public Class ctlToolWindow
         End If
         Log($"Finished: Set={NewState} for {Nodes.Count} node(s)")
     End Function
+
+    ''' <summary>
+    ''' Moves the rows of a file's component down by lines inserted above them.
+    ''' </summary>
+    Private Sub MoveNodesDown(Project As ProjectInfoEx, FileInfo As clsFile, LinesAdded As Integer)
+        Dim ComponentRow As clsLanguageGridRow = FindComponentInSourceTreeByRelativeName(Project, FileInfo.RelativePath)
+        For Each GridRow As clsLanguageGridRow In ComponentRow.Nodes
+            Dim SourceNode As clsSourceNode = TryCast(GridRow, clsSourceNode)
+            Dim RazorNode As clsRazorNode = TryCast(GridRow, clsRazorNode)
+            If SourceNode IsNot Nothing Then
+                SourceNode.LineNumber += LinesAdded
+            End If
+            If RazorNode IsNot Nothing Then
+                Dim OuterPos As System.Web.Razor.Text.SourceLocation = RazorNode.OuterPos
+                Dim OuterEnd As System.Web.Razor.Text.SourceLocation = RazorNode.OuterEnd
+                ' Only the line index moves; AbsoluteIndex and
+                ' CharacterIndex keep their old values.
+                OuterPos = New System.Web.Razor.Text.SourceLocation(OuterPos.AbsoluteIndex, OuterPos.LineIndex + LinesAdded, OuterPos.CharacterIndex)
+                OuterEnd = New System.Web.Razor.Text.SourceLocation(OuterEnd.AbsoluteIndex, OuterEnd.LineIndex + LinesAdded, OuterEnd.CharacterIndex)
+                RazorNode.SetPositions(OuterPos, OuterEnd)
+            End If
+        Next
+    End Sub
 
 End Class
