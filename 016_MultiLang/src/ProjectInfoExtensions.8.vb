@@ -65,7 +65,7 @@ Partial Public Module ProjectInfoExtensions
             If p.ManagedCode Then
                 p.Dirty = True
                 mci.Dirty = True
-                Languages(p).GetByIetfTag(mci.IetfTag).Dirty = True
+                If Languages(p).GetByIetfTag(mci.IetfTag) IsNot Nothing Then Languages(p).GetByIetfTag(mci.IetfTag).Dirty = True
             ElseIf TranslationStatus <> ITranslation.enumTranslationStatus.tsImportedLocalization Then
                 p.Dirty = True
             End If
@@ -286,7 +286,7 @@ Partial Public Module ProjectInfoExtensions
 
         p.Dirty = True
         mci.Dirty = True
-        Languages(p).GetByIetfTag(mci.IetfTag).Dirty = True
+        If Languages(p).GetByIetfTag(mci.IetfTag) IsNot Nothing Then Languages(p).GetByIetfTag(mci.IetfTag).Dirty = True
         ' Texts in the original neutral language are left in the global memory.
         If gdb IsNot Nothing AndAlso AddInSettings.GlobalDBStoreAll AndAlso OriginalText.Length > 0 AndAlso DeletedText.Length > 0 AndAlso mci.GdbLanguageId <> ExtensionData(p).OriginalCulture.GdbNeutralId Then
             Dim GeneralTextRowsByNeutralID As IGdbGeneralTexts

@@ -107,6 +107,28 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
+    ' Both projects shown, German in VbWinApp only: Copy from current text on the German cell of CsLib's "Something went
+    ' wrong" shows no error and stores nothing for CsLib in German.
+    <Fact>
+    Public Sub CopyingFromTheCurrentTextInALanguageTheProjectLacks()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Open(h, "VbWinApp", "frmSelectProjects", Sub(f As Form)
+                                                              h.Project("CsLib").Selected = True
+                                                              f.DialogResult = DialogResult.OK
+                                                          End Sub)
+                AddGerman(h)
+                Seed(h, h.Project("CsLib"))
+                h.Window.ProjectListSelectedItem = GetField(h.Window, "SelectProjects")
+                PumpUntil(h, Function() Has(h.Resources, "Something went wrong"))
+                Menu(h, "cmiCopyFromCurrentText", text:="Something went wrong")
+                h.Pump(Task.Delay(2000))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.DoesNotContain("de-DE", h.ReadFile("CsLib/CsLib_ml.xml"))
+                Assert.Empty(IO.Directory.GetFiles(IO.Path.Combine(h.Folder, "CsLib"), "*.de-DE.resx", IO.SearchOption.AllDirectories))
+            End Sub)
+    End Sub
+
     ' German "Willkommen" for "Welcome to the sample"; Copy to current text on its German cell makes it the current text,
     ' in Resources.resx too.
     <Fact>
