@@ -121,7 +121,7 @@ Partial Public Class ctlToolWindow
 
                                 cls.OpenResourceSet(MLProject)
 
-                                For Each ssinfo In (From x As SourceStringInfo In parser.StringInfos Where x.LocalizerClass = slocalizerClass)
+                                For Each ssinfo In (From x As SourceStringInfo In parser.StringInfos Where x.LocalizerClass = slocalizerClass AndAlso x.LocalizerKey IsNot Nothing)
                                     Dim tr_escaped = cls.GetStringFromResourceSet(ssinfo.LocalizerKey)
 
                                     If tr_escaped IsNot Nothing Then ssinfo.EscapedText = tr_escaped

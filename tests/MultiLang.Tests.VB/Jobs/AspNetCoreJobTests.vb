@@ -70,6 +70,23 @@ Public Class AspNetCoreJobTests
             End Sub, "AspNetCore.sln")
     End Sub
 
+    ' Space on the first string of a plain class, then on its second: the using, field and constructor the first added moved
+    ' the class's lines, so it is rescanned first, its plain literal among the localizer's strings; the second is localized too.
+    <Fact>
+    Public Sub LocalizingTwoStringsOfAPlainClassLocalizesBoth()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                ProjectInfoExtensions.SuppportModeInClass(p)("CoreWebApp.Models.StockReport") = enumSourceCodeSupport.StringLocalizer
+                SourceAndResourceJobTests.Press(h, h.Source, "Stock on hand", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Models/StockReport.cs").Contains("_localizer["))
+                SourceAndResourceJobTests.Press(h, h.Source, "Counted at closing", Keys.Space, Function() h.UnexpectedDialogs.Count > 0 OrElse h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Models/StockReport.cs").Contains("_localizer[""Counted"))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim code = h.ReadFile("CoreWebApp/Models/StockReport.cs")
+                Assert.Contains("return _localizer[""Stock on hand""];", code)
+                Assert.Contains("return _localizer[""Counted at closing""];", code)
+            End Sub, "AspNetCore.sln")
+    End Sub
+
     ' Runtime Support > Store resources with the controller's string localized, German added and the string translated:
     ' the controller's German resx in the resource directory holds the translation and joins the project.
     <Fact>
@@ -114,6 +131,20 @@ Public Class AspNetCoreJobTests
                 h.Execute(h.Window.Command_rescan_source_current_project)
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.DoesNotContain(GridTexts(h.Source), Function(t) t.Contains("IViewLocalizer"))
+            End Sub, "AspNetCore.sln")
+    End Sub
+
+    ' Rescan source after the controller's string is localized: of the controller's strings only the localizer's indexers
+    ' are read from its resx (ViewData["Message"] is a plain literal); the controller's rows stay, the string's among them.
+    <Fact>
+    Public Sub RescanningALocalizedClassKeepsItsRows()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                SourceAndResourceJobTests.Press(h, h.Source, "Welcome to the shop", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Controllers/HomeController.cs").Contains("_localizer["))
+                h.Execute(h.Window.Command_rescan_source_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("Welcome to the shop", GridTexts(h.Source))
             End Sub, "AspNetCore.sln")
     End Sub
 

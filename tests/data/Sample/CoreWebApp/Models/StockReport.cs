@@ -6,5 +6,10 @@ namespace CoreWebApp.Models
         {
             return "Stock on hand";
         }
+
+        public string Footer()
+        {
+            return "Counted at closing";
+        }
     }
 }
