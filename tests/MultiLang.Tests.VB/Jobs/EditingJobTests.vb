@@ -18,18 +18,11 @@ Public Class EditingJobTests
     Public Sub AddingAColumnsLanguageToOneMoreProject()
         ToolWindowHarness.Run(
             Sub(h)
-                Open(h, "VbWinApp", "frmSelectProjects", Sub(f As Form)
-                                                              h.Project("CsLib").Selected = True
-                                                              f.DialogResult = DialogResult.OK
-                                                          End Sub)
-                AddGerman(h)
+                ShowCsLibBesideVbWinAppInGerman(h)
                 ' No online translation of the new language (options).
                 MultiLangServices.SettingsService.GeneralSettings.UseMicrosoftTranslator = False
                 MultiLangServices.SettingsService.GeneralSettings.UseGoogleTranslator = False
                 MultiLangServices.SettingsService.GeneralSettings.UseDeepLTranslator = False
-                Seed(h, h.Project("CsLib"))
-                h.Window.ProjectListSelectedItem = GetField(h.Window, "SelectProjects")
-                PumpUntil(h, Function() Has(h.Resources, "Something went wrong"))
                 RightClick(h, h.Resources, "Something went wrong", "de-DE")
                 Click(h, "cmiLanguageAddToProject")
                 PumpUntil(h, Function() h.ReadFile("CsLib/CsLib_ml.xml").Contains("de-DE"))
@@ -113,14 +106,7 @@ Public Class EditingJobTests
     Public Sub CopyingFromTheCurrentTextInALanguageTheProjectLacks()
         ToolWindowHarness.Run(
             Sub(h)
-                Open(h, "VbWinApp", "frmSelectProjects", Sub(f As Form)
-                                                              h.Project("CsLib").Selected = True
-                                                              f.DialogResult = DialogResult.OK
-                                                          End Sub)
-                AddGerman(h)
-                Seed(h, h.Project("CsLib"))
-                h.Window.ProjectListSelectedItem = GetField(h.Window, "SelectProjects")
-                PumpUntil(h, Function() Has(h.Resources, "Something went wrong"))
+                ShowCsLibBesideVbWinAppInGerman(h)
                 Menu(h, "cmiCopyFromCurrentText", text:="Something went wrong")
                 h.Pump(Task.Delay(2000))
                 Assert.Empty(h.UnexpectedDialogs)
@@ -329,6 +315,19 @@ Public Class EditingJobTests
         Assert.Empty(h.UnexpectedDialogs)
         Return p
     End Function
+
+    ''' <summary>VbWinApp opened with CsLib ticked too (Select projects), German added to VbWinApp only, CsLib's original
+    ''' language seeded, both projects shown.</summary>
+    Private Shared Sub ShowCsLibBesideVbWinAppInGerman(h As ToolWindowHarness)
+        Open(h, "VbWinApp", "frmSelectProjects", Sub(f As Form)
+                                                      h.Project("CsLib").Selected = True
+                                                      f.DialogResult = DialogResult.OK
+                                                  End Sub)
+        AddGerman(h)
+        Seed(h, h.Project("CsLib"))
+        h.Window.ProjectListSelectedItem = GetField(h.Window, "SelectProjects")
+        PumpUntil(h, Function() Has(h.Resources, "Something went wrong"))
+    End Sub
 
     ''' <summary>The original language the new-project wizard (WPF) would give, in the project store.</summary>
     Private Shared Sub Seed(h As ToolWindowHarness, p As ProjectInfoEx)
