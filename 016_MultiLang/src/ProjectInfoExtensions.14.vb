@@ -83,6 +83,7 @@ Partial Public Module ProjectInfoExtensions
             oCompNode = clsLanguageGridRow.NewComponentNode(p, oFile)
             oCompNode.ImageIndex = 87
             oCompNode.ClassName = ClassName
+            oCompNode.AspNetCoreResx = True
             ' Keeps the resource nodes sorted by name.
             InsertNodeAlphabetically(RootNodeResources(p).Nodes, oCompNode)
         End If

@@ -419,6 +419,7 @@ Partial Public Class ctlToolWindow
                         NamedResourceName = newData.Text
                         SourceNode.FullName = NamedResourceName
                         NewExpression = _RoslynUtil.LocalizerExpression(languageName, LocalizerName.Value, newData.Text)
+                        newData.LocalizerVariable = LocalizerName.Value
                         Await ProjectInfo.SimilarStuffLocalizerResourcesAsync(stringId, SourceNode.ClassName, newData.Text)
                     End If
             End Select

@@ -205,6 +205,8 @@ Partial Public Class ctlToolWindow
                         NewNode = _RoslynUtil.LiteralStringNode(RoslynLanguageName, GridRow.TextForUpdate, Node.IsVerbatim)
                     ElseIf IsValidationAttribute(Node.NodeType) Then
                         NewNode = _RoslynUtil.LiteralStringNode(RoslynLanguageName, GridRow.TextForUpdate, Node.IsVerbatim)
+                    ElseIf IsLocalizer(GridRow.NodeType) Then
+                        NewNode = _RoslynUtil.LocalizerExpression(RoslynLanguageName, Node.ParserInfo.LocalizerVariable, GridRow.TextForUpdate)
                     ElseIf IsNamedResourceEnabled(GridRow.NodeType) = False Then
                         If IsAttribute(GridRow.NodeType) Then
                             NewNode = _RoslynUtil.LiteralStringNode(RoslynLanguageName, GridRow.TextForUpdate, Node.IsVerbatim)

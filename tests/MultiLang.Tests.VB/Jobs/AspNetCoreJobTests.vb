@@ -148,4 +148,27 @@ Public Class AspNetCoreJobTests
             End Sub, "AspNetCore.sln")
     End Sub
 
+    ' Space on the controller's string, then a new text typed into its original-language cell: the indexer and the
+    ' controller's resx key follow the text; a rescan keeps the string's ID and shows the new text.
+    <Fact>
+    Public Sub TypingANewOriginalTextOfALocalizedClassStringRenamesItsKey()
+        ToolWindowHarness.Run(
+            Sub(h)
+                ProjectJobTests.Open(h, "CoreWebApp", enumSourceCodeSupport.StringLocalizer)
+                SourceAndResourceJobTests.Press(h, h.Source, "Welcome to the shop", Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Controllers/HomeController.cs").Contains("_localizer["))
+                Dim id = EditingJobTests.Node(h.Source, "Welcome to the shop").StringId
+                Dim english = h.Source.Columns.OfType(Of clsDgvLanguageTextColumn)().Single(Function(c) c.LanguageIetfTag = "en-US").Index
+                EditingJobTests.Type(h, "Welcome to the shop", english, "Welcome to our shop", Keys.None, h.Source)
+                PumpUntil(h, Function() h.UnexpectedDialogs.Count > 0 OrElse h.Window.Enabled_UI AndAlso h.ReadFile("CoreWebApp/Controllers/HomeController.cs").Contains("our shop"))
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("ViewData[""Message""] = _localizer[""Welcome to our shop""];", h.ReadFile("CoreWebApp/Controllers/HomeController.cs"))
+                Dim resx = h.ReadFile("CoreWebApp/Resources/Controllers/HomeController.resx")
+                Assert.Contains("<data name=""Welcome to our shop""", resx)
+                Assert.DoesNotContain("<data name=""Welcome to the shop""", resx)
+                h.Execute(h.Window.Command_rescan_source_current_project)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Equal(id, EditingJobTests.Node(h.Source, "Welcome to our shop")?.StringId)
+            End Sub, "AspNetCore.sln")
+    End Sub
+
 End Class

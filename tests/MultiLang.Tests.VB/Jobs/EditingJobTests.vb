@@ -374,9 +374,10 @@ Public Class EditingJobTests
         CType(GetField(h.Window, item), ToolStripItem).PerformClick()
     End Sub
 
-    ''' <summary>Begin edit on the row's cell, type, press the key (if any) in the editor, leave the cell.</summary>
-    Private Shared Sub Type(h As ToolWindowHarness, text As String, column As Integer, value As String, key As Keys)
-        Dim g = h.Resources
+    ''' <summary>Begin edit on the row's cell (of the resources grid unless another is given), type, press the key (if any)
+    ''' in the editor, leave the cell.</summary>
+    Friend Shared Sub Type(h As ToolWindowHarness, text As String, column As Integer, value As String, key As Keys, Optional g As TreeGridView = Nothing)
+        g = If(g, h.Resources)
         g.CurrentCell = Row(g, text).Cells(column)
         Assert.True(g.BeginEdit(False))
         g.EditingControl.Text = value
@@ -398,7 +399,7 @@ Public Class EditingJobTests
         Return g.Rows.Cast(Of DataGridViewRow)().Any(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = text))
     End Function
 
-    Private Shared Function Node(g As TreeGridView, text As String) As clsLanguageGridRow
+    Friend Shared Function Node(g As TreeGridView, text As String) As clsLanguageGridRow
         If Not Has(g, text) Then Return Nothing
         Return CType(g.GetNodeForVirtualIndex(Row(g, text).Index), clsLanguageGridRow)
     End Function
