@@ -222,7 +222,7 @@ namespace MultiLangCommon
                                     // range of unicode characters ( using surrogate pairs ), you need to escape
                                     // the value with \U, which takes 8 hex values rather than 4.
 
-                                    // Convert 8 Hex characters into 2 Unicode characters
+                                    // Convert 8 Hex characters into a character or a surrogate pair
                                     bool ok = true;
                                     for (int i = 0; i <= 7; i++)
                                     {
@@ -233,15 +233,16 @@ namespace MultiLangCommon
                                     }
                                     if (ok)
                                     {
-                                        string hexstr = InputString.Substring(index, 4);
-                                        index += 4;
-                                        sb.Append((char)Convert.ToInt32(hexstr, 16));
-
-                                        hexstr = InputString.Substring(index, 4);
-                                        index += 4;
-                                        sb.Append((char)Convert.ToInt32(hexstr, 16));
+                                        string hexstr = InputString.Substring(index, 8);
+                                        int codePoint = Convert.ToInt32(hexstr, 16);
+                                        ok = codePoint >= 0 && codePoint <= 0x10FFFF;
+                                        if (ok)
+                                        {
+                                            index += 8;
+                                            sb.Append(codePoint > 0xFFFF ? char.ConvertFromUtf32(codePoint) : ((char)codePoint).ToString());
+                                        }
                                     }
-                                    else
+                                    if (!ok)
                                     {
                                         // Invalid \U, treat as normal slash u
                                         sb.Append("\\U");
@@ -318,7 +319,7 @@ namespace MultiLangCommon
                                 // Steps back so the first digit is read as part of the octal
                                 // number.
                                 index--; // Extract escaped number starting from 0
-                                while (index < InputString.Length && "01234567".IndexOf(InputString[index]) != -1)
+                                if (index < InputString.Length && "01234567".IndexOf(InputString[index]) != -1)
                                 {
                                     // Convert up to 3 octal digits into a character
                                     int cnt = 1;
