@@ -81,7 +81,7 @@ namespace MultiLangCommon
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return unchecked(((this.Filename == null ? 0 : this.Filename.GetHashCode()) * 397) ^ (this._NameSpace == null ? 0 : this._NameSpace.GetHashCode()));
         }
     }
 }
