@@ -470,12 +470,12 @@ namespace MultiLangCodeParser
                                             FileLinePositionSpan lpIdInText = Tree.GetLineSpan(arg2.Span);
                                             string s1 = attributeargumentlist.ToString();
                                             int i1 = s1.IndexOf(arg2.ToString());
-                                            int i2 = s1.IndexOf(tkstring);
+                                            int i2 = s1.IndexOf(tk.Text);
                                             // The outer text runs from the ID argument through the
                                             // closing quote of the literal. Example: s1 = (5,
-                                            // "Hi") gives i1 = 1 and i2 = 5, so Substring(1, 7) is
+                                            // "Hi") gives i1 = 1 and i2 = 4, so Substring(1, 7) is
                                             // 5, "Hi".
-                                            string s2 = s1.Substring(i1, i2 + tkstring.Length - i1 + 1);
+                                            string s2 = s1.Substring(i1, i2 + tk.Text.Length - i1);
 
                                             // The outer start is taken from the ID argument, and
                                             // the outer end from the literal, to match s2.
@@ -730,7 +730,7 @@ namespace MultiLangCodeParser
                                     if (parent1.IsKind(SyntaxKind.ParenthesizedExpression) && parent2.IsKind(SyntaxKind.ParenthesizedExpression))
                                     {
                                         HiddenString = true;
-                                        lpcall = Tree.GetLineSpan(parent3.Span);
+                                        lpcall = Tree.GetLineSpan(parent2.Span);
                                         stringcall = parent2.ToString();
 
                                     }
