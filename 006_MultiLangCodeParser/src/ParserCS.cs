@@ -361,12 +361,12 @@ namespace MultiLangCodeParser
                                                     FileLinePositionSpan s1 = Tree.GetLineSpan(firstArgument.Span);
                                                     string part = m_on_m.ArgumentList.ToString();//use the argument list from the first argument up to the string
                                                     int sp = part.IndexOf(firstArgument.ToString());
-                                                    int ep = part.IndexOf(s2);
+                                                    int ep = part.IndexOf(t.Text);
                                                     // [ml_text(12, "Hello")] gives part (12, "Hello"),
-                                                    // sp 1 and ep 6. The length is 6 + 5 - 1 + 1 = 11,
+                                                    // sp 1 and ep 5. The length is 5 + 7 - 1 = 11,
                                                     // so useHalf is 12, "Hello": from the ID through the
                                                     // closing quote.
-                                                    string useHalf = part.Substring(sp, ep + s2.Length - sp + 1);
+                                                    string useHalf = part.Substring(sp, ep + t.Text.Length - sp);
 
                                                     sourceString.SetOuterPosStartEnd2(s1.StartLinePosition.Line + 1, s1.StartLinePosition.Character + 1, s.EndLinePosition.Line + 1, s.EndLinePosition.Character + 1, useHalf);
 
@@ -396,7 +396,7 @@ namespace MultiLangCodeParser
                                                     // produce none.
                                                     if( name1 == "Name" || name1 == "ShortName" || name1 == "Prompt" || name1 == "Description")                                                     
                                                     {
-                                                        var token = (onmm.Expression as LiteralExpressionSyntax).Token;
+                                                        var token = t;
                                                         string s2 = token.ValueText;
                                                         bool isVerbatim = token.Text[0] == '@';
                                                         sourceString = new SourceStringInfo(
@@ -432,9 +432,9 @@ namespace MultiLangCodeParser
                                                 else if (nn.Type.BaseType.Equals(Model.Compilation.GetTypeByMetadataName(FrameworkValidationBaseType.FullName)))
                                                 {
                                                     {
-                                                        if (onmm.NameEquals.Name.ToString() == "ErrorMessage")
+                                                        if (onmm.NameEquals?.Name.ToString() == "ErrorMessage")
                                                         {
-                                                            var token = (onmm.Expression as LiteralExpressionSyntax).Token;
+                                                            var token = t;
                                                             bool isVerbatim = token.Text[0] == '@';
                                                             sourceString = new SourceStringInfo(
                                                             token.ValueText,//text
@@ -608,7 +608,7 @@ namespace MultiLangCodeParser
                                 if (!BlockedFunctionsRangeList.ContainsLine(linePos.Line))
                                 {
                                     var parentStatement = x.Ancestors(true).OfType<StatementSyntax>().FirstOrDefault();
-                                    FileLinePositionSpan parentStatementPos = Tree.GetLineSpan(parentStatement.Span);
+                                    FileLinePositionSpan parentStatementPos = Tree.GetLineSpan((parentStatement ?? (SyntaxNode)x).Span);
                                     string name2 = "";
                                     int line2 = 0;
                                     GetContainingElement(Tree, x, ref name2, ref line2);
@@ -622,7 +622,7 @@ namespace MultiLangCodeParser
                                     if (p.Kind() == SyntaxKind.ParenthesizedExpression && p1.Kind() == SyntaxKind.ParenthesizedExpression)
                                     {
                                         IsHiddenString = true;
-                                        parent_lineSpan_plus_parameter_list = Tree.GetLineSpan(p2.Span);
+                                        parent_lineSpan_plus_parameter_list = Tree.GetLineSpan(p1.Span);
                                         parentText = p1.ToString();
                                     }
                                     bool IsLineHidden = HiddenLines.Contains(linePos.Line);
