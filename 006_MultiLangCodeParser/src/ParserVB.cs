@@ -444,7 +444,7 @@ namespace MultiLangCodeParser
                                             case "Prompt":
                                             case "Description":
                                                 {
-                                                    var curTok = (curExpression.Expression as LiteralExpressionSyntax).Token;
+                                                    var curTok = theToken;
                                                     string curStringDefault = curTok.ValueText;
                                                     char curCtrlChar = curTok.Text[0];
                                                     bool isVerbatim = curCtrlChar == '@';
@@ -501,9 +501,9 @@ namespace MultiLangCodeParser
                                             // Only the ErrorMessage argument is recorded here;
                                             // other string arguments of a validation attribute
                                             // give no record.
-                                            if(((curExpression.NameColonEquals.Name.ToString()) == "ErrorMessage"))
+                                            if(((curExpression.NameColonEquals?.Name.ToString()) == "ErrorMessage"))
                                             {
-                                                var curTok = (curExpression.Expression as LiteralExpressionSyntax).Token;
+                                                var curTok = theToken;
                                                 string curStr = curTok.ValueText;
                                                 char curCtrlChar = curTok.Text[0];
                                                 bool isVerbatim = curCtrlChar == '@';

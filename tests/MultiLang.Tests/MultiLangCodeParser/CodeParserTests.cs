@@ -73,6 +73,22 @@ End Class
             Assert.All(parser.StringInfos, x => Assert.NotNull(x.RoslynNodePath));
         }
 
+        // A validation attribute's positional pattern is no text and leaves the file's other strings found; a
+        // Display name hidden in double brackets is read from its literal.
+        [Fact]
+        public async Task ParseAsync_ReadsVisualBasicAttributeArguments()
+        {
+            const string code = "Imports System.ComponentModel.DataAnnotations\r\nClass Order\r\n"
+                + "    <RegularExpression(\"[a-z]+\", ErrorMessage:=\"Letters only\")>\r\n    <Display(Name:=((\"Order name\")))>\r\n"
+                + "    Property Name As String\r\n    Sub Init()\r\n        Dim a = \"Hello world\"\r\n    End Sub\r\nEnd Class\r\n";
+            var document = MakeDocument(LanguageNames.VisualBasic, code).Project
+                .AddMetadataReference(MetadataReference.CreateFromFile(typeof(System.ComponentModel.DataAnnotations.ValidationAttribute).Assembly.Location)).Documents.Single();
+            var parser = new Parser();
+            await parser.ParseAsync(document, LanguageNames.VisualBasic, new Dictionary<string, Dictionary<string, ResourceString>>(), "", "MLHIDE", new List<string>());
+
+            Assert.Equal(new[] { "Hello world", "Letters only", "Order name" }, parser.StringInfos.Select(x => x.Text).OrderBy(x => x));
+        }
+
         private static SyntaxTree Parse(string language, string code)
         {
             return language == "C#" ? Microsoft.CodeAnalysis.CSharp.CSharpSyntaxTree.ParseText(code)
