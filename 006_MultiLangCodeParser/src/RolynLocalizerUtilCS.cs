@@ -118,8 +118,15 @@ namespace MultiLangCodeParser
                         // add statement _localizer = localizer
                         // _localizer = localizer
                         var assign = _RoslynUtilCS.LocalizerAsignment().WithAdditionalAnnotations(Formatter.Annotation);
+                        //expression-bodied constructor: turn it into a block
+                        if (controllerConstructor.Body == null)
+                        {
+                            RoslynEditor.ReplaceNode(controllerConstructor, (node, gen) => ((ConstructorDeclarationSyntax)node)
+                                .WithBody(SyntaxFactory.Block(assign, SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)node).ExpressionBody.Expression)))
+                                .WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                        }
                         //check if there are any statement inside the body block
-                        if (controllerConstructor.Body.Statements.Count == 0)
+                        else if (controllerConstructor.Body.Statements.Count == 0)
                         {
                             //create new body if not exist
                             // {
@@ -142,17 +149,23 @@ namespace MultiLangCodeParser
                         int numberOfLocalizerAssignInBlock = controllerConstructor.DescendantNodes().OfType<AssignmentExpressionSyntax>()
                             .Where(node => node.Kind() == SyntaxKind.SimpleAssignmentExpression)
                             .Where(node => (node.Left).ToString() == "_localizer")
-                            .Where(node => (node.Right).ToString() == "localizer")
+                            .Where(node => (node.Right).ToString() == lcoalizerParameterName)
                             .Count();
 
                         //if does not exist
                         if (numberOfLocalizerAssignInBlock == 0)
                         {
-                            // add statement _localizer = localizer
-                            // _localizer = localizer
-                            var assign = _RoslynUtilCS.LocalizerAsignment().WithAdditionalAnnotations(Formatter.Annotation);
+                            // add statement _localizer = <found parameter name>
+                            var assign = _RoslynUtilCS.SimpleAsignment("_localizer", lcoalizerParameterName).WithAdditionalAnnotations(Formatter.Annotation);
+                            //expression-bodied constructor: turn it into a block
+                            if (controllerConstructor.Body == null)
+                            {
+                                RoslynEditor.ReplaceNode(controllerConstructor, (node, gen) => ((ConstructorDeclarationSyntax)node)
+                                    .WithBody(SyntaxFactory.Block(assign, SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)node).ExpressionBody.Expression)))
+                                    .WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                            }
                             //check if there are any statement inside the body block
-                            if (controllerConstructor.Body.Statements.Count == 0)
+                            else if (controllerConstructor.Body.Statements.Count == 0)
                             {
                                 //create new body if not exist
                                 // {
