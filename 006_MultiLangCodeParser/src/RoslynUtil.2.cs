@@ -1054,9 +1054,8 @@ namespace MultiLangCodeParser
         }
 
         /// <summary>
-        /// Results is replaced for each document rather than combined, so the list returned comes
-        /// from the last document that has a syntax tree. The result is null when no document
-        /// qualifies.
+        /// Results combines the classes of every document that has a syntax tree. The result is
+        /// null when no document qualifies.
         /// </summary>
         public async Task<List<string>> GetClassesInProjectAsync(Project RoslynProject)
         {
@@ -1070,13 +1069,24 @@ namespace MultiLangCodeParser
 
                     SemanticModel model = await RoslynDoc.GetSemanticModelAsync();
 
+                    List<string> DocResults = null;
+
                     if (model.Language == "C#")
                     {
-                        Results = _RoslynUtilCS.GetClassesInFile(RoslynDoc, Root, model);
+                        DocResults = _RoslynUtilCS.GetClassesInFile(RoslynDoc, Root, model);
                     }
                     else if (model.Language == "Visual Basic")
                     {
-                        Results = _RoslynUtilVB.GetClassesInFile(RoslynDoc, Root, model);
+                        DocResults = _RoslynUtilVB.GetClassesInFile(RoslynDoc, Root, model);
+                    }
+
+                    if (DocResults != null)
+                    {
+                        if (Results == null)
+                        {
+                            Results = new List<string>();
+                        }
+                        Results.AddRange(DocResults);
                     }
                 }
             }
