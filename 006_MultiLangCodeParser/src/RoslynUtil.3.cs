@@ -170,9 +170,13 @@ namespace MultiLangCodeParser
                         var StmtNode = _RoslynUtilCS.LocalizerAsignment().WithAdditionalAnnotations(Formatter.Annotation);
 
                         // An empty body is replaced by a new block, presumably because there is no
-                        // statement to insert before. A constructor with an expression body has a
-                        // null Body and throws here.
-                        if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
+                        // statement to insert before. An expression body becomes a block holding the
+                        // assignment followed by the original expression.
+                        if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
+                        {
+                            RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block((StatementSyntax)StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                        }
+                        else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
                         {
                             var Blk = _RoslynUtilCS.PutItInABlock(StmtNode).WithAdditionalAnnotations(Formatter.Annotation);
                             RoslynEditor.ReplaceNode((ConstructorNode as BaseMethodDeclarationSyntax).Body, Blk);
@@ -198,7 +202,11 @@ namespace MultiLangCodeParser
                         {
                             var StmtNode = _RoslynUtilCS.LocalizerAsignment().WithAdditionalAnnotations(Formatter.Annotation);
 
-                            if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
+                            if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
+                            {
+                                RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block((StatementSyntax)StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                            }
+                            else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
                             {
                                 var Blk = _RoslynUtilCS.PutItInABlock(StmtNode).WithAdditionalAnnotations(Formatter.Annotation);
                                 RoslynEditor.ReplaceNode((ConstructorNode as BaseMethodDeclarationSyntax).Body, Blk);
