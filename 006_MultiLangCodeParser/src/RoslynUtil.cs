@@ -387,9 +387,9 @@ namespace MultiLangCodeParser
         private string ConvertInterpolatedString(string InterpolatedString)
         {
             // The pattern captures everything after an opening brace up to the first closing
-            // brace, comma or colon, so in "{x,5}" or "{d:N2}" only the expression part ("x", "d")
-            // is captured and the alignment or format suffix stays in the text.
-            Regex UsesFind_Args = new Regex(@"\{(?<param>.*?)(\}|,|:)");
+            // brace, comma or colon outside parentheses, so in "{x,5}" or "{d:N2}" only the
+            // expression part ("x", "d") is captured and the alignment or format suffix stays in the text.
+            Regex UsesFind_Args = new Regex(@"\{(?<param>(?:[^(),:}\n]|\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))*?)(\}|,|:)");
             StringBuilder sb = new StringBuilder(InterpolatedString);
 
 
@@ -429,7 +429,7 @@ namespace MultiLangCodeParser
             // {a}" has length 9, so Substring(2, 6) gives Hi {a}.
             String = String.Substring(2, String.Length - 3);
 
-            Regex UsesFind_Args = new Regex(@"\{(?<param>.*?)(\}|,|:)");
+            Regex UsesFind_Args = new Regex(@"\{(?<param>(?:[^(),:}\n]|\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))*?)(\}|,|:)");
             StringBuilder sb = new StringBuilder(String);
 
             MatchCollection mc = UsesFind_Args.Matches(String);
