@@ -18,7 +18,7 @@ namespace MultiLangCodeParser
     {
         public SyntaxToken LiteralStringToken(string UnescapedText )
         {
-            string EscapeText = EscapeUtil.Escape(UnescapedText, enumProgrammingLanguage.CSharp,false);
+            string EscapeText = UnescapedText.Replace("\"", "\"\"");
 
             // The first argument is the token text exactly as written in source, so the quotes are
             // added here; the second is the value, so ValueText stays the unescaped input.
@@ -31,7 +31,7 @@ namespace MultiLangCodeParser
         }
         public ExpressionSyntax MlStringNode( int StringID , string UnescapedText , ref SyntaxNode NewMLNode )
         {
-            string EscapeText = EscapeUtil.Escape(UnescapedText, enumProgrammingLanguage.CSharp, false);
+            string EscapeText = UnescapedText.Replace("\"", "\"\"");
             SyntaxToken literalStringToken =  SyntaxFactory.Literal("\"" + EscapeText + "\"", UnescapedText);
             var MLStringNode = SyntaxFactory.LiteralExpression(SyntaxKind.StringLiteralExpression, literalStringToken);
 
@@ -239,11 +239,8 @@ namespace MultiLangCodeParser
             {
                 var ArgsSep = SyntaxFactory.SeparatedList<ArgumentSyntax>();
 
-                ArgsSep = ArgsSep.AddRange(ListNode.Arguments);
-
-                var NewArgList = SyntaxFactory.ArgumentList(ArgsSep.AddRange(NewArgs));
-
-                RoslynEditor.ReplaceNode(ArgumentListNode,NewArgList);
+                RoslynEditor.ReplaceNode(ArgumentListNode, (CurrentNode, Generator) =>
+                    SyntaxFactory.ArgumentList(ArgsSep.AddRange(((ArgumentListSyntax)CurrentNode).Arguments).AddRange(NewArgs)));
             }
         }
 
