@@ -222,6 +222,10 @@ namespace MultiLangBaseUI
                                                  DependencyPropertyChangedEventArgs e)
         {
             LanguageList ll = (d as LanguageList);
+            if (ll.QuickSearch == null)
+            {
+                return;
+            }
             // The first culture whose DisplayName starts with the typed text, ignoring case, is
             // chosen. "First" follows CultureList order, not the sorted order shown in the grid.
             CultureInfo culture = ll.CultureList.FirstOrDefault(x => x.DisplayName.StartsWith(ll.QuickSearch,
@@ -229,9 +233,9 @@ namespace MultiLangBaseUI
             // When no culture matches, the current selection is left unchanged.
             if (culture != null)
             {
-                // This sets SelectedCulture, not InternalCulture, which is the property the grid's
-                // SelectedItem binds to.
-                ll.SelectedCulture = culture;
+                // This sets InternalCulture, which is the property the grid's SelectedItem binds
+                // to; SelectedCulture follows through its change callback.
+                ll.InternalCulture = culture;
             }
             
         }
