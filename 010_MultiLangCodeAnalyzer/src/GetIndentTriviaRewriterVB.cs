@@ -43,7 +43,7 @@ namespace MultiLangCodeAnalyzer
                     // same line must not be taken as indentation.
                     _eolDetected = false;
                     var span = _tree.GetLineSpan(trivia.Span);
-                    if (span.StartLinePosition.Line == _lineNumber)
+                    if (span.StartLinePosition.Line == _lineNumber && span.StartLinePosition.Character == 0)
                     {
                         IndentTrivia = trivia;
                         // Once found, later trivia is ignored, so IndentTrivia keeps the first
