@@ -26,10 +26,6 @@ namespace MultiLangCodeAnalyzer
         //https://github.com/dotnet/roslyn/blob/master/docs/analyzers/Walkthrough%20-%20Analyzer%20with%20code%20fix%20(C%20Sharp).md
 
         private const string title = "Localize with a resource";
-        private string _projectFile = null;
-        private string _resourceFile = null;
-        private ProjectInfoEx _projectInfo = null;
-        private Dictionary<string, string> _AllResourcesMap = null;
         private RoslynUtil _RoslynUtil = null;
 
         public Localize_with_Resource_VB()
@@ -60,9 +56,9 @@ namespace MultiLangCodeAnalyzer
 
             // A null project path means the document has no project file, so the project info is
             // looked up from the source file.
-            _projectFile = context.Document.Project.FilePath;
+            string _projectFile = context.Document.Project.FilePath;
 
-            _projectInfo = null;
+            ProjectInfoEx _projectInfo = null;
             if (_projectFile == null)
             {
                 _projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
@@ -126,7 +122,8 @@ namespace MultiLangCodeAnalyzer
 
             // Reread on every call, so names created by earlier fixes are seen by the uniqueness
             // check.
-            _AllResourcesMap = AnalyzerGlobal.GetResources( _projectInfo, out _resourceFile);
+            string _resourceFile;
+            Dictionary<string, string> _AllResourcesMap = AnalyzerGlobal.GetResources( _projectInfo, out _resourceFile);
 
             Boolean IsNewResource = false;
 
