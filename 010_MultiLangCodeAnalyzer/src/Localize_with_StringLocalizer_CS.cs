@@ -155,11 +155,15 @@ namespace MultiLangCodeAnalyzer
 
 			// get the <stringlit>.
 			var token = root.FindToken(diagnosticSpan.Start, false);
-			// First() throws if the token is not inside a string literal or a class, so the
-			// diagnostic must always be reported on a literal within a class.
-			LiteralExpressionSyntax stringNode = token.Parent.AncestorsAndSelf(true).OfType<LiteralExpressionSyntax>().First();
+			// If the token is not inside a string literal within a class, no fix is offered.
+			LiteralExpressionSyntax stringNode = token.Parent.AncestorsAndSelf(true).OfType<LiteralExpressionSyntax>().FirstOrDefault();
 
-			ClassDeclarationSyntax classNode = token.Parent.AncestorsAndSelf(true).OfType<ClassDeclarationSyntax>().First();
+			ClassDeclarationSyntax classNode = token.Parent.AncestorsAndSelf(true).OfType<ClassDeclarationSyntax>().FirstOrDefault();
+
+			if (stringNode == null || classNode == null)
+			{
+				return;
+			}
 
 			// look for an IStringLocalizer<T> variable in the class we're contained in.
 			string LocalizerName = null;

@@ -263,6 +263,8 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
 
             Assert.Equal(code.Replace("=> \"Save file\"", "=> _loc[\"Save file\"]"), await ApplyAsync(LanguageNames.CSharp, code, "Localize with StringLocalizer", web));
             Assert.DoesNotContain("Localize with StringLocalizer", (await FixesAsync(LanguageNames.CSharp, code)).Item3.Select(a => a.Title));
+            // An interpolated string is no literal for the localizer: asking for fixes gives no error and no localizer fix.
+            Assert.DoesNotContain("Localize with StringLocalizer", (await FixesAsync(LanguageNames.CSharp, code.Replace("\"Save file\"", "$\"Save {1} files\""), web)).Item3.Select(a => a.Title));
         });
     }
 }
