@@ -20,17 +20,18 @@ namespace MultiLangCodeAnalyzer
         public int AddResourceString(string resourceName, string originalText, string resourceFilePath, ITypeResolutionService TypeResolver)
         {
             int numStringsInEnum = 0;
+            string existingContents = File.Exists(resourceFilePath) ? File.ReadAllText(resourceFilePath) : null;
 
             Directory.CreateDirectory(Path.GetDirectoryName(resourceFilePath));
             using (ResXResourceWriter writer = new ResXResourceWriter(resourceFilePath))
             {
-                if (File.Exists(resourceFilePath))
+                if (existingContents != null)
                 {
                     // Metadata keys seen so far. A data entry with the same key is skipped below,
                     // so each key is written only once.
                     HashSet<string> hs = new HashSet<string>();
 
-                    using (ResXResourceReader reader = new ResXResourceReader(resourceFilePath, TypeResolver))
+                    using (ResXResourceReader reader = new ResXResourceReader(new StringReader(existingContents), TypeResolver))
                     {
                         reader.BasePath = Path.GetDirectoryName(resourceFilePath);
                         IDictionaryEnumerator dictionaryMetadata = reader.GetMetadataEnumerator();
@@ -73,7 +74,7 @@ namespace MultiLangCodeAnalyzer
                     }
 
                     // Read existing resources
-                    using (ResXResourceReader reader = new ResXResourceReader(resourceFilePath, TypeResolver))
+                    using (ResXResourceReader reader = new ResXResourceReader(new StringReader(existingContents), TypeResolver))
                     {
                         // Needs to be true else we read the DATA serialized (as a string), and dont read the value object data...
                         reader.UseResXDataNodes = true;

@@ -230,6 +230,11 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             if (newProject != null)
                 await PrepareAsync(projectFile);
             var info = Info(projectFile);
+            var resx = Path.Combine(info.BaseDirectory, info.NamedResxDirectoryRel, info.FileForNamedResources);
+            // An existing resource file with metadata keeps its resources.
+            var kept = File.Exists(resx) ? Resx(resx).Keys.ToList() : new List<string>();
+            if (kept.Any())
+                File.WriteAllText(resx, File.ReadAllText(resx).Replace("</root>", "<metadata name=\"Note\"><value>x</value></metadata></root>"));
             var inserted = new TaskCompletionSource<AnalzerEventArgs>();
             CodeAnalyzerEvents.AnalyzerEventHandler handler = (sender, e) => inserted.TrySetResult(e);
             GlobalService.CAEvents.CodeAnalyzerEvent += handler;
@@ -239,7 +244,8 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
                 var text = await ApplyAsync(language, Code(language), title, projectFile);
 
                 Assert.Equal(Lines(Code(language).Replace("\"Save file\"", property)), Lines(text));
-                Assert.Equal("Save file", Resx(Path.Combine(info.BaseDirectory, info.NamedResxDirectoryRel, info.FileForNamedResources))["Save_file"]);
+                Assert.Equal("Save file", Resx(resx)["Save_file"]);
+                Assert.Subset(new HashSet<string>(Resx(resx).Keys), new HashSet<string>(kept));
                 Assert.Same(inserted.Task, await Task.WhenAny(inserted.Task, Task.Delay(10000)));
                 var id = inserted.Task.Result.StringID;
                 Assert.Equal((AnalyzerEventType.ResourceInserted, id), (inserted.Task.Result.EventType, info.ProjectInfo.FindProperty(info.FileForNamedResources, "Save_file").StringID));
