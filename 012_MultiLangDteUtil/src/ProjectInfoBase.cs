@@ -364,7 +364,7 @@ namespace MultiLangDteUtil
                 // An SDK-style UseWpf property overrides the extender result either way. Because
                 // the field is assigned directly rather than through the setter, false is honoured
                 // here.
-                ProjectProperty useWpfProp = p.AllEvaluatedProperties.FirstOrDefault(x => x.Name == "UseWpf");
+                ProjectProperty useWpfProp = p.AllEvaluatedProperties.FirstOrDefault(x => string.Equals(x.Name, "UseWpf", StringComparison.OrdinalIgnoreCase));
                 if (null != useWpfProp)
                 {
                     bool useWpf = false;
