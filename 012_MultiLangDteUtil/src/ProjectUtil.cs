@@ -408,9 +408,10 @@ namespace MultiLangDteUtil
 				case "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}":
 				case "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}":
 				case "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}":  // better to be save
-					// The cast result is used without a null check, so these kinds are assumed to
-					// expose a VSProject.
+					// The cast result is checked for null, since not every one of these kinds
+					// exposes a VSProject.
 					VSProject vsproj = Proj.Object as VSProject;
+					if (vsproj != null)
 					foreach (Reference proref in vsproj.References)
 					{
 						// Reference equality against the shared project object; the name match and
