@@ -211,7 +211,7 @@ namespace MultiLangProject
                 // CacheCleared fires before any ProjectAdded from the rebuild.
                 ProjectMap.Clear();
                 CacheCleared?.Invoke();
-                InitialzeProjectMap_Async();
+                await InitialzeProjectMap_Async();
             }
             catch (Exception ex)
             {
