@@ -1323,8 +1323,10 @@ namespace MultiLangProject
                     else
                     {
                         this.mTranslationStore = new PdbXml_TranslationStore();
-                        await this.mTranslationStore.InitForProjectAsync(this.mProj, false, XmlTranslationStoreName);
-                        SolutionLevelTS = this.mTranslationStore;
+                        if (await this.mTranslationStore.InitForProjectAsync(this.mProj, false, XmlTranslationStoreName))
+                        {
+                            SolutionLevelTS = this.mTranslationStore;
+                        }
                     }
 
                     this.mProjectInitState = ProjectInitialisationState.InitialisedInactive;
@@ -1718,11 +1720,13 @@ namespace MultiLangProject
                     {
                         await MultiLangServices.ErrorMessageService.ShowMessageAsync(ml.ml_string(45, "No template file is defined for the MlString module for this type of project."), "Multi-Language", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
                         Response = DialogResult.Cancel;
+                        AddFile = File.Exists(strFilename);
                     }
                     else if ((!File.Exists(MlTemplate)))
                     {
                         await MultiLangServices.ErrorMessageService.ShowMessageAsync(string.Format(ml.ml_string(46, "The template file for the MlString module\r\n{0}\r\ndoes not exist."), MlTemplate), "Multi-Language", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1);
                         Response = DialogResult.Cancel;
+                        AddFile = File.Exists(strFilename);
                     }
                     else
                     {
@@ -2144,6 +2148,10 @@ namespace MultiLangProject
                     await this.mProjectInfo.SetBooleanAttributeAsync("MfcPerLanguageRcFile", this.mMfcPerLanguageRcFile);
                     await this.mProjectInfo.SetBooleanAttributeAsync("MfcSatForOriginalLang", this.mMfcSatForOriginalLang);
                     await this.mProjectInfo.SetBooleanAttributeAsync("AlternativeSupport", this.mAlternativeSupport);
+                    await this.mProjectInfo.SetBooleanAttributeAsync("RuntimeSwitching", this.mRuntimeSwitching);
+                    await this.mProjectInfo.SetBooleanAttributeAsync("UsesTelerik", this.mUsesTelerik);
+                    await this.mProjectInfo.SetBooleanAttributeAsync("UsesInfragistics", this.mUsesInfragistics);
+                    await this.mProjectInfo.SetBooleanAttributeAsync("UsesJavaScript", this.mUsesJavaScript);
                     await this.mProjectInfo.SetIntegerAttributeAsync("HtmlLocalization", (int)this.mHtmlLocalization);
                     await this.mProjectInfo.SetBooleanAttributeAsync("EnableCodeFix", this.mEnableCodeFix);
                     await this.mProjectInfo.SetIntegerAttributeAsync("ColumnMode", (int)(this._columnMode));

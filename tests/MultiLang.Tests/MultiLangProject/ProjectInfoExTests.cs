@@ -95,14 +95,15 @@ namespace MultiLang.Tests.MultiLangProject
             info.BeginEdit();
             info.UseNamedResources = true;
             info.HtmlTextUseGlobalResource = true;
+            info.RuntimeSwitching = true;
             await info.EndEditAsync();
             info.Dispose();
 
             var back = Info(dir, "CsLib/CsLib.csproj");
             await back.InitInactive_Async();
             Assert.Equal(ProjectInfoEx.ProjectInitialisationState.InitialisedInactive, back.ProjectInitState);
-            Assert.Equal((false, true, enumSourceCodeSupport.NamedResources, PlainHtmlLocalization.UseGlobalResource, "de-DE"),
-                (back.SupportSourceCode, back.SupportControls, back.SourceCodeSupport, back.HtmlLocalization, back.OriginalIetfTag));
+            Assert.Equal((false, true, enumSourceCodeSupport.NamedResources, PlainHtmlLocalization.UseGlobalResource, true, "de-DE"),
+                (back.SupportSourceCode, back.SupportControls, back.SourceCodeSupport, back.HtmlLocalization, back.RuntimeSwitching, back.OriginalIetfTag));
             Assert.Equal("de-DE", back.ProjectInfo.GetStringAttribute("OriginalLanguageIetfTag"));
             await back.OpenFromInactiveAsync();
             Assert.Equal(ProjectInfoEx.ProjectInitialisationState.InitialisedActive, back.ProjectInitState);
