@@ -190,17 +190,16 @@ namespace MultiLangCodeParser
                     }
                     else
                     {
-                        // Only the literal text "_localizer = localizer" counts, so an existing
-                        // parameter with another name still gets a new assignment added.
+                        // An assignment of the found parameter to _localizer counts as present.
                         var QueryAssignements = (from node in (ConstructorNode as SyntaxNode).DescendantNodes().OfType<AssignmentExpressionSyntax>()
                                                  where node.Kind() == Microsoft.CodeAnalysis.CSharp.SyntaxKind.SimpleAssignmentExpression
                                                  where (node as AssignmentExpressionSyntax).Left.ToString() == "_localizer"
-                                                 where (node as AssignmentExpressionSyntax).Right.ToString() == "localizer"
+                                                 where (node as AssignmentExpressionSyntax).Right.ToString() == ParName
                                                  select node);
 
                         if (QueryAssignements.Count() == 0)
                         {
-                            var StmtNode = _RoslynUtilCS.LocalizerAsignment().WithAdditionalAnnotations(Formatter.Annotation);
+                            var StmtNode = _RoslynUtilCS.SimpleAsignment("_localizer", ParName).WithAdditionalAnnotations(Formatter.Annotation);
 
                             if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
                             {
