@@ -441,15 +441,15 @@ namespace MultiLangCodeParser
 
         /// <summary>
         /// Turns an interpolated string body into the text of a String.Format call. Each "{expr" up
-        /// to the first "}", "," or ":" has its expression replaced by its index, and the
-        /// expressions are appended in order as arguments. Example: "Hi {name}, {n:D2}" becomes
+        /// to the first "}", "," or ":" outside parentheses has its expression replaced by its index,
+        /// and the expressions are appended in order as arguments. Example: "Hi {name}, {n:D2}" becomes
         /// String.Format ( "Hi {0}, {1:D2}", name, n ).
         /// </summary>
         private string ConvertInterpolatedString(string InterpolatedString)
         {
-            // The lazy group stops at the first "}", "," or ":", so an expression that itself
-            // holds one of these characters, or a nested brace, is cut short at that point.
-            Regex r = new Regex(@"\{(?<param>.*?)(\}|,|:)");
+            // The lazy group stops at the first "}", "," or ":" outside parentheses, so a call
+            // with several arguments stays whole; a nested brace still cuts it short.
+            Regex r = new Regex(@"\{(?<param>(?:[^(),:}\n]|\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))*?)(\}|,|:)");
 
             StringBuilder sb = new StringBuilder(InterpolatedString);
 
@@ -504,7 +504,7 @@ namespace MultiLangCodeParser
                 InterpolatedString = EscapeUtil.UnEscape(InterpolatedString, enumProgrammingLanguage.clVisualBasic, false);
             }
 
-            Regex r = new Regex(@"\{(?<param>.*?)(\}|,|:)");
+            Regex r = new Regex(@"\{(?<param>(?:[^(),:}\n]|\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))*?)(\}|,|:)");
 
             StringBuilder sb = new StringBuilder(InterpolatedString);
 

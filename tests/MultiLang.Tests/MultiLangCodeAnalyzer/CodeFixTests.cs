@@ -217,6 +217,20 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             Assert.Equal("Save file", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
         });
 
+        // An interpolated string's hole holding a call with two arguments is one placeholder of the stored text.
+        [Fact]
+        public void LocalizeAnInterpolatedStringWithMlString() => OnSample(async dir =>
+        {
+            var info = Info(ProjectFile(LanguageNames.CSharp));
+            var id = info.TranslationStore.MaxStringID + 1;
+
+            await ApplyAsync(LanguageNames.CSharp, Cs.Replace("\"Save file\"", "$\"Saved {System.Math.Max(1, 2)} files\""), "Localize with ml_string()");
+
+            for (int i = 0; i < 100 && info.TranslationStore.TranslationForIDAndLang(id, "en-US") == null; i++)
+                await Task.Delay(50);
+            Assert.Equal("Saved {0} files", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
+        });
+
         // The string becomes the resource's property; the resource goes into the project's resource file and the
         // project store links its name to an ID that holds the original text. A new SDK-style project has no
         // Properties folder yet: the fix makes it.
