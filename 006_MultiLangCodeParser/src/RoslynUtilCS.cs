@@ -344,11 +344,10 @@ namespace MultiLangCodeParser
             if ( aaslist.Count > 0 )
             {
                 SeparatedSyntaxList<AttributeArgumentSyntax> aalist = CSharp.SyntaxFactory.SeparatedList<AttributeArgumentSyntax> ( ) ;
-                aalist = aalist.AddRange ( aals.Arguments ) ;
 
-                AttributeArgumentListSyntax newAALS = CSharp.SyntaxFactory.AttributeArgumentList ( aalist.AddRange ( aaslist ) ) ;
-
-                RoslynEditor.ReplaceNode ( ArgumentListNode , newAALS ) ;
+                // Rebuilt from the list's current form, so an argument replaced in place above keeps
+                // its new value.
+                RoslynEditor.ReplaceNode ( ArgumentListNode , ( current , generator ) => CSharp.SyntaxFactory.AttributeArgumentList ( aalist.AddRange ( ( ( AttributeArgumentListSyntax ) current ).Arguments ).AddRange ( aaslist ) ) ) ;
             }
         }
 

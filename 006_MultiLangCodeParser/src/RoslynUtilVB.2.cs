@@ -559,13 +559,10 @@ namespace MultiLangCodeParser
                 var ListBuilder = SyntaxFactory.SeparatedList<ArgumentSyntax>();
             
                 // Existing arguments keep their order and the new ones go at the end, type before
-                // name.
-                ListBuilder = ListBuilder.AddRange(RequiredArgumentList.Arguments);                        
-                var NewArgList = SyntaxFactory.ArgumentList(ListBuilder.AddRange(NewArgumentList));
-                
-                // This replaces the list that also holds nodes already queued for in-place
-                // replacement, so both edits act on the same subtree.
-                RoslynEditor.ReplaceNode(ArgumentListNode, NewArgList);
+                // name. The list is rebuilt from its current form, so an argument replaced in place
+                // above keeps its new value.
+                RoslynEditor.ReplaceNode(ArgumentListNode, (CurrentNode, Generator) =>
+                    SyntaxFactory.ArgumentList(ListBuilder.AddRange(((ArgumentListSyntax)CurrentNode).Arguments).AddRange(NewArgumentList)));
             }
         } // void AddLocalizationToValidationAttributeArgumentList
 
