@@ -436,7 +436,7 @@ namespace MultiLangCodeAnalyzer
 					_eolDetected = false;
 					FileLinePositionSpan Span = _tree.GetLineSpan(trivia.Span);
 					var Start = Span.StartLinePosition;
-					if (Start.Line == _lineNumber)
+					if (Start.Line == _lineNumber && Start.Character == 0)
 					{
 						IndentTrivia = trivia;
 						_done = true;
