@@ -30,12 +30,6 @@ namespace MultiLangCodeAnalyzer
        
 
         private const string title = "Localize with ml_string()";
-        /// <summary>
-        /// These fields are set per RegisterCodeFixesAsync call and read later by GetStringIDAsync,
-        /// so they hold the most recent call's project.
-        /// </summary>
-        string _projectFile = null;
-        ProjectInfoEx _projectInfo;
         RoslynUtil _RoslynUtil = null;
 
         public Localize_with_ml_string_CS()
@@ -63,9 +57,9 @@ namespace MultiLangCodeAnalyzer
             {
                 return;
             }
-            _projectFile = context.Document.Project.FilePath;
+            string _projectFile = context.Document.Project.FilePath;
 
-            _projectInfo = null;
+            ProjectInfoEx _projectInfo = null;
             
 
             if (_projectFile == null)
@@ -136,7 +130,7 @@ namespace MultiLangCodeAnalyzer
             }
 
             Ref<bool> IsNewStringID = new Ref<bool>(false);
-            var StringID = await GetStringIDAsync(context, OriginalText, IsNewStringID);
+            var StringID = await GetStringIDAsync(_projectInfo, OriginalText, IsNewStringID);
             // -1 means no translation store was available, so no fix is offered.
             if (StringID == -1)
             {
@@ -257,7 +251,7 @@ namespace MultiLangCodeAnalyzer
             return document.WithSyntaxRoot(newRoot);
         }
 
-        private async Task<int> GetStringIDAsync(CodeFixContext context, string OriginalText, Ref<bool> IsNewStringID)
+        private async Task<int> GetStringIDAsync(ProjectInfoEx _projectInfo, string OriginalText, Ref<bool> IsNewStringID)
         {
             int StringId = -1;
             IsNewStringID.Value = false;

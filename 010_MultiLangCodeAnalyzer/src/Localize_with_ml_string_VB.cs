@@ -22,8 +22,6 @@ namespace MultiLangCodeAnalyzer
     class Localize_with_ml_string_VB : CodeFixProvider
     {
         private const string title = "Localize with ml_string()";
-        private string _projectFile = null;
-        private ProjectInfoEx _projectInfo = null;
         private RoslynUtil _RoslynUtil = null;
 
         public Localize_with_ml_string_VB()
@@ -55,9 +53,9 @@ namespace MultiLangCodeAnalyzer
 
             // Documents outside a project file have a null project path, so the project info is
             // looked up from the source file instead.
-            _projectFile = context.Document.Project.FilePath;
+            string _projectFile = context.Document.Project.FilePath;
 
-            _projectInfo = null;
+            ProjectInfoEx _projectInfo = null;
             if (_projectFile == null)
             {
                 _projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
@@ -122,7 +120,7 @@ namespace MultiLangCodeAnalyzer
             // store under a fresh id.
             Ref<bool> IsNewStringID = new Ref<bool>(false);
 
-            int StringID = await GetStringIDAsync(context, OriginalText, IsNewStringID);
+            int StringID = await GetStringIDAsync(_projectInfo, OriginalText, IsNewStringID);
             // -1 means the project has no translation store, so there is no id to use.
             if (StringID == -1)
             {
@@ -189,7 +187,7 @@ namespace MultiLangCodeAnalyzer
         /// Returns the stored id for the text, or the next free id (for example MaxStringID 41
         /// gives 42) with IsNewStringID set; returns -1 when there is no store.
         /// </summary>
-        private async Task<int> GetStringIDAsync(CodeFixContext context, string OriginalText, Ref<bool> IsNewStringID)
+        private async Task<int> GetStringIDAsync(ProjectInfoEx _projectInfo, string OriginalText, Ref<bool> IsNewStringID)
         {
             int StringId = -1;
 
