@@ -217,6 +217,20 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             Assert.Equal("Save file", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
         });
 
+        // An interpolated string's hole holding a call with two arguments is one placeholder of the stored text.
+        [Fact]
+        public void LocalizeAnInterpolatedStringWithMlString() => OnSample(async dir =>
+        {
+            var info = Info(ProjectFile(LanguageNames.CSharp));
+            var id = info.TranslationStore.MaxStringID + 1;
+
+            await ApplyAsync(LanguageNames.CSharp, Cs.Replace("\"Save file\"", "$\"Saved {System.Math.Max(1, 2)} files\""), "Localize with ml_string()");
+
+            for (int i = 0; i < 100 && info.TranslationStore.TranslationForIDAndLang(id, "en-US") == null; i++)
+                await Task.Delay(50);
+            Assert.Equal("Saved {0} files", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
+        });
+
         // The string becomes the resource's property; the resource goes into the project's resource file and the
         // project store links its name to an ID that holds the original text. A new SDK-style project has no
         // Properties folder yet: the fix makes it.
@@ -230,6 +244,11 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             if (newProject != null)
                 await PrepareAsync(projectFile);
             var info = Info(projectFile);
+            var resx = Path.Combine(info.BaseDirectory, info.NamedResxDirectoryRel, info.FileForNamedResources);
+            // An existing resource file with metadata keeps its resources.
+            var kept = File.Exists(resx) ? Resx(resx).Keys.ToList() : new List<string>();
+            if (kept.Any())
+                File.WriteAllText(resx, File.ReadAllText(resx).Replace("</root>", "<metadata name=\"Note\"><value>x</value></metadata></root>"));
             var inserted = new TaskCompletionSource<AnalzerEventArgs>();
             CodeAnalyzerEvents.AnalyzerEventHandler handler = (sender, e) => inserted.TrySetResult(e);
             GlobalService.CAEvents.CodeAnalyzerEvent += handler;
@@ -239,7 +258,8 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
                 var text = await ApplyAsync(language, Code(language), title, projectFile);
 
                 Assert.Equal(Lines(Code(language).Replace("\"Save file\"", property)), Lines(text));
-                Assert.Equal("Save file", Resx(Path.Combine(info.BaseDirectory, info.NamedResxDirectoryRel, info.FileForNamedResources))["Save_file"]);
+                Assert.Equal("Save file", Resx(resx)["Save_file"]);
+                Assert.Subset(new HashSet<string>(Resx(resx).Keys), new HashSet<string>(kept));
                 Assert.Same(inserted.Task, await Task.WhenAny(inserted.Task, Task.Delay(10000)));
                 var id = inserted.Task.Result.StringID;
                 Assert.Equal((AnalyzerEventType.ResourceInserted, id), (inserted.Task.Result.EventType, info.ProjectInfo.FindProperty(info.FileForNamedResources, "Save_file").StringID));
@@ -263,6 +283,8 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
 
             Assert.Equal(code.Replace("=> \"Save file\"", "=> _loc[\"Save file\"]"), await ApplyAsync(LanguageNames.CSharp, code, "Localize with StringLocalizer", web));
             Assert.DoesNotContain("Localize with StringLocalizer", (await FixesAsync(LanguageNames.CSharp, code)).Item3.Select(a => a.Title));
+            // An interpolated string is no literal for the localizer: asking for fixes gives no error and no localizer fix.
+            Assert.DoesNotContain("Localize with StringLocalizer", (await FixesAsync(LanguageNames.CSharp, code.Replace("\"Save file\"", "$\"Save {1} files\""), web)).Item3.Select(a => a.Title));
         });
     }
 }
