@@ -56,25 +56,25 @@ namespace MultiLangCodeAnalyzer
 
             // A null project path means the document has no project file, so the project info is
             // looked up from the source file.
-            string _projectFile = context.Document.Project.FilePath;
+            string projectFile = context.Document.Project.FilePath;
 
-            ProjectInfoEx _projectInfo = null;
-            if (_projectFile == null)
+            ProjectInfoEx projectInfo = null;
+            if (projectFile == null)
             {
-                _projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
+                projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
             }
             else
             {
-                _projectInfo = ProjectService.GetProjectInfo(_projectFile);
+                projectInfo = ProjectService.GetProjectInfo(projectFile);
             }
 
-            if (_projectInfo == null)
+            if (projectInfo == null)
             {
                 return;
             }
 
             // Projects in ml_string mode get the ml_string fix instead, so this fix skips them.
-            if (_projectInfo.SourceCodeSupport == enumSourceCodeSupport.MLString)
+            if (projectInfo.SourceCodeSupport == enumSourceCodeSupport.MLString)
             {
                 return;
             }
@@ -122,21 +122,21 @@ namespace MultiLangCodeAnalyzer
 
             // Reread on every call, so names created by earlier fixes are seen by the uniqueness
             // check.
-            string _resourceFile;
-            Dictionary<string, string> _AllResourcesMap = AnalyzerGlobal.GetResources( _projectInfo, out _resourceFile);
+            string resourceFile;
+            Dictionary<string, string> allResourcesMap = AnalyzerGlobal.GetResources( projectInfo, out resourceFile);
 
             Boolean IsNewResource = false;
 
             // Reuses the first resource whose value is exactly the same text; when none matches,
             // Key is null and a new name is made.
-            string ResourceName = _AllResourcesMap.Where(x => x.Value == OriginalText).FirstOrDefault().Key;
+            string ResourceName = allResourcesMap.Where(x => x.Value == OriginalText).FirstOrDefault().Key;
             if (String.IsNullOrEmpty(ResourceName))
             {
                 IsNewResource = true;
                 ResourceName = ResourceNameUtil.FabricateNonUniqueResourceName(OriginalText, target_id_prefix);
                 // Makes the generated name unique among the existing keys, since two texts can
                 // give the same base name.
-                ResourceName = ResourceNameUtil.CheckUniqueResourceName(ResourceName, _AllResourcesMap.Keys);
+                ResourceName = ResourceNameUtil.CheckUniqueResourceName(ResourceName, allResourcesMap.Keys);
             }
 
             string PropertyExpression = "My.Resources.Resources." + ResourceName;
@@ -145,7 +145,7 @@ namespace MultiLangCodeAnalyzer
             Ref<string> NewNodeString = new Ref<string>();
 
             Microsoft.CodeAnalysis.CodeActions.CodeAction action = null;
-            action = new LocalizeWithResourceCodeAction(title, _ => Localize_With_Resource_Async(context.Document, declaration, PropertyExpression, NewNodeString, _), title, ResourceName, OriginalText, _resourceFile, _projectFile, context.Document.FilePath, declaration, NewNodeString, IsNewResource);
+            action = new LocalizeWithResourceCodeAction(title, _ => Localize_With_Resource_Async(context.Document, declaration, PropertyExpression, NewNodeString, _), title, ResourceName, OriginalText, resourceFile, projectFile, context.Document.FilePath, declaration, NewNodeString, IsNewResource);
 
             context.RegisterCodeFix(action, diagnostic);
         }

@@ -57,28 +57,28 @@ namespace MultiLangCodeAnalyzer
             {
                 return;
             }
-            string _projectFile = context.Document.Project.FilePath;
+            string projectFile = context.Document.Project.FilePath;
 
-            ProjectInfoEx _projectInfo = null;
+            ProjectInfoEx projectInfo = null;
             
 
-            if (_projectFile == null)
+            if (projectFile == null)
             {
-                _projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
+                projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
             }
             else
             {
-                _projectInfo = ProjectService.GetProjectInfo(_projectFile);
+                projectInfo = ProjectService.GetProjectInfo(projectFile);
 
             }
 
-            if (_projectInfo == null)
+            if (projectInfo == null)
             {
                 return;
             }
 
             // The fix is offered only for projects in ml_string mode.
-            if (_projectInfo.SourceCodeSupport != enumSourceCodeSupport.MLString)
+            if (projectInfo.SourceCodeSupport != enumSourceCodeSupport.MLString)
             {
                 return;
             }
@@ -130,7 +130,7 @@ namespace MultiLangCodeAnalyzer
             }
 
             Ref<bool> IsNewStringID = new Ref<bool>(false);
-            var StringID = await GetStringIDAsync(_projectInfo, OriginalText, IsNewStringID);
+            var StringID = await GetStringIDAsync(projectInfo, OriginalText, IsNewStringID);
             // -1 means no translation store was available, so no fix is offered.
             if (StringID == -1)
             {
@@ -145,7 +145,7 @@ namespace MultiLangCodeAnalyzer
             // Register a code action that will invoke the fix.
             action = new LocalizeWithMLStringCodeAction(title,
                         c => Localize_With_ml_string_Async(context.Document, declaration, StringID,NewNodeString, c), title,
-                        StringID, OriginalText, _projectFile, context.Document.FilePath, declaration, NewNodeString,
+                        StringID, OriginalText, projectFile, context.Document.FilePath, declaration, NewNodeString,
                         AnalyzerGlobal.VsWorkspace, IsNewStringID.Value);
 
             context.RegisterCodeFix(action, diagnostic);
@@ -251,26 +251,26 @@ namespace MultiLangCodeAnalyzer
             return document.WithSyntaxRoot(newRoot);
         }
 
-        private async Task<int> GetStringIDAsync(ProjectInfoEx _projectInfo, string OriginalText, Ref<bool> IsNewStringID)
+        private async Task<int> GetStringIDAsync(ProjectInfoEx projectInfo, string OriginalText, Ref<bool> IsNewStringID)
         {
             int StringId = -1;
             IsNewStringID.Value = false;
 
 
             // The project must be opened before its translation store can be read.
-            await _projectInfo.OpenFromInactiveAsync();
-            if (_projectInfo.TranslationStore != null)
+            await projectInfo.OpenFromInactiveAsync();
+            if (projectInfo.TranslationStore != null)
             {
 
                 // An existing ID is reused when the same text is already stored for the project's
                 // original language.
-                StringId = _projectInfo.TranslationStore.FindExistingId(OriginalText, _projectInfo.OriginalIetfTag);
+                StringId = projectInfo.TranslationStore.FindExistingId(OriginalText, projectInfo.OriginalIetfTag);
                 if (StringId == -1)
                 {
                     // A new ID is the current maximum plus one, e.g. 41 when the maximum is 40;
                     // nothing is stored here, and IsNewStringID tells the action it still has to
                     // be added.
-                    StringId = _projectInfo.TranslationStore.MaxStringID + 1;
+                    StringId = projectInfo.TranslationStore.MaxStringID + 1;
                     IsNewStringID.Value = true;
                 }
             }

@@ -53,26 +53,26 @@ namespace MultiLangCodeAnalyzer
 
             // Documents outside a project file have a null project path, so the project info is
             // looked up from the source file instead.
-            string _projectFile = context.Document.Project.FilePath;
+            string projectFile = context.Document.Project.FilePath;
 
-            ProjectInfoEx _projectInfo = null;
-            if (_projectFile == null)
+            ProjectInfoEx projectInfo = null;
+            if (projectFile == null)
             {
-                _projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
+                projectInfo = ProjectService.GetProjectInfoForSourceFile(context.Document.FilePath);
             }
             else
             {
-                _projectInfo = ProjectService.GetProjectInfo(_projectFile);
+                projectInfo = ProjectService.GetProjectInfo(projectFile);
             }
 
-            if (_projectInfo == null)
+            if (projectInfo == null)
             {
                 return;
             }
 
             // This fix is offered only for projects in ml_string mode, the opposite of the resource
             // fixes, which skip exactly that mode.
-            if (_projectInfo.SourceCodeSupport != enumSourceCodeSupport.MLString)
+            if (projectInfo.SourceCodeSupport != enumSourceCodeSupport.MLString)
             {
                 return;
             }
@@ -120,7 +120,7 @@ namespace MultiLangCodeAnalyzer
             // store under a fresh id.
             Ref<bool> IsNewStringID = new Ref<bool>(false);
 
-            int StringID = await GetStringIDAsync(_projectInfo, OriginalText, IsNewStringID);
+            int StringID = await GetStringIDAsync(projectInfo, OriginalText, IsNewStringID);
             // -1 means the project has no translation store, so there is no id to use.
             if (StringID == -1)
             {
@@ -132,7 +132,7 @@ namespace MultiLangCodeAnalyzer
             Ref<string> NewNodeString = new Ref<string>();
 
             Microsoft.CodeAnalysis.CodeActions.CodeAction action = null;
-            action = new LocalizeWithMLStringCodeAction(title, _ => Localize_With_ml_string_Async(context.Document, declaration, StringID, NewNodeString, _), title, StringID, OriginalText, _projectFile, context.Document.FilePath, declaration, NewNodeString, AnalyzerGlobal.VsWorkspace, IsNewStringID.Value);
+            action = new LocalizeWithMLStringCodeAction(title, _ => Localize_With_ml_string_Async(context.Document, declaration, StringID, NewNodeString, _), title, StringID, OriginalText, projectFile, context.Document.FilePath, declaration, NewNodeString, AnalyzerGlobal.VsWorkspace, IsNewStringID.Value);
 
             context.RegisterCodeFix(action, diagnostic);
         }
@@ -187,7 +187,7 @@ namespace MultiLangCodeAnalyzer
         /// Returns the stored id for the text, or the next free id (for example MaxStringID 41
         /// gives 42) with IsNewStringID set; returns -1 when there is no store.
         /// </summary>
-        private async Task<int> GetStringIDAsync(ProjectInfoEx _projectInfo, string OriginalText, Ref<bool> IsNewStringID)
+        private async Task<int> GetStringIDAsync(ProjectInfoEx projectInfo, string OriginalText, Ref<bool> IsNewStringID)
         {
             int StringId = -1;
 
@@ -195,14 +195,14 @@ namespace MultiLangCodeAnalyzer
 
             // The store may not be loaded until this completes, so it must run before
             // TranslationStore is read.
-            await _projectInfo.InitInactive_Async();
+            await projectInfo.InitInactive_Async();
             
-            if (_projectInfo.TranslationStore != null)
+            if (projectInfo.TranslationStore != null)
             {
-                StringId = _projectInfo.TranslationStore.FindExistingId(OriginalText, _projectInfo.OriginalIetfTag);
+                StringId = projectInfo.TranslationStore.FindExistingId(OriginalText, projectInfo.OriginalIetfTag);
                 if (StringId == -1)
                 {
-                    StringId = _projectInfo.TranslationStore.MaxStringID + 1;
+                    StringId = projectInfo.TranslationStore.MaxStringID + 1;
                     IsNewStringID.Value = true;
                 }
             }
