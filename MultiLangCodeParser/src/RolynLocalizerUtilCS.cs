@@ -174,7 +174,7 @@ namespace MultiLangCodeParser
                         // assignment followed by the original expression.
                         if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
                         {
-                            RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block((StatementSyntax)StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                            RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block(StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
                         }
                         else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
                         {
@@ -203,7 +203,7 @@ namespace MultiLangCodeParser
 
                             if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
                             {
-                                RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block((StatementSyntax)StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                                RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block(StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
                             }
                             else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
                             {

@@ -239,7 +239,7 @@ namespace MultiLangCommon
                                         if (ok)
                                         {
                                             index += 8;
-                                            sb.Append(codePoint > 0xFFFF ? char.ConvertFromUtf32(codePoint) : ((char)codePoint).ToString());
+                                            sb.Append(codePoint > char.MaxValue ? char.ConvertFromUtf32(codePoint) : ((char)codePoint).ToString());
                                         }
                                     }
                                     if (!ok)
