@@ -593,7 +593,8 @@ Partial Friend Class clsProject
       Case "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}", _
        "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}", _
        "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}"
-        Dim VSProj As VSLangProj.VSProject = DirectCast(Proj.Object, VSLangProj.VSProject)
+        Dim VSProj As VSLangProj.VSProject = TryCast(Proj.Object, VSLangProj.VSProject)
+        If VSProj IsNot Nothing Then
         For Each ref As VSLangProj.Reference In VSProj.References
           If ref.SourceProject Is TargetSharedProject Then
             RetVal = Proj
@@ -609,6 +610,7 @@ Partial Friend Class clsProject
             Exit For
           End If
         Next
+        End If
       Case "{66A26720-8FB5-11D2-AA7E-00C04F688DDE}"
         For Each pit As EnvDTE.ProjectItem In Proj.ProjectItems
           If Not pit.SubProject Is Nothing AndAlso TypeOf pit.SubProject Is EnvDTE.Project Then
