@@ -440,6 +440,13 @@ namespace MultiLangCodeParser
         }
 
         /// <summary>
+        /// An interpolation hole: "{" and its expression, up to the first "}", "," or ":" outside
+        /// parentheses, so a call with several arguments stays whole; a nested brace still cuts it
+        /// short. Used by ConvertInterpolatedString and NewFormatString.
+        /// </summary>
+        private static readonly Regex InterpolationHole = new Regex(@"\{(?<param>(?:[^(),:}\n]|\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))*?)(\}|,|:)");
+
+        /// <summary>
         /// Turns an interpolated string body into the text of a String.Format call. Each "{expr" up
         /// to the first "}", "," or ":" outside parentheses has its expression replaced by its index,
         /// and the expressions are appended in order as arguments. Example: "Hi {name}, {n:D2}" becomes
@@ -447,13 +454,9 @@ namespace MultiLangCodeParser
         /// </summary>
         private string ConvertInterpolatedString(string InterpolatedString)
         {
-            // The lazy group stops at the first "}", "," or ":" outside parentheses, so a call
-            // with several arguments stays whole; a nested brace still cuts it short.
-            Regex r = new Regex(@"\{(?<param>(?:[^(),:}\n]|\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))*?)(\}|,|:)");
-
             StringBuilder sb = new StringBuilder(InterpolatedString);
 
-            MatchCollection matches = r.Matches(InterpolatedString);
+            MatchCollection matches = InterpolationHole.Matches(InterpolatedString);
             string ParamString = "";
             string NewString;
 
@@ -504,11 +507,9 @@ namespace MultiLangCodeParser
                 InterpolatedString = EscapeUtil.UnEscape(InterpolatedString, enumProgrammingLanguage.clVisualBasic, false);
             }
 
-            Regex r = new Regex(@"\{(?<param>(?:[^(),:}\n]|\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))*?)(\}|,|:)");
-
             StringBuilder sb = new StringBuilder(InterpolatedString);
 
-            MatchCollection matches = r.Matches(InterpolatedString);
+            MatchCollection matches = InterpolationHole.Matches(InterpolatedString);
 
             if (matches.Count == 0)
             {
