@@ -78,6 +78,16 @@ namespace MultiLangCodeParser
         private RoslynUtilCS _RoslynUtilCS = new RoslynUtilCS();
 
         /// <summary>
+        /// The constructor with its expression body turned into a block: the statement first, then
+        /// the expression.
+        /// </summary>
+        private static ConstructorDeclarationSyntax BlockBodyWith(ConstructorDeclarationSyntax Constructor, StatementSyntax FirstStatement)
+        {
+            return Constructor.WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block(FirstStatement, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(Constructor.ExpressionBody.Expression)))
+                              .WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation);
+        }
+
+        /// <summary>
         /// Returns the name of the class's IStringLocalizer&lt;T&gt; field, adding the field, a
         /// constructor parameter and its assignment when no such field exists. Edits are only
         /// queued on the editor; the caller must apply them.
@@ -174,7 +184,7 @@ namespace MultiLangCodeParser
                         // assignment followed by the original expression.
                         if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
                         {
-                            RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block(StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                            RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => BlockBodyWith((ConstructorDeclarationSyntax)n, StmtNode));
                         }
                         else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
                         {
@@ -203,7 +213,7 @@ namespace MultiLangCodeParser
 
                             if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
                             {
-                                RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => ((ConstructorDeclarationSyntax)n).WithBody(Microsoft.CodeAnalysis.CSharp.SyntaxFactory.Block(StmtNode, Microsoft.CodeAnalysis.CSharp.SyntaxFactory.ExpressionStatement(((ConstructorDeclarationSyntax)n).ExpressionBody.Expression))).WithExpressionBody(null).WithSemicolonToken(default(SyntaxToken)).WithAdditionalAnnotations(Formatter.Annotation));
+                                RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => BlockBodyWith((ConstructorDeclarationSyntax)n, StmtNode));
                             }
                             else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
                             {
