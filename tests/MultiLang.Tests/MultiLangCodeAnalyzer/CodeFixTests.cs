@@ -196,6 +196,14 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
                 return reader.Cast<DictionaryEntry>().ToDictionary(e => (string)e.Key, e => e.Value as string);
         }
 
+        // The fix stores the text in the background: the en-US text of the ID, once it is there (null after 5 s).
+        static async Task<string> StoredTextAsync(ProjectInfoEx info, int id)
+        {
+            for (int i = 0; i < 100 && info.TranslationStore.TranslationForIDAndLang(id, "en-US") == null; i++)
+                await Task.Delay(50);
+            return info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text;
+        }
+
         // The string becomes ml_string(ID, text); the next free ID gets the text in the project store and in
         // MultiLang.resx (as "_ID"), which the fix adds to the project, as it adds the project's MlString module.
         [Theory]
@@ -212,9 +220,7 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             Assert.Equal("Save file", Resx(Path.Combine(info.MultiLangResxDirectory, "MultiLang.resx"))["_" + id]);
             Assert.NotNull(ProjectUtil.FindProjectItemRecursive(info.Project.ProjectItems, "MultiLang.resx"));
             Assert.NotNull(ProjectUtil.FindProjectItemRecursive(info.Project.ProjectItems, info.MlStringModuleName()));
-            for (int i = 0; i < 100 && info.TranslationStore.TranslationForIDAndLang(id, "en-US") == null; i++)
-                await Task.Delay(50);
-            Assert.Equal("Save file", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
+            Assert.Equal("Save file", await StoredTextAsync(info, id));
         });
 
         // An interpolated string's hole holding a call with two arguments is one placeholder of the stored text.
@@ -226,9 +232,7 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
 
             await ApplyAsync(LanguageNames.CSharp, Cs.Replace("\"Save file\"", "$\"Saved {System.Math.Max(1, 2)} files\""), "Localize with ml_string()");
 
-            for (int i = 0; i < 100 && info.TranslationStore.TranslationForIDAndLang(id, "en-US") == null; i++)
-                await Task.Delay(50);
-            Assert.Equal("Saved {0} files", info.TranslationStore.TranslationForIDAndLang(id, "en-US")?.Text);
+            Assert.Equal("Saved {0} files", await StoredTextAsync(info, id));
         });
 
         // The string becomes the resource's property; the resource goes into the project's resource file and the
