@@ -242,7 +242,7 @@ namespace MultiLangCommon
         {
             ProgrammingLanguage = ProgLang;
             // When the text is not yet escaped it is escaped using the language rules, and
-            // OuterText is still built from the raw text.
+            // OuterText is built from the escaped text.
             if (TextIsEscaped)
             {
                 EscapedText = TextArg;
@@ -259,7 +259,7 @@ namespace MultiLangCommon
             OuterEndChar = EndChar + 1; // one step past the closing quote
             // OuterText always starts with the plain quote character, even for verbatim strings,
             // so any prefix such as @ is not part of it.
-            OuterText = QuoteChar.ToString() + TextArg + QuoteChar.ToString();
+            OuterText = QuoteChar.ToString() + EscapedText + QuoteChar.ToString();
             StringID = -1;
             IsVerbatim = bIsVerbatim;
             IsSLiteral = false;
