@@ -349,7 +349,7 @@ Public Class GeneralOptions
     <ml_Category(1738, "General"), _
         DisplayName("Incremental search"), _
         Description("Search for texts by typing when Multi-Language has the focus"), _
-        System.ComponentModel.DefaultValue(False)> _
+        System.ComponentModel.DefaultValue(True)> _
     Public Property IncrementalSearch() As Boolean
         Get
             Return mIncrementalSearch
