@@ -364,7 +364,7 @@ Partial Public Class PdbSqlCompact
     Private Function Transfer(ByVal Destination As ILanguage, ByVal Source As ILanguage) As Boolean Implements ITranslationStore.Transfer
         mAdapterGeneralTexts.SwitchLanguage(Destination.IetfTag, Source.IetfTag)
 
-        Return False
+        Return True
     End Function
 
     Private Sub SetColumnNumber(ByVal IetfTag As String, ByVal ColumnNumber As Integer) Implements ITranslationStore.SetColumnNumber
@@ -508,23 +508,26 @@ Partial Public Class PdbSqlCompact
         ' LIKE with the name and ".%" removes every property of the control. For example,
         ' "Button1.%" matches "Button1.Text" and "Button1.ToolTip". A Nothing component is sent as
         ' an empty string.
-        Dim cmd As New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name LIKE @Name", mPdbAdoNetConnection)
-        cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
-        cmd.Parameters.AddWithValue("@Name", ControlName & ".%")
-        cmd.ExecuteNonQuery()
+        Using cmd As New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name LIKE @Name", mPdbAdoNetConnection)
+            cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
+            cmd.Parameters.AddWithValue("@Name", If(ControlName, String.Empty).Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & ".%")
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     Private Sub RemoveSingleProperty(ByVal Component As String, ByVal ControlName As String) Implements IProjectInfo.RemoveSingleProperty
-        Dim cmd As New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name = @Name", mPdbAdoNetConnection)
-        cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
-        cmd.Parameters.AddWithValue("@Name", If(ControlName, String.Empty))
-        cmd.ExecuteNonQuery()
+        Using cmd As New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name = @Name", mPdbAdoNetConnection)
+            cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
+            cmd.Parameters.AddWithValue("@Name", If(ControlName, String.Empty))
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     Private Sub RemoveComponent(ByVal Component As String) Implements IProjectInfo.RemoveComponent
-        Dim cmd As New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component", mPdbAdoNetConnection)
-        cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
-        cmd.ExecuteNonQuery()
+        Using cmd As New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component", mPdbAdoNetConnection)
+            cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
+            cmd.ExecuteNonQuery()
+        End Using
     End Sub
 
     Private Function PropertiesForComponent(ByVal Component As String) As System.Collections.Generic.ICollection(Of IControlProperty) Implements IProjectInfo.PropertiesForComponent
@@ -768,7 +771,10 @@ Partial Public Class PdbSqlCompact
             Dim dt As PdbSqlCompact.PropertiesDataTable = mAdapterProperties.GetDataByComponentNameAndPropertyName(ppR.Component, Name)
             Dim propertiesRow As PdbSqlCompact.PropertiesRow = Nothing
             If dt.Count = 0 Then
-                propertiesRow = dt.AddPropertiesRow(ppR.Component, Name, ppR.GeneralIDsRow, ppR.Selected, ppR.ResourceName, ppR.Hidden)
+                propertiesRow = dt.AddPropertiesRow(ppR.Component, Name, ppR.GeneralIDsRow, If(ppR.IsSelectedNull, False, ppR.Selected), If(ppR.IsResourceNameNull, Nothing, ppR.ResourceName), If(ppR.IsHiddenNull, False, ppR.Hidden))
+                If ppR.IsSelectedNull Then propertiesRow.SetSelectedNull()
+                If ppR.IsResourceNameNull Then propertiesRow.SetResourceNameNull()
+                If ppR.IsHiddenNull Then propertiesRow.SetHiddenNull()
                 propertiesRow.Detected = ppR.Detected
             Else
                 propertiesRow = CType(dt.Rows(0), PdbSqlCompact.PropertiesRow)
@@ -789,7 +795,9 @@ Partial Public Class PdbSqlCompact
 
             mAdapterProperties.Update(propertiesRow)
 
-            RemoveProperties(ppR.Component, ppR.Name)   '   <- Remove old-name occurence
+            If propertiesRow.Name <> ppR.Name Then
+                RemoveSingleProperty(ppR.Component, ppR.Name)   '   <- Remove old-name occurence
+            End If
 
             ' The caller's proxy is pointed at the renamed row, so later SetSelected, SetHidden
             ' and similar calls write to the new name.
@@ -836,7 +844,7 @@ Partial Public Class PdbSqlCompact
 
             Properties.Rows.Add(newProP)
             mAdapterProperties.Update(newProP)
-            RemoveSingleProperty(OldName, propR.Name)
+            If String.Compare(OldName, NewName, True) <> 0 Then RemoveSingleProperty(OldName, propR.Name)
 
             If propR.Proxy IsNot Nothing Then
                 newProP.Proxy = propR.Proxy
@@ -888,7 +896,7 @@ Partial Public Class PdbSqlCompact
 
                     Properties.Rows.Add(newProP)
                     mAdapterProperties.Update(newProP)
-                    RemoveSingleProperty(Component, propR.Name)
+                    If String.Compare(oldPropName, newPropName, True) <> 0 Then RemoveSingleProperty(Component, propR.Name)
                 End If
             End If
         Next
