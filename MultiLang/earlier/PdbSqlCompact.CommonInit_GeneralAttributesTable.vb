@@ -55,8 +55,7 @@ Partial Public Class PdbSqlCompact
                                 MLString.ml_string(231, "does not exist.") + vbCrLf +
                                 MLString.ml_string(232, "The path to this file can be configured in the setup dialog."),
                                 MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                    ' With Cancel, nothing is added to the project. The file still does not exist,
-                    ' so File.GetAttributes below throws and the Catch returns False.
+                    ' With Cancel, nothing is added to the project and False is returned below.
                     DlgRes = DialogResult.Cancel
                 Else
                     Log("Copying template database")
@@ -73,6 +72,7 @@ Partial Public Class PdbSqlCompact
                     Project.ProjectItems.AddFromFile(mSdfFileName)
                 End If
             End If
+            If DlgRes <> DialogResult.OK Then Return False
 
             ' The check-out runs before the attribute test, so the test sees the file's state
             ' after check-out.
@@ -95,7 +95,9 @@ Partial Public Class PdbSqlCompact
             ' This is set before the version check. An exception there is caught below and returns
             ' False.
             mInitialised = True
-            Call CheckDatabaseVersion()
+            If Not mPdbReadOnly Then
+                Call CheckDatabaseVersion()
+            End If
 
             bRes = True
             Return bRes
@@ -119,6 +121,8 @@ Partial Public Class PdbSqlCompact
         If VersionAvailable Then
             DatabaseVersion = CInt(DataReader.Item("NumValue"))
         End If
+        DataReader.Close()
+        cmd.Dispose()
         Log("Checking database version. Current version = " & CStr(DatabaseVersion))
 
         ' Every version below 3, including a missing row, goes through the 2-to-3 step. That step
@@ -141,6 +145,7 @@ Partial Public Class PdbSqlCompact
 
         cmd = New SqlCeCommand(cmdString, mPdbAdoNetConnection)
         cmd.ExecuteNonQuery()
+        cmd.Dispose()
 
     End Sub
 
