@@ -681,21 +681,23 @@ Partial Public Class PdbXml_TranslationStore
         mBulkUpdateTS = True
 
         'set all translations from source language to destination language (only updates the LanguageID key value)
-        DestinationLangRow = mLanguagesTable.FindByLanguageID(Destination.LCID)
-        For Each grow As GeneralTextsRow In mGeneralTextsTable.Select("LanguageID = " & Source.LCID)
-            ' Setting the parent row rewrites LanguageID through the relation. AcceptChanges
-            ' commits each move, and bulk mode stops the per-row writes, leaving the single write
-            ' below.
-            grow.LanguagesRow = DestinationLangRow
-            grow.AcceptChanges()
-        Next
-
-        'restore original value
-        mBulkUpdateTS = OrgValue
+        Try
+            DestinationLangRow = mLanguagesTable.FindByLanguageID(Destination.LCID)
+            For Each grow As GeneralTextsRow In mGeneralTextsTable.Select("LanguageID = " & Source.LCID)
+                ' Setting the parent row rewrites LanguageID through the relation. AcceptChanges
+                ' commits each move, and bulk mode stops the per-row writes, leaving the single write
+                ' below.
+                grow.LanguagesRow = DestinationLangRow
+                grow.AcceptChanges()
+            Next
+        Finally
+            'restore original value
+            mBulkUpdateTS = OrgValue
+        End Try
 
         InternalWriteXml()
 
-        Return False
+        Return True
     End Function
 
     Private Sub ITranslationStore_SetColumnNumber(ByVal IetfTag As String, ByVal ColumnNumber As Integer) Implements ITranslationStore.SetColumnNumber
@@ -749,8 +751,9 @@ Partial Public Class PdbXml_TranslationStore
             ' use the error form, and neither is rethrown to the caller.
             clsMessage.ShowMessage(String.Format("{1}{0}{2}", vbCrLf, xCpt.GetType.ToString, xCpt.Message), MessageBoxButtons.OK, MessageBoxIcon.None, MessageBoxDefaultButton.Button1)
         Catch xCpt As Exception
-            Dim frm As New frmError
-            frm.ShowError(xCpt, "Error saving XML project database")
+            Using frm As New frmError
+                frm.ShowError(xCpt, "Error saving XML project database")
+            End Using
         End Try
     End Sub
 
