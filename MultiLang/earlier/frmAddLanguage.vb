@@ -34,8 +34,8 @@ Friend Class frmAddLanguage
         If Response = DialogResult.OK Then
             mciNewLanguage = mciNew
             UseGlobalDatabase = cbGlobalDatabase.Checked
-            UseMicrosoftTranslator = cbMicrosoftTranslator.Checked
-            UseGoogleTranslator = cbGoogleTranslator.Checked
+            UseMicrosoftTranslator = cbMicrosoftTranslator.Checked AndAlso cbMicrosoftTranslator.Enabled
+            UseGoogleTranslator = cbGoogleTranslator.Checked AndAlso cbGoogleTranslator.Enabled
         End If
         Return Response
     End Function
