@@ -124,10 +124,13 @@ Friend Class frmError
         Try
             If saveFileDialog1.ShowDialog(controlToolWindow) = System.Windows.Forms.DialogResult.OK Then
                 myStream = saveFileDialog1.OpenFile()
-                Dim sw As New System.IO.StreamWriter(myStream)
-                sw.Write(ReportString())
-                sw.Close()
-                myStream.Close()
+                Try
+                    Dim sw As New System.IO.StreamWriter(myStream)
+                    sw.Write(ReportString())
+                    sw.Close()
+                Finally
+                    myStream.Close()
+                End Try
             End If
         Catch exc As Exception
             clsMessage.ShowMessage( _
@@ -170,6 +173,7 @@ Friend Class frmError
             ' A help failure opens a second modal error dialog on top of this one.
             Dim fNewErr As New frmError
             fNewErr.ShowError(exc, "Unhandled error")
+            fNewErr.Dispose()
         End Try
 
     End Sub
