@@ -645,13 +645,13 @@ Friend Class frmLanguageSwitching
                                                                       Path.GetFileName(MlRuntimeTemplate),
                                                                       False)
                 End If
+                ActionProjectMLRuntime.Performed = True
+                ActionProjectMLRuntime.StatusText = ml_string(846, "Added")
             Catch ex As Exception
                 Using _frmError As New frmError
                     _frmError.ShowError(ex, "Error adding MlRuntime project to solution")
                 End Using
             End Try
-            ActionProjectMLRuntime.Performed = True
-            ActionProjectMLRuntime.StatusText = ml_string(846, "Added")
         End If
         dgvActions.InvalidateRow(enumActionsRows.rowProjectMLRuntime)
     End Sub
@@ -682,6 +682,12 @@ Friend Class frmLanguageSwitching
                 End With
             End If
         Next
+        If Not MlRuntimeProjectFound AndAlso FindMlRuntimeProject() Then
+            MlRuntimeProjectFound = True
+            oDte.Solution.Remove(mMLRuntimeProject)
+            ActionProjectMLRuntime.Performed = True
+            ActionProjectMLRuntime.StatusText = ml_string(798, "Removed")
+        End If
         If Not MlRuntimeProjectFound Then
             ActionProjectMLRuntime.Performed = True
             ActionProjectMLRuntime.StatusText = ml_string(780, "Not present")
