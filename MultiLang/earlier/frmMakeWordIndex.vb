@@ -62,6 +62,7 @@ Friend Class frmMakeWordIndex
                                 ' repainted explicitly.
                                 pbWordIndex.Refresh()
                             End If
+                            Application.DoEvents()
                             If mCanceled Then
                                 ' Exit For leaves only the inner loop; the outer loop checks
                                 ' mCanceled again.
@@ -82,6 +83,7 @@ Friend Class frmMakeWordIndex
             End If
 
         Catch ex As Exception
+            mFinishing = True
             Dim f As New frmError
             f.ShowError(ex, "Unhandled error")
         End Try
