@@ -371,6 +371,9 @@ Partial Public Class MdbTranslationStore
                     Log("StringID {0} not found in GeneralIDs DataTable. Cannot add translation.", ID)
                 ElseIf StringID Is Nothing = False AndAlso Language IsNot Nothing Then
                     Log("Adding new translation")
+                    ' OldText is empty for a new translation.
+                    Status = ITranslationStore.AddTranslationStatus.NewTranslation
+                    OldText = String.Empty
                     Translation = GeneralTexts.AddGeneralTextsRow(StringID, CType(Language, MdbTranslationStore.LanguagesRow), Text, CByte(TranslationStatus))
                     If mBulkUpdateTS = False Then
                         If mStorageMode = enumStorageMode.ADONET Then
@@ -380,9 +383,6 @@ Partial Public Class MdbTranslationStore
                         End If
                     End If
                 End If
-                ' OldText is empty for a new translation.
-                Status = ITranslationStore.AddTranslationStatus.NewTranslation
-                OldText = String.Empty
             End If
         End If
 
@@ -423,6 +423,7 @@ Partial Public Class MdbTranslationStore
                         ' table updates.
                         Dim mConnection As New System.Data.OleDb.OleDbConnection(mConnectionString)
                         mConnection.Open()
+                        Try
                         With New MultiLang.MdbTranslationStoreTableAdapters.PropertiesTableAdapter
                             .Connection = mConnection
                             ' One failing Properties row does not stop the remaining rows from
@@ -447,8 +448,10 @@ Partial Public Class MdbTranslationStore
                             .Connection = Nothing
                             .Dispose()
                         End With
+                        Finally
                         mConnection.Close()
                         mConnection.Dispose()
+                        End Try
                     Else
                         InternalWriteXmlIfNotBulkUpdate()
                     End If
@@ -792,6 +795,7 @@ Partial Public Class MdbTranslationStore
             SqlString = "UPDATE GeneralTexts SET LanguageID = " & Destination.LCID & " WHERE LanguageID = " & Source.LCID
             Cmd = New OleDb.OleDbCommand(SqlString, mPdbAdoNetConnection)
             Cmd.ExecuteNonQuery()
+            Cmd.Dispose()
             mAdapterLanguages.Update(Me)
         End If
 
@@ -800,18 +804,21 @@ Partial Public Class MdbTranslationStore
         PrevBulk = mBulkUpdateTS
         mBulkUpdateTS = True
 
-        mLangDsgT = mLanguagesTable.FindByLanguageID(Destination.LCID)
+        Try
+            mLangDsgT = mLanguagesTable.FindByLanguageID(Destination.LCID)
 
-        For Each t As GeneralTextsRow In mGeneralTextsTable.Select("LanguageID = " & Source.LCID)
-            t.LanguagesRow = mLangDsgT
-            ' Accepts the new parent so that the row matches the SQL update already run.
-            t.AcceptChanges()
-        Next
-        mBulkUpdateTS = PrevBulk
+            For Each t As GeneralTextsRow In mGeneralTextsTable.Select("LanguageID = " & Source.LCID)
+                t.LanguagesRow = mLangDsgT
+                ' Accepts the new parent so that the row matches the SQL update already run.
+                t.AcceptChanges()
+            Next
+        Finally
+            mBulkUpdateTS = PrevBulk
+        End Try
         If mStorageMode = enumStorageMode.XML Then
             InternalWriteXml()
         End If
-        Return False
+        Return True
     End Function
 
     Private Sub SetColumnNumber(ByVal IetfTag As String, ByVal ColumnNumber As Integer) Implements ITranslationStore.SetColumnNumber
