@@ -24,8 +24,9 @@ Partial Public Class MdbTranslationStore
         If mStorageMode = enumStorageMode.AccessDatabase Then
 
             Dim LOleCommand As String = $"UPDATE GeneralTexts SET LanguageID = {Destination.LCID} WHERE LanguageID = {Source.LCID}"
-            Dim LAccessCommand = New OleDbCommand(LOleCommand, mPdbAdoNetConnection)
-            LAccessCommand.ExecuteNonQuery()
+            Using LAccessCommand = New OleDbCommand(LOleCommand, mPdbAdoNetConnection)
+                LAccessCommand.ExecuteNonQuery()
+            End Using
 
             With mAdapterLanguages
                 .Update(Me)
@@ -35,13 +36,19 @@ Partial Public Class MdbTranslationStore
 
         IncrementBulkUpdate()
 
-        Dim LLanguagesRow = mLanguagesTable.FindByLanguageID(Destination.LCID)
-        For Each GeneralTextRow As GeneralTextsRow In mGeneralTextsTable.Select($"LanguageID = {Source.LCID}")
-            GeneralTextRow.LanguagesRow = LLanguagesRow
-            GeneralTextRow.AcceptChanges()
-        Next
+        Dim TransferError As Exception = Nothing
+        Try
+            Dim LLanguagesRow = mLanguagesTable.FindByLanguageID(Destination.LCID)
+            For Each GeneralTextRow As GeneralTextsRow In mGeneralTextsTable.Select($"LanguageID = {Source.LCID}")
+                GeneralTextRow.LanguagesRow = LLanguagesRow
+                GeneralTextRow.AcceptChanges()
+            Next
+        Catch ex As Exception
+            TransferError = ex
+        End Try
 
         Await DecrementBulkUpdate()
+        If TransferError IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(TransferError).Throw()
 
         If mStorageMode = enumStorageMode.XML Then
             Await InternalWriteXmlAsync()
@@ -174,18 +181,22 @@ Partial Public Class MdbTranslationStore
         If mStorageMode = enumStorageMode.AccessDatabase Then
 
             Dim LConnection = New OleDbConnection(mConnectionString)
-            LConnection.Open()
+            Try
+                LConnection.Open()
 
-            Dim LAdapter As New PropertiesTableAdapter With {
-                .Connection = LConnection
-            }
-            LAdapter.Update(CType(pirogue, PropertiesRow))
-            LAdapter.Connection = Nothing
-            LAdapter.Dispose()
+                Dim LAdapter As New PropertiesTableAdapter With {
+                    .Connection = LConnection
+                }
+                LAdapter.Update(CType(pirogue, PropertiesRow))
+                LAdapter.Connection = Nothing
+                LAdapter.Dispose()
 
-            LConnection.Close()
-            LConnection.Dispose()
-            LConnection = Nothing
+                LConnection.Close()
+                LConnection.Dispose()
+                LConnection = Nothing
+            Finally
+                LConnection?.Dispose()
+            End Try
 
         Else
 
