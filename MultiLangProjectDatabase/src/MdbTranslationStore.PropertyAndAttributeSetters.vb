@@ -18,7 +18,7 @@ Partial Public Class MdbTranslationStore
     Private Async Function RemoveSinglePropertyAsync(Component As String, PropertyName As String) As Task Implements IProjectInfo.RemoveSinglePropertyAsync
         Dim sFilter As String
 
-        sFilter = String.Format("Component = '{0}' AND Name = '{1}'", Component, PropertyName)
+        sFilter = String.Format("Component = '{0}' AND Name = '{1}'", Component?.Replace("'", "''"), PropertyName?.Replace("'", "''"))
         ' Select returns an array of the matching rows, so deleting inside the loop does not
         ' disturb the iteration. Deleted rows reach the database only when a save runs.
         For Each Rw As PropertiesRow In Properties.Select(sFilter)
@@ -39,7 +39,7 @@ Partial Public Class MdbTranslationStore
     Private Async Function RemoveComponentAsync(Component As String) As Task Implements IProjectInfo.RemoveComponentAsync
         Dim sFilter As String
 
-        sFilter = String.Format("Component = '{0}'", Component)
+        sFilter = String.Format("Component = '{0}'", Component?.Replace("'", "''"))
         For Each Rw As PropertiesRow In Properties.Select(sFilter)
             Rw.Delete()
         Next
