@@ -27,6 +27,10 @@ Partial Public Class MdbTranslationStore
             ' Deleted or detached rows are skipped because reading their fields throws.
             If row.RowState = DataRowState.Deleted Or row.RowState = DataRowState.Detached Then Continue For
             Dim p As IControlProperty = row
+            If String.Equals(OldName, NewName, StringComparison.CurrentCultureIgnoreCase) Then
+                row.Component = NewName
+                Continue For
+            End If
             ' Any property already stored under the new component with this name is removed first,
             ' so the copy does not duplicate it.
             Await RemoveSinglePropertyAsync(NewName, p.Name)
@@ -75,6 +79,10 @@ Partial Public Class MdbTranslationStore
             End If
             ' For example, "button1.Text" renamed to "okButton" becomes "okButton.Text".
             Dim NewRowName = NewName & OldRowName.Substring(index)
+            If String.Equals(OldRowName, NewRowName, StringComparison.CurrentCultureIgnoreCase) Then
+                row.Name = NewRowName
+                Continue For
+            End If
             Await RemoveSinglePropertyAsync(Component, NewRowName)
 
             Dim NewRow As PropertiesRow = Properties.NewRow()
