@@ -128,6 +128,10 @@ Partial Public Class MdbTranslationStore
                     End If
                 End If
 
+                If dr <> DialogResult.OK Then
+                    Return False
+                End If
+
                 '
                 ' The database file is now set-up as required.
                 ' Now check whether it is read-only.
