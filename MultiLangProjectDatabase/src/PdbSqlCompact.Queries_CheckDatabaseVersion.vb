@@ -287,15 +287,22 @@ Partial Public Class PdbSqlCompact
         Dim sql As String
 
         current_version = 0
+        reader = Nothing
 
         ' Get the current version
         command = New SqlCeCommand("SELECT NumValue FROM GeneralAttributes WHERE NAME='DatabaseVersion'", mPdbAdoNetConnection)
-        reader = command.ExecuteReader()
-        versionFound = reader.Read()
-        If versionFound Then
-            current_version = reader.Item("NumValue")
-        End If
-        reader.Close()
+        Try
+            reader = command.ExecuteReader()
+            versionFound = reader.Read()
+            If versionFound Then
+                current_version = reader.Item("NumValue")
+            End If
+        Finally
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
+            command.Dispose()
+        End Try
         _log.Log("Checking database version. Current version = " & current_version)
 
         ' Check various upgrade needs of the current database version
@@ -316,7 +323,11 @@ Partial Public Class PdbSqlCompact
             sql = String.Format("INSERT INTO GeneralAttributes ( Name, TextValue, NumValue ) Values ( 'DatabaseVersion', '{0}', {0} )", 4)
         End If
         updateCommand = New SqlCeCommand(sql, mPdbAdoNetConnection)
-        updateCommand.ExecuteNonQuery()
+        Try
+            updateCommand.ExecuteNonQuery()
+        Finally
+            updateCommand.Dispose()
+        End Try
     End Sub
 
 
