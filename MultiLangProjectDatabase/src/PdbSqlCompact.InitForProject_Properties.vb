@@ -28,7 +28,7 @@ Partial Public Class PdbSqlCompact
 
         mAdapterGeneralTexts.SwitchLanguage(Destination.IetfTag, Source.IetfTag)
 
-        Return False
+        Return True
 
     End Function
 
@@ -180,15 +180,16 @@ Partial Public Class PdbSqlCompact
 
         Await System.Threading.Tasks.Task.CompletedTask ' FUDGE to prevent async warning
 
-        Dim Cmd = New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name LIKE @Name", mPdbAdoNetConnection)
+        Using Cmd = New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name LIKE @Name ESCAPE '\'", mPdbAdoNetConnection)
         ' A null component becomes an empty string, so rows whose Component is NULL never match,
         ' because "=" is never true against NULL.
         Cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
         ' The pattern "Button1.%" matches every dotted member such as "Button1.Text", but not
         ' "Button1" itself or "Button10.Text". A null control name gives ".%".
-        Cmd.Parameters.AddWithValue("@Name", If(ControlName, String.Empty) & ".%")
+        Cmd.Parameters.AddWithValue("@Name", If(ControlName, String.Empty).Replace("\", "\\").Replace("%", "\%").Replace("_", "\_").Replace("[", "\[") & ".%")
 
         Cmd.ExecuteNonQuery()
+        End Using
 
     End Function
 
@@ -198,11 +199,12 @@ Partial Public Class PdbSqlCompact
 
         ' This is an exact match, so the dotted child properties that RemovePropertiesAsync
         ' deletes are kept.
-        Dim Cmd = New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name = @Name", mPdbAdoNetConnection)
+        Using Cmd = New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component AND Name = @Name", mPdbAdoNetConnection)
         Cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
         Cmd.Parameters.AddWithValue("@Name", If(ControlName, String.Empty))
 
         Cmd.ExecuteNonQuery()
+        End Using
 
     End Function
 
@@ -210,10 +212,11 @@ Partial Public Class PdbSqlCompact
 
         Await System.Threading.Tasks.Task.CompletedTask ' FUDGE to prevent async warning
 
-        Dim Cmd = New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component", mPdbAdoNetConnection)
+        Using Cmd = New SqlCeCommand("DELETE FROM PROPERTIES WHERE Component = @Component", mPdbAdoNetConnection)
         Cmd.Parameters.AddWithValue("@Component", If(Component, String.Empty))
 
         Cmd.ExecuteNonQuery()
+        End Using
 
     End Function
 
