@@ -111,7 +111,10 @@ Partial Public Class PdbSqlCompact
             '   Si la table n'est pas vide, la première ligne trouvée reçoit les valeurs
             If int_PropOldTable.Count = 0 Then
                 '   Ajouter nouvelle propriété : elle n'existe pas dans le fichier
-                int_PropRow = int_PropOldTable.AddPropertiesRow(int_PropRow.Component, Name, int_PropRow.GeneralIDsRow, int_PropRow.Selected, int_PropRow.ResourceName, int_PropRow.Hidden)
+                int_PropRow = int_PropOldTable.AddPropertiesRow(int_PropRow.Component, Name, int_PropRow.GeneralIDsRow, If(int_PropRow.IsSelectedNull, False, int_PropRow.Selected), If(int_PropRow.IsResourceNameNull, Nothing, int_PropRow.ResourceName), If(int_PropRow.IsHiddenNull, False, int_PropRow.Hidden))
+                If int_Prop.PropertyRow.IsSelectedNull Then int_PropRow.SetSelectedNull()
+                If int_Prop.PropertyRow.IsResourceNameNull Then int_PropRow.SetResourceNameNull()
+                If int_Prop.PropertyRow.IsHiddenNull Then int_PropRow.SetHiddenNull()
                 '   Met à jour l'état de détection pour que la proxy ne la traite pas
                 int_PropRow.Detected = int_Prop.PropertyRow.Detected
             Else
@@ -127,7 +130,9 @@ Partial Public Class PdbSqlCompact
             '   Enregistre la bonne et nouvelle ligne
             Me.mAdapterProperties.Update(int_PropRow)
             '   Supprimer l'ancienne propriété
-            Await Me.RemovePropertiesAsync(int_Prop.PropertyRow.Component, int_Prop.PropertyRow.Name)
+            If int_PropRow.Name <> int_Prop.PropertyRow.Name Then
+                Await Me.RemoveSinglePropertyAsync(int_Prop.PropertyRow.Component, int_Prop.PropertyRow.Name)
+            End If
             '   Avoir la lien sur la nouvelle
             int_PropRow.Proxy = int_Prop
         End If
