@@ -523,7 +523,7 @@ Partial Public Class PdbSqlCompact
     Private Sub ITranslationStore_Dispose() Implements ITranslationStore.Dispose
         If mAdapterGeneralIDs IsNot Nothing Then
             ' The adapter is detached from the shared connection before it is disposed. The
-            ' connection object itself is only dereferenced at the end of this method.
+            ' connection object itself is disposed and dereferenced at the end of this method.
             mAdapterGeneralIDs.Connection = Nothing
             mAdapterGeneralIDs.Dispose()
             mAdapterGeneralIDs = Nothing
@@ -556,6 +556,9 @@ Partial Public Class PdbSqlCompact
         ' After this every adapter field is Nothing, so any later query method throws
         ' NullReferenceException.
         MyBase.Dispose()
+        If mPdbAdoNetConnection IsNot Nothing Then
+            mPdbAdoNetConnection.Dispose()
+        End If
         mPdbAdoNetConnection = Nothing
     End Sub
 
