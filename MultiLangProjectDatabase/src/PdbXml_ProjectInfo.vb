@@ -20,7 +20,9 @@ Implements IProjectInfo
 		For Each oRow As PropertiesRow In Properties.Select($"Component = '{If(OldName, "").Replace("'", "''")}'")
 			' Drops any row NewName already has with this property name first, so the rename
 			' cannot create a duplicate Component and Name pair.
-			Await RemoveSinglePropertyAsync(NewName, CType(oRow, IControlProperty).Name)
+			If String.Compare(oRow.Component, NewName, Not Properties.CaseSensitive, Properties.Locale) <> 0 Then
+				Await RemoveSinglePropertyAsync(NewName, CType(oRow, IControlProperty).Name)
+			End If
 			oRow.Component = NewName
 		Next
 		Await InternalWriteXmlIfNotBulkUpdateAsync()
@@ -36,7 +38,9 @@ Implements IProjectInfo
 				' "btnSave.Text".
 				Dim NewFullName As String = NewName & OldFullName.Substring(i)
 				' Removes an existing target row first so the renamed row does not duplicate it.
-				Await RemoveSinglePropertyAsync(Component, NewFullName)
+				If String.Compare(OldFullName, NewFullName, Not Properties.CaseSensitive, Properties.Locale) <> 0 Then
+					Await RemoveSinglePropertyAsync(Component, NewFullName)
+				End If
 				oRow.Name = NewFullName
 			End If
 		Next
