@@ -161,7 +161,11 @@ Partial Public Class PdbXml_TranslationStore
                     If IO.File.Exists(Me.mXmlFileName) Then
                         ' Create mode still reads a file that is already present instead of
                         ' overwriting it, then adds it to the solution items like a new file.
-                        ReadXml(Me.mXmlFileName)
+                        Try
+                            ReadXml(Me.mXmlFileName)
+                        Catch ex As ConstraintException
+                            tRepairedConstraint = True
+                        End Try
                     Else
                         ' The empty store is written first so that AddFromFile below has a file on
                         ' disk to reference.
