@@ -118,16 +118,22 @@ Partial Public Class PdbXml_TranslationStore
     Private Async Function ITranslationStore_TransferAsync(Destination As ILanguage, Source As ILanguage) As Task(Of Boolean) Implements ITranslationStore.TransferAsync
         ' Batching keeps the RowChanged handler from writing the file once per moved text.
         IncrementBulkUpdate()
-        Dim TargetLanguagesRow As LanguagesRow = mLanguagesTable.FindByLanguageID(Destination.LCID)
-        Dim SourceTexts As GeneralTextsRow() = CType(mGeneralTextsTable.Select("LanguageID = " & CStr(Source.LCID)), GeneralTextsRow())
-        For Each SourceText As GeneralTextsRow In SourceTexts
-            SourceText.LanguagesRow = TargetLanguagesRow
-            SourceText.AcceptChanges()
-        Next
+        Dim TransferError As Exception = Nothing
+        Try
+            Dim TargetLanguagesRow As LanguagesRow = mLanguagesTable.FindByLanguageID(Destination.LCID)
+            Dim SourceTexts As GeneralTextsRow() = CType(mGeneralTextsTable.Select("LanguageID = " & CStr(Source.LCID)), GeneralTextsRow())
+            For Each SourceText As GeneralTextsRow In SourceTexts
+                SourceText.LanguagesRow = TargetLanguagesRow
+                SourceText.AcceptChanges()
+            Next
+        Catch ex As Exception
+            TransferError = ex
+        End Try
         Await DecrementBulkUpdateAsync
+        If TransferError IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(TransferError).Throw()
         ' This write runs even if an outer batch is still open.
         Await InternalWriteXmlAsync()
-        Return False
+        Return True
     End Function
 
 #End Region
