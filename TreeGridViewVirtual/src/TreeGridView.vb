@@ -585,12 +585,14 @@ Public Class TreeGridView
 
         ' The control is hidden, disabled and out of the tab order, so it never takes input or
         ' focus.
-        Me.hideScrollBarControl = New Control()
-        Me.hideScrollBarControl.Visible = False
-        Me.hideScrollBarControl.Enabled = False
-        Me.hideScrollBarControl.TabStop = False
+        If Me.hideScrollBarControl Is Nothing Then
+            Me.hideScrollBarControl = New Control()
+            Me.hideScrollBarControl.Visible = False
+            Me.hideScrollBarControl.Enabled = False
+            Me.hideScrollBarControl.TabStop = False
 
-        Me.Controls.Add(Me.hideScrollBarControl)
+            Me.Controls.Add(Me.hideScrollBarControl)
+        End If
     End Sub
 
 #End Region
