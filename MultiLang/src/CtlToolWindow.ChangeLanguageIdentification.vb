@@ -29,11 +29,15 @@ Imports System.Runtime.InteropServices.ComTypes
 Partial Public Class ctlToolWindow
     Inherits UserControl
 
+    Private _projectsLanguageChanged As Boolean
+
     ''' <summary>
     ''' Moves every active project that contains the old tag to the new tag. Projects that already
     ''' hold the new tag are left unchanged. If both tags have the same name, nothing happens.
     ''' </summary>
     Private Async Function ChangeLanguageInProjectsAsync(mci As MyCultureInfo, ciNew As MyCultureInfo) As Task
+
+        _projectsLanguageChanged = False
 
         If ciNew.CultureInfo.Name <> mci.CultureInfo.Name Then
 
@@ -84,6 +88,7 @@ Partial Public Class ctlToolWindow
 
             If ProjectsToBeChanged.Count > 0 Then
 
+                _projectsLanguageChanged = True
                 'get the "missing" ci
                 ciNew.AddSpecificAndNeutralToGDB()
                 ciNew.InitMicrosoftTranslatorSupport()
@@ -174,6 +179,7 @@ Partial Public Class ctlToolWindow
                 Dim ciNew As New MyCultureInfo(ciSelected)
 
                 Await ChangeLanguageInProjectsAsync(MouseClickLang, ciNew)
+                If Not _projectsLanguageChanged Then Exit Function
 
                 ' Columns are matched by the old tag and reinitialised for the new culture. The
                 ' same is done for the source and resource grids below.
