@@ -22,6 +22,7 @@ Public Class EnumDescConverter
     ''' <returns></returns> 
     Public Function GetEnumDescription_FromValue(ByVal value As [Enum]) As String
         Dim fieldInfo As FieldInfo = value.GetType().GetField(value.ToString())
+        If fieldInfo Is Nothing Then Return value.ToString()
         Return GetEnumDescription_FromFieldInfo(fieldInfo)
     End Function
 
