@@ -30,7 +30,7 @@ Public Enum enumNodeType
     ''' Adds ntMaskNamedResource to the simple property: &amp;H40000 + &amp;H2303 = &amp;H42303.
     ''' </summary>
     ntNamedResourceProperty = &H42303
-    ntNamedResourcePropertyDisabled = &H2203
+    ntNamedResourcePropertyDisabled = &H42203
 
     ntStringArrayObject = &H2004
     ntStringArrayElement = &H2305
