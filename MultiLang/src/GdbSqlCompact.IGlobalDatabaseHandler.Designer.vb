@@ -184,6 +184,8 @@ Partial Public Class GdbSqlCompact
         Do While rReader.Read()
             res.Add(CInt(rReader("StringId")))
         Loop
+        rReader.Close()
+        cmd.Dispose()
         Return res
     End Function
 
@@ -323,9 +325,10 @@ Partial Public Class GdbSqlCompact
         LanguageText = modGlobalDbUtil.TrimAndRemoveDoubleSpaces(LanguageText, ci)
         Dim SplittedParts() As String = Split(LanguageText, " ")
         Dim WordSet As HashSet(Of String) = SplittedParts.ToHashSet
+        Dim DoneWords As New HashSet(Of String)
         For Each CurWord As String In WordSet
             CurWord = RemoveLeadingAndTrailingPunctuation(CurWord)
-            If CurWord.Length > 0 AndAlso Not modGlobal.IsNumeric(CurWord) Then
+            If CurWord.Length > 0 AndAlso Not modGlobal.IsNumeric(CurWord) AndAlso DoneWords.Add(CurWord) Then
                 Dim Words = Me.AdapterWords.GetDataByWord(CurWord, GdbNeutralId)
 
                 If Words.Rows.Count = 0 Then
