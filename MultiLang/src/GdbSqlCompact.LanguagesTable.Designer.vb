@@ -374,17 +374,19 @@ Partial Public Class GdbSqlCompact
         End Sub
 
         Sub RestoreSelected() Implements IGdbLanguages.RestoreSelected
-            Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
+            Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
             For Each lang As LanguagesRow In Me.Rows
                 lang.Selected = CBool(regKey.GetValue(lang.IetfLanguageTag, 0))
             Next
+            End Using
         End Sub
 
         Sub SaveSelected() Implements IGdbLanguages.SaveSelected
-            Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
+            Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
             For Each lang As LanguagesRow In Me.Rows
                 regKey.SetValue(lang.IetfLanguageTag, If(lang.Selected, 1, 0))
             Next
+            End Using
         End Sub
 
         Function GdbLanguages_AddLanguagesRow(LanguageID As Integer, LanguageName As String, NeutralID As Integer, ColumnNumber As Integer, PreferredFont As String, PreferredSize As Integer, IetfLanguageTag As String) As IGdbLanguagesRow Implements IGdbLanguages.AddLanguagesRow
