@@ -390,8 +390,9 @@ Partial Public Class GdbSqlCompact
         
         Public Sub DeleteMe()
             Dim lConn As SqlServerCe.SqlCeConnection = DirectCast(gdb, GdbSqlCompact).mConnection
-            Dim cmdUpdate As SqlServerCe.SqlCeCommand = New SqlServerCe.SqlCeCommand("DELETE FROM WordMap WHERE TextID = " & CStr(TextID), lConn)
-            cmdUpdate.ExecuteNonQuery()
+            Using cmdUpdate As SqlServerCe.SqlCeCommand = New SqlServerCe.SqlCeCommand("DELETE FROM WordMap WHERE TextID = " & CStr(TextID), lConn)
+                cmdUpdate.ExecuteNonQuery()
+            End Using
             Me.Delete
         End Sub
         
