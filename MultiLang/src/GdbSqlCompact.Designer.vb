@@ -585,8 +585,8 @@ Partial Public Class GdbSqlCompact
     End Sub
 
     Private Sub GlobalDatabaseDoctor()
+        Dim R As System.Data.SqlServerCe.SqlCeDataReader = Nothing
         Try
-            Dim R As System.Data.SqlServerCe.SqlCeDataReader
             R = New System.Data.SqlServerCe.SqlCeCommand("SELECT TextID, PreferredTranslation, LanguageText FROM GeneralTexts G JOIN " &
                                             "(select StringID, LanguageID from generaltexts " &
                                             "                        Group by StringID, LanguageID having COUNT(*) = 1) O " &
@@ -599,6 +599,8 @@ Partial Public Class GdbSqlCompact
             End While
         Catch e As Exception
             Log("Error in GlobalDatabaseDoctor")
+        Finally
+            If R IsNot Nothing Then R.Dispose()
         End Try
     End Sub
 
