@@ -227,6 +227,8 @@ Partial Public Class GdbSqlite
         While RowReader.Read
             UsedStringIds.Add(CType(RowReader.Item("StringId"), Integer))
         End While
+        RowReader.Close()
+        StringIdCommand.Dispose()
         Return UsedStringIds
     End Function
 
@@ -398,9 +400,10 @@ Partial Public Class GdbSqlite
         ' Split text into words
         LanguageText = TrimAndRemoveDoubleSpaces(LanguageText, ci)
         ' Split with no delimiter splits on spaces. Duplicates are removed before punctuation is
-        ' trimmed, so "end" and "end." are both processed.
+        ' trimmed, so "end" and "end." both trim to "end"; DoneWords maps it only once.
         Dim TextWords() As String = Split(LanguageText)
         Dim WordsHash As HashSet(Of String) = TextWords.ToHashSet()
+        Dim DoneWords As New HashSet(Of String)
 
         Dim WordID As Integer
 
@@ -408,7 +411,7 @@ Partial Public Class GdbSqlite
             UsedWord = RemoveLeadingAndTrailingPunctuation(UsedWord)
 
             ' A token made only of punctuation trims to an empty string and is skipped.
-            If UsedWord.Length <= 0 Then Continue For
+            If UsedWord.Length <= 0 OrElse Not DoneWords.Add(UsedWord) Then Continue For
 
             If IsNumeric(UsedWord) Then
                 ' We want to keep the numbers in the words, but do not want
@@ -422,6 +425,11 @@ Partial Public Class GdbSqlite
             Try
                 WID = mAdapterWords.GetDataByWord(UsedWord, GdbNeutralId)
             Catch vEx As System.Data.ConstraintException
+                Using IgnoredCmd As New SQLiteCommand("UPDATE Words SET Ignored = 0 WHERE Ignored IS NULL AND NeutralLanguageID = @NeutralID", mConnection)
+                    IgnoredCmd.Parameters.AddWithValue("@NeutralID", GdbNeutralId)
+                    IgnoredCmd.ExecuteNonQuery()
+                End Using
+                WID = mAdapterWords.GetDataByWord(UsedWord, GdbNeutralId)
                 For Each rr As WordsRow In WID
                     If rr.IsNull(Words.IgnoredColumn.ColumnName) Then
                         rr.Ignored = False
@@ -606,9 +614,9 @@ Partial Public Class GdbSqlite
         If ExistsTable = 0 Then
             Dim NewWordTableCmd As New SQLiteCommand(
                 "CREATE TABLE Words (" &
-                "  WordID             IDENTITY(1,1) NOT NULL," &
+                "  WordID             Integer NOT NULL," &
                 "  NeutralLanguageID  Integer NOT NULL," &
-                "  WordText           Varchar(255) WITH COMPRESSION NOT NULL," &
+                "  WordText           Varchar(255) NOT NULL," &
                 "  Ignored            Bit Default 0 NOT NULL," &
                 "  PRIMARY KEY(WordID))", gdbn)
             NewWordTableCmd.ExecuteNonQuery()
@@ -660,6 +668,7 @@ Partial Public Class GdbSqlite
                 Exit While
             End If
         End While
+        r.Close()
         If Not ColumnExists Then
             'add field IetfLanguageTag to table Languages
             Com = New SQLiteCommand("ALTER TABLE Languages ADD IetfLanguageTag varchar(50) Default 'x-ML' NOT NULL", gdbn)
