@@ -652,13 +652,14 @@ Partial Public Class GdbSqlite
             ' modGlobal.gdb must be a GdbSqlite, or CType throws InvalidCastException. The
             ' connection must already be open, or ExecuteNonQuery throws.
             Dim lConnection = CType(modGlobal.gdb, GdbSqlite).mConnection
-            Dim lDeleteCommand = New Global.System.Data.SQLite.SQLiteCommand("DELETE FROM WordMap" & " WHERE TextID = @TextID", lConnection)
+            Using lDeleteCommand As New Global.System.Data.SQLite.SQLiteCommand("DELETE FROM WordMap" & " WHERE TextID = @TextID", lConnection)
             ' TextID has to be read before Delete(). Once a row already stored is marked Deleted,
             ' its current values can no longer be read.
             lDeleteCommand.Parameters.AddWithValue("@TextID", TextID)
             ' If this throws, Delete() is never reached and the row stays as it was. Zero matching
             ' WordMap rows is not an error.
             lDeleteCommand.ExecuteNonQuery()
+            End Using
             ' For a row added and never saved, Delete() drops it from the table entirely rather
             ' than marking it Deleted.
             Delete()
