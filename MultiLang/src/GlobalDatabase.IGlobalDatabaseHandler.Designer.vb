@@ -169,6 +169,8 @@ Partial Public Class GlobalDatabase
         Do While OleDbDataReader.Read
             UsedStringIDs.Add(CInt(OleDbDataReader.Item("StringId")))
         Loop
+        OleDbDataReader.Close()
+        OleDbCommandUsedStringIds.Dispose()
 
         Return UsedStringIDs
     End Function
@@ -331,11 +333,12 @@ Partial Public Class GlobalDatabase
         Dim WordId As Integer
 
         Dim WordList As HashSet(Of String) = Split(LanguageText, " ").ToHashSet
+        Dim DoneWords As New HashSet(Of String)
 
         For Each Word In WordList
             Word = RemoveLeadingAndTrailingPunctuation(Word)
 
-            If Word.Length > 0 Then
+            If Word.Length > 0 AndAlso DoneWords.Add(Word) Then
                 If Not modGlobal.IsNumeric(Word) Then
                     Dim Words As GlobalDatabase.WordsDataTable = Nothing
 
@@ -346,6 +349,11 @@ Partial Public Class GlobalDatabase
                         ' Try to find out which one must go
                         'Apparently this happens if the Word is translated to its own language
                         'Removing All Attributes doesn't help because Ignored is null
+                        Using IgnoredCmd As New OleDb.OleDbCommand("UPDATE Words SET Ignored = 0 WHERE Ignored IS NULL AND NeutralLanguageID = ?", mConnection)
+                            IgnoredCmd.Parameters.AddWithValue("@NeutralID", GdbNeutralId)
+                            IgnoredCmd.ExecuteNonQuery()
+                        End Using
+                        Words = mAdapterWords.GetDataByWord(Word, GdbNeutralId)
                         For Each Row In Words
                             If Row.IsNull(Me.Words.IgnoredColumn.ColumnName) Then
                                 Row.Ignored = False
@@ -504,6 +512,7 @@ Partial Public Class GlobalDatabase
             VersionReader.Read()
             DatabaseVersion = CInt(VersionReader.Item("NumValue"))
         End If
+        VersionReader.Close()
 
         If DatabaseVersion < 3 Then
             ConvertGlobalDbFormat_2_to_3(gdbn)
