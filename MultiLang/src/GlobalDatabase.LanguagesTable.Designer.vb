@@ -311,17 +311,19 @@ Partial Public Class GlobalDatabase
         End Function
         
         Public Sub RestoreSelected()
-            Dim key As Global.Microsoft.Win32.RegistryKey = Global.Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
-            For Each row As LanguagesRow In Me.Rows
-                row.Selected = CBool(key.GetValue(row.IetfLanguageTag, 0))
-            Next
+            Using key As Global.Microsoft.Win32.RegistryKey = Global.Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
+                For Each row As LanguagesRow In Me.Rows
+                    row.Selected = CBool(key.GetValue(row.IetfLanguageTag, 0))
+                Next
+            End Using
         End Sub
         
         Public Sub SaveSelected()
-            Dim key As Global.Microsoft.Win32.RegistryKey = Global.Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
-            For Each row As LanguagesRow In Me.Rows
-                key.SetValue(row.IetfLanguageTag, If(row.Selected, 1, 0))
-            Next
+            Using key As Global.Microsoft.Win32.RegistryKey = Global.Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
+                For Each row As LanguagesRow In Me.Rows
+                    key.SetValue(row.IetfLanguageTag, If(row.Selected, 1, 0))
+                Next
+            End Using
         End Sub
         
         Public Function FindByIetfTag(ByVal IetfTag As String) As LanguagesRow
