@@ -72,33 +72,41 @@ Partial Public Class ctlToolWindow
                         End If
 
                         ' The bulk update and the suspended renumbering are undone by the matching
-                        ' calls after the loop.
+                        ' calls after the loop, also when the scan throws.
                         MLProject.TranslationStore.IncrementBulkUpdate()
                         modGlobal.tgvControlsGlobal.SuspendRenumbering()
-                        modGlobal.HtmlParser.ScanWebConfig(MLProject)
+                        Dim scanError As Exception = Nothing
+                        Try
+                            modGlobal.HtmlParser.ScanWebConfig(MLProject)
 
-                        For Each f As clsFormOrControl In MLProject.FormsAndControls.WithDesignerSelected
-                            If MLProject.ProjectInfo.IsIgnoredModule(f.InternalName) Then
-                                Me.IgnoreControlsSingleComponent(f)
-                            Else
-                                Await Me.ScanSingleHtmlFileAsync(f)
+                            For Each f As clsFormOrControl In MLProject.FormsAndControls.WithDesignerSelected
+                                If MLProject.ProjectInfo.IsIgnoredModule(f.InternalName) Then
+                                    Me.IgnoreControlsSingleComponent(f)
+                                Else
+                                    Await Me.ScanSingleHtmlFileAsync(f)
+                                End If
+                                ' Ignored components count too, so the bar reaches
+                                ' WithDesignerSelectedCount.
+                                modProgress.IncrementProgressBar()
+                            Next
+
+                            Await modGlobal.CollapseOnMainThreadAsync(MLProject.RootNodeControls)
+                            ' Top-level nodes are re-sorted by name because newly found pages may have
+                            ' been added out of order.
+                            MLProject.RootNodeControls.Nodes.Sort(Function(a0 As TreeGridViewVirtual.TreeGridNode, a1 As TreeGridViewVirtual.TreeGridNode) clsLanguageGridRow.CompareNames(DirectCast(a0, clsLanguageGridRow), DirectCast(a1, clsLanguageGridRow)))
+
+                            If modGlobal.AddInSettings.CacheAdditionalInformation Then
+                                Await Me.RestoreHtmlExpandStatusAsync(MLProject)
                             End If
-                            ' Ignored components count too, so the bar reaches
-                            ' WithDesignerSelectedCount.
-                            modProgress.IncrementProgressBar()
-                        Next
-
-                        Await modGlobal.CollapseOnMainThreadAsync(MLProject.RootNodeControls)
-                        ' Top-level nodes are re-sorted by name because newly found pages may have
-                        ' been added out of order.
-                        MLProject.RootNodeControls.Nodes.Sort(Function(a0 As TreeGridViewVirtual.TreeGridNode, a1 As TreeGridViewVirtual.TreeGridNode) clsLanguageGridRow.CompareNames(DirectCast(a0, clsLanguageGridRow), DirectCast(a1, clsLanguageGridRow)))
-
-                        If modGlobal.AddInSettings.CacheAdditionalInformation Then
-                            Await Me.RestoreHtmlExpandStatusAsync(MLProject)
-                        End If
+                        Catch ex As Exception
+                            scanError = ex
+                        End Try
 
                         Await MLProject.TranslationStore.DecrementBulkUpdateAsync()
                         Await modGlobal.ResumeRenumberingOnMainThreadAsync(modGlobal.tgvControlsGlobal)
+                        If scanError IsNot Nothing Then
+                            System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(scanError).Throw()
+                        End If
                         Await MLProject.ProjectInfo.SavePropertiesAsync()
                     Else
                         Await Me.ActionPreScanPropertiesAsync(MLProject)
