@@ -417,10 +417,11 @@ Public Class MyCultureInfo
     ' language specific font is stored in HKCU, no need for synchronization
     Private Sub StoreLanguageFont()
         Dim Ietf As String = mCultureInfo.Name
-        Dim RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(RegLangFonts)
+        Using RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(RegLangFonts)
         RegCurUsr.SetValue(Ietf, mFont.Name)
         Dim FontSize As Integer = CInt(mFont.Size)
         RegCurUsr.SetValue(Ietf & "size", FontSize)
+        End Using
     End Sub
 
     ' language specific font is stored in HKCU, no need for synchronization
@@ -428,7 +429,7 @@ Public Class MyCultureInfo
         Dim Ietf As String = mCultureInfo.Name
         Dim NeutralLangId As Integer = mCultureInfo.LCID
         Dim NeutralLangIdAsStr As String = CStr(NeutralLangId)
-        Dim RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(RegLangFonts)
+        Using RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(RegLangFonts)
         Dim StoredFontFamily As String = CStr(RegCurUsr.GetValue(Ietf))
         If (StoredFontFamily Is Nothing) Then If (NeutralLangId <> &H1000) Then StoredFontFamily = CStr(RegCurUsr.GetValue(NeutralLangIdAsStr))
         If (StoredFontFamily Is Nothing) Then Return
@@ -448,19 +449,21 @@ Public Class MyCultureInfo
         End If
 
         mFont = New Font(StoredFontFamily, FontSize)
+        End Using
     End Sub
 
     Private Function IsLanguageColumnHidden(ByVal IetfTag As String) As Boolean
         If (AddInSettings Is Nothing) Then Return False
-        Dim RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings & "\HiddenLanguageColumns")
+        Using RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings & "\HiddenLanguageColumns")
         ' A missing value reads as 0, so the column counts as visible.
         Return CBool(RegCurUsr.GetValue(IetfTag, 0))
+        End Using
     End Function
 
     Private Sub HideLanguageColumn(ByVal IetfTag As String, ByVal HideColumn As Boolean)
         'True to hide, False to show
         If (AddInSettings Is Nothing) Then Exit Sub
-        Dim RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings & "\HiddenLanguageColumns")
+        Using RegCurUsr As RegistryKey = Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings & "\HiddenLanguageColumns")
 
         If (HideColumn = True) Then
             RegCurUsr.SetValue(IetfTag, 1, RegistryValueKind.DWord)
@@ -468,6 +471,7 @@ Public Class MyCultureInfo
             ' Passing False means no exception if the value was never written.
             RegCurUsr.DeleteValue(IetfTag, False)
         End If
+        End Using
     End Sub
 
 #End Region
