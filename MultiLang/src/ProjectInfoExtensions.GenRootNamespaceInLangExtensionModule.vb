@@ -50,6 +50,7 @@ Partial Public Module ProjectInfoExtensions
 
                 Dim Util As New RoslynUtil
                 Dim LangExtDoc = RoslynProject(p).Documents.FirstOrDefault(Function(x) x.FilePath.Equals(LangExtension, StringComparison.InvariantCultureIgnoreCase))
+                If LangExtDoc Is Nothing Then Return
 
                 Dim Ed = Await DocumentEditor.CreateAsync(LangExtDoc)
                 Await Util.UpdateRootNamespaceAsync(RootNamespace(p), LangExtDoc, Ed)
