@@ -89,6 +89,10 @@ Partial Public Module ProjectInfoExtensions
                     Dim refItem As New Ref(Of ProjectItem)(Nothing)
                     Dim res As DialogResult = Await p.AddFileFromTemplateExAsync(sFileName, sTemplate, bCancel, refItem)
                     item = refItem.Value
+                    If item Is Nothing Then
+                        modGlobal.Log("Adding MlExtension was cancelled or failed")
+                        Return
+                    End If
                 End If
 
                 If action <> 0 Then
