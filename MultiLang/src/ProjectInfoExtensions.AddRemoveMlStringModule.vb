@@ -83,7 +83,8 @@ Partial Public Module ProjectInfoExtensions
             SubModule = Await RemovePitByNameAsync(p, p.MlStringModuleName(), Delete)
         Else
             SubModule = Await RemovePitByNameAsync(p, "MlString.h", Delete)
-            SubModule = Await RemovePitByNameAsync(p, "MlString.cpp", Delete)
+            Dim CppResult As enumRemoveItemResult = Await RemovePitByNameAsync(p, "MlString.cpp", Delete)
+            If CppResult <> enumRemoveItemResult.NotFound Then SubModule = CppResult
         End If
         Return SubModule
     End Function
