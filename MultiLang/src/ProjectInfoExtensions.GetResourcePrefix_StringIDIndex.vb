@@ -64,7 +64,7 @@ Partial Public Module ProjectInfoExtensions
                Group Translation By Text = Translation.Text Into Group
                Where Group.Count > 1).Select(Function(g) g.Text)
 
-  ExtensionData(p).DuplicateTrans_CI = New List(Of Integer)((From Translation In origTrans Join Text In dups On Translation.Text.ToUpper Equals Text Select Translation.ID))
+  ExtensionData(p).DuplicateTrans_CI = New List(Of Integer)((From Translation In origTrans Join Text In dups On If(Translation.Text, String.Empty).ToUpper Equals Text Select Translation.ID))
   ExtensionData(p).DuplicateTrans_CS = New List(Of Integer)((From Translation In origTrans Join Text In ddups On Translation.Text Equals Text Select Translation.ID))
   Dim nodes = GetEnabledNodesForProjectAllGrids(p, False)
   For Each node In nodes
@@ -303,8 +303,9 @@ Partial Public Module ProjectInfoExtensions
    ' For these three project kinds the reference list decides. A reference counts when it points
    ' to the shared project, has the same name, or is named "Windows" in any case.
    Case "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}", "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}", "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}"
-    If p.VSProject IsNot Nothing Then
-     For Each Ref As VSLangProj.Reference In p.VSProject.References
+    Dim vsProj = TryCast(Proj.Object, VSLangProj.VSProject)
+    If vsProj IsNot Nothing Then
+     For Each Ref As VSLangProj.Reference In vsProj.References
       If Ref.SourceProject Is TargetSharedProject OrElse Ref.Name = TargetSharedProject.Name OrElse Ref.Name.EqualsNoCase("Windows") Then
        ret = Proj
        Exit For
