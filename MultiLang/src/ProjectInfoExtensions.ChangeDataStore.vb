@@ -202,7 +202,7 @@ Partial Public Module ProjectInfoExtensions
                For Each fi In aItems
                   sFileName = fi.FileNames(0).ToLower
 
-                  If sFileName.EndsWith("_ml.sdf") OrElse sFileName.EndsWith("_mlp.xml") Then
+                  If sFileName.EndsWith("_mlp.xml") Then
                      fi.Remove()
                   End If
                Next
