@@ -182,7 +182,7 @@ Partial Public Module ProjectInfoExtensions
             ResourceName = MultiLangCommon.ResourceNameUtil.FabricateNonUniqueResourceName(OriginalText, p.UnmanagedResourcePrefix)
             ResourceName = MultiLangCommon.ResourceNameUtil.CheckUniqueResourceName(ResourceName, p.ResourceHSymbols.Keys)
 
-            Dim vc = Await p.RcUtil.NewStringIdFromResourceH()
+            Dim vc = Await p.RcUtil.NewStringIdFromResourceH(ResourceName)
             ID = vc.Item1
             ResourceName = vc.Item2
         End If

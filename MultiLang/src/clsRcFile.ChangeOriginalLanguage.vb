@@ -188,13 +188,12 @@ Partial Public Class clsRcFile
 
 #Region "New String ID"
 
-    Public Async Function NewStringIdAsync() As Task(Of (Success As Boolean, Id As Integer, Name As String))
+    Public Async Function NewStringIdAsync(Optional NewIdName As String = Nothing) As Task(Of (Success As Boolean, Id As Integer, Name As String))
         Dim Id = mMinStringID
 
-        ' This is False for a Boolean, so running out of IDs returns (False, -1, Nothing).
+        ' This is False for a Boolean, so running out of IDs returns (False, -1, NewIdName).
         Dim Success As Boolean = Nothing
         Dim NewId As Integer = -1
-        Dim NewIdName As String = Nothing
 
         Dim usedIds = mMLProject.TranslationStore.ProjectStringIDs.Select(Function(x) x.ID).ToList
         If usedIds.Contains(Id) Then
@@ -215,8 +214,7 @@ Partial Public Class clsRcFile
         If Id <= mMaxStringID Then
             NewId = Id
             If String.IsNullOrWhiteSpace(NewIdName) Then
-                ' NewIdName is always empty at this point, so the name is the prefix followed by
-                ' the decimal ID.
+                ' Without a name given, the name is the prefix followed by the decimal ID.
                 NewIdName = mMLProject.UnmanagedResourcePrefix & Id.ToString
             End If
             Success = True

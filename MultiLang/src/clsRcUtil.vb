@@ -435,7 +435,7 @@ Public Class clsRcUtil
 #End Region
 
 #Region "Synchronisation"
-    Public Async Function NewStringIdFromResourceH() As Task(Of (Integer, String))
+    Public Async Function NewStringIdFromResourceH(Optional NewIdName As String = Nothing) As Task(Of (Integer, String))
         Dim FoundOne As Boolean = False
         Dim NewId As Integer = 128
         Dim strNewId As String = Nothing
@@ -444,7 +444,7 @@ Public Class clsRcUtil
         'so we can add the string ID directly into the correct table.
         If Not mCurrentScan Is Nothing Then
             ' While a file is being scanned, new IDs come from that file's own string table.
-            With Await mCurrentScan.NewStringIdAsync()
+            With Await mCurrentScan.NewStringIdAsync(NewIdName)
                 FoundOne = .Item1
                 NewId = .Item2
                 strNewId = .Item3
@@ -455,7 +455,7 @@ Public Class clsRcUtil
         ' are returned; with no files at all, (128, Nothing).
         If Not FoundOne Then
             For Each rcFile As clsRcFile In mRcFiles
-                With Await rcFile.NewStringIdAsync()
+                With Await rcFile.NewStringIdAsync(NewIdName)
                     FoundOne = .Item1
                     NewId = .Item2
                     strNewId = .Item3

@@ -21,7 +21,7 @@ Public Class CppJobTests
             End Sub)
     End Sub
 
-    ' Source grid, Space on a string of CppApp.cpp: it becomes ML_STRING with the string's define (CppApp.rc and resource.h
+    ' Source grid, Space on a string of CppApp.cpp: it becomes ML_STRING with a define named from its text (CppApp.rc and resource.h
     ' get it); Space again restores the literal.
     <Fact>
     Public Sub SpaceOnACppSourceStringLocalizesItAndBack()
@@ -31,7 +31,8 @@ Public Class CppJobTests
                 File.WriteAllText(cpp, File.ReadAllText(cpp).Replace("AfxMessageBox(text);", "AfxMessageBox(_T(""Cleaning cycle finished""));"))
                 SourceAndResourceJobTests.Open(h, "CppApp")
                 SourceAndResourceJobTests.Press(h, h.Source, "Cleaning cycle finished", Keys.Space, Function() h.ReadFile("CppApp/CppApp.cpp").Contains("ML_STRING("))
-                Assert.Matches("AfxMessageBox\(ML_STRING\(IDS_\d+, _T\(""Cleaning cycle finished""\)\)\);", h.ReadFile("CppApp/CppApp.cpp"))
+                Assert.Matches("AfxMessageBox\(ML_STRING\(IDS_Cleaning_cycle_finished, _T\(""Cleaning cycle finished""\)\)\);", h.ReadFile("CppApp/CppApp.cpp"))
+                Assert.Matches("#define IDS_Cleaning_cycle_finished\s+\d+", h.ReadFile("CppApp/resource.h"))
                 SourceAndResourceJobTests.Press(h, h.Source, "Cleaning cycle finished", Keys.Space, Function() Not h.ReadFile("CppApp/CppApp.cpp").Contains("ML_STRING("))
                 Assert.Empty(h.UnexpectedDialogs)
                 Assert.Contains("AfxMessageBox(_T(""Cleaning cycle finished""));", h.ReadFile("CppApp/CppApp.cpp"))
