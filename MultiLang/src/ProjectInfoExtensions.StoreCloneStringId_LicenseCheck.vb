@@ -1,4 +1,5 @@
 Imports System.Runtime.CompilerServices
+Imports System.Runtime.ExceptionServices
 Imports System.Windows.Forms
 Imports EnvDTE
 Imports MultiLangCommon
@@ -44,17 +45,24 @@ Partial Public Module ProjectInfoExtensions
 		' Bulk update stays raised while the clone adds every translation. The decrement below
 		' must follow all of the adds.
 		p.TranslationStore.IncrementBulkUpdate()
+		Dim NewStringID As Integer
+		Dim failure As Exception = Nothing
+		Try
 		Dim si As IStringID
 		si = p.TranslationStore.GetStringID(StringID)
 		Dim comment As String = Nothing
 		If Not si Is Nothing Then comment = si.Comment
 		Dim text As String = p.TranslationStore.TranslationForIDAndLang(StringID, p.OriginalIetfTag).Text
-		Dim NewStringID As Integer = Await GetNewStringIDValueExAsync(p, text, comment)
+		NewStringID = Await GetNewStringIDValueExAsync(p, text, comment)
 		' Every language is copied, including the original, with its text and status unchanged.
 		For Each Translation As ITranslation In p.TranslationStore.TranslationsForID(StringID)
 			Await p.TranslationStore.AddTranslationAsync(NewStringID, Translation.IetfTag, Translation.Text, Translation.Status, New Ref(Of String)(Nothing), New Ref(Of ITranslationStore.AddTranslationStatus), New Ref(Of ITranslation.enumTranslationStatus))
 		Next
+		Catch ex As Exception
+			failure = ex
+		End Try
 		Await p.TranslationStore.DecrementBulkUpdateAsync()
+		If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
 		Return NewStringID
 	End Function
 
