@@ -86,8 +86,8 @@ Friend Class PropertyComparer(Of T)
             Dim xString As String = CType(_property.GetValue(x, Nothing), String)
             Dim yString As String = CType(_property.GetValue(y, Nothing), String)
             ' Ampersands are dropped before comparing, so "&Open" sorts as "Open".
-            xString = xString.Replace("&", "")
-            yString = yString.Replace("&", "")
+            xString = If(xString Is Nothing, Nothing, xString.Replace("&", ""))
+            yString = If(yString Is Nothing, Nothing, yString.Replace("&", ""))
 
             If _sortDirection = ListSortDirection.Ascending Then
                 Return Comparer.Default.Compare(xString, yString)
