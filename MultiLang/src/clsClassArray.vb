@@ -174,7 +174,12 @@ Friend Class clsClassArray : Inherits ArrayList : Implements IDisposable
                     End If
             End Select
         Catch ex As Exception
-            MultiLangServices.LoggingService.GetService().Log(ex.Message & " in clsClassArray.AddClassesRecursive. CodeElement = {ce.Name}")
+            Dim ceName As String = ""
+            Try
+                ceName = ce.Name
+            Catch
+            End Try
+            MultiLangServices.LoggingService.GetService().Log(ex.Message & " in clsClassArray.AddClassesRecursive. CodeElement = " & ceName)
         End Try
     End Sub
 
