@@ -35,8 +35,8 @@ Friend Class clsDesignerWindowInfo : Implements IDisposable
                     Doc.Close(EnvDTE.vsSaveChanges.vsSaveChangesYes)
                     Wnd.Close(EnvDTE.vsSaveChanges.vsSaveChangesYes)
                 Else
-                    Doc.Close(EnvDTE.vsSaveChanges.vsSaveChangesYes)
-                    Wnd.Close(EnvDTE.vsSaveChanges.vsSaveChangesYes)
+                    Doc.Close(EnvDTE.vsSaveChanges.vsSaveChangesNo)
+                    Wnd.Close(EnvDTE.vsSaveChanges.vsSaveChangesNo)
                 End If
             Catch ex As Exception
             End Try
