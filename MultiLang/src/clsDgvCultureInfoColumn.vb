@@ -16,6 +16,7 @@ Public Class clsDgvCultureInfoColumn
 
     Public Overrides Function Clone() As Object
         Dim result As clsDgvCultureInfoColumn = MyBase.Clone
+        result.DefaultLanguage = mDefaultLanguage
         Return result
     End Function
 
