@@ -101,6 +101,9 @@ Public Class clsDgvExtendedCheckboxColumn
 
         result.mImageUnchecked = mImageUnchecked
         result.mImageChecked = mImageChecked
+        result.mImageFalse = mImageFalse
+        result.mImageTrue = mImageTrue
+        result.mRaiseClickEvent = mRaiseClickEvent
 
         Return result
     End Function
