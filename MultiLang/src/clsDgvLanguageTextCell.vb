@@ -81,9 +81,10 @@ Public Class clsDgvLanguageTextCell
             MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, cellState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
         Else
             'Paint the cell as blank
-            Dim filledBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.ForwardDiagonal, SystemColors.ControlDark, Color.White)
-            ' Draw the filled rectangle.
-            graphics.FillRectangle(filledBrush, cellBounds)
+            Using filledBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.ForwardDiagonal, SystemColors.ControlDark, Color.White)
+                ' Draw the filled rectangle.
+                graphics.FillRectangle(filledBrush, cellBounds)
+            End Using
             ' The border is still painted so the grid lines stay continuous across hatched
             ' cells.
             Call MyBase.PaintBorder(graphics, clipBounds, cellBounds, cellStyle, advancedBorderStyle)
