@@ -56,6 +56,7 @@ Public Class clsDgvLanguageTextColumn
         ' The base Clone cannot know these private fields, so they are copied by hand after
         ' it.
         Dim oNewColumn As clsDgvLanguageTextColumn = CType(MyBase.Clone(), clsDgvLanguageTextColumn)
+        oNewColumn.mLanguageName = Me.mLanguageName
         oNewColumn.mLanguageIetfTag = Me.mLanguageIetfTag
         oNewColumn.mFont = Me.mFont
         Return oNewColumn
