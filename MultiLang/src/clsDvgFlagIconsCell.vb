@@ -77,7 +77,7 @@ Public Class clsDvgFlagIconsCell
                     l_num_flag += 1
                 End If
                 ' A StringId of -1 skips the translation lookup, so no change icon is counted.
-                If str_row.StringId <> -1 Then
+                If str_row.StringId <> -1 AndAlso str_row.MLProject IsNot Nothing AndAlso str_row.MLProject.TranslationStore IsNot Nothing Then
                     ' Only the translation in the project's original language is checked. Status
                     ' tsOriginalChanged adds one icon, and Paint shows either the "here" or the
                     ' "not here" image for it.
