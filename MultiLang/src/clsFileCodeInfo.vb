@@ -317,7 +317,7 @@ Skip_To_Children:
             i += 1
         Loop
         LastFuncIndex = FirstLine
-        If FirstLine > 0 Then
+        If FirstLine >= 0 Then
             Return Functions.Values(FirstLine)
         Else
             Return Nothing
