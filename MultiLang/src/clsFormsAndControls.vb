@@ -564,7 +564,7 @@ Public Class clsFormsAndControls
                       For Each part As CodeElement In codeClass.Parts
                         If part IsNot classFilePit AndAlso part IsNot classFileDesignerPit Then
                           Dim classPartFile As clsFile = mFiles.AddProjectItem(mProject, part.ProjectItem)
-                          If FindByInternalName(classPartFile.InternalName) Is Nothing Then
+                          If FindByRelativePath(classPartFile.RelativePath) Is Nothing Then
                             Dim foc As New clsFormOrControl(classPartFile, classPartFile, enumFormOrControl.NoneOfThem, mProject, False, False, "")
                             Me.Add(foc)
                           End If
