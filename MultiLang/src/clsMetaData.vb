@@ -264,7 +264,12 @@ Public Class clsMetaData
                             Log(String.Format("XAML meta data: Reading {0}", ref.Path))
                             Dim Scope As MetaDataUtilCLR.MetaDataScope = mMetaDataUtil.OpenScope(ref.Path)
                             Log(String.Format("XAML meta data: Done"))
-                            mMetaDataScopes.Add(Scope.Name, Scope)
+                            Try
+                                mMetaDataScopes.Add(Scope.Name, Scope)
+                            Catch
+                                Scope.Dispose()
+                                Throw
+                            End Try
 
                             ' -----------------
                             ' Save all meta data for multiple xmlns attributes.
@@ -428,8 +433,11 @@ Public Class clsMetaData
         If Scope IsNot Nothing Then
             Log(String.Format("XAML: clr-namespace: Prefix: {0} Namespace: {1} Scope.Name: {2}", Prefix, ClrNamespace, Scope.Name))
             Dim Lookup As New OrderedDictionary(Of String, MetaDataUtilCLR.TypeDef)
-            ' Add throws if the prefix is already mapped, unlike CopyFromXmlClrMapToPrefixClrMap,
-            ' which checks first.
+            ' The first mapping of a prefix wins, as in CopyFromXmlClrMapToPrefixClrMap.
+            If mPrefixTypeLookup.ContainsKey(Prefix) Then
+                Log(String.Format("Prefix {0} already defined", Prefix))
+                Exit Sub
+            End If
             mPrefixTypeLookup.Add(Prefix, Lookup)
             For Each typeDef As MetaDataUtilCLR.TypeDef In Scope.TypeDefs.Values
                 If typeDef.Namespace = ClrNamespace Then
