@@ -170,9 +170,8 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
         Cols = Ws.GetFirstChild(Of DocumentFormat.OpenXml.Spreadsheet.Columns)()
         If Cols Is Nothing Then
             Cols = New DocumentFormat.OpenXml.Spreadsheet.Columns
-            ' The Columns element is inserted at the front so it sits ahead of SheetData in the
-            ' worksheet.
-            Ws.InsertAt(Cols, 0)
+            ' The Columns element is inserted directly ahead of SheetData in the worksheet.
+            Ws.InsertBefore(Cols, Ws.GetFirstChild(Of DocumentFormat.OpenXml.Spreadsheet.SheetData))
         End If
         Cols.RemoveAllChildren()
 
@@ -486,9 +485,13 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
 
                     Dim StringId As Integer
 
-                    ' An empty or non-numeric ID cell leaves StringId at 0. CheckWorksheetFormat
+                    ' An empty or non-numeric ID cell skips the row. CheckWorksheetFormat
                     ' accepts empty ID cells.
-                    Integer.TryParse(mUtil.GetStringFromCell(1, RowIndex, ExlBookPart, ExlSheetPart), StringId)
+                    If Not Integer.TryParse(mUtil.GetStringFromCell(1, RowIndex, ExlBookPart, ExlSheetPart), StringId) Then
+                        ProgressCounter += 1
+                        RaiseEvent ProgressValue(ProgressCounter)
+                        Continue For
+                    End If
 
                     For Each Language As MyCultureInfo In NewLanguages
 
