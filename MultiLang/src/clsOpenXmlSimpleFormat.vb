@@ -312,8 +312,8 @@ Partial Class clsOpenXmlSimpleFormat
 		If XlsColumns Is Nothing Then
 			XlsColumns = New Columns()
 			' Columns must come before SheetData in the worksheet element order, so they are
-			' inserted at the front.
-			aWorksheet.InsertAt(XlsColumns, 0)
+			' inserted directly before SheetData.
+			aWorksheet.InsertBefore(XlsColumns, aWorksheet.GetFirstChild(Of SheetData)())
 		End If
 
 		XlsColumns.RemoveAllChildren()
@@ -559,7 +559,7 @@ Partial Class clsOpenXmlSimpleFormat
 			aWorksheet = ExlSheetPart.Worksheet
 		End If
 
-		LangAdded.Value = True
+		LangAdded.Value = False
 
 		' This is paired with the decrement at the end of the method. The Exit For below leaves
 		' only the row loop, so the decrement is still reached.
