@@ -316,7 +316,7 @@ Friend Class clsOpenXmlStandardFormat
 
         mOrigIDsForProject = OrigIDsForProject
 
-        LangAdded.Value = True
+        LangAdded.Value = False
 
         ' Increment bulk database updates
         MLProject.TranslationStore.IncrementBulkUpdate()
@@ -1170,12 +1170,16 @@ Friend Class clsOpenXmlStandardFormat
                     ExlWorksheet = ExlSheetPart.Worksheet
                 End If
             End If
+
+            ' The new-file path opens the workbook again below
+            If blnNewFile Then Doc?.Dispose()
         Catch ex As IOException
             ' File is open in Excel - the user has to close it first
             FileInUse = True
         Catch ex As Exception
             ' Show error message
             ErrorMessageService.ShowErrorDialog(ex)
+            ExlBookPart?.OpenXmlPackage.Dispose()
             ' Any failure other than an IOException while opening is shown as an error and
             ' ends the export with False.
             Exit Function
@@ -1290,6 +1294,8 @@ Friend Class clsOpenXmlStandardFormat
             ErrorMessageService.ShowErrorDialog(ex, "Unhandled error performing Excel Export")
             Exit Function
 
+        Finally
+            ExlBookPart?.OpenXmlPackage.Dispose()
         End Try
 
         Return True
