@@ -152,7 +152,7 @@ Friend Class clsOpenXmlStructuredFormat
         ColsXml = ControlsSheet.GetFirstChild(Of Columns)
         If ColsXml Is Nothing Then
             ColsXml = New Columns
-            ControlsSheet.InsertAt(ColsXml, 0)
+            ControlsSheet.InsertBefore(ColsXml, SheetData)
         End If
 
         ' Existing column definitions from the template are removed so the widths below are not
@@ -437,7 +437,7 @@ Friend Class clsOpenXmlStructuredFormat
         ColsXml = SourceSheet.GetFirstChild(Of Columns)
         If ColsXml Is Nothing Then
             ColsXml = New Columns
-            SourceSheet.InsertAt(ColsXml, 0)
+            SourceSheet.InsertBefore(ColsXml, SheetData)
         End If
 
         ColsXml.RemoveAllChildren()
@@ -728,14 +728,15 @@ Friend Class clsOpenXmlStructuredFormat
             ' An existing destination file is overwritten.
             IO.File.Copy(TemplateFileName, DestinationFile, True)
             ExlDocument = SpreadsheetDocument.Open(DestinationFile, True, New OpenSettings With {.RelationshipErrorHandlerFactory = Function(package) New UriRelationshipErrorHandler()})
+            Try
 
             ExlBookPart = ExlDocument.WorkbookPart
             Workbook = ExlBookPart.Workbook
 
-            ControlsSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet.SheetProperties.CodeName = "VBAControls")
-            SourceSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet.SheetProperties.CodeName = "VBASource")
-            TextsSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet.SheetProperties.CodeName = "VBATexts")
-            WelcomeSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet.SheetProperties.CodeName = "WelcomePage")
+            ControlsSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet?.SheetProperties?.CodeName = "VBAControls")
+            SourceSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet?.SheetProperties?.CodeName = "VBASource")
+            TextsSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet?.SheetProperties?.CodeName = "VBATexts")
+            WelcomeSheet = ExlBookPart.WorksheetParts.FirstOrDefault(Function(s) s.Worksheet?.SheetProperties?.CodeName = "WelcomePage")
             If ControlsSheet Is Nothing Then
                 Await ErrorMessageService.ShowMessageAsync(ml_string(520, "Controls worksheet (CodeName=""VBAControls"") not found in Excel template"))
             ElseIf SourceSheet Is Nothing Then
@@ -826,9 +827,11 @@ Friend Class clsOpenXmlStructuredFormat
 
                 ' Save the spreadsheet
                 Workbook.Save()
-                ExlDocument.Close()
 
             End If
+            Finally
+                ExlDocument.Close()
+            End Try
         End If
         Return True
     End Function
