@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports System.Xml
 
@@ -369,7 +370,10 @@ ByVal FillColour As System.Drawing.Color, ByVal FontColour As System.Drawing.Col
 		For i = 0 To InputString.Length - 1
 			Dim currentchar As Char = InputString(i)
 			' If this character is not valid for XmlDocument Append it Hex escaped e.g. _x0000_
-			If XmlConvert.IsXmlChar(currentchar) Then
+			If currentchar = "_"c AndAlso StartsHexEscape(InputString, i) Then
+				' A literal underscore that would read back as an escape is written as _x005F_.
+				sbESCAPE.Append("_x005F_")
+			ElseIf XmlConvert.IsXmlChar(currentchar) Then
 				sbESCAPE.Append(currentchar)
 			Else
 				' A character that XmlConvert.IsXmlChar rejects becomes _xHHHH_ with four hex
@@ -380,6 +384,11 @@ ByVal FillColour As System.Drawing.Color, ByVal FontColour As System.Drawing.Col
 		Next
 
 		Return sbESCAPE.ToString
+	End Function
+
+	Private Function StartsHexEscape(ByVal text As String, ByVal index As Integer) As Boolean
+		Dim m As Match = RegExHexCharacter.Match(text, index)
+		Return m.Success AndAlso m.Index = index
 	End Function
 
 	Private Function UnescapeForOpenXml(ByVal InputString As String) As String
@@ -395,8 +404,9 @@ ByVal FillColour As System.Drawing.Color, ByVal FontColour As System.Drawing.Col
 		For i As Integer = matches.Count - 1 To 0 Step -1
 			' Replace hex sequences with appropriate characters
 			Dim match As Match = matches.Item(i)
-			Dim dec As Integer = Convert.ToInt32(match.Groups("hexval").Value, 16)
-			Dim unesc As Char = Convert.ToChar(dec)
+			Dim dec As Long
+			If Not Long.TryParse(match.Groups("hexval").Value, NumberStyles.HexNumber, CultureInfo.InvariantCulture, dec) OrElse dec < 0 OrElse dec > &HFFFF Then Continue For
+			Dim unesc As Char = Convert.ToChar(CInt(dec))
 			sb.Remove(match.Index, match.Length)
 			sb.Insert(match.Index, unesc)
 		Next
