@@ -202,7 +202,7 @@ Partial Class clsProject
                     mProjectInfo.SetBooleanAttribute("SupportSource", mSupportSourceCode)
                 End If
 
-                NotifyPropertyChanged("SupportSource")
+                NotifyPropertyChanged("SupportSourceCode")
             End If
         End Set
     End Property
