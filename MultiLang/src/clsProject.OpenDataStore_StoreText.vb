@@ -417,6 +417,7 @@ Partial Friend Class clsProject
 
         KeepBulkUpdate = mTranslationStore.BulkUpdate
         mTranslationStore.BulkUpdate = True
+        Try
         OrigId = mTranslationStore.GetStringID(StringID)
         OrigComment = Nothing
         If OrigId IsNot Nothing Then OrigComment = OrigId.Comment
@@ -425,7 +426,9 @@ Partial Friend Class clsProject
             NewText = Nothing
             mTranslationStore.AddTranslation(NewStringId, Trans.IetfTag, Trans.Text, Trans.Status, NewText, AddStatus, OldStatus)
         Next
+        Finally
         mTranslationStore.BulkUpdate = KeepBulkUpdate
+        End Try
         Return NewStringId
     End Function
 
@@ -776,8 +779,12 @@ Partial Friend Class clsProject
         If FullPath.StartsWith(mBaseDirectory) Then
             If mBaseDirectory.EndsWith("\") Then
                 Return FullPath.Substring(mBaseDirectory.Length)
-            Else
+            ElseIf FullPath.Length = mBaseDirectory.Length Then
+                Return ""
+            ElseIf FullPath.Chars(mBaseDirectory.Length) = "\"c Then
                 Return FullPath.Substring(mBaseDirectory.Length + 1)
+            Else
+                Return FullPath
             End If
         Else
             Return FullPath
