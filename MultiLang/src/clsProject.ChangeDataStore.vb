@@ -151,7 +151,7 @@ GotNewFile:
                         Dim FileName As String = pi.FileNames(0).ToLower
                         ' Only the project part (_mlp.xml) is removed. The solution-wide _mlt.xml
                         ' file stays.
-                        If FileName.EndsWith("_ml.sdf") OrElse FileName.EndsWith("_mlp.xml") Then
+                        If FileName.EndsWith("_mlp.xml") Then
                             pi.Remove()
                         End If
                     Next
