@@ -198,6 +198,7 @@ Partial Friend Class clsProject
             Next st
         End If
 
+        If ProjectInfoFoc Is Nothing Then Return
         Dim OuterLanguageGridRow As clsLanguageGridRow = FindOrCreateComponentNodeInNodes(Me, mRootNodeResources.Nodes, ProjectInfoFoc.RelativePath, ProjectInfoFoc)
         Dim ResourceNameLanguageGridRow As clsLanguageGridRow = FindNodeWithFullNameRecursive(OuterLanguageGridRow.Nodes, ResourceName)
         ' The grid row is created only once. Later calls update the same row in place.
