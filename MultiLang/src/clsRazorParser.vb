@@ -184,7 +184,7 @@ Partial Friend Class clsRazorParser : Implements IDisposable
       Case VBSymbolType.CharacterLiteral
         Return CSharpSymbolType.CharacterLiteral
       Case VBSymbolType.LeftParenthesis
-        Return CSharpSymbolType.StringLiteral
+        Return CSharpSymbolType.LeftParenthesis
       Case VBSymbolType.RightBrace
         Return CSharpSymbolType.RightBrace
       Case VBSymbolType.LeftBrace
@@ -675,7 +675,7 @@ Partial Friend Class clsRazorParser : Implements IDisposable
               ' ResourceSet.GetString throws InvalidOperationException for a value that is not a
               ' string; Text then keeps the resource name.
               Try
-                Text = mResSet.GetString(ResName)
+                Text = If(mResSet.GetString(ResName), ResName)
               Catch ex As InvalidOperationException
               End Try
             End If
@@ -773,6 +773,7 @@ Partial Friend Class clsRazorParser : Implements IDisposable
     If NamedResource IsNot Nothing Then
       QualifiedNameEndPosition =
         s.Start + rb.Start + New SourceLocation(rb.Content.Count(), 0, rb.Content.Count())
+      SymbolContent = rb.Content
     Else
       Dim ModuleFullName As String = rb.Content
       Dim ExpectDot As Boolean = True
