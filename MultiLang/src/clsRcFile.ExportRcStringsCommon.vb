@@ -112,7 +112,7 @@ Partial Public Class clsRcFile
                 If FsInp Is Nothing Then
                     Await MultiLangServices.ErrorMessageService.ShowMessageAsync(String.Format(ml_string(1417, "Failed to open (backup) file{0}{2}{0}in order to update the resource file{0}{1}"), vbCrLf, RcFileName, RcBackupFileName),
                                                                          MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
-                End If
+                Else
 
                 Try
                     ' The rewritten script is always UTF-16 with a byte order mark, whatever the
@@ -128,9 +128,11 @@ Partial Public Class clsRcFile
                     Await MultiLangServices.ErrorMessageService.ShowMessageAsync(String.Format(ml_string(1416, "Failed to open resource file {0}{1}{0}in order to update the resources"), vbCrLf, RcFileName),
                                                                          MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                 End If
+                End If
 
                 ' Parsing runs only when both streams opened. Either stream that did open is still
                 ' closed at the end.
+                Try
                 If Not FsInp Is Nothing AndAlso Not FsOut Is Nothing Then
                     ' Parse the RC file
                     '
@@ -585,6 +587,7 @@ Partial Public Class clsRcFile
                     Next
                 End If
 
+                Finally
                 ' Close the files
                 '
                 If Not FsOut Is Nothing Then
@@ -598,6 +601,7 @@ Partial Public Class clsRcFile
                     FsInp.Dispose()
                     FsInp = Nothing
                 End If
+                End Try
 
             End If
         End If
