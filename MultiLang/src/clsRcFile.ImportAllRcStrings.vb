@@ -58,6 +58,7 @@ Partial Public Class clsRcFile
     Dim sOriginalIetfTag As String
 
     Dim iSaveLCID = 0
+    Dim bSaveLanguageApplied As Boolean = False
     Dim ciSaveOriginalLanguage As CultureInfo
     Dim oSaveOriginalLanguage As MyCultureInfo
     Dim sSaveOriginalLanguageIetfTag As String
@@ -89,6 +90,7 @@ Partial Public Class clsRcFile
     collExistingIDs.Sort()
     sOriginalIetfTag = mMLProject.OriginalIetfTag
 
+    Try
     While True
       ' read & analyze line
       sLine = srInputFile.ReadLine()
@@ -142,6 +144,7 @@ Partial Public Class clsRcFile
             Continue While
           End If
           iSaveLCID = iPathLanguageLCID
+          bSaveLanguageApplied = bLanguageApplied
           oSaveOriginalLanguage = oPathLanguageCulture
           ciSaveOriginalLanguage = ciPathLanguage
           sSaveOriginalLanguageIetfTag = sPathLanguageIetfTag
@@ -174,6 +177,7 @@ Partial Public Class clsRcFile
             bInMenu = False
             bInStringTable = False
             iPathLanguageLCID = iSaveLCID
+            bLanguageApplied = bSaveLanguageApplied
             oPathLanguageCulture = oSaveOriginalLanguage
             ciPathLanguage = ciSaveOriginalLanguage
             sPathLanguageIetfTag = sSaveOriginalLanguageIetfTag
@@ -299,11 +303,13 @@ Partial Public Class clsRcFile
 
     ' EOF reached
 
+    Finally
     If srInputFile IsNot Nothing Then
       srInputFile.Close()
       srInputFile.Dispose()
       srInputFile = Nothing
     End If
+    End Try
 
   End Function
 
