@@ -22,9 +22,9 @@ Partial Public Class clsRcFile
                                                       ByVal NewMci As MyCultureInfo) As Task
         'Change Language in *.rc / *.rc2 / *.h / *.rh files
         For Each File In AllFiles
-            ' Only files where LanguageInFile finds the new language's tag are rewritten; all
+            ' Only files where LanguageInFile finds the old language's tag are rewritten; all
             ' other files are left untouched.
-            If LanguageInFile(File, NewMci.IetfTag) Then
+            If LanguageInFile(File, OldMci.IetfTag) Then
                 Await RemoveLanguageFromFileAsync(File, NewMci.IetfTag)
                 Await ChangeOriginalLanguageInFileAsync(File, OldMci, NewMci)
             End If
