@@ -139,7 +139,7 @@ Partial Public Class clsRcFile
         Catch ex As Exception
             ' Every exception in this method is caught here and logged with this message,
             ' including any raised by the dialog.
-            Log("Failed to open input file {0}", FileName)
+            Log("Failed to check missing language resources in {0}: {1}", FileName, ex.ToString())
         End Try
 
 
