@@ -270,8 +270,10 @@ Partial Public Class clsRcFile
 
                         Dim StringDefined As Boolean = False
 
+                        ConfirmedTranslationFound = False
+
                         If ReadLineStrings.Length > 1 Then
-                            LanguageLine = ReadLineStrings(1)
+                            LanguageLine = ReadLineStrings(1).TrimEnd
                         Else
                             LanguageLine = ""
 
@@ -280,6 +282,11 @@ Partial Public Class clsRcFile
                         ' A key alone on its line takes its quoted text from the next line.
                         If LanguageLine.Length = 0 AndAlso Not RcReader.EndOfStream Then
                             LanguageLine = RcReader.ReadLine.Trim
+                        End If
+
+                        ' Anything after the closing quote, such as a comment, is not part of the text.
+                        If LanguageLine.StartsWith("""") AndAlso LanguageLine.LastIndexOf(""""c) > 0 Then
+                            LanguageLine = LanguageLine.Substring(0, LanguageLine.LastIndexOf(""""c) + 1)
                         End If
 
                         ' Strips the surrounding quotes and then C++ escapes, so "A\tB" becomes A,
