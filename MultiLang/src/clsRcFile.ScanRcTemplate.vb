@@ -35,6 +35,7 @@ Partial Public Class clsRcFile
         End Try
 
         If wStreamReader IsNot Nothing Then
+            Try
             Dim wFileContent = wStreamReader.ReadToEnd
             wMatchCollection = wLangSubLangRE.Matches(wFileContent) 'With this command it is searched for all language blocks in the created string. (All matches are returned.)
             For Each wMatch As Match In wMatchCollection
@@ -67,9 +68,11 @@ Partial Public Class clsRcFile
                     End If
                 End If
             Next wMatch
+            Finally
             wStreamReader.Close()
             wStreamReader.Dispose()
             wStreamReader = Nothing
+            End Try
         End If
     End Function
 
