@@ -160,6 +160,12 @@ Partial Public Class clsRcFile
                 inFile.Dispose()
                 inFile = Nothing
             End If
+        Else
+            For Each sr As StreamWriter In fileStreams.Values
+                sr.Close()
+                sr.Dispose()
+            Next
+            fileStreams.Clear()
         End If
     End Function
 
