@@ -27,12 +27,12 @@ Partial Public Class clsRcFile
     Dim dups As List(Of String) =
       (From vv As String In mResourceHSymbols.Keys Where vv.StartsWith(OldPrefix)).ToList
     ' The matching keys are copied to a list first because the dictionary cannot be changed while
-    ' its Keys are being enumerated. Add throws if the renamed key is already present.
+    ' its Keys are being enumerated. If the renamed key is already present, its value is replaced.
     For Each s As String In dups
-      Dim key = s.Replace(OldPrefix, NewPrefix)
+      Dim key = NewPrefix & s.Substring(OldPrefix.Length)
       Dim value As Integer = mResourceHSymbols(s)
       mResourceHSymbols.Remove(s)
-      mResourceHSymbols.Add(key, value)
+      mResourceHSymbols(key) = value
     Next s
 
   End Function
