@@ -142,6 +142,7 @@ Public Class clsResH
     Public Function SymbolExists(Symbol As String) As Boolean
         ' Symbol is used directly as part of the pattern, and only decimal-valued defines count as
         ' existing.
+        If mFullText Is Nothing Then Return False
         Dim mtSymExists = System.Text.RegularExpressions.Regex.Match(mFullText, String.Format("#define\s+{0}\s+[0-9]+", Symbol))
         Return mtSymExists.Success
     End Function
@@ -258,7 +259,7 @@ Public Class clsResH
             ' "." also matches CR, so .*$ eats the CR of a CRLF line and stops before the LF.
             ' Appending vbCr restores the CRLF ending.
             Dim ReplText = String.Format("#define {0,-31} {1}", NewName, IDValue) & vbCr
-            Dim reWholeLineOld = New Regex(String.Format("#define\s+{0}.*$", OldName), RegexOptions.Multiline)
+            Dim reWholeLineOld = New Regex(String.Format("#define\s+{0}(?!\S).*$", OldName), RegexOptions.Multiline)
             mFullText = reWholeLineOld.Replace(mFullText, ReplText)
             mDirty = True
         End If
