@@ -110,7 +110,7 @@ Public Class clsSimpleRcFile
                                                 Dim UsesSymbol As Boolean = False
 
                                                 If LineElements.Length > 1 Then
-                                                    StringVal = LineElements(1)
+                                                    StringVal = LineElements(1).TrimEnd
                                                 Else
                                                     StringVal = ""
                                                 End If
@@ -119,6 +119,12 @@ Public Class clsSimpleRcFile
                                                 ' its quoted text on the following line.
                                                 If StringVal.Length = 0 AndAlso Not sr.EndOfStream Then
                                                     StringVal = sr.ReadLine.Trim
+                                                End If
+
+                                                ' Anything after the closing quote, such as a comment,
+                                                ' is not part of the text.
+                                                If StringVal.StartsWith("""") AndAlso StringVal.LastIndexOf(""""c) > 0 Then
+                                                    StringVal = StringVal.Substring(0, StringVal.LastIndexOf(""""c) + 1)
                                                 End If
 
                                                 Dim Value As String = Nothing
