@@ -287,7 +287,7 @@ Friend Class clsSourceParser
                                             ' Now let's see if it is maybe an appended symbol
                                             Dim strAppendSymbol As String = mMLProject.UnmanagedResourcePrefix
 
-                                            If strAppendSymbol.HasRealContent Then
+                                            If strAppendSymbol.HasRealContent AndAlso mMLProject.ResourceHSymbols IsNot Nothing Then
                                                 ' We have to check against resource identifier symbols from .h file
                                                 strSymbol = mMLProject.ResourceHSymbols.FirstOrDefault(Function(x) x.Value = StringID AndAlso x.Key.StartsWith(strAppendSymbol)).Key
                                             End If
@@ -535,6 +535,9 @@ Friend Class clsSourceParser
                             basicStr.SetOuterPosStartEnd2(lStartLine, lStartChar, CodeBuf.LineNumber, CodeBuf.LineOffset, strSubstringEnd)
                         End If
                     Else
+                        If basicStr IsNot Nothing Then
+                            mSubStrings.Remove(basicStr)
+                        End If
                         CodeBuf.RestorePosition()
                         mBracketDepth += 1
                         CodeBuf.Skip()
