@@ -125,7 +125,7 @@ Friend Class clsXamlNode
             SortKey = String.Format("L{0:00000}C{1:0000}", LineInfo.LineNumber, LineInfo.LinePosition)
         End If
 
-        SimpleName = PropertyName
+        SimpleName = UsedPropertyName
         Me.ControlName = ControlName
         Me.Uid = UidName
         Me.LocalName = LocalName
