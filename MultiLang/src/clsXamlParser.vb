@@ -400,7 +400,7 @@ Friend Class clsXamlParser
         Dim PitControl As ProjectItem
 
         ' Only store apps write the edited text back into the markup.
-        If mMLProject.WindowsStoreApp Then
+        If foc.MLProject.WindowsStoreApp Then
             mFoc = foc
             mCompName = mFoc.InternalName
             mMLProject = mFoc.MLProject
@@ -683,6 +683,7 @@ Friend Class clsXamlParser
                     GetXamlDesignCulture = System.Globalization.CultureInfo.InvariantCulture
                 End Try
             End If
+            FreeSomeStuff()
         End If
     End Function
 
@@ -717,6 +718,7 @@ Friend Class clsXamlParser
             End If
 
             SaveXmlDocument(PitControl)
+            FreeSomeStuff()
         End If
     End Sub
 
@@ -1397,7 +1399,7 @@ Friend Class clsXamlParser
                         Log("XAML node {0} type {1}", LocalName, TypeFullName)
                         PropertyName = mMLProject.MetaData.DefaultPropertyName(TypeFullName)
                         Dim NameAttr As XAttribute = ElementNode.Attribute("Name")
-                        Dim UidAttr As XAttribute = ElementNode.Attribute(xx + "Uid")
+                        Dim UidAttr As XAttribute = If(xx Is Nothing, Nothing, ElementNode.Attribute(xx + "Uid"))
                         Dim IsXName As Boolean = False
                         If NameAttr Is Nothing AndAlso xx IsNot Nothing Then
                             NameAttr = ElementNode.Attribute(xx + "Name")
@@ -1680,7 +1682,7 @@ Friend Class clsXamlParser
                 Dim Found As Boolean = False
                 For Each ChildRow As clsLanguageGridRow In ComponentNode.Nodes
                     Dim ChildNode As clsXamlNode = TryCast(ChildRow, clsXamlNode)
-                    If ChildNode IsNot Nothing AndAlso ChildNode.SimpleName = InferredResource.Item1 Then
+                    If ChildNode IsNot Nothing AndAlso ChildNode.Uid = UidName AndAlso ChildNode.SimpleName = InferredResource.Item1 Then
                         Found = True
                         Exit For
                     End If
