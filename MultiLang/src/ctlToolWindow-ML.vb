@@ -92,7 +92,6 @@ Partial Public Class ctlToolWindow
         If Cancelled.Value Then Exit Function
 
         Await MLProject.DropText2Async(StringId.Value, mci, MyRow.OriginalText, _sngText)
-        Await MLProject.DropText2Async(StringId.Value, mci, MyRow.OriginalText, _sngText)
 
         UpdateControlsTranslationInProject(dirtyNodes, OrigText, mci.IetfTag)
         InvalidateNodes(dirtyNodes)
