@@ -93,9 +93,19 @@ Partial Public Class ctlToolWindow
                         ' to the collection in the first loop.
                         lang.Selected = mcicAllAvailableLanguages.GetByIetfTag(lang.IetfTag).Selected
                     Next
-                    Await DoOnlineTranslationAsync(proj, TranslatorWrapper, aliResource)
+                    aliResource = New List(Of clsLanguageGridRow)
+                    Dim translateError As Exception = Nothing
+                    Try
+                        Await DoOnlineTranslationAsync(proj, TranslatorWrapper, aliResource)
+                    Catch te As Exception
+                        translateError = te
+                    End Try
                     Await proj.TranslationStore.DecrementBulkUpdateAsync
                     Await proj.ProjectInfo.DecrementBulkUpdateAsync
+                    If translateError IsNot Nothing Then
+                        ex = translateError
+                        Exit For
+                    End If
                     Await StoreDirtyResourcesAsync(aliResource, proj)
                 Next
 
