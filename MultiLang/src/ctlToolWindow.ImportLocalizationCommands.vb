@@ -29,11 +29,20 @@ Partial Public Class ctlToolWindow
                 ' matched by a decrement below, before the modified resources are stored.
                 MenuCommandProject.TranslationStore.IncrementBulkUpdate()
                 MenuCommandProject.ProjectInfo.IncrementBulkUpdate()
-                Await DoOnlineTranslationAsync(MenuCommandProject, TranslatorWrapper, ListOfUpdatedResources)
+                Dim translateError As Exception = Nothing
+                Try
+                    Await DoOnlineTranslationAsync(MenuCommandProject, TranslatorWrapper, ListOfUpdatedResources)
+                Catch te As Exception
+                    translateError = te
+                End Try
                 Await MenuCommandProject.TranslationStore.DecrementBulkUpdateAsync()
                 Await MenuCommandProject.ProjectInfo.DecrementBulkUpdateAsync()
-                ' store any modifications
-                Await StoreDirtyResourcesAsync(ListOfUpdatedResources, MenuCommandProject)
+                If translateError Is Nothing Then
+                    ' store any modifications
+                    Await StoreDirtyResourcesAsync(ListOfUpdatedResources, MenuCommandProject)
+                Else
+                    ex = translateError
+                End If
             End If
 
         Catch e As Exception
