@@ -102,11 +102,11 @@ Partial Public Class ctlToolWindow
                         Dim MLProject = TryCast(ProjectListSelectedItem, ProjectInfoEx)
 
                         If MLProject IsNot Nothing Then
-                            ' Task.Run unwraps the returned task, so this waits for the whole
+                            ' Closing, loading and any error dialog touch UI and environment
+                            ' objects, so they run on the main thread; this waits for the whole
                             ' load, not just its start.
-                            Await Task.Run(Function()
-                                               Return ProjectSelectedFromSubAsync(MLProject, EnumProjectInitMode.NoProjectInit)
-                                           End Function)
+                            Await ThreadHelper.JoinableTaskFactory.SwitchToMainThreadAsync()
+                            Await ProjectSelectedFromSubAsync(MLProject, EnumProjectInitMode.NoProjectInit)
                             ColumnMode = MLProject.ColumnMode
                         End If
                     End If
