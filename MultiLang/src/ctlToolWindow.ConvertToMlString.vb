@@ -41,6 +41,7 @@ Partial Public Class ctlToolWindow
             ' nodes.
             Dim fl = Await MLProject.FormsAndControls.Files.FindByInternalName(NName)
             If fl Is Nothing Then
+                foundfiles3.ExceptWith(From n In rnodes Where n.ComponentName = NName Select n.FullName)
                 Continue For
             End If
             Dim item = fl.Pit
@@ -113,7 +114,9 @@ Partial Public Class ctlToolWindow
                     ' newly needed.
                     changedRoot = _RoslynUtil.AddFirstUsingNamespace(fl.RoslynLanguageName, "MultiLang", changedRoot)
                 End If
-                Await GlobalService.TryApplyChangesAsync(formclass.WithSyntaxRoot(changedRoot))
+                If Not Await GlobalService.TryApplyChangesAsync(formclass.WithSyntaxRoot(changedRoot)) Then
+                    foundfiles3.ExceptWith(From n In rnodes Where n.ComponentName = NName Select n.FullName)
+                End If
 
             Else
 
@@ -122,6 +125,7 @@ Partial Public Class ctlToolWindow
                     ' Continue For leaves the Using block, so the wrapper is still disposed.
                     If Txt.StartTextPoint Is Nothing Then
                         Log("Skipping nodes in {0}, because StartPoint=NULL", fl.InternalName)
+                        foundfiles3.ExceptWith(From n In rnodes Where n.ComponentName = NName Select n.FullName)
                         Continue For
                     End If
 
