@@ -239,8 +239,8 @@ Partial Public Class ctlToolWindow
                 Dim RazorNode As clsRazorNode = TryCast(Node, clsRazorNode)
                 If RazorNode IsNot Nothing Then
                     Try
-                        Dim PosStart = RazorNode.InnerPos
-                        Dim PosEnd = RazorNode.InnerEnd
+                        Dim PosStart = RazorNode.OuterPos
+                        Dim PosEnd = RazorNode.OuterEnd
                         Dim StringStartEdit As EditPoint = ViewWrapper.EditPointAtLineAndOffset(PosStart.LineIndex + 1, PosStart.CharacterIndex + 1)
                         Dim StringEndEdit As EditPoint = ViewWrapper.EditPointAtLineAndOffset(PosEnd.LineIndex + 1, PosEnd.CharacterIndex + 1)
                         ' A span that cannot be read counts as changed, the same as a text
