@@ -189,9 +189,10 @@ Partial Public Class ctlToolWindow
 
     ''' <summary>
     ''' Runs as an Async Sub event handler, so no caller can observe its exceptions. Every error
-    ''' is caught here and dropped.
+    ''' is caught here and shown in an error dialog.
     ''' </summary>
     Private Async Sub CodeAnalyzerEventHandler(sender As Object, args As AnalzerEventArgs)
+        Dim CaughtException As Exception = Nothing
         Try
             Dim MLProject As ProjectInfoEx = Nothing
             ' With no project file in the event, the project is found through the source file.
@@ -278,8 +279,11 @@ Partial Public Class ctlToolWindow
                 Next
             End If
         Catch ex As Exception
-
+            CaughtException = ex
         End Try
+        If (CaughtException IsNot Nothing) Then
+            Await ErrorMessageService.ShowErrorDialogAsync(CaughtException, "Unhandled error in CodeAnalyzerEventHandler")
+        End If
     End Sub
 
 End Class
