@@ -8,6 +8,7 @@ Imports EnvDTE
 Imports Microsoft.VisualStudio.Threading
 Imports System.ComponentModel
 Imports System.Runtime.CompilerServices
+Imports System.Runtime.ExceptionServices
 Imports Microsoft.VisualStudio.Shell
 Imports TreeGridViewVirtual
 
@@ -126,9 +127,17 @@ Partial Public Class ctlToolWindow
             ' bulk updates are grouped per project.
             MLProject.TranslationStore.IncrementBulkUpdate()
             MLProject.ProjectInfo.IncrementBulkUpdate()
-            Await DoubleScanAsync(MLProject, RescanSource, RescanControls, IsRescan, ImportResX)
+            Dim ScanFailure As Exception = Nothing
+            Try
+                Await DoubleScanAsync(MLProject, RescanSource, RescanControls, IsRescan, ImportResX)
+            Catch ex As Exception
+                ScanFailure = ex
+            End Try
             Await MLProject.TranslationStore.DecrementBulkUpdateAsync()
             Await MLProject.ProjectInfo.DecrementBulkUpdateAsync()
+            If ScanFailure IsNot Nothing Then
+                ExceptionDispatchInfo.Capture(ScanFailure).Throw()
+            End If
         Next
     End Function
 
