@@ -57,12 +57,14 @@ Partial Public Class ctlToolWindow
 
         Me.CompareToResXMode = False
 
+        Dim LastSelectedMLHTCControlTabIndex As Integer
+
         Try
             EnableUserInterface(False, False)
             ShowProgressBar()
             CloseNonVisibleWindows()
 
-            Dim LastSelectedMLHTCControlTabIndex As Integer = Me.UITabIndex
+            LastSelectedMLHTCControlTabIndex = Me.UITabIndex
 
             If AddInSettings.CacheAdditionalInformation = False Then DeleteTemporaryCacheFiles(MLProject)
 
@@ -208,7 +210,7 @@ Partial Public Class ctlToolWindow
         End Try
 
         ' The tab is set again only after a scan that finished without an exception.
-        Await SetTabIndexAsync(CType(Me.TabIndex, enumTabNumbers))
+        Await SetTabIndexAsync(CType(LastSelectedMLHTCControlTabIndex, enumTabNumbers))
 
     End Function
 
