@@ -71,6 +71,7 @@ Partial Class ctlToolWindow
     CompareToResXMode = False
     ' The current tab is remembered so that it can be restored once the rescan is finished.
     Dim currentTabIndex = UITabIndex
+    Try
     EnableUserInterface(False)
     ShowProgressBar()
     'Check whether foc.InternalName is an ignored module
@@ -88,7 +89,7 @@ Partial Class ctlToolWindow
         If IsWPF(foc.UiType) Then
           Dim lgrXaml = Await ScanSingleXamlFileAsync(foc)
           'Expand all expanded nodes
-          Await lgrXaml?.ExpandOnMainThreadAsync()
+          If lgrXaml IsNot Nothing Then Await lgrXaml.ExpandOnMainThreadAsync()
         Else
           InitProgressBar(10, String.Format(ml_string(245, "Scanning Controls: {0}"), MLProject.ProjectName))
 
@@ -134,9 +135,11 @@ Partial Class ctlToolWindow
     Await StoreDirtyResourcesAsync(newResourceRowList, MLProject)
 
     MLProject.CheckForInconsistentCase
-    Me.ShowProjectsList()
     Await SetTabIndexAsync(CType(currentTabIndex, enumTabNumbers))
+    Finally
+    Me.ShowProjectsList()
     EnableUserInterface(True)
+    End Try
   End Function
 
 #End Region
