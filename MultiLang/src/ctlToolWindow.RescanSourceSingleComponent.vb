@@ -3,6 +3,7 @@ Imports System.Windows.Threading
 Imports Accessibility
 Imports System.Runtime.InteropServices
 Imports System.Runtime.InteropServices.ComTypes
+Imports System.Runtime.ExceptionServices
 Imports System.Security.Permissions
 Imports System.ComponentModel
 Imports EnvDTE
@@ -49,19 +50,26 @@ Partial Public Class ctlToolWindow
         ' suppress renumbering while updating lines
         tgvSourceGlobal.SuspendRenumbering()
 
-        If cf.CodeFile Then
-            NewNode = Await ScanSourceCodeSingleComponentAsync(cf, 100)
-        ElseIf String.Compare(cf.DotExtension, ".cshtml", True) = 0 OrElse
-            String.Compare(cf.DotExtension, ".vbhtml", True) = 0 Then
-            Using XamlParser As New clsRazorParser
-                Dim RazorNode As clsLanguageGridRow = Await XamlParser.ScanRazorSingleComponentAsync(cf, 100, MLProject)
-                ' For Razor files NewNode is never assigned, so this function returns Nothing
-                ' for them.
-                If RazorNode IsNot Nothing Then tgvSourceGlobal.ShowHiddenNodes = AddInSettings.ShowHiddenProperties
-            End Using
-        End If
+        ' The error is kept and rethrown after the cleanup because Await is not allowed
+        ' inside a Catch block.
+        Dim ex As Exception = Nothing
+        Try
+            If cf.CodeFile Then
+                NewNode = Await ScanSourceCodeSingleComponentAsync(cf, 100)
+            ElseIf String.Compare(cf.DotExtension, ".cshtml", True) = 0 OrElse
+                String.Compare(cf.DotExtension, ".vbhtml", True) = 0 Then
+                Using XamlParser As New clsRazorParser
+                    Dim RazorNode As clsLanguageGridRow = Await XamlParser.ScanRazorSingleComponentAsync(cf, 100, MLProject)
+                    ' For Razor files the scanned node is returned as NewNode.
+                    NewNode = RazorNode
+                    If RazorNode IsNot Nothing Then tgvSourceGlobal.ShowHiddenNodes = AddInSettings.ShowHiddenProperties
+                End Using
+            End If
 
-        If AddInSettings.CacheAdditionalInformation Then MLProject.SaveSourceScanResults()
+            If AddInSettings.CacheAdditionalInformation Then MLProject.SaveSourceScanResults()
+        Catch ex2 As Exception
+            ex = ex2
+        End Try
 
         Await MLProject.TranslationStore.DecrementBulkUpdateAsync()
 
@@ -69,6 +77,8 @@ Partial Public Class ctlToolWindow
 
         ShowProjectsList()
         EnableUserInterface(True, False)
+
+        If ex IsNot Nothing Then ExceptionDispatchInfo.Capture(ex).Throw()
 
         Return NewNode
     End Function
