@@ -49,6 +49,7 @@ Partial Public Class ctlToolWindow
 
         If ErrMessage IsNot Nothing Then
             Log("ScanControlsSingleComponent(): " & ErrMessage)
+            Exit Function
         Else
             ErrMessage = "Unhandled Error"
         End If
