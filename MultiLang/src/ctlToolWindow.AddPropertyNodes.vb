@@ -243,6 +243,7 @@ Partial Public Class ctlToolWindow
                         Next
                     Catch ex As Exception
 
+                        Log(String.Format("Error reading string array in AddPropertyNodes(): {0}", FullName))
                     End Try
                 End If
                 Continue For
