@@ -135,7 +135,7 @@ Partial Public Class ctlToolWindow
                     ElseIf IsNamedResource(n.NodeType) Then
                         ' All named resources live in one file, so that file is marked rather than
                         ' the row's own component.
-                        Dim FoundFC = n.MLProject.FormsAndControls.FindByInternalName(Node.MLProject.FileForNamedResources)
+                        Dim FoundFC = n.MLProject.FormsAndControls.FindByInternalName(n.MLProject.FileForNamedResources)
                         If FoundFC IsNot Nothing Then
                             FoundFC.SetDirtyLanguage(n.MLProject.OriginalIetfTag)
                         End If
