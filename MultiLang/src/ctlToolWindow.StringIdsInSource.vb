@@ -148,7 +148,7 @@ Partial Public Class ctlToolWindow
                     Await LineNumberCorrectMultipleRoslynAsync(SelectedNodes, Project, ComponentName, ThisFile, ParsedDocument, Root, _RoslynText, True)    ' Update Line numbers
 
                     Dim ThisProject As Microsoft.CodeAnalysis.Project = Project.RoslynProject
-                    ThisRoslynDocument = ThisProject.Documents.FirstOrDefault(Function(y) y.FilePath = ThisFile.FullPath)
+                    ThisRoslynDocument = ThisProject.Documents.FirstOrDefault(Function(y) String.Equals(y.FilePath, ThisFile.FullPath, StringComparison.OrdinalIgnoreCase))
                     ' Every replacement for this file goes through this one editor, so the changes
                     ' are applied together after the loop.
                     ThisDocumentEditor = Await DocumentEditor.CreateAsync(ThisRoslynDocument)
