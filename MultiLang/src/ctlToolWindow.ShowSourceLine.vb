@@ -175,9 +175,14 @@ Partial Public Class ctlToolWindow
                     Dim TextSel As EnvDTE.TextSelection = TextDoc.Selection
                     TextSel.MoveToLineAndOffset(RazorNode.OuterPos.LineIndex + 1, RazorNode.OuterPos.CharacterIndex + 1, False)
                     TextSel.MoveToLineAndOffset(RazorNode.OuterEnd.LineIndex + 1, RazorNode.OuterEnd.CharacterIndex + 1, True)
-                    ShowToolWindow()
                 Catch ex As Exception
+                    Log("Error selecting Razor text in ShowSourceLine")
+                    Log("Name: " & CompName)
+                    Log(ex.GetType().ToString())
+                    Log(ex.Message)
+                    Log(ex.StackTrace)
                 End Try
+                ShowToolWindow()
             End If
         End If
         Return Ret
