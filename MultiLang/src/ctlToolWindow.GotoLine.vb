@@ -394,7 +394,7 @@ Partial Public Class ctlToolWindow
 								End If
 								' Rows are in statement order; a statement beginning below the
 								' caret line ends the search.
-								If objSourceNode.ParserInfo.StartOfStatement > intSelLine Then Exit For
+								If objSourceNode.ParserInfo IsNot Nothing AndAlso objSourceNode.ParserInfo.StartOfStatement > intSelLine Then Exit For
 								If blnScreenParseSuccess AndAlso objSourceNode.IndexOnLine = intIndexFoundEndOfStatementSearchString Then
 									Dim strSearchText = objSearchNodeSource.OriginalText
 									' The row must have both the same index on the line and the
