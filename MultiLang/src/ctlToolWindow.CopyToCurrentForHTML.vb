@@ -182,7 +182,7 @@ Partial Public Class ctlToolWindow
 
         ' CreateSubKey opens the key or creates it if absent. A missing value returns Nothing, and
         ' the designer width of the column is kept.
-        Dim keyIDColumn = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings)
+        Using keyIDColumn = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings)
         Dim IDColumnWidth = keyIDColumn.GetValue("IDColumnWidth", Nothing)
         If IDColumnWidth IsNot Nothing Then
             Dim Width = Convert.ToInt32(IDColumnWidth)
@@ -190,6 +190,7 @@ Partial Public Class ctlToolWindow
             tgvControls.Columns(2).Width = CInt(Width)
             tgvSource.Columns(2).Width = CInt(Width)
         End If
+        End Using
 
         ' Without active projects the language columns are neither rebuilt nor refreshed.
         If ActiveProjects.Count > 0 Then
