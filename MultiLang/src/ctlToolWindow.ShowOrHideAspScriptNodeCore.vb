@@ -85,9 +85,9 @@ Partial Public Class ctlToolWindow
                             Else
                                 For Each NodeOnSameLine In Node.OnSameLine
                                     NodeOnSameLine.IsHidden = NewHiddenState
-                                    SourceStringInfo = TryCast(NodeOnSameLine.AssociatedObject, SourceStringInfo)
-                                    If SourceStringInfo IsNot Nothing Then
-                                        SourceStringInfo.IsHiddenLine = NewHiddenState
+                                    Dim SameLineInfo As SourceStringInfo = TryCast(NodeOnSameLine.AssociatedObject, SourceStringInfo)
+                                    If SameLineInfo IsNot Nothing Then
+                                        SameLineInfo.IsHiddenLine = NewHiddenState
                                     End If
                                     NodeOnSameLine.InvalidateRow()
                                 Next
@@ -136,6 +136,9 @@ Partial Public Class ctlToolWindow
                             SourceStringInfo.MlHideEnd = New PosLineCol(MlHideStartPoint.AbsoluteCharOffset, MlHideStartPoint.Line, MlHideStartPoint.LineCharOffset)
                             SourceStringInfo.ShiftRightOnLine(SourceStringInfo.ScriptPos.Line, 14)
                         End If
+                        SourceStringInfo.IsHiddenLine = NewHiddenState
+                        Node.IsHidden = NewHiddenState
+                        Node.InvalidateRow()
                         If NewHiddenState AndAlso HiddenModeForUI = HiddenModeUI.NotHidden Then
                             HiddenModeForUI = HiddenModeUI.PartiallyHidden
                             OnPropertyChanged("HiddenModeForUI")
