@@ -1,3 +1,4 @@
+Imports System.Runtime.ExceptionServices
 Imports MultiLangDteUtil
 Imports MultiLangProject
 
@@ -22,10 +23,12 @@ Partial Public Class ctlToolWindow
             MLProject.TranslationStore.IncrementBulkUpdate()
             MLProject.ProjectInfo.IncrementBulkUpdate()
 
+            Dim Failure As Exception = Nothing
+            Try
             If MLProject.WebProject Then
                 Dim ComponentNames As HashSet(Of String) = (
                         From x In Nodes
-                        Where x.ComponentName <> "").
+                        Where x.ComponentName <> "" AndAlso x.MLProject Is MLProject).
                         Select(Function(x) x.ComponentName).ToHashSet
 
                 Log($"Hidden={NewHiddenState} for {Nodes.Count} node(s) in {ComponentNames.Count} ASP pages")
@@ -47,7 +50,7 @@ Partial Public Class ctlToolWindow
                             For Each AspCsNode As clsLanguageGridRow In Nodes
                                 ' Hidden blocks and non-translatable node types are left unchanged
                                 ' in the page text.
-                                If AspCsNode.ComponentName = ComponentName AndAlso
+                                If AspCsNode.ComponentName = ComponentName AndAlso AspCsNode.MLProject Is MLProject AndAlso
                                         Not AspCsNode.IsHiddenBlock AndAlso IsTranslatable(AspCsNode.NodeType) Then
                                     If IsAspScript(AspCsNode.NodeType) Then
                                         Await ShowOrHideAspScriptNodeCoreAsync(NewHiddenState, AspCsNode, TextViewWrpr, Pfc.ScriptLanguage)
@@ -63,7 +66,7 @@ Partial Public Class ctlToolWindow
                     End If
                 Next ComponentName
             Else
-                Dim XamlNodes As IEnumerable(Of clsXamlNode) = (From x In Nodes Where TypeOf x Is clsXamlNode Select CType(x, clsXamlNode))
+                Dim XamlNodes As IEnumerable(Of clsXamlNode) = (From x In Nodes Where TypeOf x Is clsXamlNode AndAlso x.MLProject Is MLProject Select CType(x, clsXamlNode))
 
                 Dim ComponentNames As HashSet(Of String) = (
                     From x In XamlNodes
@@ -115,10 +118,17 @@ Partial Public Class ctlToolWindow
                     End If
                 Next Cng
             End If
+            Catch ex As Exception
+                Failure = ex
+            End Try
 
             Await MLProject.TranslationStore.DecrementBulkUpdateAsync
 
             Await MLProject.ProjectInfo.DecrementBulkUpdateAsync
+
+            If Failure IsNot Nothing Then
+                ExceptionDispatchInfo.Capture(Failure).Throw()
+            End If
         Next MLProject
 
         ' When a page was just opened, the grid selection is rebuilt from the given nodes. Rows
