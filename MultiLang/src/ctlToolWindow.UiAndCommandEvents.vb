@@ -518,8 +518,9 @@ Partial Public Class ctlToolWindow
                 Changed = True
             End If
             If Changed Then
-                Dim regKey As RegistryKey = Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings)
-                regKey.SetValue("IDColumnWidth", NewWidth, RegistryValueKind.DWord)
+                Using regKey As RegistryKey = Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings)
+                    regKey.SetValue("IDColumnWidth", NewWidth, RegistryValueKind.DWord)
+                End Using
             End If
         Catch ex As Exception
             ShowErrorAndCleanUpAsync(ex, "Unhandled error", True)
