@@ -216,12 +216,14 @@ Partial Public Class ctlToolWindow
 
         ' tpStart and tpEnd were copied from tp and ep before this search, so moving tp to the
         ' attribute does not change the recorded tag range.
-        tp.FindPattern("meta:resourcekey=")
-        ep.MoveToAbsoluteOffset(tp.AbsoluteCharOffset)
-        ep.FindPattern(" Text=")
+        If WithResKey Then
+            tp.FindPattern("meta:resourcekey=")
+            ep.MoveToAbsoluteOffset(tp.AbsoluteCharOffset)
+            ep.FindPattern(">")
 
-        Dim ppResKey As New PosLineCol(tp.AbsoluteCharOffset, tp.Line, tp.LineCharOffset)
-        hni.SetResourceKeyPosition(ppResKey, ep.LineCharOffset - tp.LineCharOffset)
+            Dim ppResKey As New PosLineCol(tp.AbsoluteCharOffset, tp.Line, tp.LineCharOffset)
+            hni.SetResourceKeyPosition(ppResKey, ep.LineCharOffset - tp.LineCharOffset)
+        End If
 
         ' The inner text starts right after the opening tag, which is always on one line because
         ' the format has no line break. Example: key "Hello" gives a 39-character start tag, so a
