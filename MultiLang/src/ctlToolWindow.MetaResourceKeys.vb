@@ -14,6 +14,7 @@ Imports EnvDTE
 Imports System.Collections.Immutable
 Imports Microsoft.VisualStudio.Threading
 Imports EnvDTE80
+Imports System.Runtime.ExceptionServices
 
 Partial Public Class ctlToolWindow
   Inherits System.Windows.Forms.UserControl
@@ -70,7 +71,7 @@ Private Async Function RemoveMetaResourceKeyAsync(MLProject As ProjectInfoEx, Co
   ShowToolWindow()
 
   Dim ControlName = hni.DatabaseControlName
-  If hni.DatabaseControlName IsNot Nothing Then Exit Function
+  If hni.DatabaseControlName Is Nothing Then Exit Function
   Await MLProject.ProjectInfo.RemovePropertiesAsync(ComponentName, ControlName)
 End Function
 
@@ -154,12 +155,18 @@ Private Async Function FixInfragisticsResourecNamesAsync(MLProject As ProjectInf
   MLProject.TranslationStore.IncrementBulkUpdate()
   MLProject.ProjectInfo.IncrementBulkUpdate()
 
-  For Each Form As clsFormOrControl In MLProject.FormsAndControls.WithDesignerSelected
-    Await FixInfragisticsResourecNamesCoreAsync(Form)
-  Next
+  Dim CoreError As Exception = Nothing
+  Try
+    For Each Form As clsFormOrControl In MLProject.FormsAndControls.WithDesignerSelected
+      Await FixInfragisticsResourecNamesCoreAsync(Form)
+    Next
+  Catch ex As Exception
+    CoreError = ex
+  End Try
 
   Await MLProject.TranslationStore.DecrementBulkUpdateAsync()
   Await MLProject.ProjectInfo.DecrementBulkUpdateAsync()
+  If CoreError IsNot Nothing Then ExceptionDispatchInfo.Capture(CoreError).Throw()
 End Function
 
 End Class
