@@ -329,16 +329,18 @@ skip_Lang:
         Await ErrorMessageService.ShowErrorDialogAsync(Exc, AdditionalInfo)
 
         If EnableUI Then
-            ' Any failure here ends the loop and is ignored, so the grid list, user interface and
+            ' A failure for one project is logged and the loop goes on, so the grid list, user interface and
             ' renumbering below are always restored.
-            Try
-                For Each P As ProjectInfoEx In ActiveProjects
+            For Each P As ProjectInfoEx In ActiveProjects
+                Try
                     Await P.TranslationStore.DecrementBulkUpdateAsync
                     Await P.ProjectInfo.SavePropertiesAsync
-                Next
-            Catch
-
-            End Try
+                Catch ex As Exception
+                    Log("Exception ending bulk update or saving properties: {0}", ex.Message)
+                    Log(ex.GetType.ToString)
+                    Log(ex.StackTrace)
+                End Try
+            Next
 
             ShowProjectsList()
             EnableUserInterface(True,
