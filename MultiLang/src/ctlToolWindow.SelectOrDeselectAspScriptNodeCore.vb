@@ -87,6 +87,7 @@ Partial Public Class ctlToolWindow
                     End If
                 End If
             Else
+                Dim OldStringID As Integer = StringID
                 StringID = -1
 
                 ' The resource name is captured before the node is disabled so that the named
@@ -100,7 +101,7 @@ Partial Public Class ctlToolWindow
                 SourceString.StringID = StringID
 
                 If Not NewState AndAlso Node.OriginalText.Length = 0 Then
-                    Await RemoveStringIdIfUnusedAsync(Node.MLProject.TranslationStore, StringID, True)
+                    Await RemoveStringIdIfUnusedAsync(Node.MLProject.TranslationStore, OldStringID, True)
                 End If
 
                 If Not String.IsNullOrEmpty(FullName) Then
