@@ -3,6 +3,7 @@ Imports VSLangProj
 Imports MultiLangProject
 Imports MultiLangProject.ProjectInfoExtensions
 Imports System.Text.RegularExpressions, MultiLangServices
+Imports System.Runtime.ExceptionServices
 
 Partial Public Class ctlToolWindow
 
@@ -11,6 +12,8 @@ Partial Public Class ctlToolWindow
             ' Each increment must be matched by a decrement at the end.
             .TranslationStore.IncrementBulkUpdate()
             .ProjectInfo.IncrementBulkUpdate()
+            Dim Failure As Exception = Nothing
+            Try
             Dim ChangedMultiText As Boolean = False
             ' A set, so each page of this project is opened and saved once however many of its
             ' nodes are passed.
@@ -83,8 +86,12 @@ Partial Public Class ctlToolWindow
             End If
             Await .ProjectInfo.SavePropertiesAsync
             CheckForInconsistentCase(MLProject)
+            Catch ex As Exception
+                Failure = ex
+            End Try
             Await .TranslationStore.DecrementBulkUpdateAsync()
             Await .ProjectInfo.DecrementBulkUpdateAsync()
+            If Failure IsNot Nothing Then ExceptionDispatchInfo.Capture(Failure).Throw()
             Await StoreDirtyResourcesAsync(Nothing, MLProject)
             Log($"Finished: Select={NewState} for {Nodes.Count} node(s)")
         End With
