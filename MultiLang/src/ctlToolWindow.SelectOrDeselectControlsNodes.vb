@@ -34,9 +34,12 @@ Partial Public Class ctlToolWindow
     Friend Async Function SelectOrDeselectControlsNodesAsync(MLProject As MultiLangProject.ProjectInfoEx, NewState As Boolean,
                                                              Nodes As List(Of clsLanguageGridRow)) As Task
         ' Both bulk-update counters stay raised until the properties and scan results have been
-        ' saved. They are lowered before the dirty resources are stored.
+        ' saved, or until a step fails. They are lowered before the dirty resources are stored.
         MLProject.TranslationStore.IncrementBulkUpdate()
         MLProject.ProjectInfo.IncrementBulkUpdate()
+
+        Dim Failure As System.Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
+        Try
 
         ' Store apps update the XAML nodes of their WPF components before the per-row loop, and
         ' only when enabling. Other managed projects do this after the loop. The hash set visits
@@ -208,8 +211,14 @@ Partial Public Class ctlToolWindow
 
         Await MLProject.ProjectInfo.SavePropertiesAsync()
         MLProject.SaveControlsScanResults()
+        Catch ex As Exception
+            Failure = System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
+        End Try
         Await MLProject.TranslationStore.DecrementBulkUpdateAsync()
         Await MLProject.ProjectInfo.DecrementBulkUpdateAsync()
+        If Failure IsNot Nothing Then
+            Failure.Throw()
+        End If
 
         Await StoreDirtyResourcesAsync(Nodes, MLProject)
 
