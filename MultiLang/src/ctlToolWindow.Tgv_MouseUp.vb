@@ -9,6 +9,9 @@ Partial Public Class ctlToolWindow
     Inherits UserControl
     Implements INotifyPropertyChanged
 
+    ' True while tgv_MouseUp awaits the translator checks for the grid menu.
+    Private mGridMenuPending As Boolean
+
     ''' <summary>
     ''' Async Sub because it handles a WinForms event. Any exception is caught and reported below,
     ''' since one escaping an Async Sub would be rethrown on the UI synchronization context instead
@@ -17,6 +20,8 @@ Partial Public Class ctlToolWindow
     Private Async Sub tgv_MouseUp(sender As Object, e As MouseEventArgs) Handles tgvSource.MouseUp, tgvResources.MouseUp, tgvControls.MouseUp
         ' The exception is kept here and shown after the Try block, because Visual Basic does not
         ' allow Await inside a Catch block.
+        ' A mouse-up while an earlier one is still building the grid menu is ignored.
+        If mGridMenuPending Then Return
         Dim unhandledException As Exception = Nothing
         Try
             If e.Button = MouseButtons.Right Then
@@ -71,7 +76,9 @@ Partial Public Class ctlToolWindow
 
                     If Not MouseClickNode Is Nothing AndAlso Not MouseClickRow Is Nothing Then
                         nodeIsEnabled = IsEnabled(MouseClickNode.NodeType)
-                        MouseClickCell = MouseClickRow.Cells(MouseClickColumn)
+                        If MouseClickColumn >= 0 Then
+                            MouseClickCell = MouseClickRow.Cells(MouseClickColumn)
+                        End If
                         ' mouseClickProject stays Nothing when no node was hit. Later code falls
                         ' back to the active projects in that case.
                         mouseClickProject = MouseClickNode.MLProject
@@ -386,6 +393,7 @@ Partial Public Class ctlToolWindow
                                 theProject = ActiveProjects(0)
                             End If
 
+                            mGridMenuPending = True
                             ' Each check is awaited before the menu is shown. The item is enabled
                             ' only if the service is available and the language supports it.
                             cmiLanguageMicrosoftTranslator.Enabled =
@@ -477,6 +485,8 @@ Partial Public Class ctlToolWindow
             End If
         Catch ex As Exception
             unhandledException = ex
+        Finally
+            mGridMenuPending = False
         End Try
         If Not unhandledException Is Nothing Then
             ' The third argument is passed as True to ShowErrorAndCleanUpAsync. The error is shown
