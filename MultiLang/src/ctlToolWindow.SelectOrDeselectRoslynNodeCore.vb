@@ -432,9 +432,9 @@ Partial Public Class ctlToolWindow
                 Dim EndLine As Integer = StartLine
                 Dim EndChar As Integer = StartChar
                 Dim NewText As String = NewExpression.ToString
-                ' EndLine starts equal to StartLine, so OldLineCount is zero and any line
-                ' break in the new text shifts the nodes that follow.
-                Dim OldLineCount As Integer = EndLine - StartLine
+                ' OldLineCount comes from the stored end line before it is overwritten, so
+                ' only a change in the line count shifts the nodes that follow.
+                Dim OldLineCount As Integer = newData.OuterEndLine - StartLine
                 dirtyRoslynNode = NewExpression
                 ' The new expression is wrapped into the interpolation, and the start column
                 ' moves to where the plain text sits inside the result.
