@@ -107,10 +107,15 @@ Partial Public Class ctlToolWindow
                             For Each Node In Nodes
                                 If IsSourceCode(Node.NodeType) AndAlso Node.MLProject Is Project AndAlso Node.ComponentName = Component Then
                                     ' A False result returns from the whole method at once, so
-                                    ' the remaining nodes, files and projects, the bulk-update
-                                    ' decrements, the store and the reselection are all
-                                    ' skipped.
-                                    If Not Await SelectOrDeselectRoslynNodeCoreAsync(NewState, GridRowRoot, DirectCast(Node, clsSourceNode), FileInfo, RoslynProject, RoslynDocument, SyntaxTree, SyntaxRoot, SourceText, Editor, FoundRoslynLanguageName, AddAnyGridRow, RequireMultilangNamespace) Then Return
+                                    ' the remaining nodes, files and projects and the
+                                    ' reselection are skipped; the bulk updates are closed and
+                                    ' the store done first.
+                                    If Not Await SelectOrDeselectRoslynNodeCoreAsync(NewState, GridRowRoot, DirectCast(Node, clsSourceNode), FileInfo, RoslynProject, RoslynDocument, SyntaxTree, SyntaxRoot, SourceText, Editor, FoundRoslynLanguageName, AddAnyGridRow, RequireMultilangNamespace) Then
+                                        Await Project.TranslationStore.DecrementBulkUpdateAsync
+                                        Await Project.ProjectInfo.DecrementBulkUpdateAsync
+                                        Await StoreDirtyResourcesAsync(Nothing, Project)
+                                        Return
+                                    End If
                                 End If
                             Next
                             ' The namespace edits are made once per file, after every node has
@@ -162,7 +167,12 @@ Partial Public Class ctlToolWindow
                                         Dim TextLinesAddedPerFilename As Ref(Of Int32) = New Ref(Of Int32)(0)
                                         For Each Node In Nodes
                                             If IsSourceCode(Node.NodeType) AndAlso Node.MLProject Is Project AndAlso Node.ComponentName = Component Then
-                                                If Not Await SelectOrDeselectSourceNodeCoreAsync(NewState, DirectCast(Node, clsSourceNode), TVW, FileInfo, VBFunctions, TextLinesAddedPerFilename) Then Return
+                                                If Not Await SelectOrDeselectSourceNodeCoreAsync(NewState, DirectCast(Node, clsSourceNode), TVW, FileInfo, VBFunctions, TextLinesAddedPerFilename) Then
+                                                    Await Project.TranslationStore.DecrementBulkUpdateAsync
+                                                    Await Project.ProjectInfo.DecrementBulkUpdateAsync
+                                                    Await StoreDirtyResourcesAsync(Nothing, Project)
+                                                    Return
+                                                End If
                                             End If
                                         Next
 
