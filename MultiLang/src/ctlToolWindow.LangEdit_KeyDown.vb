@@ -220,7 +220,9 @@ Partial Public Class ctlToolWindow
                 ' into this selection.
                 MultiUseInfo.ApplyToAll = False
 
-                For Each row As clsLanguageGridRow In MouseClickGrid.SelectedRows
+                For Each gridRow As DataGridViewRow In MouseClickGrid.SelectedRows
+                    ' The grid is virtual, so the row object is mapped back to its node by index.
+                    Dim row As clsLanguageGridRow = MouseClickGrid.GetNodeForVirtualIndex(gridRow.Index)
 
                     If IsEnabled(row.NodeType) Then
 
