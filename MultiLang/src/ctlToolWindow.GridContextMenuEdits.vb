@@ -46,7 +46,9 @@ Partial Public Class ctlToolWindow
             'Selected rows
             MultiUseInfo.ApplyToAll = False
 
-            For Each row As clsLanguageGridRow In MouseClickGrid.SelectedRows
+            For Each gridRow As DataGridViewRow In MouseClickGrid.SelectedRows
+                ' The grid is virtual, so the row object is mapped back to its node by index.
+                Dim row As clsLanguageGridRow = MouseClickGrid.GetNodeForVirtualIndex(gridRow.Index)
 
                 'module type not enabled
                 If IsEnabled(row.NodeType) = False Then Continue For

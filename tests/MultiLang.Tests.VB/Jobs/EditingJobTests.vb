@@ -100,6 +100,26 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
+    ' "Greet" and "Ready" selected in the controls grid, Copy from current text on the German cell of "Greet": both get
+    ' their current text in German.
+    <Fact>
+    Public Sub CopyingFromTheCurrentTextIntoSeveralSelectedRows()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h)
+                Dim texts = {"Greet", "Ready"}
+                RightClick(h, h.Controls, "Greet", "de-DE")
+                ' The rows are selected after the right click, which under Mono's grid selects the clicked cell alone.
+                For Each t In texts
+                    Row(h.Controls, t).Selected = True
+                Next
+                Click(h, "cmiCopyFromCurrentText")
+                PumpUntil(h, Function() texts.All(Function(t) p.TranslationStore.TranslationForIDAndLang(Node(h.Controls, t).StringId, "de-DE")?.Text = t))
+                Assert.Empty(h.UnexpectedDialogs)
+            End Sub)
+    End Sub
+
     ' Both projects shown, German in VbWinApp only: Copy from current text on the German cell of CsLib's "Something went
     ' wrong" shows no error and stores nothing for CsLib in German.
     <Fact>
