@@ -69,7 +69,7 @@ Partial Public Class ctlToolWindow
             If MouseClickNode Is Nothing OrElse MouseClickNode.MLProject Is Nothing Then Return
             Dim MyProject = MouseClickNode.MLProject
 
-            Dim foc = MouseClickNode.File.ParentFOC
+            Dim foc = MouseClickNode.File?.ParentFOC
             If foc IsNot Nothing AndAlso foc.HasDesigner Then
                 Await RescanSingleComponentAsync(foc)
             ElseIf foc IsNot Nothing AndAlso foc.UiType = enumFormOrControl.GlobalResourceFile Then
