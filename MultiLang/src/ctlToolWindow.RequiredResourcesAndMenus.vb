@@ -178,7 +178,7 @@ Partial Public Class ctlToolWindow : Inherits UserControl
         Dim ErrorOccured As Exception = Nothing
         Try
             ' Full rescan of all projects is offered only with more than one active project.
-            Enabled_full_rescan_all_projects = ActiveProjects.Count > 1
+            Enabled_full_rescan_all_projects = ActiveProjects IsNot Nothing AndAlso ActiveProjects.Count > 1
             OnPropertyChanged(NameOf(Enabled_full_rescan_all_projects))
 
             GetCurrentProjectItemAndProject(CurrentMenuProjectItem, MenuCommandProject)
