@@ -285,6 +285,7 @@ Partial Public Class ctlToolWindow
             Await ErrorMessageService.ShowMessageAsync(OnlineTranslationStatusText(ts.Status))
             Return False
         End If
+        If TranslatedStrings.Count <> PendingNodes.Count Then Return False
 
         For iRow = 0 To PendingNodes.Count - 1
             Await SaveOnlineTranslationAsync(iRow, PendingNodes(iRow),
