@@ -70,6 +70,8 @@ Partial Public Class ctlToolWindow
         ' Renumbering stays suspended while rows are rebuilt and is resumed only after all of them
         ' are added and expanded.
         tgvResourcesGlobal.SuspendRenumbering()
+        Dim scanFailure As System.Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
+        Try
         ' Remove these rows from the string ID index before clearing them; after Clear they can no
         ' longer be reached, and the index would keep pointing at discarded rows.
         MLProject.RemoveNodesFromStringIDIndex(MLProject.RootNodeResources.Nodes)
@@ -102,7 +104,13 @@ Partial Public Class ctlToolWindow
 
         ' The grid is a UI control, so expanding and renumbering run on the main thread.
         Await ExpandAllOnMainThreadAsync(tgvResourcesGlobal)
+        Catch ex As Exception
+            scanFailure = System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex)
+        End Try
         Await ResumeRenumberingOnMainThreadAsync(tgvResourcesGlobal)
+        If scanFailure IsNot Nothing Then
+            scanFailure.Throw()
+        End If
     End Function
 
     Private Async Function ScanSingleAdditionalResourceFileGlobalAsync(MLProject As ProjectInfoEx, foc As clsFormOrControl) As Task(Of clsLanguageGridRow)
