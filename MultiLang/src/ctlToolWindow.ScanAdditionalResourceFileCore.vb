@@ -59,6 +59,8 @@ Partial Public Class ctlToolWindow
 
             Dim DictComponentResourceNames As New HashSet(Of String)
 
+            Dim ReadFailed As Boolean = False
+
             IsIgnoredModule = MLProject.ProjectInfo.IsIgnoredModule(cf.InternalName)
 
             Dim nod = FindOrCreateEmptyComponentNode(MLProject.RootNodeResources.Nodes, cf)
@@ -197,6 +199,7 @@ Partial Public Class ctlToolWindow
                                 End If
                             Next
                         Catch ex As Exception
+                            ReadFailed = True
                             Log("Exception {0} reading resource file {1}", ex.GetType.ToString, ResxFileName)
                             Log(ex.Message)
                         End Try
@@ -213,9 +216,9 @@ Partial Public Class ctlToolWindow
                     Await ExpandOnMainThreadAsync(ParentNode)
                 End If
 
-                ' Only non-local files purge stored properties whose resource name no longer
-                ' appears among the file's string keys.
-                If Not IsLocal Then
+                ' Only non-local files that were read completely purge stored properties whose
+                ' resource name no longer appears among the file's string keys.
+                If Not IsLocal AndAlso Not ReadFailed Then
                     'Purge all the ones that statement completion did not find:
                     For Each v As IControlProperty In MLProject.ProjectInfo.PropertiesForComponent(ComponentName)
                         If Not DictComponentResourceNames.Contains(v.ResourceName) Then
