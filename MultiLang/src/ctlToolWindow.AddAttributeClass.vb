@@ -155,6 +155,7 @@ Partial Public Class ctlToolWindow
               MessageBoxIcon.None, _
               MessageBoxDefaultButton.Button1 _
             )
+            Return
           Else
             Dim EndOfNamespaceEditPoint As EnvDTE.EditPoint
             ' The C# class is placed inside the namespace named "MultiLang" in the string module,
