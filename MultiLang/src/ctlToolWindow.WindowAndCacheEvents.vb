@@ -253,6 +253,7 @@ Partial Public Class ctlToolWindow
                                 Not oDte.Solution.SolutionBuild.BuildState = vsBuildState.vsBuildStateInProgress
                             ' The change handler is attached only here, after a root component
                             ' was found. It is removed again at the next activation.
+                            If Not Me.iCCS Is Nothing Then RemoveHandler Me.iCCS.ComponentChanged, AddressOf Me.OnComponentChanged
                             Me.iCCS = CType(Me.iActiveDesigner.GetService(GetType(IComponentChangeService)), IComponentChangeService)
                             AddHandler Me.iCCS.ComponentChanged, AddressOf Me.OnComponentChanged 'Den neuen connecten, wenn ein Projekt gefunden werden konnte
                         Else
