@@ -261,7 +261,10 @@ Partial Public Class ctlToolWindow
                                 ' resources.
                                 If AddInSettings.CacheAdditionalInformation Then
                                     'NOTE, this only gets done for Code Files!
-                                    MLProject.FindBySourceScanID(SrcNode.SourceScanID).NamedResource = NewResourceName
+                                    Dim rowSource = MLProject.FindBySourceScanID(SrcNode.SourceScanID)
+                                    If rowSource IsNot Nothing Then
+                                        rowSource.NamedResource = NewResourceName
+                                    End If
                                 End If
 
                             Next
