@@ -128,6 +128,9 @@ Friend Async Function UpdateResourceNameInXamlCode(MLProject As ProjectInfoEx, O
 
             For Each Node In Nodes
                 xamlNode = TryCast(Node, clsXamlNode)
+                If xamlNode Is Nothing Then
+                    Continue For
+                End If
                 ' The property is looked up by the node's current name, so this lookup has to
                 ' happen before the node is renamed.
                 Dim JsonKey As String = Node.FullName
