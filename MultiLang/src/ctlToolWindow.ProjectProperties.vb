@@ -141,7 +141,7 @@ Partial Public Class ctlToolWindow
                         ' renamed.
                         For Each oId In oPrj.TranslationStore.ProjectStringIDs
                             If oId.ResourceName.StartsWith(sUnmanagedResourcePrefix) Then
-                                Dim sNewResourceName = oId.ResourceName.Replace(sUnmanagedResourcePrefix, oPrj.UnmanagedResourcePrefix)
+                                Dim sNewResourceName = oPrj.UnmanagedResourcePrefix & oId.ResourceName.Substring(sUnmanagedResourcePrefix.Length)
                                 oPrj.TranslationStore.SetResourceName(oId, sNewResourceName)
                             End If
                         Next
