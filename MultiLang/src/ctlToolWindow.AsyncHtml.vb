@@ -393,7 +393,7 @@ Partial Public Class ctlToolWindow
                 RefNode.Value = compareNode
                 If Reselect Then
                     CType(modGlobal.tgvControlsGlobal, System.Windows.Forms.DataGridView).ClearSelection()
-                    row.Selected = True
+                    compareNode.Selected = True
                 End If
             End If
         End If
