@@ -115,6 +115,7 @@ Partial Friend Class frmAddLanguageSelect2
             Dim aliAppDefnCodeCs As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnCodeCS,
                                    MLString.ml_string(1308, "Add an application definition code file"))
 
+            AppCodePit = Nothing
             If AppDefnPit Is Nothing Then
                 aliAppDefnXaml.SetInitialState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(1000, "Required"))
             Else
@@ -147,8 +148,10 @@ Partial Friend Class frmAddLanguageSelect2
             If WpfStartupName.HasContent Then
                 Dim app As CodeClass = modCodeModel.RecursiveFindCodeElementEx(WpfClassName, vsCMElement.vsCMElementClass,
                                                                                mMLProject.Project.CodeModel.CodeElements)
-                StartupHandler = modCodeModel.RecursiveFindCodeElement(WpfStartupName, vsCMElement.vsCMElementFunction, app.Members,
-                                                                       enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
+                If app IsNot Nothing Then
+                    StartupHandler = modCodeModel.RecursiveFindCodeElement(WpfStartupName, vsCMElement.vsCMElementFunction, app.Members,
+                                                                           enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
+                End If
             End If
             If StartupHandler Is Nothing Then
                 aliAppDefnStartupHandlerCs.SetInitialState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(1000, "Required"))
