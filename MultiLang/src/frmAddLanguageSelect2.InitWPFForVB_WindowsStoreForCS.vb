@@ -58,6 +58,7 @@ Partial Friend Class frmAddLanguageSelect2
         Await WaitABit()
         Dim oCmd_XAML As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnXaml, MLString.ml_string(1304, "Add an application definition file"))
         Dim oCmd_xmlpp As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnCodeVB, MLString.ml_string(1308, "Add an application definition code file"))
+        AppCodePit = Nothing
         If AppDefnPit Is Nothing Then
             oCmd_XAML.SetInitialState(asNotDone, MLString.ml_string(1000, "Required"))
         Else
@@ -166,6 +167,7 @@ Partial Friend Class frmAddLanguageSelect2
         Await WaitABit()
         Dim oCmd_XAML As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnXaml, MLString.ml_string(1304, "Add an application definition file"))
         Dim oCmd_xmlpp As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnCodeCS, MLString.ml_string(1308, "Add an application definition code file"))
+        AppCodePit = Nothing
         If AppDefnPit Is Nothing Then
             oCmd_XAML.SetInitialState(asNotDone, MLString.ml_string(1000, "Required"))
         Else
