@@ -42,6 +42,8 @@ Partial Friend Class frmAddLanguageSelect2
                                 RcFileList = mMLProject.RcUtil.RcFiles
                                 If RcFileList.Count = 0 Then
                                     Await ErrorMessageService.ShowMessageAsync(MLString.ml_string(3667, "Project does not contain a .rc file"))
+                                    iItem.SetFinalState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(3667, "Project does not contain a .rc file"))
+                                    Continue For
                                 Else
                                     ' Exit For stops the whole action list, not just this item.
                                     ' Later items keep their current state.
@@ -169,7 +171,12 @@ Partial Friend Class frmAddLanguageSelect2
                                         ' File.CreateText overwrites an existing modMain.vb in the
                                         ' project folder.
                                         SubMainName = IO.Path.GetDirectoryName(Me.mMLProject.Project.FullName) & "\modMain.vb"
+                                        If SMvb Is Nothing OrElse SMvb.Length < 2 Then
+                                            iItem.SetFinalState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(1015, "Can't determine which form to show"))
+                                            Continue For
+                                        End If
                                         SMstm = IO.File.CreateText(SubMainName)
+                                        Try
                                         SMstm.WriteLine("Module modMain")
                                         ' STAThread is left out for smart device projects.
                                         If Me.mMLProject.SmartDeviceProject = False Then
@@ -191,7 +198,9 @@ Partial Friend Class frmAddLanguageSelect2
                                         SMstm.WriteLine("  ")
                                         SMstm.WriteLine("  End Sub")
                                         SMstm.WriteLine("End Module")
+                                        Finally
                                         SMstm.Close()
+                                        End Try
 
 
                                         Me.mMLProject.Project.ProjectItems.AddFromFile(SubMainName)
@@ -568,6 +577,10 @@ Partial Friend Class frmAddLanguageSelect2
                             ' Insertion goes through SubMainCodeElWrap, which must wrap the file
                             ' holding that handler.
                             Me.StartupHandler = modCodeModel.RecursiveFindCodeElement("MyApplication_Startup", EnvDTE.vsCMElement.vsCMElementFunction, Me.mMLProject.Project.CodeModel.CodeElements, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
+                            If Me.StartupHandler Is Nothing Then
+                                iItem.SetFinalState(clsActionListItem.enumActionState.asDone, MLString.ml_string(1310, "Failed"))
+                                Continue For
+                            End If
                             Dim endtp As EnvDTE.TextPoint
                             Dim myend As EnvDTE.EditPoint
 
@@ -607,6 +620,10 @@ Partial Friend Class frmAddLanguageSelect2
                                 Dim cc As CodeClass
                                 cc = modCodeModel.RecursiveFindCodeElementEx(Me.WpfClassName, EnvDTE.vsCMElement.vsCMElementClass, Me.AppCodePit.FileCodeModel.CodeElements)
 
+                                If cc Is Nothing Then
+                                    iItem.SetFinalState(clsActionListItem.enumActionState.asDone, MLString.ml_string(1310, "Failed"))
+                                    Continue For
+                                End If
                                 Me.StartupHandler = modCodeModel.RecursiveFindCodeElement(Me.WpfStartupName, EnvDTE.vsCMElement.vsCMElementFunction, cc.Members, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
                                 ' The handler is generated only when missing, so a second run does
                                 ' not add a duplicate. Its name must match the WpfStartupName
@@ -648,6 +665,10 @@ Partial Friend Class frmAddLanguageSelect2
                                 Dim cc As CodeClass
                                 cc = modCodeModel.RecursiveFindCodeElementEx(Me.WpfClassName, EnvDTE.vsCMElement.vsCMElementClass, Me.AppCodePit.FileCodeModel.CodeElements)
 
+                                If cc Is Nothing Then
+                                    iItem.SetFinalState(clsActionListItem.enumActionState.asDone, MLString.ml_string(1310, "Failed"))
+                                    Continue For
+                                End If
                                 Me.StartupHandler = modCodeModel.RecursiveFindCodeElement(Me.WpfStartupName, EnvDTE.vsCMElement.vsCMElementFunction, cc.Members, enumShared.IsNotShared, enumScanClasses.Yes, False, 0)
 
                                 If Me.StartupHandler Is Nothing Then
