@@ -445,6 +445,8 @@ Public Class frmCleanup
             For Each ts In mMapOfUsedIDs.Keys
                 ts.IncrementBulkUpdate()
             Next
+            Dim deleteError As Exception = Nothing
+            Try
             ' Walk backwards because RemoveAt shifts later items down. Going forwards would skip
             ' the row after each removed one.
             For bln = mBlTranslations.Count - 1 To 0 Step -1
@@ -481,9 +483,15 @@ Public Class frmCleanup
                 mBlTranslations.RemoveAt(bln)
             Next
             dgvStrings.Refresh()
+            Catch ex As Exception
+                deleteError = ex
+            End Try
             For Each ts In mMapOfUsedIDs.Keys
                 Await ts.DecrementBulkUpdateAsync()
             Next
+            If deleteError IsNot Nothing Then
+                ErrorMessageService.ShowErrorDialog(deleteError, "Unhandled error")
+            End If
         Catch ex As Exception
             ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")
         End Try
