@@ -72,6 +72,7 @@ Friend Class frmCopy
             Else
                 Try
                     cbFromLanguage.SelectedItem = CopyInfo.SourceLang
+                    If cbFromLanguage.SelectedIndex = -1 Then cbFromLanguage.SelectedIndex = 0
                 Catch
                     cbFromLanguage.SelectedIndex = 0
                 End Try
@@ -91,6 +92,7 @@ Friend Class frmCopy
             Else
                 Try
                     cbToLanguage.SelectedItem = CopyInfo.DestLang
+                    If cbToLanguage.SelectedIndex = -1 Then cbToLanguage.SelectedIndex = 0
                 Catch
                     cbToLanguage.SelectedIndex = 0
                 End Try
@@ -129,7 +131,7 @@ Friend Class frmCopy
         End Select
         ' The designer leaves this disabled, while rbFromResources stays disabled.
         rbAdditionalResources.Enabled = True
-        lblSelectedText.Text = CurrentText
+        If rbFromCurrent.Checked Then lblSelectedText.Text = CurrentText
         If cf Is Nothing Then
             lblComponent.Text = ""
         Else
