@@ -191,7 +191,7 @@ Friend Class frmExcelCommonExport
         Try
             cboFormat.Enabled = True
             lbProjects.Enabled = True
-            fnSpreadsheetFile.FileName = modGlobal.AddInSettings.ExcelRecentDirectory & "\" & mMLProject.ProjectName & ".xlsx"
+            fnSpreadsheetFile.FileName = If(cbProjectDirectory.Checked, mMLProject.DataDirectory, modGlobal.AddInSettings.ExcelRecentDirectory) & "\" & mMLProject.ProjectName & ".xlsx"
         Catch ex As Exception
             ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")
         End Try
@@ -205,7 +205,7 @@ Friend Class frmExcelCommonExport
             cboFormat.SelectedItem = DefaultFormatMultiple
             cboFormat.Enabled = False
             lbProjects.Enabled = False
-            fnSpreadsheetFile.FileName = modGlobal.AddInSettings.ExcelRecentDirectory & "\" & Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".xlsx"
+            fnSpreadsheetFile.FileName = If(cbProjectDirectory.Checked, Path.GetDirectoryName(oDte.Solution.FileName), modGlobal.AddInSettings.ExcelRecentDirectory) & "\" & Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".xlsx"
         Catch ex As Exception
             ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")
         End Try
@@ -262,7 +262,7 @@ Friend Class frmExcelCommonExport
             ' The handler also fires while the list is being bound. A Nothing selection throws on
             ' ProjectName and is reported by the Catch.
             mMLProject = lbProjects.SelectedItem
-            fnSpreadsheetFile.FileName = modGlobal.AddInSettings.ExcelRecentDirectory & "\" & mMLProject.ProjectName & ".xlsx"
+            fnSpreadsheetFile.FileName = If(cbProjectDirectory.Checked, mMLProject.DataDirectory, modGlobal.AddInSettings.ExcelRecentDirectory) & "\" & mMLProject.ProjectName & ".xlsx"
         Catch ex As Exception
             ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")
         End Try
@@ -451,11 +451,12 @@ Friend Class frmExcelCommonExport
             btCancel.Enabled = True
             btHelp.Enabled = True
             btExport.Enabled = True
-            cboFormat.Enabled = True
+            cboFormat.Enabled = rbSingleProject.Checked
             cbResourceFallback.Enabled = True
             cbOnlyForStatus.Enabled = True
             cbBackgroundColours.Enabled = True
             cbEscapeSequences.Enabled = True
+            cbExportNonSelected.Enabled = TypeOf ExcelFormat Is clsOpenXmlStructuredFormat
             fnSpreadsheetFile.Enabled = True
             dgvLanguages.Enabled = True
             Cursor = Cursors.Default
@@ -463,6 +464,7 @@ Friend Class frmExcelCommonExport
         ' Only a successful export ends the modal dialog. Otherwise it stays open for another
         ' attempt.
         If Result Then
+            Response = DialogResult.OK
             DialogResult = DialogResult.OK
             Me.Hide()
         End If
