@@ -262,7 +262,7 @@ Partial Class frmExcelCommonImport
         Me.fnSpreadsheetFile.Location = New System.Drawing.Point(8, 70)
         Me.fnSpreadsheetFile.Name = "fnSpreadsheetFile"
         Me.fnSpreadsheetFile.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.fnSpreadsheetFile.SaveFileMode = True
+        Me.fnSpreadsheetFile.SaveFileMode = False
         Me.HelpProvider1.SetShowHelp(Me.fnSpreadsheetFile, True)
         Me.fnSpreadsheetFile.Size = New System.Drawing.Size(732, 20)
         Me.fnSpreadsheetFile.TabIndex = 34
