@@ -364,6 +364,7 @@ Partial Class frmExcelCommonImport
 
     Private Sub btLangInvert_Click(sender As Object, e As EventArgs) Handles btLangInvert.Click
         Try
+            If mLangs Is Nothing Then Exit Sub
             For Each lang In mLangs
                 lang.Selected = Not lang.Selected
             Next
@@ -376,6 +377,7 @@ Partial Class frmExcelCommonImport
 
     Private Sub SelectDeselectAllLanguages(Value As Boolean)
         Try
+            If mLangs Is Nothing Then Exit Sub
             For Each lang In mLangs
                 lang.Selected = Value
             Next
@@ -411,6 +413,9 @@ Partial Class frmExcelCommonImport
 
     Private Async Sub btImport_Click(sender As Object, e As EventArgs) Handles btImport.Click
         Dim ImportError As Exception = Nothing
+        ' Async methods cannot take ByRef parameters, so the language-added flag goes in a Ref
+        ' wrapper and is read back after the import.
+        Dim LangAdded As New MultiLangCommon.Ref(Of Boolean)(mLangAdded)
         Try
             Me.Cursor = Cursors.WaitCursor
             btOpenSpreadsheet.Enabled = False
@@ -420,9 +425,6 @@ Partial Class frmExcelCommonImport
             ' Maps a project name to the string IDs that changed in it. False means an ID is
             ' stored at most once per project.
             Dim ModifiedIds As New OrderedMultiDictionary(Of String, Integer)(False)
-            ' Async methods cannot take ByRef parameters, so the language-added flag goes in a Ref
-            ' wrapper and is read back after the import.
-            Dim LangAdded As New MultiLangCommon.Ref(Of Boolean)(mLangAdded)
             If ExcelFormat IsNot Nothing Then
                 ' Each branch runs only when the parts it needs are loaded. Otherwise nothing is
                 ' imported, but the dialog still closes with OK.
@@ -505,6 +507,7 @@ Partial Class frmExcelCommonImport
         Catch ex As Exception
             ImportError = ex
         Finally
+            mLangAdded = LangAdded.Value
             CloseExcelFile()
             btOpenSpreadsheet.Enabled = True
             btCancel.Enabled = True
