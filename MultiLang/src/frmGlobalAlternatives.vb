@@ -187,9 +187,12 @@ Friend Class frmGlobalAlternatives
                     Dim R As DataGridViewRow = tgvAlternatives.Rows(e.RowIndex)
 
                     ' Each language's text is drawn in that language's preferred font and size.
-                    NewFont = New Font(LR.FontName, LR.FontSize)
+                    Dim OldFont As Font = R.Cells(1).Style.Font
+                    If OldFont Is Nothing OrElse OldFont.Name <> LR.FontName OrElse OldFont.Size <> LR.FontSize Then
+                        NewFont = New Font(LR.FontName, LR.FontSize)
 
-                    R.Cells(1).Style.Font = NewFont
+                        R.Cells(1).Style.Font = NewFont
+                    End If
             End Select
         End If
     End Sub
