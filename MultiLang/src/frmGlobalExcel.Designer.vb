@@ -623,7 +623,7 @@ Partial Class frmGlobalExcel
         '
         'dlgExcelFile
         '
-        Me.dlgExcelFile.DefaultExt = "xls"
+        Me.dlgExcelFile.DefaultExt = "xlsx"
         Me.dlgExcelFile.Filter = "Excel Files (*.xlsx)|*.xlsx|All Files (*.*)|*.*"
         '
         'frmGlobalExcel
