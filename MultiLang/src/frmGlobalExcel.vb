@@ -423,7 +423,7 @@ Friend Class frmGlobalExcel
                     .Value = 0
                     ' Row 1 of the worksheet holds the language tags, so the data rows run from 2
                     ' to RowCount.
-                    .Maximum = RowCount - 2
+                    .Maximum = RowCount - 1
                     .Minimum = 0
 
                     ' Loop through all of the rows
