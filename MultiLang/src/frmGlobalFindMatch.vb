@@ -131,6 +131,11 @@ Friend Class frmGlobalFindMatch
 
     Private Sub InitColumns()
 
+        For Each OldCol As DataGridViewColumn In dgvGlobal.Columns
+            If OldCol.DefaultCellStyle.Font IsNot Nothing Then
+                OldCol.DefaultCellStyle.Font.Dispose()
+            End If
+        Next OldCol
         dgvGlobal.Columns.Clear()
         Dim rowLanguage As IGdbLanguagesRow
         For Each rowLanguage In gdb.Languages
