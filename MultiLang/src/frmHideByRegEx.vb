@@ -96,6 +96,7 @@ Partial Friend Class frmHideByRegEx
             rkey.SetValue("FilterPrompted", CLng(Prompted)) 
             rkey.SetValue("FilterCompareTo", CLng(ComparedToWhat))
         End If
+        rkey.Close()
         return Res
 	End Function
 
@@ -125,6 +126,7 @@ Partial Friend Class frmHideByRegEx
         If cboRegEx.Items.Count > 0 Then
             SetRegExString(cboRegEx.Items(0))
         End If
+        subkey.Close()
     End Sub
 
     Private Sub StoreStrings(NewString As String)
@@ -156,6 +158,7 @@ Partial Friend Class frmHideByRegEx
                 End If
             End If
         Next
+        Subkey.Close()
     End Sub
 
     Private Function KeyString (Index As Integer) As String
