@@ -40,6 +40,7 @@ Friend Class frmImportLocalization
         Dim regKey As Microsoft.Win32.RegistryKey
         regKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings)
         chkCaseSensitive.Checked = CBool(regKey.GetValue("ImportCaseSensitive", False))
+        regKey.Close()
 
         btImport.Enabled = False
 
@@ -71,6 +72,7 @@ Friend Class frmImportLocalization
             cboRegEx.Items.Add(s)
             i += 1
         Loop While i < 50
+        regKey.Close()
 
         If cboRegEx.Items.Count > 0 Then cboRegEx.Text = CStr(cboRegEx.Items(0))
     End Sub
@@ -110,6 +112,7 @@ Friend Class frmImportLocalization
                 If i >= 50 Then Exit For
             End If
         Next
+        regKey.Close()
         cboRegEx.Items.Insert(0, NewString)
         cboRegEx.Text = NewString
     End Sub
@@ -264,7 +267,8 @@ Friend Class frmImportLocalization
                 'save case sensitive setting
                 Dim regKey As Microsoft.Win32.RegistryKey
                 regKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(AddInSettings.RegKeySettings)
-                regKey.SetValue("FilterCaseSensitive", CLng(bCaseSensitive))
+                regKey.SetValue("ImportCaseSensitive", CLng(bCaseSensitive))
+                regKey.Close()
 
 
                 'regex
@@ -364,10 +368,10 @@ Friend Class frmImportLocalization
     End Sub
 
     Private Async Sub btImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btImport.Click
+        Dim TextViewWrapperOb As TextViewWrapper = Nothing
         Try
             Dim PitPrevious As ProjectItem = Nothing
             Dim PitCurrent As ProjectItem
-            Dim TextViewWrapperOb As TextViewWrapper = Nothing
             Dim SourceString As String = Nothing
             Dim StringBuilderOb As System.Text.StringBuilder = Nothing
             Dim Cancelled As New MultiLangCommon.Ref(Of Boolean)(False)
@@ -404,8 +408,9 @@ Friend Class frmImportLocalization
                     ' from the scan. If the file changed since the search, the loop stops.
                     ' Replacements already made in the current file are still written after the
                     ' loop, and the culture import still runs.
-                    Dim sOriginal As String = SourceString.Substring(oLocalization.Match.Index, oLocalization.Match.Length)
-                    If sOriginal <> oLocalization.Text Then
+                    Dim sOriginal As String = Nothing
+                    If oLocalization.Match.Index + oLocalization.Match.Length <= SourceString.Length Then sOriginal = SourceString.Substring(oLocalization.Match.Index, oLocalization.Match.Length)
+                    If sOriginal Is Nothing OrElse sOriginal <> oLocalization.Text Then
                         Await MultiLangServices.ErrorMessageService.ShowMessageAsync(MLString.ml_string(992, "Text in file has changed"), MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                         Exit For
                     Else
@@ -431,11 +436,11 @@ Friend Class frmImportLocalization
                         ' Nothing, so Insert adds nothing after the match is removed.
                         Select Case PitCurrent.FileCodeModel.Language
                             Case "{B5E9BD33-6D3E-4B5D-925E-8A43B79820B4}"
-                                sNewString = String.Format("ml_string({0},""{1}"")", nStringID, oLocalization.ResourceText)
+                                sNewString = String.Format("ml_string({0},""{1}"")", nStringID, EscapeVbLiteral(oLocalization.ResourceText))
                             Case "{B5E9BD34-6D3E-4B5D-925E-8A43B79820B4}"
-                                sNewString = String.Format("ml.ml_string({0}, ""{1}"")", nStringID, oLocalization.ResourceText)
+                                sNewString = String.Format("ml.ml_string({0}, ""{1}"")", nStringID, EscapeCLiteral(oLocalization.ResourceText))
                             Case "{B5E9BD32-6D3E-4B5D-925E-8A43B79820B4}"
-                                sNewString = String.Format("ML_STRING({0}, ""{1}"")", nStringID, oLocalization.ResourceText)
+                                sNewString = String.Format("ML_STRING({0}, ""{1}"")", nStringID, EscapeCLiteral(oLocalization.ResourceText))
                         End Select
                         StringBuilderOb.Remove(oLocalization.Match.Index, oLocalization.Match.Length)
                         StringBuilderOb.Insert(oLocalization.Match.Index, sNewString)
@@ -465,9 +470,18 @@ Friend Class frmImportLocalization
             Me.Response = DialogResult.OK
             Me.Close()
         Catch ex As Exception
+            If TextViewWrapperOb IsNot Nothing Then TextViewWrapperOb.Dispose()
             MultiLangServices.ErrorMessageService.ShowErrorDialog(ex, "Unhandled error importing existing localization")
         End Try
     End Sub
+
+    Private Function EscapeVbLiteral(ByVal s As String) As String
+        Return s.Replace("""", """""").Replace(vbCr, """ & vbCr & """).Replace(vbLf, """ & vbLf & """)
+    End Function
+
+    Private Function EscapeCLiteral(ByVal s As String) As String
+        Return s.Replace("\", "\\").Replace("""", "\""").Replace(vbCr, "\r").Replace(vbLf, "\n")
+    End Function
 
     ''' <summary>
     ''' Cancelled is shared by reference through the recursion, so a cancel in any folder stops the
