@@ -266,12 +266,12 @@ Partial Friend Class frmLanguageSwitching
                     Dim NewDir As System.IO.DirectoryInfo = MlRuntimePrjInfo.CreateSubdirectory("MlRuntime")
                     mMLRuntimeProject = oDte.Solution.AddFromTemplate(TemplateFilePath, NewDir.FullName, IO.Path.GetFileName(TemplateFilePath), False)
                 End If
+
+                ActionProjectMLRuntime.Performed = True
+                ActionProjectMLRuntime.StatusText = ml_string(846, "Added")
             Catch ex As Exception
                 ErrorMessageService.ShowErrorDialog(ex, "Error adding MlRuntime project to solution")
             End Try
-
-            ActionProjectMLRuntime.Performed = True
-            ActionProjectMLRuntime.StatusText = ml_string(846, "Added")
         End If
     End Sub
 
@@ -297,6 +297,13 @@ Partial Friend Class frmLanguageSwitching
                 End If
             End If
         Next
+
+        If Not FoundInSolution AndAlso FindMlRuntimeProject() Then
+            FoundInSolution = True
+            oDte.Solution.Remove(mMLRuntimeProject)
+            ActionProjectMLRuntime.Performed = True
+            ActionProjectMLRuntime.StatusText = ml_string(798, "Removed")
+        End If
 
         If Not FoundInSolution Then
             ActionProjectMLRuntime.Performed = True
@@ -780,8 +787,8 @@ Partial Friend Class frmLanguageSwitching
 
             '------------- if action ProjectMLRuntime -------
             If ActionProjectMLRuntime.Selected Then
-                ' RemoveProjectMlRuntime searches only the top-level solution entries.
-                ' FindMlRuntimeProject also descends into folder entries.
+                ' RemoveProjectMlRuntime searches the top-level solution entries first, then
+                ' uses FindMlRuntimeProject, which also descends into folder entries.
                 RemoveProjectMlRuntime()
             End If
             If ActionReferenceMLRuntime.Selected Then
