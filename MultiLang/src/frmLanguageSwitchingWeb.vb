@@ -307,7 +307,9 @@ Friend Class frmLanguageSwitchingWeb
               DesignerClass = Scanner.FormControlPageClass
 
               Await AddMlInitCultureAsync(ViewWrapper, DesignerPit, DesignerClass, ListIndex, ListItem)
-              Await AddCallToInitCultureProjectItemAsync(ViewWrapper, DesignerPit, DesignerClass, ListIndex, ListItem)
+              If ListItem.MlInitCultureStatus = enumTristate.IsTrue Then
+                Await AddCallToInitCultureProjectItemAsync(ViewWrapper, DesignerPit, DesignerClass, ListIndex, ListItem)
+              End If
             Finally
               Scanner.Dispose()
             End Try
@@ -506,6 +508,10 @@ Friend Class frmLanguageSwitchingWeb
             Await ViewWrapper.InsertAsync(ELIndent, NewCodeBlock.ToString)
           Case "{B5E9BD32-6D3E-4B5D-925E-8A43B79820B4}" ' VC
             ' Nothing to add
+            ListItem.MlInitCultureText = ml_string(829, "Missing")
+            ListItem.MlInitCultureStatus = enumTristate.IsFalse
+            dgvComponents.InvalidateCell(colComponentMlInitCulture.Index, Index)
+            Return
         End Select
 
         ' Save the code changes
