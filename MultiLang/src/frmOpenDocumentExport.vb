@@ -312,6 +312,7 @@ Class frmOpenDocumentExport
                 ' document is saved in one step.
                 mDoc.TableCollection.Add(mTable)
                 mDoc.SaveTo(Filename)
+                Response = DialogResult.OK
             End If ' Count > 0
         Catch ex As Exception
             ErrorMessageService.ShowErrorDialog(ex, "Unhandled error performing Excel Export")
