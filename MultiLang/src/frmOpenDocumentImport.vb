@@ -41,7 +41,7 @@ Friend Class frmOpenDocumentImport
             End If
         Else
             If (GeneralSettings.ExcelDirectoryMode = MultiLangBase.ExportPathMode.UseProjectDirectory) Then
-                sDefaultFile = mMLProject.DataDirectory & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".ods"
+                sDefaultFile = System.IO.Path.GetDirectoryName(oDte.Solution.FileName) & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".ods"
             Else
                 sDefaultFile = AddInSettings.ExcelRecentDirectory & "\" & System.IO.Path.GetFileNameWithoutExtension(oDte.Solution.FileName) & ".ods"
             End If
@@ -539,9 +539,9 @@ Friend Class frmOpenDocumentImport
                                 Next
                             End If
                         Catch ex As Exception
-                            'ignore
+                            ErrorMessageService.ShowErrorDialog(ex, "Unhandled error performing Open Document Import")
                         End Try
-                        ' This is placed after the swallowing Catch, so an exception thrown inside
+                        ' This is placed after the reporting Catch, so an exception thrown inside
                         ' still reaches this decrement and balances IncrementBulkUpdate.
                         Await ProjToImport.TranslationStore.DecrementBulkUpdateAsync()
 
