@@ -425,7 +425,7 @@ Friend Class frmRemoveSupportAllProjects
                         ' neutral resources stay.
                         Dim RegexLocalResx As New System.Text.RegularExpressions.Regex("^.*\.[a-z\-]*\.resx$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                         For Each ThisItem In ResxItems
-                            If RegexLocalResx.IsMatch(ThisItem.Name) Then
+                            If RegexLocalResx.IsMatch(ThisItem.Name) AndAlso IsCultureResxName(ThisItem.Name) Then
                                 ThisItem.Delete()
                                 ActionRemoveLocalResxSpecific.Item(ThisProject) = True
                                 ActionRemoveLocalResxSpecific.StatusText = ml_string(1326, "Deleted")
@@ -434,9 +434,11 @@ Friend Class frmRemoveSupportAllProjects
                         'Cleanup possible hidden files
                         Dim FilesToDelete() As String = Directory.GetFiles(ThisProject.BaseDirectory, "*.*.resx", SearchOption.AllDirectories)
                         For Each FileToDelete In FilesToDelete
-                            File.Delete(FileToDelete)
-                            ActionRemoveLocalResxSpecific.Item(ThisProject) = True
-                            ActionRemoveLocalResxSpecific.StatusText = ml_string(1326, "Deleted")
+                            If RegexLocalResx.IsMatch(Path.GetFileName(FileToDelete)) AndAlso IsCultureResxName(Path.GetFileName(FileToDelete)) Then
+                                File.Delete(FileToDelete)
+                                ActionRemoveLocalResxSpecific.Item(ThisProject) = True
+                                ActionRemoveLocalResxSpecific.StatusText = ml_string(1326, "Deleted")
+                            End If
                         Next
                         dgvActions.InvalidateCell(ThisColumnIndex, ActionIndex)
                         dgvActions.Update()
@@ -525,5 +527,19 @@ Friend Class frmRemoveSupportAllProjects
             ErrorMessageService.ShowErrorDialog(ex, "Unhandled error")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' True when the segment before ".resx" is a known culture name, e.g. "Form1.de-DE.resx".
+    ''' </summary>
+    Private Function IsCultureResxName(ByVal FileName As String) As Boolean
+        Dim Parts() As String = FileName.Split("."c)
+        If Parts.Length < 3 Then Return False
+        Dim CultureName As String = Parts(Parts.Length - 2)
+        If CultureName.Length = 0 Then Return False
+        For Each Culture As System.Globalization.CultureInfo In System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.AllCultures)
+            If String.Equals(Culture.Name, CultureName, StringComparison.OrdinalIgnoreCase) Then Return True
+        Next
+        Return False
+    End Function
 
 End Class
