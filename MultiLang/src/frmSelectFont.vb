@@ -93,6 +93,7 @@ Friend Class frmSelectFont
         End If
         FontName = mFontName
         FontSize = mFontSize
+        objInstalledFonts.Dispose()
     End Function
 
 #End Region
@@ -120,7 +121,11 @@ Friend Class frmSelectFont
                 ' Families without a Regular style are skipped because the Font constructor would
                 ' throw for them.
                 If (objCurrentFamily.IsStyleAvailable(FontStyle.Regular)) Then
+                    Dim objOldFont As Font = objFamilyRow.Cells(colExample.Index).Style.Font
                     objFamilyRow.Cells(colExample.Index).Style.Font = New Font(objCurrentFamily, mFontSize)
+                    If (objOldFont IsNot Nothing) Then
+                        objOldFont.Dispose()
+                    End If
                 End If
             Next
         Catch objException As Exception
