@@ -241,7 +241,6 @@ Friend Class frmTranslationMemory
         mOriginalText = OriginalText
         ' Translation and Status are written back only when the dialog is closed with OK.
         mOrigTranslation = Translation.Value
-        mStatus = Status.Value
 
         lblOriginalLanguage.Text = mOriginal.CultureInfo.DisplayName
         lblNewLanguage.Text = mNew.CultureInfo.DisplayName
@@ -251,6 +250,7 @@ Friend Class frmTranslationMemory
         ' user edits count.
         mOriginalEdited = False
         ShowTranslation(Translation.Value)
+        mStatus = Status.Value
         Tabber.SelectedTab = tpTranslationMemory
 
         ' Reset so the Activated handler loads the grid once for this showing.
