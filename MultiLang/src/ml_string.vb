@@ -18,7 +18,7 @@ Friend Module MLString
     End Function
 
     Public Function ml_string(ByVal StringID As Integer, Optional ByVal Text As String = "") As String
-        Return ml_internal(StringID)
+        Return If(ml_internal(StringID), Text)
     End Function
     Public Function ml_internal(ByVal StringID As Integer) As String
         ' Keys are the ID with a leading underscore, so 42 reads "_42". If the settings are
