@@ -613,7 +613,7 @@ Partial Module modCodeModel
 					LinesAdded += 1
 				End If
 			Case enumProgrammingLanguage.clVisualBasic
-				Pattern = String.Format("^[ \t]*Imports[ \t]+{0}", System.Text.RegularExpressions.Regex.Escape(NamespaceName))
+				Pattern = String.Format("^[ \t]*Imports[ \t]+{0}(?![\w.])", System.Text.RegularExpressions.Regex.Escape(NamespaceName))
 				If Not Ep.FindPattern(Pattern, vsFindOptions.vsFindOptionsRegularExpression) Then
 					NewLineTextWithLineDirective = String.Format("Imports {0}", NamespaceName)
 					Await ViewWrapper.InsertLineAsync(Ep, NewLineTextWithLineDirective)
