@@ -279,7 +279,7 @@ Partial Module modCodeModel
                             BaseMemFunLine = EdpStart.GetText(EdpStart.LineLength)
                             Dim Match = Reg.Match(BaseMemFunLine)
                             IfaceLn = Match.Value & "  "
-                            If MLProject.WindowsStoreApp Then
+                            If HandlerTypeName = "RoutedEventHandler" Then
                                 Await ViewWrapper.InsertLineAsync(EdpStart)
 
                                 Await ViewWrapper.InsertLineAsync(EdpStart, IfaceLn & "private: System::Void  " & IfaceMemberName & " ( System::Object^ sender, RoutedEventArgs^ e )")
@@ -309,7 +309,7 @@ Partial Module modCodeModel
                                 BaseMemFunLine = EdpStart.GetText(EdpStart.LineLength)
                                 Match = Reg.Match(BaseMemFunLine)
                                 IfaceLn = Match.Value & "  "
-                                Await ViewWrapper.InsertLineAsync(EdpStart, IfaceLn & "this->" & BaseMemFunName & " += gcnew System::EventHandler(this, &" & ClassEl.Name & "::" & IfaceMemberName & ");")
+                                Await ViewWrapper.InsertLineAsync(EdpStart, IfaceLn & "this->" & BaseMemFunName & " += gcnew " & HandlerTypeName.Replace(".", "::") & "(this, &" & ClassEl.Name & "::" & IfaceMemberName & ");")
                             End If
                         End If
                     ' Other languages are reported as unsupported and return before Save, leaving
