@@ -297,9 +297,11 @@ LeaveFunction:
           StatusBool.Value = True
         End If
       Else
-        ' Here the call is placed after the InitializeComponent call, and StatusText and
-        ' StatusBool keep their reset values.
+        ' Here the call is placed after the InitializeComponent call, and the item is reported
+        ' as added.
         RoslynUtil.InsertCallAfterCall(foc.MainFile.RoslynLanguageName, RoslynDocEditor, RoslynFunction, "InitializeComponent", "ml_UpdateControls")
+        StatusText.Value = ml_string(846, "Added")
+        StatusBool.Value = True
       End If
     End If
 
