@@ -49,15 +49,18 @@ Partial Public Class GdbSqlite
                 End If
 
                 If lResult = DialogResult.OK Then
-                    Dim Query1 = New SQLiteCommand("DELETE FROM WordMap      WHERE TextID IN ( SELECT TextID FROM GeneralTexts WHERE StringID = @StringID )", Me.mConnection)
-                    Query1.Parameters.AddWithValue("@StringID", StringID)
-                    Call Query1.ExecuteNonQuery()
-                    Query1 = New SQLiteCommand("DELETE FROM GeneralTexts WHERE StringID = @StringID", Me.mConnection)
-                    Query1.Parameters.AddWithValue("@StringID", StringID)
-                    Call Query1.ExecuteNonQuery()
-                    Query1 = New SQLiteCommand("DELETE FROM GeneralIds   WHERE StringID = @StringID", Me.mConnection)
-                    Query1.Parameters.AddWithValue("@StringID", StringID)
-                    Call Query1.ExecuteNonQuery()
+                    Using Query1 = New SQLiteCommand("DELETE FROM WordMap      WHERE TextID IN ( SELECT TextID FROM GeneralTexts WHERE StringID = @StringID )", Me.mConnection)
+                        Query1.Parameters.AddWithValue("@StringID", StringID)
+                        Call Query1.ExecuteNonQuery()
+                    End Using
+                    Using Query1 = New SQLiteCommand("DELETE FROM GeneralTexts WHERE StringID = @StringID", Me.mConnection)
+                        Query1.Parameters.AddWithValue("@StringID", StringID)
+                        Call Query1.ExecuteNonQuery()
+                    End Using
+                    Using Query1 = New SQLiteCommand("DELETE FROM GeneralIds   WHERE StringID = @StringID", Me.mConnection)
+                        Query1.Parameters.AddWithValue("@StringID", StringID)
+                        Call Query1.ExecuteNonQuery()
+                    End Using
                 End If
 
             End If
