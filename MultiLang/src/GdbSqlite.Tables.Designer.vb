@@ -1016,17 +1016,19 @@ Partial Public Class GdbSqlite
 
         Public Sub RestoreSelected() Implements IGdbLanguages.RestoreSelected
             ' The Selected flags live in the registry, one value per IETF tag.
-            Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
-            For Each lang As LanguagesRow In Me.Rows
-                lang.Selected = CBool(regKey.GetValue(lang.IetfLanguageTag, 0))
-            Next
+            Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
+                For Each lang As LanguagesRow In Me.Rows
+                    lang.Selected = CBool(regKey.GetValue(lang.IetfLanguageTag, 0))
+                Next
+            End Using
         End Sub
 
         Public Sub SaveSelected() Implements IGdbLanguages.SaveSelected
-            Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
-            For Each lang As LanguagesRow In Me.Rows
-                regKey.SetValue(lang.IetfLanguageTag, If(lang.Selected, 1, 0))
-            Next
+            Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(RegKeyGdb)
+                For Each lang As LanguagesRow In Me.Rows
+                    regKey.SetValue(lang.IetfLanguageTag, If(lang.Selected, 1, 0))
+                Next
+            End Using
         End Sub
     End Class
 
