@@ -45,9 +45,10 @@ Partial Public Class GlobalDatabase
         
         Public Sub DeleteMe()
             Dim cn As OleDb.OleDbConnection = CType(modGlobal.gdb, GlobalDatabase).mConnection
-            Dim cmd As New OleDb.OleDbCommand("DELETE FROM WordMap WHERE TextID = ?", cn)
-            cmd.Parameters.AddWithValue("@TextID", TextID)
-            cmd.ExecuteNonQuery()
+            Using cmd As New OleDb.OleDbCommand("DELETE FROM WordMap WHERE TextID = ?", cn)
+                cmd.Parameters.AddWithValue("@TextID", TextID)
+                cmd.ExecuteNonQuery()
+            End Using
             Me.Delete()
         End Sub
         
