@@ -272,8 +272,9 @@ Partial Friend Class clsProject
             RemoveItemResult = RemovePitByName(MlStringModuleName, Delete)
         Else
             RemoveItemResult = RemovePitByName("MlString.h", Delete)
-            ' The result reported is the one for MlString.cpp. The header's result is replaced.
-            RemoveItemResult = RemovePitByName("MlString.cpp", Delete)
+            ' The result for MlString.cpp is reported, unless the cpp item was not found.
+            Dim CppResult As enumRemoveItemResult = RemovePitByName("MlString.cpp", Delete)
+            If CppResult <> enumRemoveItemResult.NotFound Then RemoveItemResult = CppResult
         End If
         Return RemoveItemResult
     End Function
