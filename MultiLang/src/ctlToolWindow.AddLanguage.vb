@@ -45,7 +45,7 @@ Partial Public Class ctlToolWindow
             vm.OriginalLanguages = languages
 
             If ShowAddLanguageWindow(vm) Then
-                Await AddLanguageAsync(New MyCultureInfo(vm.SelectedLanguage), vm.UseGlobalDatabase, vm.UseMicrosoftTranslator, vm.UseGoogleTranslator, vm.UseDeepLTranslator)
+                Await AddLanguageAsync(New MyCultureInfo(vm.SelectedLanguage), vm.UseGlobalDatabase, vm.UseMicrosoftTranslator AndAlso vm.AvailableMicrosoftTranslator, vm.UseGoogleTranslator AndAlso vm.AvailableGoogleTranslator, vm.UseDeepLTranslator AndAlso vm.AvailableDeepLTranslator)
             End If
         Catch ex As Exception
             caughtEx = ex
