@@ -19,41 +19,47 @@ Partial Public Class ctlToolWindow
 
         tgvControlsGlobal.SuspendRenumbering()
 
-        Dim foc As clsFormOrControl
-        Dim aspFiles As List(Of clsFormOrControl)
-        aspFiles = MLProject.FormsAndControls.Asp
-        Await SetTabIndexAsync(enumTabNumbers.tnControls)
-        InitProgressBar(aspFiles.Count, String.Format(ml_string(1637, "Scanning HTML: {0}"), MLProject.ProjectName))
-        ' Drop the old rows from the string ID index before clearing the nodes, so the index holds
-        ' no entries for rows that no longer exist.
-        RemoveNodesFromStringIDIndex(MLProject, MLProject.RootNodeControls.Nodes)
+        Dim scanError As Exception = Nothing
+        Try
+            Dim foc As clsFormOrControl
+            Dim aspFiles As List(Of clsFormOrControl)
+            aspFiles = MLProject.FormsAndControls.Asp
+            Await SetTabIndexAsync(enumTabNumbers.tnControls)
+            InitProgressBar(aspFiles.Count, String.Format(ml_string(1637, "Scanning HTML: {0}"), MLProject.ProjectName))
+            ' Drop the old rows from the string ID index before clearing the nodes, so the index holds
+            ' no entries for rows that no longer exist.
+            RemoveNodesFromStringIDIndex(MLProject, MLProject.RootNodeControls.Nodes)
 
-        MLProject.RootNodeControls.Nodes.Clear()
+            MLProject.RootNodeControls.Nodes.Clear()
 
-        HtmlParser.ScanWebConfig(MLProject)
+            HtmlParser.ScanWebConfig(MLProject)
 
-        For Each foc In aspFiles
-            If MLProject.ProjectInfo.IsIgnoredModule(foc.InternalName) Then
-                IgnoreControlsSingleComponent(foc)
-            Else
-                Await ScanSingleHtmlFileAsync(foc)
+            For Each foc In aspFiles
+                If MLProject.ProjectInfo.IsIgnoredModule(foc.InternalName) Then
+                    IgnoreControlsSingleComponent(foc)
+                Else
+                    Await ScanSingleHtmlFileAsync(foc)
+                End If
+
+                IncrementProgressBar()
+            Next
+            ' Collapse before sorting and expand afterwards; the saved expand state is then restored
+            ' on top of that.
+            Await CollapseOnMainThreadAsync(MLProject.RootNodeControls)
+
+            MLProject.RootNodeControls.Nodes.Sort(AddressOf clsLanguageGridRow.CompareNames)
+            Await ExpandOnMainThreadAsync(MLProject.RootNodeControls)
+
+            If AddInSettings.CacheAdditionalInformation Then
+                Await RestoreHtmlExpandStatusAsync(MLProject)
             End If
-
-            IncrementProgressBar()
-        Next
-        ' Collapse before sorting and expand afterwards; the saved expand state is then restored
-        ' on top of that.
-        Await CollapseOnMainThreadAsync(MLProject.RootNodeControls)
-
-        MLProject.RootNodeControls.Nodes.Sort(AddressOf clsLanguageGridRow.CompareNames)
-        Await ExpandOnMainThreadAsync(MLProject.RootNodeControls)
-
-        If AddInSettings.CacheAdditionalInformation Then
-            Await RestoreHtmlExpandStatusAsync(MLProject)
-        End If
+        Catch ex As Exception
+            scanError = ex
+        End Try
 
         Await MLProject.TranslationStore.DecrementBulkUpdateAsync()
         Await ResumeRenumberingOnMainThreadAsync(tgvControlsGlobal)
+        If scanError IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(scanError).Throw()
 
         ' save list of ignored controls / view code
         Await MLProject.ProjectInfo.SavePropertiesAsync()
@@ -79,21 +85,28 @@ Partial Public Class ctlToolWindow
         End If
         MLProject.TranslationStore.IncrementBulkUpdate()
         tgvControlsGlobal.SuspendRenumbering()
-        HtmlParser.ScanWebConfig(MLProject)
+        Dim scanError As Exception = Nothing
+        Try
+            HtmlParser.ScanWebConfig(MLProject)
 
 
-        NewRow = Await ScanSingleHtmlFileAsync(foc)
-        ' Modified texts are only checked when no current language is set.
-        If foc.CurrentLanguage Is Nothing Then
-            Await CheckForModifiedTextsAsync(MLProject)
-        End If
+            NewRow = Await ScanSingleHtmlFileAsync(foc)
+            ' Modified texts are only checked when no current language is set.
+            If foc.CurrentLanguage Is Nothing Then
+                Await CheckForModifiedTextsAsync(MLProject)
+            End If
 
-        If AddInSettings.CacheAdditionalInformation Then
-            Await RestoreHtmlExpandStatusAsync(MLProject)
-        End If
+            If AddInSettings.CacheAdditionalInformation Then
+                Await RestoreHtmlExpandStatusAsync(MLProject)
+            End If
+        Catch ex As Exception
+            scanError = ex
+        End Try
+
         Await MLProject.TranslationStore.DecrementBulkUpdateAsync()
 
         Await ResumeRenumberingOnMainThreadAsync(tgvControlsGlobal)
+        If scanError IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(scanError).Throw()
 
         ' save list of ignored controls / view code
         Await MLProject.ProjectInfo.SavePropertiesAsync()
