@@ -48,6 +48,7 @@ Partial Friend Class frmAddLanguageSelect2
         'We need 4 actions if we add code to the project (or an App.xaml file in the case of a WinStore app).
         Dim aliAppDefn As New clsActionListItem(enumActionCode.ac_LangSelect_AddAppDefnXaml, ml_string(1304, "Add an application definition file"))
         Dim aliAppCode As New clsActionListItem(enumActionCode.ac_LangSelect_AddAppDefnCodeVB, ml_string(1308, "Add an application definition code file"))
+        AppCodePit = Nothing
         If AppDefnPit Is Nothing Then
             aliAppDefn.SetInitialState(enumActionState.asNotDone, ml_string(1000, "Required"))
         Else
