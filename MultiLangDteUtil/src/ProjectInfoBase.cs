@@ -822,8 +822,8 @@ namespace MultiLangDteUtil
 
         /// <summary>
         /// Returns the path unchanged when it is not under the base directory. The prefix test is
-        /// case-sensitive. An empty base directory matches everything and drops the first
-        /// character.
+        /// case-sensitive. A path that only shares a name prefix with the base (a sibling folder) is
+        /// also returned unchanged.
         /// </summary>
         public string GetRelativePath(string FullPath)
         {
@@ -833,9 +833,17 @@ namespace MultiLangDteUtil
                 {
                     return FullPath.Substring(mBaseDirectory.Length);
                 }
-                else
+                else if (FullPath.Length == mBaseDirectory.Length)
+                {
+                    return "";
+                }
+                else if (FullPath[mBaseDirectory.Length] == '\\' || FullPath[mBaseDirectory.Length] == Path.DirectorySeparatorChar)
                 {
                     return FullPath.Substring(mBaseDirectory.Length + 1);
+                }
+                else
+                {
+                    return FullPath;
                 }
             }
             else
