@@ -56,6 +56,7 @@ Partial Public Class PdbSqlCompact
                     Project.ProjectItems.AddFromFile(mSdfFileName)
                 End If
             End If
+            If DlgRes <> DialogResult.OK Then Return False
 
             mPdbReadOnly = (File.GetAttributes(mSdfFileName) And FileAttributes.ReadOnly) <> 0
             If mPdbReadOnly Then
@@ -70,7 +71,9 @@ Partial Public Class PdbSqlCompact
             mPdbAdoNetConnection.Open()
 
             mInitialised = True
-            CheckDatabaseVersion()
+            If Not mPdbReadOnly Then
+                CheckDatabaseVersion()
+            End If
             Return True
         Catch ex As Exception
             exc = ex
@@ -137,7 +140,9 @@ Partial Public Class PdbSqlCompact
 
     Private Async Function RenameComponentAsync(OldName As String, NewName As String) As Task Implements IProjectInfo.RenameComponentAsync
         For Each oRow As PropertiesRow In mAdapterProperties.GetDataByComponentName(OldName)
-            Await RemoveSinglePropertyAsync(NewName, oRow.Name)
+            If String.Compare(OldName, NewName, True) <> 0 Then
+                Await RemoveSinglePropertyAsync(NewName, oRow.Name)
+            End If
             oRow.Component = NewName
             mAdapterProperties.Update(oRow)
         Next
@@ -148,7 +153,9 @@ Partial Public Class PdbSqlCompact
             Dim OldFullName As String = oRow.Name
             If OldFullName.StartsWith(OldName & ".") Then
                 Dim NewFullName As String = NewName & OldFullName.Substring(OldName.Length)
-                Await RemoveSinglePropertyAsync(Component, NewFullName)
+                If String.Compare(OldFullName, NewFullName, True) <> 0 Then
+                    Await RemoveSinglePropertyAsync(Component, NewFullName)
+                End If
                 oRow.Name = NewFullName
                 mAdapterProperties.Update(oRow)
             End If
