@@ -279,7 +279,7 @@ namespace MultiLangServices
         [ml_Category(67, "General")]
         [ml_DisplayName(101, "Incremental search")]
         [ml_Description(102, "Search for texts by typing when Multi-Language has the focus")]
-        [DefaultValue(false)]
+        [DefaultValue(true)]
         public bool IncrementalSearch { get; set; }
 
 
