@@ -68,6 +68,7 @@ namespace MultiLangServices
         public string GetEnumDescription_FromValue(Enum value)
         {
             FieldInfo fi = value.GetType().GetField(value.ToString());
+            if (fi == null) return value.ToString();
             return GetEnumDescription_FromFieldInfo(fi);
         }
 
