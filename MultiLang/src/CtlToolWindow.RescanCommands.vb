@@ -52,11 +52,17 @@ Partial Public Class ctlToolWindow
 
                 ' Runs on a thread-pool thread so the tool window's UI thread stays responsive
                 ' during the scan.
-                Await Task.Run(Function() DoubleScanAsync(Me.MenuCommandProject, enumScanRestore.Rescan, enumScanRestore.Rescan, True, False))
+                Dim scanError As Exception = Nothing
+                Try
+                    Await Task.Run(Function() DoubleScanAsync(Me.MenuCommandProject, enumScanRestore.Rescan, enumScanRestore.Rescan, True, False))
+                Catch se As Exception
+                    scanError = se
+                End Try
 
                 Await Me.MenuCommandProject.TranslationStore.DecrementBulkUpdateAsync()
 
                 Await Me.MenuCommandProject.ProjectInfo.DecrementBulkUpdateAsync()
+                exError = scanError
             End If
         Catch ex As Exception
             exError = ex
