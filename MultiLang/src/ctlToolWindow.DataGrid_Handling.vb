@@ -75,11 +75,18 @@ Partial Public Class ctlToolWindow
                         lang.Selected = False
                     End If
                 Next
-                Await DoOnlineTranslationAsync(proj, TranslatorWrapper, dirtyNodes)
+                dirtyNodes = New List(Of clsLanguageGridRow)
+                Dim translateError As Exception = Nothing
+                Try
+                    Await DoOnlineTranslationAsync(proj, TranslatorWrapper, dirtyNodes)
+                Catch te As Exception
+                    translateError = te
+                End Try
                 ' Bulk updates end before the dirty resources are stored, so the store sees the
                 ' finished translations.
                 Await proj.TranslationStore.DecrementBulkUpdateAsync()
                 Await proj.ProjectInfo.DecrementBulkUpdateAsync()
+                If translateError IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(translateError).Throw()
                 Await StoreDirtyResourcesAsync(dirtyNodes, proj)
             Next
 
