@@ -111,6 +111,8 @@ Partial Public Class ctlToolWindow
                 End If
 
                 'Non-deep translation
+                Dim translateError As Exception = Nothing
+                Try
                 If GeneralSettings.UseMicrosoftTranslator Then
                     ' Before each translator runs, the new language is made the only selected one.
                     ' This is repeated for each translator.
@@ -136,9 +138,13 @@ Partial Public Class ctlToolWindow
                     newLanguage.Selected = True
                     Await DoOnlineTranslationAsync(project, DLWrapper, dirtyResources)
                 End If
+                Catch te As Exception
+                    translateError = te
+                End Try
 
                 Await project.TranslationStore.DecrementBulkUpdateAsync()
                 Await project.ProjectInfo.DecrementBulkUpdateAsync()
+                If translateError IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(translateError).Throw()
 
                 ' Dirty rows are stored only after both bulk updates have been ended.
                 Await StoreDirtyResourcesAsync(dirtyResources, project)
