@@ -126,6 +126,8 @@ Partial Public Class ctlToolWindow
                         ' Before each translator runs, only the new culture is left selected. The
                         ' translators run in a fixed order (Microsoft, Google, DeepL) and share
                         ' lstRows.
+                        Dim translateError As Exception = Nothing
+                        Try
                         If blnTranslateWithMicrosoft Then
                             For Each l In objProject.Languages
                                 l.Selected = False
@@ -152,9 +154,13 @@ Partial Public Class ctlToolWindow
                             newCultureInfo.Selected = True
                             Await DoOnlineTranslationAsync(objProject, modGlobal.DLWrapper, lstRows)
                         End If
+                        Catch te As Exception
+                            translateError = te
+                        End Try
 
                         Await objProject.TranslationStore.DecrementBulkUpdateAsync
                         Await objProject.ProjectInfo.DecrementBulkUpdateAsync
+                        If translateError IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(translateError).Throw()
 
                         ' store all dirty and status changed resources
                         Await StoreDirtyResourcesAsync(lstRows, objProject)
