@@ -29,15 +29,12 @@ Imports System.Runtime.InteropServices.ComTypes
 Partial Public Class ctlToolWindow
     Inherits UserControl
 
-    Private _projectsLanguageChanged As Boolean
-
     ''' <summary>
     ''' Moves every active project that contains the old tag to the new tag. Projects that already
     ''' hold the new tag are left unchanged. If both tags have the same name, nothing happens.
+    ''' Returns True when at least one project was changed.
     ''' </summary>
-    Private Async Function ChangeLanguageInProjectsAsync(mci As MyCultureInfo, ciNew As MyCultureInfo) As Task
-
-        _projectsLanguageChanged = False
+    Private Async Function ChangeLanguageInProjectsAsync(mci As MyCultureInfo, ciNew As MyCultureInfo) As Task(Of Boolean)
 
         If ciNew.CultureInfo.Name <> mci.CultureInfo.Name Then
 
@@ -88,7 +85,6 @@ Partial Public Class ctlToolWindow
 
             If ProjectsToBeChanged.Count > 0 Then
 
-                _projectsLanguageChanged = True
                 'get the "missing" ci
                 ciNew.AddSpecificAndNeutralToGDB()
                 ciNew.InitMicrosoftTranslatorSupport()
@@ -120,9 +116,11 @@ Partial Public Class ctlToolWindow
                     End If
 
                 Next
+                Return True
 
             End If
         End If
+        Return False
 
     End Function
 
@@ -178,8 +176,7 @@ Partial Public Class ctlToolWindow
             If ciSelected IsNot Nothing Then
                 Dim ciNew As New MyCultureInfo(ciSelected)
 
-                Await ChangeLanguageInProjectsAsync(MouseClickLang, ciNew)
-                If Not _projectsLanguageChanged Then Exit Function
+                If Not Await ChangeLanguageInProjectsAsync(MouseClickLang, ciNew) Then Exit Function
 
                 ' Columns are matched by the old tag and reinitialised for the new culture. The
                 ' same is done for the source and resource grids below.
