@@ -104,9 +104,9 @@ Partial Module modCodeModel
 
         Select Case LanguageUUID
             Case CodeModelLanguageConstants.vsCMLanguageVB
-                ' A VB line ending in "_" continues onto the next line. Keep stepping down until
+                ' A VB line ending in "_", "," or "(" continues onto the next line. Keep stepping down until
                 ' the signature is complete.
-                While FuncText.EndsWith("_")
+                While FuncText.EndsWith("_") OrElse FuncText.EndsWith(",") OrElse FuncText.EndsWith("(")
                     'sometimes the param list spans several lines
                     SigEnd.LineDown()
                     FuncText = SigEnd.GetText(SigEnd.LineLength)
