@@ -81,8 +81,8 @@ Partial Module modCodeModel
             ' unchanged.
             DocModified.Value = False
             With ListItem
-                .AddHandlerStatus = enumTristate.IsTrue
-                .AddHandlerText = ml_string ( 845 , "Already present" )
+                .RemoveHandlerStatus = enumTristate.IsTrue
+                .RemoveHandlerText = ml_string ( 845 , "Already present" )
             End With
             GoTo DoneWithRemoveHandler
         End If
@@ -312,9 +312,9 @@ AddRemoveHandlerStatementExistingMethodUsingRoslyn:
                                       RoslynRemoveHandlerStatement )
 
         With ListItem
-            .AddHandlerText = ml_string ( 846 , _
-                                          "Added" )
-            .AddHandlerStatus = enumTristate.IsTrue
+            .RemoveHandlerText = ml_string ( 846 , _
+                                             "Added" )
+            .RemoveHandlerStatus = enumTristate.IsTrue
         End With
 
 DoneWithRemoveHandler:
