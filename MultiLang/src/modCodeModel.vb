@@ -376,6 +376,7 @@ Partial Module modCodeModel
 
               ' Replace "\" with "\\" to avoid escapes like "\n", "\t", "\r"
               Dim Text = Replace(OrigText, "\", "\\")
+              Text = Replace(Text, """", "\""")
               sb.Append(IndentString)
               sb.AppendLine(String.Format("  {0}.InnerHtml = ml.ml_string ( {1}, ""{2}"" ) ;", prop.TagIdAttribute, row.StringId, Text))
 
@@ -491,7 +492,7 @@ Partial Module modCodeModel
                 str_name = String.Format("resources->GetString(L""{0}"")", ResourceName)
               End If
               If NodeType = enumNodeType.ntExtendedProperty Then
-                CompilerName = CompilerName.Replace("?", String.Format("ML_STRING ( {0}, ""{1}"" )", row.StringId, Text))
+                CompilerName = CompilerName.Replace("?", str_name)
                 sb.Append(IndentString)
                 sb.AppendLine(String.Format("  {0} ;", CompilerName))
               ElseIf UpdateControlsMode = enumUpdateControlsMode.ExplicitLocal Then
@@ -509,7 +510,7 @@ Partial Module modCodeModel
                 End If
               Else
                 sb.Append(IndentString)
-                sb.AppendLine(String.Format("  {0} = ML_STRING ( {1}, ""{2}"" ) ;", CompilerName, row.StringId, Text))
+                sb.AppendLine(String.Format("  {0} = {1} ;", CompilerName, str_name))
               End If
           End Select
         End If
