@@ -1185,6 +1185,9 @@ Module modGlobal
                 '   11110xxx = 4 bytes +
                 byteCount = 4
                 llUtf8 = True
+            Else
+                llRetVal = False
+                Exit While
             End If
 
             Dim I2 As Integer
@@ -1275,6 +1278,9 @@ Module modGlobal
                 '   11110xxx = 4 bytes +
                 byteCount = 4
                 llUtf8 = True
+            Else
+                llRetVal = False
+                Exit While
             End If
 
             Dim I2 As Integer
@@ -1506,8 +1512,8 @@ Module modGlobal
                     Dim CItem As ColorableItems
                     CItem = FoCItems.Item("Plain Text")
                     If CItem Is Nothing Then
-                        PlainTextForeground = SystemColors.Window
-                        PlainTextBackground = SystemColors.WindowText
+                        PlainTextForeground = SystemColors.WindowText
+                        PlainTextBackground = SystemColors.Window
                     Else
                         ' Fonts and Colors reports OLE colour values, hence
                         ' ColorTranslator.FromOle.
