@@ -209,6 +209,11 @@ Module modGlobalDbUtil
                                                                        MLString.ml_string(1249, "Database is configured to use the SQL Server Compact file:") + ControlChars.CrLf + AddInSettings.GlobalDBSQLCompactFileName + ControlChars.CrLf +
                                                                        MLString.ml_string(964, "The connection string used was:") + ControlChars.CrLf + ConnectionString,
                                                                        MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                        Case enumGbdConnectionMode.SQLite
+                            Await ErrorMessageService.ShowMessageAsync(MLString.ml_string(962, "Failed to open global database.") + ControlChars.CrLf +
+                                                                       MLString.ml_string(3702, "Database is configured to use the SQLite file:") + ControlChars.CrLf + AddInSettings.GlobalDBSQLiteFileName + ControlChars.CrLf +
+                                                                       MLString.ml_string(964, "The connection string used was:") + ControlChars.CrLf + ConnectionString,
+                                                                       MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     End Select
                 End If
             Else
