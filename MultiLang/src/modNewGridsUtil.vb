@@ -724,7 +724,6 @@ Module modNewGridsUtil
 			If Node.Nodes.Count > 0 Then
 				If Node.MLProject Is Nothing Then
 					GetHiddenNodesForProject(MLProject, Node.Nodes, FoundNodes)
-					GetHiddenNodes(Node.Nodes, FoundNodes)
 				ElseIf Node.MLProject Is MLProject Then
 					GetHiddenNodes(Node.Nodes, FoundNodes)
 				End If
