@@ -95,6 +95,7 @@ Module modSubStringInfo
         Dim RightEditPoint = TextDoc.CreateEditPoint()
         RightEditPoint.MoveToLineAndOffset(this.OuterEndLine, this.OuterEndChar)
         Await ViewWrapper.ReplaceTextAsync(LeftEditPoint, RightEditPoint, AttribName)
+        Dim LiteralStartPoint = LeftEditPoint.CreateEditPoint()
 
         ' The literal has already been replaced using the stored outer positions. Only now is the
         ' attribute name position read, so the prefix can be checked and edited.
@@ -123,7 +124,7 @@ Module modSubStringInfo
         End If
 
 
-        this.SetOuterPosStartEnd2(LeftEditPoint.Line, LeftEditPoint.LineCharOffset, RightEditPoint.Line, RightEditPoint.LineCharOffset, AttribName)
+        this.SetOuterPosStartEnd2(LiteralStartPoint.Line, LiteralStartPoint.LineCharOffset, RightEditPoint.Line, RightEditPoint.LineCharOffset, AttribName)
 
     End Function
 
@@ -161,6 +162,7 @@ Module modSubStringInfo
         Dim RightEditPoint = TextDoc.CreateEditPoint()
         RightEditPoint.MoveToLineAndOffset(this.OuterEndLine, this.OuterEndChar)
         Await ViewWrapper.ReplaceTextAsync(LeftEditPoint, RightEditPoint, AttribName)
+        Dim LiteralStartPoint = LeftEditPoint.CreateEditPoint()
 
         LeftEditPoint.MoveToLineAndOffset(this.AttribPosLine, this.AttribPosChar)
 
@@ -184,7 +186,7 @@ Module modSubStringInfo
         End If
 
 
-        this.SetOuterPosStartEnd2(LeftEditPoint.Line, LeftEditPoint.LineCharOffset, RightEditPoint.Line, RightEditPoint.LineCharOffset, AttribName)
+        this.SetOuterPosStartEnd2(LiteralStartPoint.Line, LiteralStartPoint.LineCharOffset, RightEditPoint.Line, RightEditPoint.LineCharOffset, AttribName)
 
     End Function
 
