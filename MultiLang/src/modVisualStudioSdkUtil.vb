@@ -134,7 +134,14 @@ Module modVisualStudioSdkUtil
         ' Requests the new folder as IVsHierarchy so the pointer can be cast directly below.
         Dim Iid As Guid = GetType(IVsHierarchy).GUID
         Microsoft.VisualStudio.ErrorHandler.ThrowOnFailure(vssolution.CreateProject(solutionFolderGUID, Nothing, Nothing, "Solution Items", 0, Iid, newFolder))
-        Dim hierarchy As IVsHierarchy = DirectCast(System.Runtime.InteropServices.Marshal.GetObjectForIUnknown(newFolder), IVsHierarchy)
+        Dim hierarchy As IVsHierarchy
+        Try
+            hierarchy = DirectCast(System.Runtime.InteropServices.Marshal.GetObjectForIUnknown(newFolder), IVsHierarchy)
+        Finally
+            If newFolder <> IntPtr.Zero Then
+                System.Runtime.InteropServices.Marshal.Release(newFolder)
+            End If
+        End Try
         Const VSITEMID_ROOT As UInteger = &HFFFFFFFEUI
         Dim objextern As Object = Nothing
         ' VSITEMID_ROOT reads the property of the folder node itself.
