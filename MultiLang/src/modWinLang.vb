@@ -651,6 +651,12 @@ Module modWinLang
                 SubLangCode = 1
             Case "SUBLANG_SYS_DEFAULT"
                 SubLangCode = 2
+            Case "SUBLANG_CUSTOM_DEFAULT"
+                SubLangCode = 3
+            Case "SUBLANG_CUSTOM_UNSPECIFIED"
+                SubLangCode = 4
+            Case "SUBLANG_UI_CUSTOM_DEFAULT"
+                SubLangCode = 5
         End Select
 
         ' Names are compared with =, so case sensitivity follows the Option Compare setting in

@@ -40,19 +40,23 @@ Public Class CppJobTests
     End Sub
 
     ' Original language on the added Portuguese (Brazil), whose block a store wrote into CppApp.rc: the English block becomes
-    ' the Portuguese (Brazil) one, and after the next store the file holds one block per language.
-    <Fact>
-    Public Sub MakingAnAddedLanguageTheOriginalKeepsOneRcBlockPerLanguage()
+    ' the Portuguese (Brazil) one, and after the next store the file holds one block per language. Croatian (Bosnia and
+    ' Herzegovina) has no sub-language name of its own, so its block is written as SUBLANG_CUSTOM_UNSPECIFIED and must be
+    ' read back as hr-BA.
+    <Theory>
+    <InlineData("pt-BR", "Adeus", "LANG_PORTUGUESE, SUBLANG_PORTUGUESE_BRAZILIAN")>
+    <InlineData("hr-BA", "Zbogom", "LANG_BOSNIAN, SUBLANG_CUSTOM_UNSPECIFIED")>
+    Public Sub MakingAnAddedLanguageTheOriginalKeepsOneRcBlockPerLanguage(IetfTag As String, Translation As String, Block As String)
         ToolWindowHarness.Run(
             Sub(h)
-                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "pt-BR", "Goodbye", "Adeus")
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", IetfTag, "Goodbye", Translation)
                 h.Execute(h.Window.Command_store_resources_current_project)
-                NavigationJobTests.SetField(h.Window, "MouseClickIetfTag", "pt-BR")
+                NavigationJobTests.SetField(h.Window, "MouseClickIetfTag", IetfTag)
                 ToolWindowHarness.Invoke(h.Window, "cmiLanguageOriginal_Click", Nothing, EventArgs.Empty)
-                ToolWindowHarness.PumpUntil(h, Function() h.Project("CppApp").OriginalIetfTag = "pt-BR")
+                ToolWindowHarness.PumpUntil(h, Function() h.Project("CppApp").OriginalIetfTag = IetfTag)
                 h.Execute(h.Window.Command_store_resources_current_project)
                 Assert.Empty(h.UnexpectedDialogs)
-                Assert.Equal({"LANG_PORTUGUESE, SUBLANG_PORTUGUESE_BRAZILIAN", "LANG_ENGLISH, SUBLANG_ENGLISH_US"},
+                Assert.Equal({Block, "LANG_ENGLISH, SUBLANG_ENGLISH_US"},
                              Text.RegularExpressions.Regex.Matches(h.ReadFile("CppApp/CppApp.rc"), "LANGUAGE (\w+, \w+)").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value))
             End Sub)
     End Sub
