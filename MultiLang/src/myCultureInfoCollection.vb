@@ -100,6 +100,10 @@ Public Class MyCultureInfoCollection
         Log("Initialising languages collection from project database")
         For Each Lang As ILanguage In Store.ProjectLanguages
             Dim mci As MyCultureInfo = Me.AddIetfTag(Lang.IetfTag)
+            If mci Is Nothing Then
+                Log("Language tag not recognised: {0}", Lang.IetfTag)
+                Continue For
+            End If
 
             Dim id As Integer = Lang.LCID
             mci.AddSpecificAndNeutralToGDB()
