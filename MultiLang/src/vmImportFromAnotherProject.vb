@@ -425,9 +425,9 @@ Public Class vmImportFromAnotherProject
 
                 If ext.EqualsNoCase(".resx") Then
 
-                    ' Three or more dot parts mean a culture file was picked. Stripping one more
-                    ' extension turns "Strings.de" into "Strings".
-                    If (allparts.Count > 2) Then
+                    ' Three or more dot parts mean a culture file was picked when the shorter base
+                    ' file exists. Stripping one more extension turns "Strings.de" into "Strings".
+                    If (allparts.Count > 2 AndAlso IO.File.Exists(IO.Path.Combine(folder, String.Format("{0}.resx", System.IO.Path.GetFileNameWithoutExtension(name))))) Then
                         name = System.IO.Path.GetFileNameWithoutExtension(name)
                     End If
 
@@ -443,10 +443,10 @@ Public Class vmImportFromAnotherProject
                     Dim files As String() = IO.Directory.GetFiles(folder, String.Format("{0}.*.resx", name), IO.SearchOption.TopDirectoryOnly)
 
                     For Each aNeutralFile As String In files
-                        ' The culture is the part after the first dot, for example "de-DE" from
-                        ' "Strings.de-DE.resx". A part that CultureInfo rejects causes the whole
-                        ' file to be skipped.
-                        Dim neutralext As String = IO.Path.GetFileName(aNeutralFile).Split("."c)(1)
+                        ' The culture is the part between the base name and ".resx", for example
+                        ' "de-DE" from "Strings.de-DE.resx". A part that CultureInfo rejects causes
+                        ' the whole file to be skipped.
+                        Dim neutralext As String = IO.Path.GetFileNameWithoutExtension(aNeutralFile).Substring(name.Length + 1)
                         Dim neutralCulture As Globalization.CultureInfo = Nothing
                         Try
                             neutralCulture = New Globalization.CultureInfo(neutralext)
@@ -730,7 +730,7 @@ Public Class vmImportFromAnotherProject
                     Dim ri As New clsImportFromResource With {.ResourceName = resName, .OriginalText = originalText}
                     ResourceItems.Add(ri)
                     For Each translation As KeyValuePair(Of String, String) In resource.Translations
-
+                        If Not languages.ContainsKey(translation.Key) Then Continue For
                         Dim ietf As String
                         ietf = languages(translation.Key)
                         If (ri.Translations.ContainsKey(ietf)) Then

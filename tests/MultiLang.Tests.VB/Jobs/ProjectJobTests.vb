@@ -120,6 +120,26 @@ Public Class ProjectJobTests
             End Sub)
     End Sub
 
+    ' Import from another project, the base file picked being "My.Strings.resx" (a dot in its name) with
+    ' "My.Strings.de.resx" beside it translating "Greet" as "Hallo": the German text is imported.
+    <Fact>
+    Public Sub ImportingFromAResxWhoseNameHasADotStoresItsTranslations()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h, p, "Greet", "Grüßen")
+                Dim folder = Directory.CreateDirectory(Path.Combine(h.Folder, "Other")).FullName
+                File.WriteAllText(Path.Combine(folder, "My.Strings.resx"), h.ReadFile("VbWinApp/Form1.resx"))
+                File.WriteAllText(Path.Combine(folder, "My.Strings.de.resx"), h.ReadFile("VbWinApp/Form1.resx").Replace("<value>Greet</value>", "<value>Hallo</value>"))
+                Dim vm As New vmImportFromAnotherProject(p) With {.MatchingOption = ImportFromAnotherProjectMatch.OriginalText, .TranslationsOption = ImportFromAnotherProjectTranslations.AllTranslations, .AutomaticRefresh = True}
+                vm.ResourceFile = Path.Combine(folder, "My.Strings.resx")
+                h.Pump(CType(vm.ImportCommand, IAsyncRelayCommand).ExecuteAsync(Nothing))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim id = p.TranslationStore.TranslationsForLang("en-US", ITranslationStore.SortTranslations.stNone).First(Function(t) t.Text = "Greet").ID
+                Assert.Equal("Hallo", p.TranslationStore.TranslationForIDAndLang(id, "de").Text)
+            End Sub)
+    End Sub
+
     ' Tools > Project properties, storage "XML files at project and solution level" chosen: the translations move to
     ' the solution's Sample_mlt.xml, the settings to VbWinApp_mlp.xml; VbWinApp_ml.xml leaves the project.
     <Fact>
