@@ -276,8 +276,11 @@ Public Class vmModifiedTexts
         Try
             If Me.ShowNode IsNot Nothing AndAlso currentItem IsNot Nothing AndAlso currentItem.Node IsNot Nothing Then
                 Me.EnableUI = False
-                Await Me.ShowNode.Invoke(currentItem.Node)
-                Me.EnableUI = True
+                Try
+                    Await Me.ShowNode.Invoke(currentItem.Node)
+                Finally
+                    Me.EnableUI = True
+                End Try
             End If
         Catch ex As Exception
         End Try
