@@ -38,8 +38,8 @@ Partial Public Class ctlToolWindow
             For Each ietftag As String In PrjLangSet(order)
 
                 If (Not ActiveLanguages.ExistsByIetfTag(ietftag)) Then
-                    Dim mci As MyCultureInfo = New MyCultureInfo(New System.Globalization.CultureInfo(ietftag))
-                    ActiveLanguages.Add(mci)
+                    ' A tag that CultureInfo rejects is skipped, as in InitFromDatabase.
+                    ActiveLanguages.AddIetfTag(ietftag)
                 End If
 
             Next

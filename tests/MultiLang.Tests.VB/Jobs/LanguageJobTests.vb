@@ -72,6 +72,22 @@ Public Class LanguageJobTests
             End Sub)
     End Sub
 
+    ' The project store holds, beside German, a language tag this system's cultures do not know (written elsewhere):
+    ' closing and selecting VbWinApp again opens it with its German column; the unknown tag is left out.
+    <Fact>
+    Public Sub SelectingAProjectWhoseStoreHoldsAnUnknownLanguageOpensIt()
+        ToolWindowHarness.Run(
+            Sub(h)
+                AddGerman(Open(h))
+                Dim p = h.Project("VbWinApp")
+                h.Pump(p.TranslationStore.AddLanguageAsync("qq-ZZ", 4096, "Unknown", 3))
+                h.Pump(CType(Invoke(h.Window, "CloseAllProjectsAsync"), Task))
+                h.Execute(h.Window.Command_select_project_scan, p)
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains(h.Resources.Columns.OfType(Of clsDgvLanguageTextColumn)(), Function(c) c.LanguageIetfTag = "de-DE")
+            End Sub)
+    End Sub
+
     ''' <summary>Pre-seeds the original language (the new-project wizard is WPF) and picks VbWinApp with a scan. The
     ''' dialog of that name gets the answer; any other is cancelled, the Localizable query (as in the scan test) unlisted.</summary>
     Private Shared Function Open(h As ToolWindowHarness, Optional dialog As String = Nothing, Optional answer As Action(Of Form) = Nothing) As ToolWindowHarness
