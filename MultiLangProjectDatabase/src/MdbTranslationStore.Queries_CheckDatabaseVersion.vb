@@ -719,7 +719,7 @@ Partial Public Class MdbTranslationStore
 
       Dim lIetfTmp As String
       Dim lLangID As Integer
-      Dim lComma As Integer = 1
+      Dim lUnknownTagNumber As Integer = 1
 
       lCmd = New System.Data.OleDb.OleDbCommand("SELECT * FROM Languages", Me.mPdbAdoNetConnection)
       Dim lAdap As New System.Data.OleDb.OleDbDataAdapter(lCmd)
@@ -733,8 +733,8 @@ Partial Public Class MdbTranslationStore
           ' unique index below can be built.
           lIetfTmp = (New System.Globalization.CultureInfo(lLangID)).Name
         Catch ex As Exception
-          lIetfTmp = "x-ML" & lComma
-          lComma += 1
+          lIetfTmp = "x-ML" & lUnknownTagNumber
+          lUnknownTagNumber += 1
         End Try
         Dim lCmd2 = New System.Data.OleDb.OleDbCommand(String.Format(
                     "UPDATE Languages SET IetfLanguageTag = '{0}' WHERE LanguageID = {1}",
