@@ -55,7 +55,7 @@ namespace MultiLangOnline
         bool OpenConnection();
         Task<bool> GetLanguages();
         bool SupportedAsSource(CultureInfo SourceLanguage);
-        bool SupportedAsTarget(CultureInfo SourceLanguage);
+        bool SupportedAsTarget(CultureInfo TargetLanguage);
 
         /// <summary>
         /// Results go into OutputList supplied by the caller rather than a return value; the

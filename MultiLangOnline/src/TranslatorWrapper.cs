@@ -59,7 +59,7 @@ namespace MultiLangOnline
         }
 
         public bool SupportedAsSource(CultureInfo SourceLanguage) { return Code(SourceCodes, SourceLanguage) != null; }
-        public bool SupportedAsTarget(CultureInfo SourceLanguage) { return Code(TargetCodes, SourceLanguage) != null; }
+        public bool SupportedAsTarget(CultureInfo TargetLanguage) { return Code(TargetCodes, TargetLanguage) != null; }
 
         public async Task<bool> ProcessTranslations(List<string> InputList, List<string> OutputList, CultureInfo SourceLanguage, CultureInfo TargetLanguage)
         {
