@@ -32,10 +32,10 @@ Partial Public Class PdbXml_ProjectInfo
         End If
     End Function
 
-    Private Async Function SetStringIDAsync(ByVal pirogue As IControlProperty, ByVal StringID As Integer) As Task Implements IProjectInfo.SetStringIDAsync
-        ' CType throws if pirogue is not a PropertiesRow; Nothing passes through, so only the save
+    Private Async Function SetStringIDAsync(ByVal ControlProperty As IControlProperty, ByVal StringID As Integer) As Task Implements IProjectInfo.SetStringIDAsync
+        ' CType throws if ControlProperty is not a PropertiesRow; Nothing passes through, so only the save
         ' runs.
-        Dim r = CType(pirogue, PropertiesRow)
+        Dim r = CType(ControlProperty, PropertiesRow)
         If r IsNot Nothing Then
             ' -1 means no string ID and is stored as a null column, not as -1.
             If StringID = -1 Then
@@ -47,8 +47,8 @@ Partial Public Class PdbXml_ProjectInfo
         Await InternalWriteXmlIfNotBulkUpdateAsync()
     End Function
 
-    Private Async Function SetSelectedAsync(ByVal pirogue As IControlProperty, ByVal Selected As Boolean) As Task Implements IProjectInfo.SetSelectedAsync
-        Dim r = CType(pirogue, PropertiesRow)
+    Private Async Function SetSelectedAsync(ByVal ControlProperty As IControlProperty, ByVal Selected As Boolean) As Task Implements IProjectInfo.SetSelectedAsync
+        Dim r = CType(ControlProperty, PropertiesRow)
         If r IsNot Nothing Then
             r.Selected = Selected
             ' Selecting unhides the row; SetHiddenAsync does the reverse, so these setters never
@@ -60,8 +60,8 @@ Partial Public Class PdbXml_ProjectInfo
         Await InternalWriteXmlIfNotBulkUpdateAsync()
     End Function
 
-    Private Async Function SetResourceNameAsync(ByVal pirogue As IControlProperty, ByVal ResourceName As String) As Task Implements IProjectInfo.SetResourceNameAsync
-        Dim r = CType(pirogue, PropertiesRow)
+    Private Async Function SetResourceNameAsync(ByVal ControlProperty As IControlProperty, ByVal ResourceName As String) As Task Implements IProjectInfo.SetResourceNameAsync
+        Dim r = CType(ControlProperty, PropertiesRow)
         If r IsNot Nothing Then
             ' Null and empty names are both stored as a null column, so they read back the same.
             If String.IsNullOrEmpty(ResourceName) Then
@@ -73,8 +73,8 @@ Partial Public Class PdbXml_ProjectInfo
         Await InternalWriteXmlIfNotBulkUpdateAsync()
     End Function
 
-    Private Async Function SetHiddenAsync(ByVal pirogue As IControlProperty, ByVal Hidden As Boolean) As Task Implements IProjectInfo.SetHiddenAsync
-        Dim r = CType(pirogue, PropertiesRow)
+    Private Async Function SetHiddenAsync(ByVal ControlProperty As IControlProperty, ByVal Hidden As Boolean) As Task Implements IProjectInfo.SetHiddenAsync
+        Dim r = CType(ControlProperty, PropertiesRow)
         If r IsNot Nothing Then
             r.Hidden = Hidden
             If Hidden Then
@@ -86,8 +86,8 @@ Partial Public Class PdbXml_ProjectInfo
         Await InternalWriteXmlIfNotBulkUpdateAsync()
     End Function
 
-    Private Async Function SetNameAsync(ByVal pirogue As IControlProperty, ByVal Name As String) As Task Implements IProjectInfo.SetNameAsync
-        Dim r = CType(pirogue, PropertiesRow)
+    Private Async Function SetNameAsync(ByVal ControlProperty As IControlProperty, ByVal Name As String) As Task Implements IProjectInfo.SetNameAsync
+        Dim r = CType(ControlProperty, PropertiesRow)
         If r IsNot Nothing Then
             r.Name = Name
         End If

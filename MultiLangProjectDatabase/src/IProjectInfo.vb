@@ -44,13 +44,13 @@ Public Interface IProjectInfo
   Function IgnoredModuleNames() As ICollection(Of String)
   Function IgnoreModuleAsync(ModuleName As String, Ignore As Boolean) As Task
 
-  Function SavePropertyAsync(pirogue As IControlProperty) As Task
+  Function SavePropertyAsync(ControlProperty As IControlProperty) As Task
   Function SavePropertiesAsync() As Task
-  Function SetStringIDAsync(pirogue As IControlProperty, StringID As Integer) As Task
-  Function SetSelectedAsync(pirogue As IControlProperty, Selected As Boolean) As Task
-  Function SetResourceNameAsync(pirogue As IControlProperty, ResourceName As String) As Task
-  Function SetHiddenAsync(pirogue As IControlProperty, Hidden As Boolean) As Task
-  Function SetNameAsync(pirogue As IControlProperty, ResourceName As String) As Task
+  Function SetStringIDAsync(ControlProperty As IControlProperty, StringID As Integer) As Task
+  Function SetSelectedAsync(ControlProperty As IControlProperty, Selected As Boolean) As Task
+  Function SetResourceNameAsync(ControlProperty As IControlProperty, ResourceName As String) As Task
+  Function SetHiddenAsync(ControlProperty As IControlProperty, Hidden As Boolean) As Task
+  Function SetNameAsync(ControlProperty As IControlProperty, ResourceName As String) As Task
 
   Function RenameComponentAsync(OldName As String, NewName As String) As Task
   Function RenameControlAsync(Component As String, OldName As String, NewName As String) As Task

@@ -171,7 +171,7 @@ Partial Public Class MdbTranslationStore
 
     End Function
 
-    Private Async Function SavePropertyAsync(pirogue As IControlProperty) As Task Implements IProjectInfo.SavePropertyAsync
+    Private Async Function SavePropertyAsync(ControlProperty As IControlProperty) As Task Implements IProjectInfo.SavePropertyAsync
 
         If mPdbReadOnly Then
             _log.Log("Not storing StringID for property in read only database")
@@ -187,7 +187,7 @@ Partial Public Class MdbTranslationStore
                 Dim LAdapter As New PropertiesTableAdapter With {
                     .Connection = LConnection
                 }
-                LAdapter.Update(CType(pirogue, PropertiesRow))
+                LAdapter.Update(CType(ControlProperty, PropertiesRow))
                 LAdapter.Connection = Nothing
                 LAdapter.Dispose()
 

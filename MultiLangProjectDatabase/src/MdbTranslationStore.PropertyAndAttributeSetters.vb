@@ -76,12 +76,12 @@ Partial Public Class MdbTranslationStore
     '   Called to adjust the selected value of a property
     '
     '------------------------------------------------------------------------------------
-    Private Async Function SetStringIDAsync(pirogue As IControlProperty, StringID As Integer) As Task Implements IProjectInfo.SetStringIDAsync
+    Private Async Function SetStringIDAsync(ControlProperty As IControlProperty, StringID As Integer) As Task Implements IProjectInfo.SetStringIDAsync
         Dim prRow As PropertiesRow
 
-        prRow = pirogue
+        prRow = ControlProperty
 
-        ' When pirogue is Nothing no row changes, but the save below still runs.
+        ' When ControlProperty is Nothing no row changes, but the save below still runs.
         If Not prRow Is Nothing Then
             ' A value of -1 clears the string link by storing null rather than -1.
             If StringID = -1 Then
@@ -94,10 +94,10 @@ Partial Public Class MdbTranslationStore
         Await SavePropertiesIfNotBulkUpdateAsync()
     End Function
 
-    Private Async Function SetSelectedAsync(pirogue As IControlProperty, Selected As Boolean) As Task Implements IProjectInfo.SetSelectedAsync
+    Private Async Function SetSelectedAsync(ControlProperty As IControlProperty, Selected As Boolean) As Task Implements IProjectInfo.SetSelectedAsync
         Dim prRow As PropertiesRow
 
-        prRow = pirogue
+        prRow = ControlProperty
         If Not prRow Is Nothing Then
             prRow.Selected = Selected
             ' Selecting a property also unhides it, so these setters never leave a row both
@@ -115,10 +115,10 @@ Partial Public Class MdbTranslationStore
     '   Called to change these values
     '
     '------------------------------------------------------------------------------------
-    Private Async Function SetResourceNameAsync(pirogue As IControlProperty, ResourceName As String) As Task Implements IProjectInfo.SetResourceNameAsync
+    Private Async Function SetResourceNameAsync(ControlProperty As IControlProperty, ResourceName As String) As Task Implements IProjectInfo.SetResourceNameAsync
         Dim prRow As PropertiesRow
 
-        prRow = pirogue
+        prRow = ControlProperty
 
         If Not prRow Is Nothing Then
             ' Nothing and an empty name are both stored as null, so an empty resource name is
@@ -133,10 +133,10 @@ Partial Public Class MdbTranslationStore
         Await SavePropertiesIfNotBulkUpdateAsync()
     End Function
 
-    Private Async Function SetHiddenAsync(pirogue As IControlProperty, Hidden As Boolean) As Task Implements IProjectInfo.SetHiddenAsync
+    Private Async Function SetHiddenAsync(ControlProperty As IControlProperty, Hidden As Boolean) As Task Implements IProjectInfo.SetHiddenAsync
         Dim prRow As PropertiesRow
 
-        prRow = pirogue
+        prRow = ControlProperty
 
         If Not prRow Is Nothing Then
             prRow.Hidden = Hidden

@@ -12,8 +12,8 @@ Partial Public Class MdbTranslationStore
     Implements ITranslationStore
     Implements IProjectInfo
 
-    Async Function SetName(pirogue As IControlProperty, Name As String) As Task Implements IProjectInfo.SetNameAsync
-        Dim PropertyRow As PropertiesRow = pirogue
+    Async Function SetName(ControlProperty As IControlProperty, Name As String) As Task Implements IProjectInfo.SetNameAsync
+        Dim PropertyRow As PropertiesRow = ControlProperty
         If PropertyRow IsNot Nothing Then
             PropertyRow.Name = Name
         End If

@@ -143,7 +143,7 @@ Partial Public Class PdbSqlCompact
 
     End Function
 
-    Private Async Function SavePropertyAsync(Pirogue As IControlProperty) As Threading.Tasks.Task Implements IProjectInfo.SavePropertyAsync
+    Private Async Function SavePropertyAsync(ControlProperty As IControlProperty) As Threading.Tasks.Task Implements IProjectInfo.SavePropertyAsync
 
         Await System.Threading.Tasks.Task.CompletedTask ' FUDGE to prevent async warning
 
@@ -154,7 +154,7 @@ Partial Public Class PdbSqlCompact
 
         ' Only PropertyProxy instances carry a row to write. Any other IControlProperty is
         ' silently skipped.
-        Dim Pr0 = TryCast(Pirogue, PropertyProxy)
+        Dim Pr0 = TryCast(ControlProperty, PropertyProxy)
 
         If Pr0 IsNot Nothing Then
 

@@ -32,9 +32,9 @@ Partial Public Class PdbSqlCompact
 
 #Region "Properties"
 
-    Private Async Function IProjectInfo_SetStringID(pirogue As IControlProperty, StringID As Integer) As Task Implements IProjectInfo.SetStringIDAsync
+    Private Async Function IProjectInfo_SetStringID(ControlProperty As IControlProperty, StringID As Integer) As Task Implements IProjectInfo.SetStringIDAsync
         Await Task.CompletedTask
-        Dim int_Prop As PropertyProxy = TryCast(pirogue, PropertyProxy)
+        Dim int_Prop As PropertyProxy = TryCast(ControlProperty, PropertyProxy)
 
         If int_Prop IsNot Nothing Then
             Dim int_PropRow As PropertiesRow = int_Prop.PropertyRow
@@ -48,9 +48,9 @@ Partial Public Class PdbSqlCompact
         End If
     End Function
 
-    Private Async Function IProjectInfo_SetSelected(pirogue As IControlProperty, Selected As Boolean) As Task Implements IProjectInfo.SetSelectedAsync
+    Private Async Function IProjectInfo_SetSelected(ControlProperty As IControlProperty, Selected As Boolean) As Task Implements IProjectInfo.SetSelectedAsync
         Await Task.CompletedTask
-        Dim int_Prop As PropertyProxy = TryCast(pirogue, PropertyProxy)
+        Dim int_Prop As PropertyProxy = TryCast(ControlProperty, PropertyProxy)
 
         If int_Prop IsNot Nothing Then
             Dim int_PropRow As PropertiesRow = int_Prop.PropertyRow
@@ -63,9 +63,9 @@ Partial Public Class PdbSqlCompact
         End If
     End Function
 
-    Private Async Function IProjectInfo_SetResourceName(pirogue As IControlProperty, ResourceName As String) As Task Implements IProjectInfo.SetResourceNameAsync
+    Private Async Function IProjectInfo_SetResourceName(ControlProperty As IControlProperty, ResourceName As String) As Task Implements IProjectInfo.SetResourceNameAsync
         Await Task.CompletedTask
-        Dim int_Prop As PropertyProxy = TryCast(pirogue, PropertyProxy)
+        Dim int_Prop As PropertyProxy = TryCast(ControlProperty, PropertyProxy)
 
         If int_Prop IsNot Nothing Then
             Dim Prop As PropertiesRow = int_Prop.PropertyRow
@@ -79,9 +79,9 @@ Partial Public Class PdbSqlCompact
         End If
     End Function
 
-    Private Async Function IProjectInfo_SetHidden(pirogue As IControlProperty, Hidden As Boolean) As Task Implements IProjectInfo.SetHiddenAsync
+    Private Async Function IProjectInfo_SetHidden(ControlProperty As IControlProperty, Hidden As Boolean) As Task Implements IProjectInfo.SetHiddenAsync
         Await Task.CompletedTask
-        Dim int_Prop As PropertyProxy = TryCast(pirogue, PropertyProxy)
+        Dim int_Prop As PropertyProxy = TryCast(ControlProperty, PropertyProxy)
 
         If int_Prop IsNot Nothing Then
             Dim Prop As PropertiesRow = int_Prop.PropertyRow
@@ -97,8 +97,8 @@ Partial Public Class PdbSqlCompact
         End If
     End Function
 
-    Private Async Function IProjectInfo_SetName(pirogue As IControlProperty, Name As String) As Task Implements IProjectInfo.SetNameAsync
-        Dim int_Prop As PropertyProxy = TryCast(pirogue, PropertyProxy)
+    Private Async Function IProjectInfo_SetName(ControlProperty As IControlProperty, Name As String) As Task Implements IProjectInfo.SetNameAsync
+        Dim int_Prop As PropertyProxy = TryCast(ControlProperty, PropertyProxy)
         Dim int_PropRow As PropertiesRow
         Dim int_PropOldTable As PropertiesDataTable
 

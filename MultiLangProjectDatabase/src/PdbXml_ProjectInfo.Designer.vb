@@ -78,7 +78,7 @@ Partial Public Class PdbXml_ProjectInfo
         Return RowProperty
     End Function
 
-    Private Async Function SavePropertyAsync(ByVal pirogue As IControlProperty) As System.Threading.Tasks.Task Implements IProjectInfo.SavePropertyAsync
+    Private Async Function SavePropertyAsync(ByVal ControlProperty As IControlProperty) As System.Threading.Tasks.Task Implements IProjectInfo.SavePropertyAsync
         'This tiny piece of code answers to the question "What to do with newly detected string ids from controls?"
         'The problem is as follows:
         'In ProcessFile, we scan element trees for controls with resource name and string id.
@@ -106,7 +106,7 @@ Partial Public Class PdbXml_ProjectInfo
         'control is likely to be the same as before.
 
         'Anyway, information about localisations, independant from the key/name, is not handled here. If such info
-        'becomes reachable somewhere else, it can be stored in pirogue now.
+        'becomes reachable somewhere else, it can be stored in ControlProperty now.
         If mPdbReadOnly Then
             _log.Log("Not storing StringID for property in read only database")
         Else
