@@ -66,10 +66,10 @@ Friend Class frmSetLocalizable
 
             For Each Item In New List(Of clsSetLocalizableItem)(mItems)  'Copy list, Item.IsLocalizable may remove item from mItems because of filter dependencies!
                 If Not Item.IsIgnored AndAlso (Item.IsLocalizable Xor mNewState) Then
-                    For Each Foo As DataGridViewRow In dgvComponents.Rows
-                        If Item Is Foo.DataBoundItem Then
+                    For Each GridRow As DataGridViewRow In dgvComponents.Rows
+                        If Item Is GridRow.DataBoundItem Then
                             ' Making the row current scrolls it into view.
-                            dgvComponents.CurrentCell = Foo.Cells(0)
+                            dgvComponents.CurrentCell = GridRow.Cells(0)
                             Exit For
                         End If
                     Next
