@@ -417,12 +417,12 @@ Partial Friend Class frmLanguageSwitching
         Max = mMLProject.FormsAndControls.Count - 1
         For i = 0 To Max
 
-            Dim FriendFocModeFormOrControl As clsFormOrControl = mMLProject.FormsAndControls(i)
+            Dim Foc As clsFormOrControl = mMLProject.FormsAndControls(i)
 
             ' Only WinForms components that have a user code file are listed. Every other
             ' component gets no row and is never edited by this dialog.
-            If IsWinForms(FriendFocModeFormOrControl.UiType) AndAlso Not FriendFocModeFormOrControl.UserCodeFile Is Nothing Then
-                Dim UserCodeFile As clsFile = FriendFocModeFormOrControl.UserCodeFile
+            If IsWinForms(Foc.UiType) AndAlso Not Foc.UserCodeFile Is Nothing Then
+                Dim UserCodeFile As clsFile = Foc.UserCodeFile
 
                 Dim VSDoc As Document = Nothing
                 Dim VSProject = mMLProject.RoslynProject
@@ -440,7 +440,7 @@ Partial Friend Class frmLanguageSwitching
                     ' list entirely.
                     Dim rootNode As SyntaxNode = Await rUtil.FormControlPageClassAsync(UserCodeFile.RoslynLanguageName, VSDoc, ClassName, Nothing, Nothing)
                     If Not rootNode Is Nothing Then
-                        Dim NewItem As New clsLanguageSwitchingCompListItem(FriendFocModeFormOrControl, ClassName.Value)
+                        Dim NewItem As New clsLanguageSwitchingCompListItem(Foc, ClassName.Value)
                         NewItem.ClassName = ClassName.Value
                         If rUtil.FindFunctionInSyntaxNode(UserCodeFile.RoslynLanguageName, rootNode, "ml_UpdateControls", Nothing) Is Nothing Then
                             NewItem.MlUpdateControlsStatus = enumTristate.IsFalse
@@ -469,7 +469,7 @@ Partial Friend Class frmLanguageSwitching
                         bsClsLanguageSwitchingCompListItem.Add(NewItem)
                     End If
                 Else
-                    Dim MainClassArray As New clsClassArray(FriendFocModeFormOrControl.UserCodePit)
+                    Dim MainClassArray As New clsClassArray(Foc.UserCodePit)
                     Dim MainClass As EnvDTE.CodeElement = MainClassArray.FormControlPageClass
 
                     If Not MainClass Is Nothing Then
@@ -491,7 +491,7 @@ Partial Friend Class frmLanguageSwitching
                             End With
                         End If
 
-                        Dim NewItem As New clsLanguageSwitchingCompListItem(FriendFocModeFormOrControl, MainClassName) With {.ClassName = MainClass.FullName}
+                        Dim NewItem As New clsLanguageSwitchingCompListItem(Foc, MainClassName) With {.ClassName = MainClass.FullName}
 
                         If FindMemberFunction(MainClass, "ml_UpdateControls") Is Nothing Then
                             NewItem.MlUpdateControlsStatus = enumTristate.IsFalse
@@ -614,11 +614,11 @@ Partial Friend Class frmLanguageSwitching
                 Dim item As clsLanguageSwitchingCompListItem = mComponentList(i)
                 ' When no component action is selected, the loop touches no files.
                 If item.Selected AndAlso (ActionMlUpdateControls.Selected OrElse ActionLanguageChangedHandler.Selected OrElse ActionRemoveHandler.Selected) Then
-                    Dim FriendFocModeFormOrControl As clsFormOrControl = item.FormOrControl
-                    Dim UserCodePit As EnvDTE.ProjectItem = FriendFocModeFormOrControl.UserCodePit
-                    Dim UserCodeFile As clsFile = FriendFocModeFormOrControl.UserCodeFile
+                    Dim Foc As clsFormOrControl = item.FormOrControl
+                    Dim UserCodePit As EnvDTE.ProjectItem = Foc.UserCodePit
+                    Dim UserCodeFile As clsFile = Foc.UserCodeFile
                     Dim FromTo As enumFormOrControl
-                    Dim bWpf As Boolean = IsWPF(FriendFocModeFormOrControl.UiType)
+                    Dim bWpf As Boolean = IsWPF(Foc.UiType)
 
                     ' WPF components are reported as successful with "Not required", and their
                     ' code is never edited.
@@ -662,7 +662,7 @@ Partial Friend Class frmLanguageSwitching
 
                         rootNode = Await rUtil.FormControlPageClassAsync(UserCodeFile.RoslynLanguageName, VSDoc, mainClassName, Nothing, Nothing)
                         If ActionMlUpdateControls.Selected Then
-                            Await AddMlUpdateControlsWithRoslyn(VSSyntaxEditor, rootNode, FriendFocModeFormOrControl)
+                            Await AddMlUpdateControlsWithRoslyn(VSSyntaxEditor, rootNode, Foc)
                             item.MlUpdateControlsText = ml_string(839, "Updated")
                             item.MlUpdateControlsStatus = enumTristate.IsTrue
                             dgvComponents.InvalidateCell(colComponentMlUpdateControls.Index, i)
@@ -694,7 +694,7 @@ Partial Friend Class frmLanguageSwitching
                         ' workspace.
                         If ActionMlUpdateControls.Selected Then
                             ' Add Import if required.
-                            Await CheckForUsingMultiLangUsingRoslyn(FriendFocModeFormOrControl)
+                            Await CheckForUsingMultiLangUsingRoslyn(Foc)
                         End If
 
                         ' This skips the text editor branch, which handles files that have no
@@ -710,7 +710,7 @@ Partial Friend Class frmLanguageSwitching
                         If ActionMlUpdateControls.Selected Then
                             Using MainClassArray As New clsClassArray(UserCodePit)
                                 MainClass = MainClassArray.FormControlPageClass
-                                Await AddMlUpdateControlsProjectItemExAsync(tw, FriendFocModeFormOrControl, MainClass)
+                                Await AddMlUpdateControlsProjectItemExAsync(tw, Foc, MainClass)
                                 item.MlUpdateControlsStatus = enumTristate.IsTrue
                                 item.MlUpdateControlsText = ml_string(839, "Updated")
                                 dgvComponents.InvalidateCell(colComponentMlUpdateControls.Index, i)
@@ -801,11 +801,11 @@ Partial Friend Class frmLanguageSwitching
             For i = 0 To Max
                 Dim item As clsLanguageSwitchingCompListItem = mComponentList(i)
                 If item.Selected AndAlso (ActionMlUpdateControls.Selected OrElse ActionLanguageChangedHandler.Selected OrElse ActionRemoveHandler.Selected) Then
-                    Dim FriendFocModeFormOrControl As clsFormOrControl = item.FormOrControl
-                    Dim UserCodePit As EnvDTE.ProjectItem = FriendFocModeFormOrControl.UserCodePit
-                    Dim UserCodeFile As clsFile = FriendFocModeFormOrControl.UserCodeFile
+                    Dim Foc As clsFormOrControl = item.FormOrControl
+                    Dim UserCodePit As EnvDTE.ProjectItem = Foc.UserCodePit
+                    Dim UserCodeFile As clsFile = Foc.UserCodeFile
 
-                    Dim bWpf As Boolean = IsWPF(FriendFocModeFormOrControl.UiType)
+                    Dim bWpf As Boolean = IsWPF(Foc.UiType)
                     Dim RemoveIn As clsFormOrControl = item.FormOrControl
 
                     Dim VSDoc As Document = Nothing
