@@ -133,9 +133,9 @@ Friend Class frmUnusedStringIDs
 			' with no string ID.
 			If IsNotEnabled(r.NodeType) AndAlso r.StringId <> -1 Then
 				Dim ts As ITranslationStore = r.MLProject.TranslationStore
-				For Each osa As UnusedID In lr
+				For Each unusedEntry As UnusedID In lr
 					' Match of translation stores and StringID: switch off the flag
-					If osa.TransStore Is ts AndAlso osa.StringID = r.StringId Then
+					If unusedEntry.TransStore Is ts AndAlso unusedEntry.StringID = r.StringId Then
 						r.StringId = -1
 						' Repaints the row so the cleared ID shows.
 						r.InvalidateRow()
