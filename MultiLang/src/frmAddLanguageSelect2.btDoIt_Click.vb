@@ -774,7 +774,7 @@ Partial Friend Class frmAddLanguageSelect2
                                                          "(?:, \s* (?<par2> [^,\(\)]* ) )?             (?# optional non matching group with named capture for second parameter)" &
                                                          "\)                                           (?# closing bracket)", vsFindOptions.vsFindOptionsRegularExpression, ptNav, rngNav) AndAlso Not rngNav Is Nothing Then
                                     Dim newRng As TextRange = Nothing
-                                    Dim frameRng As String = Nothing
+                                    Dim indentStr As String = Nothing
                                     Dim argForm As TextRange = Nothing
                                     Dim argFormStr As String = Nothing
                                     Dim argParams As TextRange = Nothing
@@ -789,14 +789,14 @@ Partial Friend Class frmAddLanguageSelect2
                                     ' that starts exactly at the match start is the indentation.
                                     ' The next non-empty range is the first argument and the one
                                     ' after it is the second. When the line has no indentation,
-                                    ' frameRng stays Nothing and formats as an empty string.
+                                    ' indentStr stays Nothing and formats as an empty string.
                                     For Each rng As TextRange In rngNav
                                         Dim relOffset = rng.StartPoint.AbsoluteCharOffset()
                                         Dim lenRg As Integer = rng.EndPoint.AbsoluteCharOffset - relOffset
                                         If relOffset >= offset AndAlso lenRg <> 0 AndAlso lenRg <> len Then
                                             If relOffset = offset Then
                                                 newRng = rng
-                                                frameRng = newRng.StartPoint.GetText(newRng.EndPoint)
+                                                indentStr = newRng.StartPoint.GetText(newRng.EndPoint)
                                             ElseIf argForm Is Nothing Then
                                                 argForm = rng
                                                 argFormStr = argForm.StartPoint.GetText(argForm.EndPoint)
@@ -817,13 +817,13 @@ Partial Friend Class frmAddLanguageSelect2
                                         ' Doubled braces are String.Format escapes for the literal
                                         ' braces of the object initializer.
                                         NewHandlerCode = String.Format("{0}MultiLang.SelectLanguageParameters  sl = new MultiLang.SelectLanguageParameters {{ MainPageType = {1}, Arguments = {2} }} ;", _
-                                                                        frameRng, argFormStr, argFormParams)
+                                                                        indentStr, argFormStr, argFormParams)
                                     ElseIf iItem.ActionCode = clsActionListItem.enumActionCode.ac_LangSelect_ShowFromOnLaunchedVB Then
                                         If argFormParams.IsNullOrEmpty Then
                                             argFormParams = "Nothing"
                                         End If
                                         NewHandlerCode = String.Format("{0}Dim sl As New MultiLang.SelectLanguageParameters With {{ .MainPageType = {1}, .Arguments = {2} }}",
-                                                                        frameRng, argFormStr, argFormParams)
+                                                                        indentStr, argFormStr, argFormParams)
 
 
                                     End If
