@@ -773,7 +773,7 @@ Partial Friend Class frmAddLanguageSelect2
                                                          ")                                            (?# end named capture for parameter 1)" &
                                                          "(?:, \s* (?<par2> [^,\(\)]* ) )?             (?# optional non matching group with named capture for second parameter)" &
                                                          "\)                                           (?# closing bracket)", vsFindOptions.vsFindOptionsRegularExpression, ptNav, rngNav) AndAlso Not rngNav Is Nothing Then
-                                    Dim newRng As TextRange = Nothing
+                                    Dim indentRng As TextRange = Nothing
                                     Dim indentStr As String = Nothing
                                     Dim argForm As TextRange = Nothing
                                     Dim argFormStr As String = Nothing
@@ -795,8 +795,8 @@ Partial Friend Class frmAddLanguageSelect2
                                         Dim lenRg As Integer = rng.EndPoint.AbsoluteCharOffset - relOffset
                                         If relOffset >= offset AndAlso lenRg <> 0 AndAlso lenRg <> len Then
                                             If relOffset = offset Then
-                                                newRng = rng
-                                                indentStr = newRng.StartPoint.GetText(newRng.EndPoint)
+                                                indentRng = rng
+                                                indentStr = indentRng.StartPoint.GetText(indentRng.EndPoint)
                                             ElseIf argForm Is Nothing Then
                                                 argForm = rng
                                                 argFormStr = argForm.StartPoint.GetText(argForm.EndPoint)
