@@ -164,7 +164,7 @@ Partial Friend Class frmAddLanguageSelect2
                             If Me.mMLProject.ManagedCode Then
                                 ' Only VB writes a Sub Main module. Other managed languages leave
                                 ' this item in its current state.
-                                Select Case CType(Me.mMLProject.ProgrammingLanguage, enumProgrammingLanguage)
+                                Select Case Me.mMLProject.ProgrammingLanguage
                                     Case enumProgrammingLanguage.clVisualBasic
                                         Dim SubMainName As String
                                         Dim SMstm As System.IO.StreamWriter
@@ -279,7 +279,7 @@ Partial Friend Class frmAddLanguageSelect2
                                 End If
                                 mystart.StartOfDocument()
                             Else
-                                Select Case CType(Me.mMLProject.ProgrammingLanguage, enumProgrammingLanguage)
+                                Select Case Me.mMLProject.ProgrammingLanguage
                                     Case enumProgrammingLanguage.clVisualBasic
                                         Dim starttp As EnvDTE.TextPoint
                                         starttp = Me.SubMain.GetStartPoint(vsCMPart.vsCMPartBody)
