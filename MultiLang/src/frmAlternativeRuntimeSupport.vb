@@ -874,8 +874,7 @@ Friend Class frmAlternativeRuntimeSupport
                     Dim ComponentItem As New clsAltSupportCompListItem(foc, ucp.Name)
                     If ClassElement IsNot Nothing Then
 
-                        Dim sCmpName As String = ClassElement.Name
-                        ComponentItem.ComponentName = sCmpName
+                        ComponentItem.ComponentName = ClassElement.Name
                         ComponentItem.ClassName = ClassElement.FullName
 
                         Dim el As EnvDTE.CodeElement = FindMemberFunction(ClassElement, "ml_UpdateControls")
