@@ -313,8 +313,7 @@ Friend Class frmImportLocalization
                         ResMap.Clear()
                         Dim de As System.Collections.IDictionaryEnumerator = rr.GetEnumerator
                         While de.MoveNext
-                            Dim v As Object = de.Current
-                            Dim kvp As DictionaryEntry = CType(v, DictionaryEntry)
+                            Dim kvp As DictionaryEntry = CType(de.Current, DictionaryEntry)
                             ' Only string values are kept, so non-string resources are never
                             ' matched.
                             If TypeOf kvp.Value Is String Then
@@ -522,8 +521,7 @@ Friend Class frmImportLocalization
                                     rrCur.BasePath = System.IO.Path.GetDirectoryName(pit.FileNames(0))
                                     Dim de As System.Collections.IDictionaryEnumerator = rrCur.GetEnumerator
                                     While de.MoveNext
-                                        Dim objCurrent As Object = de.Current
-                                        Dim kvp As DictionaryEntry = CType(objCurrent, DictionaryEntry)
+                                        Dim kvp As DictionaryEntry = CType(de.Current, DictionaryEntry)
                                         If TypeOf kvp.Value Is String Then
                                             ResText.Add(CStr(kvp.Key), kvp.Value.ToString)
                                         End If
