@@ -364,8 +364,7 @@ Friend Class frmLanguageSwitchingWeb
         'Get the componentInfo from the ListItem
         If ListItem.Selected Then
 
-          Dim FormOrControl As clsFormOrControl = ListItem.FormOrControl
-          DesignerPit = FormOrControl.DesignerPit
+          DesignerPit = ListItem.FormOrControl.DesignerPit
 
           ' Scan the given project item for valid class elements
           Dim ViewWrapper As New TextViewWrapper(DesignerPit, False)
