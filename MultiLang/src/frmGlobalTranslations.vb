@@ -214,9 +214,9 @@ Friend Class frmGlobalTranslations
 
         Dim sTmp As String
         Dim i As Integer
-        Dim so As Integer
+        Dim KeyIndex As Integer
 
-        so = 0
+        KeyIndex = 0
         ' The loop runs backwards so RemoveAt does not skip the item that moves into the freed
         ' slot.
         For i = cboSearch.Items.Count - 1 To 0 Step -1
@@ -226,14 +226,14 @@ Friend Class frmGlobalTranslations
             End If
         Next
 
-        RegKey.SetValue(KeyString(so), NewString)
-        so += 1
+        RegKey.SetValue(KeyString(KeyIndex), NewString)
+        KeyIndex += 1
         For i = 0 To cboSearch.Items.Count - 1
             sTmp = cboSearch.Items(i).ToString
             If Not String.IsNullOrEmpty(sTmp) Then
-                RegKey.SetValue(KeyString(so), sTmp)
-                so += 1
-                If so >= 50 Then Exit For
+                RegKey.SetValue(KeyString(KeyIndex), sTmp)
+                KeyIndex += 1
+                If KeyIndex >= 50 Then Exit For
             End If
         Next
 
