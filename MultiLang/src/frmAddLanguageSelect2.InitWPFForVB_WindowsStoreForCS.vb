@@ -57,7 +57,7 @@ Partial Friend Class frmAddLanguageSelect2
         '@/@/ Application.Run method (System.Windows)  http://msdn.microsoft.com/en-us/library/system.windows.application.run.aspx
         Await WaitABit()
         Dim oCmd_XAML As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnXaml, MLString.ml_string(1304, "Add an application definition file"))
-        Dim oCmd_xmlpp As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnCodeVB, MLString.ml_string(1308, "Add an application definition code file"))
+        Dim oCmd_Code As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnCodeVB, MLString.ml_string(1308, "Add an application definition code file"))
         AppCodePit = Nothing
         If AppDefnPit Is Nothing Then
             oCmd_XAML.SetInitialState(asNotDone, MLString.ml_string(1000, "Required"))
@@ -69,14 +69,14 @@ Partial Friend Class frmAddLanguageSelect2
             AppCodePit = Await mMLProject.GetPitAsync(VBPitName)
         End If
         If AppCodePit Is Nothing Then
-            oCmd_xmlpp.SetInitialState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(1000, "Required"))
+            oCmd_Code.SetInitialState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(1000, "Required"))
         Else
-            oCmd_xmlpp.SetInitialState(clsActionListItem.enumActionState.asDone, MLString.ml_string(845, "Already present"))
+            oCmd_Code.SetInitialState(clsActionListItem.enumActionState.asDone, MLString.ml_string(845, "Already present"))
             ' The wrapper is created only when the code file exists.
             SubMainCodeElWrap = New TextViewWrapper(AppCodePit, False)
         End If
         Hits.Add(oCmd_XAML)
-        Hits.Add(oCmd_xmlpp)
+        Hits.Add(oCmd_Code)
 
         'NB: vb method name (shared sub Main) is not the same as the VB Startup URI property
         Dim oCmd2 As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnStartupHandlerVB, MLString.ml_string(1305, "Add an Application.Startup event handler"))
@@ -166,7 +166,7 @@ Partial Friend Class frmAddLanguageSelect2
         '@/@/ Application.Run method (System.Windows)  http://msdn.microsoft.com/en-us/library/system.windows.application.run.aspx
         Await WaitABit()
         Dim oCmd_XAML As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnXaml, MLString.ml_string(1304, "Add an application definition file"))
-        Dim oCmd_xmlpp As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnCodeCS, MLString.ml_string(1308, "Add an application definition code file"))
+        Dim oCmd_Code As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddAppDefnCodeCS, MLString.ml_string(1308, "Add an application definition code file"))
         AppCodePit = Nothing
         If AppDefnPit Is Nothing Then
             oCmd_XAML.SetInitialState(asNotDone, MLString.ml_string(1000, "Required"))
@@ -178,12 +178,12 @@ Partial Friend Class frmAddLanguageSelect2
             AppCodePit = Await mMLProject.GetPitAsync(Pitname)
         End If
         If AppCodePit Is Nothing Then
-            oCmd_xmlpp.SetInitialState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(1000, "Required"))
+            oCmd_Code.SetInitialState(clsActionListItem.enumActionState.asNotDone, MLString.ml_string(1000, "Required"))
         Else
-            oCmd_xmlpp.SetInitialState(clsActionListItem.enumActionState.asDone, MLString.ml_string(845, "Already present"))
+            oCmd_Code.SetInitialState(clsActionListItem.enumActionState.asDone, MLString.ml_string(845, "Already present"))
         End If
         Hits.Add(oCmd_XAML)
-        Hits.Add(oCmd_xmlpp)
+        Hits.Add(oCmd_Code)
 
         'NB: vb method name (shared sub Main) is not the same as the VB Startup URI property
         Dim oCmd2 As New clsActionListItem(clsActionListItem.enumActionCode.ac_LangSelect_AddOnLaunchedCS, MLString.ml_string(3664, "OnLaunched function"))
