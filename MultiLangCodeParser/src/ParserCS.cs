@@ -854,7 +854,7 @@ namespace MultiLangCodeParser
                 // Works from where the entry's node starts. Each pass up the ancestors re-scans a
                 // wider subtree for a line break on that line.
                 FileLinePositionSpan lp = Tree.GetLineSpan(syntax1.Span);
-                LinePosition punched = lp.StartLinePosition;
+                LinePosition nodeStart = lp.StartLinePosition;
                 // The loop stops below the root, so a line break found only at compilation-unit
                 // level never changes the defaults.
                 while (!found && parent1?.Parent != null)
@@ -866,7 +866,7 @@ namespace MultiLangCodeParser
                     {
                         if (syntaxTrivia.IsKind(SyntaxKind.EndOfLineTrivia))
                         {
-                            if (Tree.GetLineSpan(syntaxTrivia.Span).StartLinePosition.Line == punched.Line)
+                            if (Tree.GetLineSpan(syntaxTrivia.Span).StartLinePosition.Line == nodeStart.Line)
                             {
                                 // The node owning the token that carries this line break gives the
                                 // statement range. That range is then stored as 1-based lines.
