@@ -209,10 +209,10 @@ namespace MultiLangCodeAnalyzer
       foreach (var method in Root.DescendantNodes().OfType<Microsoft.CodeAnalysis.VisualBasic.Syntax.MethodBlockSyntax>())
       {
         // The first MethodStatementSyntax under the block is its own header, which holds the name.
-        var bloc = method.DescendantNodes().OfType<Microsoft.CodeAnalysis.VisualBasic.Syntax.MethodStatementSyntax>().FirstOrDefault();
-        if (bloc != null)
+        var methodStatement = method.DescendantNodes().OfType<Microsoft.CodeAnalysis.VisualBasic.Syntax.MethodStatementSyntax>().FirstOrDefault();
+        if (methodStatement != null)
         {
-          var methodName = bloc.Identifier.ToString();
+          var methodName = methodStatement.Identifier.ToString();
           if (sIgnoreMethodNameList.ContainsCaseInsensitive(methodName))
           {
             var methodSpan = Tree.GetLineSpan(method.Span);
