@@ -336,10 +336,10 @@ namespace MultiLangCodeParser
 
                                     //detect string identifier
 
-                                    string curMonolingualStringID = curInvoke.Expression.ToString();
+                                    string curFunctionName = curInvoke.Expression.ToString();
                                     // Literals inside ml_string calls are recorded by the
                                     // ml_string walk above, so they produce no second record here.
-                                    if (curMonolingualStringID == "ml_string")
+                                    if (curFunctionName == "ml_string")
                                     {
                                         int curStringID;
                                         int.TryParse(curArgumentList.Arguments[0].ToString(), out curStringID);
