@@ -213,11 +213,11 @@ namespace MultiLangCodeAnalyzer
 		private SyntaxNode LocalizerExpression(string LocalizerVariableName, string Text)
 		{
 			// Builds Name["Text"], with the original text as the lookup key.
-			ExpressionSyntax IDLit2Type = SyntaxFactory.IdentifierName(LocalizerVariableName);
+			ExpressionSyntax localizerIdentifier = SyntaxFactory.IdentifierName(LocalizerVariableName);
 			var argument = SyntaxFactory.Argument(SyntaxFactory.LiteralExpression(SyntaxKind.StringLiteralExpression, SyntaxFactory.Literal(Text)));
 			var nodeList = SyntaxFactory.SeparatedList<ArgumentSyntax>().Add(argument);
 			BracketedArgumentListSyntax elementAccessArgs = SyntaxFactory.BracketedArgumentList(nodeList);
-			var node = SyntaxFactory.ElementAccessExpression(IDLit2Type, elementAccessArgs);
+			var node = SyntaxFactory.ElementAccessExpression(localizerIdentifier, elementAccessArgs);
 
 			return node;
 		}
