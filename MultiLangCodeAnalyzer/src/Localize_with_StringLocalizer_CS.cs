@@ -170,7 +170,7 @@ namespace MultiLangCodeAnalyzer
 			// Only fields declared directly in the containing class are searched, so a localizer
 			// in a base class or in a property is not found. The first matching field wins, and so
 			// does its first declarator.
-			foreach(var item in ((SyntaxNode)classNode).ChildNodes().OfType<FieldDeclarationSyntax>())
+			foreach(var item in classNode.ChildNodes().OfType<FieldDeclarationSyntax>())
 			{
 				var variable = item.Declaration;
 				var typeInfo = semanticModel.GetTypeInfo((ExpressionSyntax)variable.Type);
