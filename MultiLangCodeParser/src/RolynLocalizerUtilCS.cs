@@ -104,7 +104,7 @@ namespace MultiLangCodeParser
             // and the loop below throws.
             var ClassNode = Root.DescendantNodes().OfType<ClassDeclarationSyntax>().Where(x => (Model.GetDeclaredSymbol(x)).ToString() == ClassName).FirstOrDefault();
 
-            foreach (var FieldNode in (ClassNode as SyntaxNode).ChildNodes().OfType<FieldDeclarationSyntax>())
+            foreach (var FieldNode in ClassNode.ChildNodes().OfType<FieldDeclarationSyntax>())
             {
                 var VarDec = FieldNode.Declaration;
 
@@ -159,7 +159,7 @@ namespace MultiLangCodeParser
 
                     string ParName = null;
 
-                    foreach (var  par in (ConstructorNode as BaseMethodDeclarationSyntax).ParameterList.Parameters)
+                    foreach (var  par in ConstructorNode.ParameterList.Parameters)
                     {
                         var GenericType  = par.Type as GenericNameSyntax;
 
@@ -182,48 +182,48 @@ namespace MultiLangCodeParser
                         // An empty body is replaced by a new block, presumably because there is no
                         // statement to insert before. An expression body becomes a block holding the
                         // assignment followed by the original expression.
-                        if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
+                        if (ConstructorNode.Body == null)
                         {
                             RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => BlockBodyWith((ConstructorDeclarationSyntax)n, StmtNode));
                         }
-                        else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
+                        else if (ConstructorNode.Body.Statements.Count() == 0)
                         {
                             var Blk = _RoslynUtilCS.PutItInABlock(StmtNode).WithAdditionalAnnotations(Formatter.Annotation);
-                            RoslynEditor.ReplaceNode((ConstructorNode as BaseMethodDeclarationSyntax).Body, Blk);
+                            RoslynEditor.ReplaceNode(ConstructorNode.Body, Blk);
 
                         }
                         else
                         {
-                            RoslynEditor.InsertBefore((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.First(), StmtNode);
+                            RoslynEditor.InsertBefore(ConstructorNode.Body.Statements.First(), StmtNode);
                         }
 
                     }
                     else
                     {
                         // An assignment of the found parameter to _localizer counts as present.
-                        var QueryAssignements = (from node in (ConstructorNode as SyntaxNode).DescendantNodes().OfType<AssignmentExpressionSyntax>()
+                        var QueryAssignements = (from node in ConstructorNode.DescendantNodes().OfType<AssignmentExpressionSyntax>()
                                                  where node.Kind() == Microsoft.CodeAnalysis.CSharp.SyntaxKind.SimpleAssignmentExpression
-                                                 where (node as AssignmentExpressionSyntax).Left.ToString() == "_localizer"
-                                                 where (node as AssignmentExpressionSyntax).Right.ToString() == ParName
+                                                 where node.Left.ToString() == "_localizer"
+                                                 where node.Right.ToString() == ParName
                                                  select node);
 
                         if (QueryAssignements.Count() == 0)
                         {
                             var StmtNode = _RoslynUtilCS.SimpleAsignment("_localizer", ParName).WithAdditionalAnnotations(Formatter.Annotation);
 
-                            if ((ConstructorNode as BaseMethodDeclarationSyntax).Body == null)
+                            if (ConstructorNode.Body == null)
                             {
                                 RoslynEditor.ReplaceNode(ConstructorNode, (n, g) => BlockBodyWith((ConstructorDeclarationSyntax)n, StmtNode));
                             }
-                            else if ((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.Count() == 0)
+                            else if (ConstructorNode.Body.Statements.Count() == 0)
                             {
                                 var Blk = _RoslynUtilCS.PutItInABlock(StmtNode).WithAdditionalAnnotations(Formatter.Annotation);
-                                RoslynEditor.ReplaceNode((ConstructorNode as BaseMethodDeclarationSyntax).Body, Blk);
+                                RoslynEditor.ReplaceNode(ConstructorNode.Body, Blk);
 
                             }
                             else
                             {
-                                RoslynEditor.InsertBefore((ConstructorNode as BaseMethodDeclarationSyntax).Body.Statements.First(), StmtNode);
+                                RoslynEditor.InsertBefore(ConstructorNode.Body.Statements.First(), StmtNode);
                             }
 
 
