@@ -51,9 +51,9 @@ namespace MultiLangCodeParser
             argslist = argslist.Add ( asid ) .Add ( asstr ) ;
 
             Microsoft.CodeAnalysis.CSharp.Syntax.InvocationExpressionSyntax ies = CSharp.SyntaxFactory.InvocationExpression ( CSharp.SyntaxFactory.MemberAccessExpression ( SyntaxKind.SimpleMemberAccessExpression , CSharp.SyntaxFactory.IdentifierName ( "ml" ) , CSharp.SyntaxFactory.IdentifierName ( "ml_string" ) ) , CSharp.SyntaxFactory.ArgumentList ( argslist ) ) ;
-            NewMLNode = ees as SyntaxNode ;
+            NewMLNode = ees ;
 
-            return ( ExpressionSyntax ) ies ;
+            return ies ;
         }
 
         public ExpressionSyntax DottedExpression ( string Expression )
@@ -261,7 +261,7 @@ namespace MultiLangCodeParser
             aalist1 = aalist1.Add ( n ) ;
 
             AttributeArgumentListSyntax aals = CSharp.SyntaxFactory.AttributeArgumentList ( aalist1.Add ( r ) ) ;
-            NewMLNode = ees as SyntaxNode ;
+            NewMLNode = ees ;
             return aals ;
         }
 
