@@ -460,7 +460,7 @@ namespace MultiLangCodeParser
             
             if (ErrorMessageResourceType != null)
             {
-                RoslynEditor.RemoveNode(ErrorMessageResourceType as SyntaxNode);
+                RoslynEditor.RemoveNode(ErrorMessageResourceType);
             }
                 
             var ErrorMessageResourceName = 
@@ -469,7 +469,7 @@ namespace MultiLangCodeParser
            
             if (ErrorMessageResourceName != null)
             {
-                RoslynEditor.RemoveNode(ErrorMessageResourceName as SyntaxNode);
+                RoslynEditor.RemoveNode(ErrorMessageResourceName);
             }  
         } // void RemoveLocalizationFromValidationAttributeArgumentList
 
@@ -1018,7 +1018,7 @@ namespace MultiLangCodeParser
             var TargetCall = 
                 FunctionNode.DescendantNodes().OfType<InvocationExpressionSyntax>()
                             .Where(x => x.Expression?.ToString() == TargetName)
-                            .FirstOrDefault() as SyntaxNode;
+                            .FirstOrDefault();
                                             
             return TargetCall;
         } // SyntaxNode FindMethodCallInFunctionNode
