@@ -159,9 +159,9 @@ namespace MultiLangCodeParser
             }
 
             // find ml.ml_string and ml.GetString
-            var localizermap1 = RootNode.DescendantNodes()
+            var invocations1 = RootNode.DescendantNodes()
                  .OfType<InvocationExpressionSyntax>();
-            foreach (var x in localizermap1)
+            foreach (var x in invocations1)
             {
                 // Matching is on the exact source text of the callee. Extra spacing, a qualified
                 // prefix or an alias around ml.ml_string is not recognised.
