@@ -33,7 +33,7 @@ namespace MultiLangCodeParser
             List<int> LinesHidden = new List<int>();
             // 0-based lines that carry a line continuation, meaning the statement goes on to the
             // next line.
-            List<int> LinesHiddenStatic = new List<int>();
+            List<int> LinesContinued = new List<int>();
 
             // MLHIDEON (true) and MLHIDEOFF (false) markers, each with its 0-based line, before
             // pairing.
@@ -78,7 +78,7 @@ namespace MultiLangCodeParser
                 {
                     var commentPos = Tree.GetLineSpan(comment.Span);
                     var commentLine = commentPos.StartLinePosition;
-                    LinesHiddenStatic.Add(commentLine.Line);
+                    LinesContinued.Add(commentLine.Line);
                 }
             }
 
@@ -113,7 +113,7 @@ namespace MultiLangCodeParser
             {
                 int curExtended = curLine2 - 1;
 
-                while (LinesHiddenStatic.Contains(curExtended))
+                while (LinesContinued.Contains(curExtended))
                 {
                     LinesHidden.Add(curExtended);
                     curExtended--;
@@ -128,7 +128,7 @@ namespace MultiLangCodeParser
             // Groups the sorted continuation lines into runs of consecutive lines. Each run's
             // range reaches one line past its last entry, because that is the line where the
             // continued statement ends.
-            var arrStaticConstructorLines = LinesHiddenStatic.OrderBy(x => x).ToArray();
+            var arrStaticConstructorLines = LinesContinued.OrderBy(x => x).ToArray();
             int ilineIndex = 0;
 
             while (ilineIndex < arrStaticConstructorLines.Length)
