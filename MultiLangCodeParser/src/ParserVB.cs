@@ -128,12 +128,12 @@ namespace MultiLangCodeParser
             // Groups the sorted continuation lines into runs of consecutive lines. Each run's
             // range reaches one line past its last entry, because that is the line where the
             // continued statement ends.
-            var arrStaticConstructorLines = LinesContinued.OrderBy(x => x).ToArray();
+            var arrContinuedLines = LinesContinued.OrderBy(x => x).ToArray();
             int ilineIndex = 0;
 
-            while (ilineIndex < arrStaticConstructorLines.Length)
+            while (ilineIndex < arrContinuedLines.Length)
             {
-                int beginLine = arrStaticConstructorLines[ilineIndex];
+                int beginLine = arrContinuedLines[ilineIndex];
                 int endLine = beginLine + 1;
 
                 ilineIndex++;
@@ -141,7 +141,7 @@ namespace MultiLangCodeParser
                 // Continuations on 9 and 10 give the range (9, 11), with keys 9, 10 and 11 all
                 // mapped to it. The next run always starts above the previous range's end, so the
                 // ranges do not overlap.
-                while ( (ilineIndex < arrStaticConstructorLines.Length) && (arrStaticConstructorLines[ilineIndex] == endLine) )
+                while ( (ilineIndex < arrContinuedLines.Length) && (arrContinuedLines[ilineIndex] == endLine) )
                 {
                     endLine++;
                     ilineIndex++;
