@@ -123,7 +123,7 @@ namespace MultiLangCodeParser
 
 
             //Find blocked functions
-            Dictionary<int, Tuple<int,int>> mapLinesBlockedFunc = new Dictionary<int, Tuple<int,int>>();
+            Dictionary<int, Tuple<int,int>> mapLinesStatementRange = new Dictionary<int, Tuple<int,int>>();
 
             // Groups the sorted continuation lines into runs of consecutive lines. Each run's
             // range reaches one line past its last entry, because that is the line where the
@@ -151,7 +151,7 @@ namespace MultiLangCodeParser
 
                 for(int curStaticCtorLine = beginLine; curStaticCtorLine <= endLine; curStaticCtorLine++)
                 {
-                    mapLinesBlockedFunc.Add(curStaticCtorLine, functionLineRange);
+                    mapLinesStatementRange.Add(curStaticCtorLine, functionLineRange);
                 }
             }
 
@@ -789,9 +789,9 @@ namespace MultiLangCodeParser
                 // OuterLine is 1-based and the map keys are 0-based, hence the -1; the range is
                 // converted back with +1. A string whose 1-based outer line is 11 sits in range
                 // (9, 11) and gets StartOfStatement 10 and EndOfStatement 12.
-                if (mapLinesBlockedFunc.ContainsKey(curStr.OuterLine - 1))
+                if (mapLinesStatementRange.ContainsKey(curStr.OuterLine - 1))
                 {
-                    var curStatement = mapLinesBlockedFunc[curStr.OuterLine - 1];
+                    var curStatement = mapLinesStatementRange[curStr.OuterLine - 1];
                     curStr.StartOfStatement = curStatement.Item1 + 1;
                     curStr.EndOfStatement = curStatement.Item2 + 1;
                 }
