@@ -147,11 +147,11 @@ namespace MultiLangCodeParser
                     ilineIndex++;
                 }
 
-                Tuple<int, int> functionLineRange = new Tuple<int, int>(beginLine, endLine);
+                Tuple<int, int> statementLineRange = new Tuple<int, int>(beginLine, endLine);
 
                 for(int curStaticCtorLine = beginLine; curStaticCtorLine <= endLine; curStaticCtorLine++)
                 {
-                    mapLinesStatementRange.Add(curStaticCtorLine, functionLineRange);
+                    mapLinesStatementRange.Add(curStaticCtorLine, statementLineRange);
                 }
             }
 
