@@ -149,9 +149,9 @@ namespace MultiLangCodeParser
 
                 Tuple<int, int> statementLineRange = new Tuple<int, int>(beginLine, endLine);
 
-                for(int curStaticCtorLine = beginLine; curStaticCtorLine <= endLine; curStaticCtorLine++)
+                for(int curStatementLine = beginLine; curStatementLine <= endLine; curStatementLine++)
                 {
-                    mapLinesStatementRange.Add(curStaticCtorLine, statementLineRange);
+                    mapLinesStatementRange.Add(curStatementLine, statementLineRange);
                 }
             }
 
