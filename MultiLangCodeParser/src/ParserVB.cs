@@ -366,7 +366,7 @@ namespace MultiLangCodeParser
 
                                     // For an attribute node this yields the attribute class, which
                                     // is used for AttribFullName and for the base-type test below.
-                                    var model = Model.GetTypeInfo(curInvoke);
+                                    var curTypeInfo = Model.GetTypeInfo(curInvoke);
 
                                     // ma_ attributes take no ID. Their default text is looked up
                                     // as a key in the NamespaceForNamedResources map to link a
@@ -381,7 +381,7 @@ namespace MultiLangCodeParser
                                         curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
                                         curStringInfo.AttribPosChar = curParentStatementSpan2.StartLinePosition.Character + 1;
                                         curStringInfo.AttribName = curAttribMethod;
-                                        curStringInfo.AttribFullName = model.Type.ToString();
+                                        curStringInfo.AttribFullName = curTypeInfo.Type.ToString();
 
                                         // When this map does not contain the text, the string is
                                         // still recorded, just without a named resource.
@@ -412,7 +412,7 @@ namespace MultiLangCodeParser
                                         curStringInfo.AttribPosChar = curParentStatementSpan2.StartLinePosition.Character + 1;
                                         curStringInfo.StringID = curStringID;
                                         curStringInfo.AttribName = curAttribMethod;
-                                        curStringInfo.AttribFullName = model.Type.ToString();
+                                        curStringInfo.AttribFullName = curTypeInfo.Type.ToString();
                                         curStringInfo.SetOuterPosStartEnd2(curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1, curLiteralExpr.ToString());
                                     }
                                     else if (curAttribMethod == "Display" || curAttribMethod == "DisplayAttribute")
@@ -463,7 +463,7 @@ namespace MultiLangCodeParser
                                                     curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
                                                     curStringInfo.AttribPosChar = curParentStatementSpan2.StartLinePosition.Character + 1;
                                                     curStringInfo.AttribName = curAttribMethod;
-                                                    curStringInfo.AttribFullName = model.Type.ToString();
+                                                    curStringInfo.AttribFullName = curTypeInfo.Type.ToString();
 
                                                     // The default text itself is the key in the
                                                     // ResourceType's map; without a ResourceType no
@@ -496,7 +496,7 @@ namespace MultiLangCodeParser
                                         // deriving from another validation attribute falls through
                                         // to the next branch instead.
                                         var curTypeSymbol = Model.Compilation.GetTypeByMetadataName(typeAttrib.FullName);
-                                        if (model.Type.BaseType.Equals((ISymbol)curTypeSymbol))
+                                        if (curTypeInfo.Type.BaseType.Equals((ISymbol)curTypeSymbol))
                                         {
                                             // Only the ErrorMessage argument is recorded here;
                                             // other string arguments of a validation attribute
@@ -519,7 +519,7 @@ namespace MultiLangCodeParser
                                                 curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
                                                 curStringInfo.AttribPosChar = curParentStatementSpan2.StartLinePosition.Character + 1;
                                                 curStringInfo.AttribName = curAttribMethod;
-                                                curStringInfo.AttribFullName = model.Type.ToString();
+                                                curStringInfo.AttribFullName = curTypeInfo.Type.ToString();
 
                                                 string resourceTypeName = null;
                                                 string resourceStrName = null;
@@ -559,7 +559,7 @@ namespace MultiLangCodeParser
                                                 }
                                             }
                                         }
-                                        else if (!model.Type.IsSealed)
+                                        else if (!curTypeInfo.Type.IsSealed)
                                         {
                                             //anything else
                                             var curTok = theToken;
@@ -576,7 +576,7 @@ namespace MultiLangCodeParser
                                             curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
                                             curStringInfo.AttribPosChar = curParentStatementSpan2.StartLinePosition.Character + 1;
                                             curStringInfo.AttribName = curAttribMethod;
-                                            curStringInfo.AttribFullName = model.Type.ToString();
+                                            curStringInfo.AttribFullName = curTypeInfo.Type.ToString();
                                         }
 
                                     }
