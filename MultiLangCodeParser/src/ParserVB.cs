@@ -444,9 +444,8 @@ namespace MultiLangCodeParser
                                             case "Prompt":
                                             case "Description":
                                                 {
-                                                    var curTok = theToken;
-                                                    string curStringDefault = curTok.ValueText;
-                                                    char curCtrlChar = curTok.Text[0];
+                                                    string curStringDefault = theToken.ValueText;
+                                                    char curCtrlChar = theToken.Text[0];
                                                     bool isVerbatim = curCtrlChar == '@';
 
                                                     // When the token text starts with '@', one more
@@ -503,9 +502,8 @@ namespace MultiLangCodeParser
                                             // give no record.
                                             if(((curExpression.NameColonEquals?.Name.ToString()) == "ErrorMessage"))
                                             {
-                                                var curTok = theToken;
-                                                string curStr = curTok.ValueText;
-                                                char curCtrlChar = curTok.Text[0];
+                                                string curStr = theToken.ValueText;
+                                                char curCtrlChar = theToken.Text[0];
                                                 bool isVerbatim = curCtrlChar == '@';
 
                                                 curStringInfo = new SourceStringInfo(curStr, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
@@ -562,12 +560,11 @@ namespace MultiLangCodeParser
                                         else if (!curTypeInfo.Type.IsSealed)
                                         {
                                             //anything else
-                                            var curTok = theToken;
-                                            var curStr = curTok.Text;
+                                            var curStr = theToken.Text;
                                             char curCtrlChar = curStr[0];
                                             bool isVerbatim = curCtrlChar == '@';
                                             
-                                            curStringInfo = new SourceStringInfo(curTok.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                            curStringInfo = new SourceStringInfo(theToken.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
                                             curStringInfo.StringID = -1;
                                             curStringInfo.IsVerbatim = isVerbatim;
