@@ -690,20 +690,20 @@ namespace MultiLangCodeParser
             }
 
             //Walk the tree looking for constants that reference resources
-            foreach (MemberAccessExpressionSyntax curLiteralExpr in Root.DescendantNodes().OfType<MemberAccessExpressionSyntax>())
+            foreach (MemberAccessExpressionSyntax curMemberAccess in Root.DescendantNodes().OfType<MemberAccessExpressionSyntax>())
             {
-                if (curLiteralExpr != null)
+                if (curMemberAccess != null)
                 {
                     // Covers references such as Resources.Name whose value comes from a resource
                     // map rather than a literal in this file.
-                    if (curLiteralExpr.Kind() == SyntaxKind.SimpleMemberAccessExpression)
+                    if (curMemberAccess.Kind() == SyntaxKind.SimpleMemberAccessExpression)
                     {
-                        var curStringPosition = Tree.GetLineSpan(curLiteralExpr.Span);
+                        var curStringPosition = Tree.GetLineSpan(curMemberAccess.Span);
                         var linePos = curStringPosition.StartLinePosition;
 
-                        var curOrigType = Model.GetTypeInfo(curLiteralExpr);
+                        var curOrigType = Model.GetTypeInfo(curMemberAccess);
 
-                        var curOrigSymInfo = Model.GetSymbolInfo(curLiteralExpr);
+                        var curOrigSymInfo = Model.GetSymbolInfo(curMemberAccess);
 
                         if (!LinesBlockedFunctions.ContainsLine(linePos.Line))
                         {
@@ -733,7 +733,7 @@ namespace MultiLangCodeParser
                                                 // the text comes from the resource entry.
                                                 var curStringInfo = new SourceStringInfo(resourceStr.Text, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, enumProgrammingLanguage.clVisualBasic, '\"');
 
-                                                curStringInfo.SetOuterPosStartEnd2(curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1, curLiteralExpr.ToString());
+                                                curStringInfo.SetOuterPosStartEnd2(curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1, curMemberAccess.ToString());
 
 
                                                 bool isHiddenLine = LinesHidden.Contains(linePos.Line);
@@ -742,18 +742,18 @@ namespace MultiLangCodeParser
                                                 curStringInfo.IsNamedResource = true;
                                                 curStringInfo.NamedResource = resourceStr;
 
-                                                var curParentStatement = curLiteralExpr.Ancestors(true).OfType<StatementSyntax>().FirstOrDefault();
+                                                var curParentStatement = curMemberAccess.Ancestors(true).OfType<StatementSyntax>().FirstOrDefault();
                                                 var curParentStatementSpan = Tree.GetLineSpan(curParentStatement.Span);
 
 
 
                                                 string containingElement = "";
                                                 int containingElementLine = 0;
-                                                GetContainingElement(Tree, curLiteralExpr, ref containingElement, ref containingElementLine);
+                                                GetContainingElement(Tree, curMemberAccess, ref containingElement, ref containingElementLine);
 
                                                 string localizer;
                                                 bool isCtrl;
-                                                GetIsController(Model, curLiteralExpr, out localizer, out isCtrl);
+                                                GetIsController(Model, curMemberAccess, out localizer, out isCtrl);
 
                                                 curStringInfo.IsHiddenString = false;
                                                 curStringInfo.IsHiddenLine = isHiddenLine;
@@ -762,7 +762,7 @@ namespace MultiLangCodeParser
                                                 curStringInfo.IsController = isCtrl;
                                                 curStringInfo.ContainingElement = containingElement;
                                                 curStringInfo.RelativeLine = curStringInfo.OuterLine - containingElementLine;
-                                                curStringInfo.RoslynSyntaxNode = curLiteralExpr; //Non-serializable
+                                                curStringInfo.RoslynSyntaxNode = curMemberAccess; //Non-serializable
                                                 curStringInfo.IndexOnLine = 0;
                                                 curStringInfo.StartOfStatement = curStringInfo.OuterLine;
                                                 curStringInfo.EndOfStatement = curStringInfo.OuterEndLine;
