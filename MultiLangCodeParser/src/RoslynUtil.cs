@@ -823,15 +823,15 @@ namespace MultiLangCodeParser
         /// </summary>
         public SyntaxNode GetEquivalentNodeInNewTree(SyntaxTree Tree, SyntaxNode OldNode)
         {
-            SyntaxNode NewRootAsCS = GetEquivalentNodeCore(Tree, OldNode);
+            SyntaxNode EquivalentNode = GetEquivalentNodeCore(Tree, OldNode);
 
             // Discard the result if its text does not match OldNode.
-            if (NewRootAsCS != null && NewRootAsCS.ToString() != OldNode.ToString())
+            if (EquivalentNode != null && EquivalentNode.ToString() != OldNode.ToString())
             {
-                NewRootAsCS = null;
+                EquivalentNode = null;
             }
 
-            return NewRootAsCS;
+            return EquivalentNode;
         }
 
         /// <summary>
