@@ -496,8 +496,8 @@ namespace MultiLangCodeParser
                 var ErrorMessageResourceTypeName = SyntaxFactory.IdentifierName("ErrorMessageResourceType");
                 var NameColonEqualsRequired      = SyntaxFactory.NameColonEquals(ErrorMessageResourceTypeName);
                   
-                var GetName                      = SyntaxFactory.ParseTypeName(NamespaceForNamedResources);
-                var TypeNameExpression           = SyntaxFactory.GetTypeExpression(GetName);
+                var TypeName                      = SyntaxFactory.ParseTypeName(NamespaceForNamedResources);
+                var TypeNameExpression           = SyntaxFactory.GetTypeExpression(TypeName);
                 var NewResourceTypeArgument      = SyntaxFactory.SimpleArgument(NameColonEqualsRequired, TypeNameExpression)
                                                              .WithAdditionalAnnotations(Formatter.Annotation);
                 
@@ -513,8 +513,8 @@ namespace MultiLangCodeParser
                 // correct argument untouched.
                 if (Original.Type.ToString() != NamespaceForNamedResources)
                 {
-                    var GetName                      = SyntaxFactory.ParseTypeName(NamespaceForNamedResources);
-                    var TypeNameExpression           = SyntaxFactory.GetTypeExpression(GetName);   
+                    var TypeName                      = SyntaxFactory.ParseTypeName(NamespaceForNamedResources);
+                    var TypeNameExpression           = SyntaxFactory.GetTypeExpression(TypeName);   
                     
                     RoslynEditor.ReplaceNode (Original, TypeNameExpression); 
                 }
