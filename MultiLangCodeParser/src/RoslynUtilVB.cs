@@ -947,10 +947,10 @@ namespace MultiLangCodeParser
         /// <param name="FunctionName">name of the function to search for</param>
         public async Task<SyntaxNode> FindFunctionInFileAsync(Document RoslynDoc, string FunctionName)
         {             
-            var ClassNode = 
+            var Root = 
                 await (await RoslynDoc.GetSyntaxTreeAsync()).GetRootAsync();
 
-            return FindFunctionInSyntaxNode(ClassNode, FunctionName);
+            return FindFunctionInSyntaxNode(Root, FunctionName);
         } // SyntaxNode FindFunctionInFile
         
         //   ***************************************************
