@@ -1982,9 +1982,9 @@ namespace MultiLangProject
             var VisualStudioSolution4 = MultiLangServices.GlobalService.ServiceProvider.GetService(typeof(Microsoft.VisualStudio.Shell.Interop.SVsSolution)) as IVsSolution4;
             IVsHierarchy ivbHierarchy = null;
             VisualStudioSolution.GetProjectOfUniqueName(DTEProject.UniqueName, out ivbHierarchy);
-            Guid ivbxVal;
-            VisualStudioSolution.GetGuidOfProject(ivbHierarchy, out ivbxVal);
-            VisualStudioSolution4.UnloadProject(ref ivbxVal, (uint)_VSProjectUnloadStatus.UNLOADSTATUS_UnloadedByUser);
+            Guid projectGuid;
+            VisualStudioSolution.GetGuidOfProject(ivbHierarchy, out projectGuid);
+            VisualStudioSolution4.UnloadProject(ref projectGuid, (uint)_VSProjectUnloadStatus.UNLOADSTATUS_UnloadedByUser);
         }
 
         /// <summary>
@@ -1997,9 +1997,9 @@ namespace MultiLangProject
             var VisualStudioSolution4 = MultiLangServices.GlobalService.ServiceProvider.GetService(typeof(Microsoft.VisualStudio.Shell.Interop.SVsSolution)) as IVsSolution4;
             IVsHierarchy ivbHierarchy = null;
             VisualStudioSolution.GetProjectOfUniqueName(DTEProject.UniqueName, out ivbHierarchy);
-            Guid ivbxVal;
-            VisualStudioSolution.GetGuidOfProject(ivbHierarchy, out ivbxVal);
-            VisualStudioSolution4.ReloadProject(ref ivbxVal);
+            Guid projectGuid;
+            VisualStudioSolution.GetGuidOfProject(ivbHierarchy, out projectGuid);
+            VisualStudioSolution4.ReloadProject(ref projectGuid);
         }
 
         /// <summary>
