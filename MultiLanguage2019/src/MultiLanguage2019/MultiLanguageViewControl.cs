@@ -153,9 +153,9 @@ namespace MultiLanguage2019
 				Point DataGridTL = tabControl.TranslatePoint(new Point(0, 0), MyToolWindow);
 				Point absolute = MyToolWindow.PointToScreen(new Point(0, 0));
 				// Absolute position as device independent pixels. 
-				Point DpiIndependentSize = PresentationSource.FromVisual(this).CompositionTarget.TransformFromDevice.Transform(absolute);
-				dlg.Left = DpiIndependentSize.X + DataGridTL.X + 20;
-				dlg.Top = DpiIndependentSize.Y + DataGridTL.Y + 20;
+				Point DpiIndependentPosition = PresentationSource.FromVisual(this).CompositionTarget.TransformFromDevice.Transform(absolute);
+				dlg.Left = DpiIndependentPosition.X + DataGridTL.X + 20;
+				dlg.Top = DpiIndependentPosition.Y + DataGridTL.Y + 20;
 
 				dlg.ShowDialog();
 			}
