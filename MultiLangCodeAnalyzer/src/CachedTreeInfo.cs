@@ -193,7 +193,7 @@ namespace MultiLangCodeAnalyzer
       // continuations on 8 and 9 adds 9 and 8.
       foreach (var item in MLHideList.OrderByDescending((x) => x))
       {
-        int iLine = (int)item - 1;
+        int iLine = item - 1;
 
         while (LineContinuationList.Contains(iLine))
         {
