@@ -170,8 +170,8 @@ namespace MultiLangCodeAnalyzer
             Arguments = Arguments.Add(SyntaxFactory.Argument(declaration));
 
 
-            var inv = (InvocationExpressionSyntax)SyntaxFactory.InvocationExpression(
-                (ExpressionSyntax)SyntaxFactory.MemberAccessExpression(
+            var inv = SyntaxFactory.InvocationExpression(
+                SyntaxFactory.MemberAccessExpression(
                                 SyntaxKind.SimpleMemberAccessExpression,
                                 SyntaxFactory.IdentifierName("ml"),
                                 SyntaxFactory.IdentifierName("ml_string")),
