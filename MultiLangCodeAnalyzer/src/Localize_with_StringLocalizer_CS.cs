@@ -173,7 +173,7 @@ namespace MultiLangCodeAnalyzer
 			foreach(var item in classNode.ChildNodes().OfType<FieldDeclarationSyntax>())
 			{
 				var variable = item.Declaration;
-				var typeInfo = semanticModel.GetTypeInfo((ExpressionSyntax)variable.Type);
+				var typeInfo = semanticModel.GetTypeInfo(variable.Type);
 
 				// Comparing the open generic definition matches IStringLocalizer<T> for any T.
 				if (typeInfo.Type.OriginalDefinition.ToString() == "Microsoft.Extensions.Localization.IStringLocalizer<T>")
