@@ -25,8 +25,8 @@ Partial Public Class GdbSqlCompact
         Return Me.AdapterLanguages.Fill(Me.Languages)
     End Function
 
-    Private Function IGlobalDatabase_Languages_Update(elrogue As IGdbLanguagesRow) As Integer Implements IGlobalDatabase.Languages_Update
-        Return Me.AdapterLanguages.Update(CType(elrogue, LanguagesRow))
+    Private Function IGlobalDatabase_Languages_Update(LangRow As IGdbLanguagesRow) As Integer Implements IGlobalDatabase.Languages_Update
+        Return Me.AdapterLanguages.Update(CType(LangRow, LanguagesRow))
     End Function
 
     Private Function IGlobalDatabase_GeneralTexts_Fill() As Integer Implements IGlobalDatabase.GeneralTexts_Fill

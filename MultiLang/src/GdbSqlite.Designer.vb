@@ -645,8 +645,8 @@ Partial Public Class GdbSqlite
         Return AdapterLanguages.Fill(Languages)
     End Function
 
-    Private Function IGlobalDatabase_Languages_Update(elrogue As IGdbLanguagesRow) As Integer Implements IGlobalDatabase.Languages_Update
-        Return AdapterLanguages.Update(CType(elrogue, LanguagesRow))
+    Private Function IGlobalDatabase_Languages_Update(LangRow As IGdbLanguagesRow) As Integer Implements IGlobalDatabase.Languages_Update
+        Return AdapterLanguages.Update(CType(LangRow, LanguagesRow))
     End Function
 
     Private Function IGlobalDatabase_GeneralTexts_Fill() As Integer Implements IGlobalDatabase.GeneralTexts_Fill

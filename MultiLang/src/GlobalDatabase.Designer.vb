@@ -642,8 +642,8 @@ Partial Public Class GlobalDatabase
         Return AdapterLanguages.Fill(Languages)
     End Function
 
-    Private Function IGlobalDatabase_Languages_Update(ByVal elrogue As IGdbLanguagesRow) As Integer Implements IGlobalDatabase.Languages_Update
-        Return AdapterLanguages.Update(CType(CType(elrogue, LanguagesRow), DataRow))
+    Private Function IGlobalDatabase_Languages_Update(ByVal LangRow As IGdbLanguagesRow) As Integer Implements IGlobalDatabase.Languages_Update
+        Return AdapterLanguages.Update(CType(CType(LangRow, LanguagesRow), DataRow))
     End Function
 
     Private Function IGlobalDatabase_GeneralTexts_Fill() As Integer Implements IGlobalDatabase.GeneralTexts_Fill

@@ -17,7 +17,7 @@ Public Interface IGlobalDatabase
     ReadOnly Property ConnectionString As String
 
     Function Languages_Fill() As Integer
-    Function Languages_Update(elrogue As IGdbLanguagesRow) As Integer
+    Function Languages_Update(LangRow As IGdbLanguagesRow) As Integer
 
     Function GeneralIds_Fill() As Integer
     Function GeneralIds_FillByStringID(StringID As Integer) As Integer
