@@ -643,7 +643,7 @@ Partial Public Class GlobalDatabase
     End Function
 
     Private Function IGlobalDatabase_Languages_Update(ByVal LangRow As IGdbLanguagesRow) As Integer Implements IGlobalDatabase.Languages_Update
-        Return AdapterLanguages.Update(CType(CType(LangRow, LanguagesRow), DataRow))
+        Return AdapterLanguages.Update(CType(LangRow, LanguagesRow))
     End Function
 
     Private Function IGlobalDatabase_GeneralTexts_Fill() As Integer Implements IGlobalDatabase.GeneralTexts_Fill
