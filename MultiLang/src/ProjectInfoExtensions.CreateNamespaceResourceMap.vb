@@ -132,12 +132,12 @@ Partial Public Module ProjectInfoExtensions
                     Dim resxFNameNoExt As String = Path.GetFileNameWithoutExtension(resxFName)
                     Dim translationFiles() As String = Directory.GetFiles(resFileDirPath, String.Format("{0}.*.resx", resxFNameNoExt))
                     For Each translationFileName As String In translationFiles
-                        Dim tfilenameNoExt As String = Path.GetFileName(translationFileName)
+                        Dim translationFName As String = Path.GetFileName(translationFileName)
                         ' The culture tag is cut from between the base name and ".resx". The 6 is
                         ' the dot before the tag plus the five characters of ".resx". Example:
                         ' base "Resources" (9 chars), file "Resources.de-DE.resx" (20 chars) gives
                         ' start 10, length 20 - 9 - 6 = 5, so "de-DE".
-                        Dim translationIetfTag As String = tfilenameNoExt.Substring(resxFNameNoExt.Length + 1, tfilenameNoExt.Length - resxFNameNoExt.Length - 6)
+                        Dim translationIetfTag As String = translationFName.Substring(resxFNameNoExt.Length + 1, translationFName.Length - resxFNameNoExt.Length - 6)
                         ' A file tagged with the original language is not read as a translation,
                         ' because the base strings already come from the neutral resx.
                         If translationIetfTag <> p.OriginalIetfTag Then
