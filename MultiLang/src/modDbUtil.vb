@@ -134,23 +134,23 @@ Module modDbUtil
                                          ByVal CompName As String,
                                          ByVal PropName As String) As Task(Of IControlProperty)
 
-        Dim pirogue As IControlProperty
+        Dim PropertyRow As IControlProperty
 
-        pirogue = MLProject.ProjectInfo.FindProperty(CompName, PropName)
+        PropertyRow = MLProject.ProjectInfo.FindProperty(CompName, PropName)
 
         ' For .resx components the property may be stored under its resource name. The match is
         ' renamed to PropName so the next FindProperty finds it directly.
-        If pirogue Is Nothing AndAlso (CompName.EndsWith(".resx", System.StringComparison.InvariantCultureIgnoreCase)) Then
+        If PropertyRow Is Nothing AndAlso (CompName.EndsWith(".resx", System.StringComparison.InvariantCultureIgnoreCase)) Then
             For Each Prop As IControlProperty In MLProject.ProjectInfo.PropertiesForComponent(CompName)
                 If Prop.ResourceName = PropName Then
-                    pirogue = Prop
-                    Await MLProject.ProjectInfo.SetNameAsync(pirogue, PropName)
+                    PropertyRow = Prop
+                    Await MLProject.ProjectInfo.SetNameAsync(PropertyRow, PropName)
                     Exit For
                 End If
             Next
         End If
 
-        Return pirogue
+        Return PropertyRow
 
     End Function
 
@@ -183,23 +183,23 @@ Module modDbUtil
                                          ByVal InProjectDB As Ref(Of Boolean),
                                          ByVal StringID As Ref(Of Integer)) As Task(Of IControlProperty)
 
-        Dim pirogue As IControlProperty
+        Dim PropertyRow As IControlProperty
 
-        pirogue = Await GetPropertyRowAsync(MLProject, CompName, PropName)
+        PropertyRow = Await GetPropertyRowAsync(MLProject, CompName, PropName)
 
-        If pirogue Is Nothing Then
+        If PropertyRow Is Nothing Then
             InProjectDB.Value = False
             StringID.Value = -1
             Selected.Value = False
             Hidden.Value = False
         Else
             InProjectDB.Value = True
-            StringID.Value = pirogue.StringID
-            Selected.Value = pirogue.Selected
-            Hidden.Value = pirogue.Hidden
+            StringID.Value = PropertyRow.StringID
+            Selected.Value = PropertyRow.Selected
+            Hidden.Value = PropertyRow.Hidden
         End If
 
-        Return pirogue
+        Return PropertyRow
 
     End Function
 
@@ -355,7 +355,7 @@ Module modDbUtil
     End Function
 
     Friend Async Function SetPropertyWithStringAsync(ByVal MLProject As ProjectInfoEx,
-                                                ByVal pirogue As IControlProperty,
+                                                ByVal PropertyRow As IControlProperty,
                                                 ByVal ResourceName As String,
                                                 ByVal Text As String) As Task(Of Integer)
 
@@ -375,11 +375,11 @@ Module modDbUtil
         End If
 
         ' The ID is set before the flags so the row is complete once selected.
-        Await MLProject.ProjectInfo.SetStringIDAsync(pirogue, StringID)
+        Await MLProject.ProjectInfo.SetStringIDAsync(PropertyRow, StringID)
 
-        Await MLProject.ProjectInfo.SetSelectedAsync(pirogue, True)
-        Await MLProject.ProjectInfo.SetHiddenAsync(pirogue, False)
-        Await MLProject.ProjectInfo.SetResourceNameAsync(pirogue, ResourceName)
+        Await MLProject.ProjectInfo.SetSelectedAsync(PropertyRow, True)
+        Await MLProject.ProjectInfo.SetHiddenAsync(PropertyRow, False)
+        Await MLProject.ProjectInfo.SetResourceNameAsync(PropertyRow, ResourceName)
 
         Return StringID
 
@@ -392,24 +392,24 @@ Module modDbUtil
                                                    ByVal StringID As Integer) As Task
 
 
-        Dim pirogue As IControlProperty
+        Dim PropertyRow As IControlProperty
 
-        pirogue = Await modDbUtil.GetPropertyRowAsync(MLProject, CompName, PropName)
+        PropertyRow = Await modDbUtil.GetPropertyRowAsync(MLProject, CompName, PropName)
 
         ' An existing row keeps its old resource name until it is overwritten below.
-        If pirogue IsNot Nothing Then
-            Await MLProject.ProjectInfo.SetStringIDAsync(pirogue, StringID)
+        If PropertyRow IsNot Nothing Then
+            Await MLProject.ProjectInfo.SetStringIDAsync(PropertyRow, StringID)
         Else
-            pirogue = Await MLProject.ProjectInfo.AddPropertyAsync(CompName, PropName, StringID, True, ResourceName, False)
+            PropertyRow = Await MLProject.ProjectInfo.AddPropertyAsync(CompName, PropName, StringID, True, ResourceName, False)
             Log("Storing: Component={0}, Property={1}, ResourceName={2}, StringID={3}",
                 CompName, PropName, ResourceName, StringID)
         End If
 
         ' These are set on both paths, so a found row is always reselected, unhidden and given
         ' ResourceName.
-        Await MLProject.ProjectInfo.SetSelectedAsync(pirogue, True)
-        Await MLProject.ProjectInfo.SetHiddenAsync(pirogue, False)
-        Await MLProject.ProjectInfo.SetResourceNameAsync(pirogue, ResourceName)
+        Await MLProject.ProjectInfo.SetSelectedAsync(PropertyRow, True)
+        Await MLProject.ProjectInfo.SetHiddenAsync(PropertyRow, False)
+        Await MLProject.ProjectInfo.SetResourceNameAsync(PropertyRow, ResourceName)
 
 
     End Function
