@@ -270,7 +270,7 @@ Partial Public Module ProjectInfoExtensions
             Dim NSResMap As Dictionary(Of String, ResourceString) = GetOrCreateResMapForNamedResources(p)
             Dim nonStringResSet As HashSet(Of String) = GetOrCreateNonStringResSetForNamedResources(p)
             '  Create a list of Resource IDs present in the resource file
-            Dim hs As HashSet(Of String) = (From pirogue In resEnum Select name = pirogue.ResourceName).ToHashSet()
+            Dim hs As HashSet(Of String) = (From prop In resEnum Select name = prop.ResourceName).ToHashSet()
             hs.UnionWith(NSResMap.Keys)
             hs.UnionWith(nonStringResSet)
             ' The name built from the text and prefix may be taken already. The next line checks
@@ -299,7 +299,7 @@ Partial Public Module ProjectInfoExtensions
         Dim NSResMap As Dictionary(Of String, ResourceString) = GetOrCreateResMapForNamedResources(p)
         Dim nonStringResSet As HashSet(Of String) = GetOrCreateNonStringResSetForNamedResources(p)
         '  Create a list of Resource IDs present in the resource file
-        Dim hs As HashSet(Of String) = (From pirogue In resEnum Select name = pirogue.ResourceName).ToHashSet()
+        Dim hs As HashSet(Of String) = (From prop In resEnum Select name = prop.ResourceName).ToHashSet()
         hs.UnionWith(NSResMap.Keys)
         hs.UnionWith(nonStringResSet)
         ' The returned name can differ from the one passed in when that name is already used.
