@@ -340,11 +340,11 @@ Partial Public Class GdbSqlite
             Dim gid As GdbSqlite.GeneralIdsDataTable = mAdapterGeneralIds.GetDataByStringID(StringID)
             ' The new row gets True as its last argument only when no text yet exists for this
             ' string in this language, so the first text saved is the preferred one.
-            Dim Pref As Integer = CInt(mAdapterGeneralTexts.GetCountForStringIDAndLanguageID(LangRow.LanguageID, StringID))
+            Dim CountForStringIDAndLanguageID As Integer = CInt(mAdapterGeneralTexts.GetCountForStringIDAndLanguageID(LangRow.LanguageID, StringID))
             ' This assumes a GeneralIds row exists for StringID. Rows(0) throws if it does not.
             LanguageTextDataRow = LanguageTextDataTable.AddGeneralTextsRow(DirectCast(gid.Rows(0), GeneralIdsRow),
                                                                     LangRow, NoAcceleratorText, AcceleratorPosition,
-                                                                    Pref = 0)
+                                                                    CountForStringIDAndLanguageID = 0)
             NewEntry = True
         Else
             LanguageTextDataRow = DirectCast(LanguageTextDataTable.Rows(0), GeneralTextsRow)
