@@ -444,15 +444,15 @@ Partial Friend Class clsProject
           Do While ResEnum.MoveNext
             Dim Res As DictionaryEntry = CType(ResEnum.Current, DictionaryEntry)
 
-            Dim studyID As Integer
+            Dim StringID As Integer
             Dim txt As String = CStr(Res.Key)
 
             ' Something like _545335556
             If txt(0) = "_"c AndAlso
-             Integer.TryParse(txt.Substring(1), studyID) Then
+             Integer.TryParse(txt.Substring(1), StringID) Then
 
               'check whether we already have the string ID:
-              Dim TextKey As String = mTranslationStore.GetStringID(studyID)
+              Dim TextKey As String = mTranslationStore.GetStringID(StringID)
               If TextKey Is Nothing Then 'we have no string-ID
                 Dim ResNode As ResXDataNode = DirectCast(Res.Value, ResXDataNode)
                 If ResNode IsNot Nothing Then
@@ -460,9 +460,9 @@ Partial Friend Class clsProject
                   ' empty strings.
                   Dim StringInCode As String = TryCast(ResNode.GetValue(mTypeResolver), String)
                   If Not String.IsNullOrEmpty(StringInCode) Then
-                    Log("Importing StringID {0} to project database", studyID)
-                    mTranslationStore.NewStringID(studyID, ResNode.Comment, txt)
-                    mTranslationStore.AddTranslation(studyID, mOriginalIetfTag, StringInCode, ITranslation.enumTranslationStatus.tsImportedLocalization, errMessage, AddTranslationStatus, status)
+                    Log("Importing StringID {0} to project database", StringID)
+                    mTranslationStore.NewStringID(StringID, ResNode.Comment, txt)
+                    mTranslationStore.AddTranslation(StringID, mOriginalIetfTag, StringInCode, ITranslation.enumTranslationStatus.tsImportedLocalization, errMessage, AddTranslationStatus, status)
                   End If
                 End If
               End If
@@ -491,30 +491,30 @@ Partial Friend Class clsProject
             Do While ResEnum.MoveNext
 
               Dim Res As DictionaryEntry = CType(ResEnum.Current, DictionaryEntry)
-              Dim studyID As Integer
+              Dim StringID As Integer
               Dim txt As String = CStr(Res.Key)
 
               ' Something like _545335556
               If txt(0) = "_"c AndAlso _
-               Integer.TryParse(txt.Substring(1), studyID) Then
+               Integer.TryParse(txt.Substring(1), StringID) Then
 
                 Dim ResNode As ResXDataNode = DirectCast(Res.Value, ResXDataNode)
                 If ResNode IsNot Nothing Then
 
                   Dim StringInCode As String = TryCast(ResNode.GetValue(mTypeResolver), String)
                   If Not String.IsNullOrEmpty(StringInCode) Then
-                    Dim tran As ITranslation = mTranslationStore.TranslationForIDAndLang(studyID, lang.IetfTag)
+                    Dim tran As ITranslation = mTranslationStore.TranslationForIDAndLang(StringID, lang.IetfTag)
                     If tran Is Nothing Then
                       'check whether we already have the string ID:
-                      Dim StrID As String = mTranslationStore.GetStringID(studyID)
+                      Dim StrID As String = mTranslationStore.GetStringID(StringID)
                       If StrID Is Nothing Then
 
-                        Log("Importing StringID {0} to project database", studyID)
-                        mTranslationStore.NewStringID(studyID, ResNode.Comment, txt)
+                        Log("Importing StringID {0} to project database", StringID)
+                        mTranslationStore.NewStringID(StringID, ResNode.Comment, txt)
                       End If
 
-                      Log("Import ID={0}, IetfTag={1}, Text = {2}", studyID, lang.IetfTag, StringInCode)
-                      mTranslationStore.AddTranslation(studyID, lang.IetfTag, StringInCode, ITranslation.enumTranslationStatus.tsImportedLocalization, errMessage, AddTranslationStatus, status)
+                      Log("Import ID={0}, IetfTag={1}, Text = {2}", StringID, lang.IetfTag, StringInCode)
+                      mTranslationStore.AddTranslation(StringID, lang.IetfTag, StringInCode, ITranslation.enumTranslationStatus.tsImportedLocalization, errMessage, AddTranslationStatus, status)
 
                     End If
 
