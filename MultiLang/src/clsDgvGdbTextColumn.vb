@@ -11,7 +11,7 @@ Imports System.Drawing
 ''' <remarks></remarks>
 Public Class clsDgvGdbTextColumn
     Inherits DataGridViewTextBoxColumn
-    Private mCards As Icon                    'MultipleBox icon
+    Private mAlternativeIcon As Icon                    'MultipleBox icon
     Private mLanguageIetfTag As String = ""   'Language Ietf tag
     Private mFont As Font                     'Font
     Private mRow As IGdbLanguagesRow          'Row of the Languages database table
@@ -26,7 +26,7 @@ Public Class clsDgvGdbTextColumn
         ' Every cell of this column is built from this template, so each one gets the icon
         ' painting and the click handling of clsDgvGdbTextCell.
         CellTemplate = New clsDgvGdbTextCell
-        mCards = ProjectResources.AlternativeIcon
+        mAlternativeIcon = ProjectResources.AlternativeIcon
         mRow = Row
         HeaderText = Row.LanguageName
         [ReadOnly] = False
@@ -106,7 +106,7 @@ Public Class clsDgvGdbTextColumn
     ''' <remarks></remarks>
     Public ReadOnly Property ImageMultiple As Icon
         Get
-            Return mCards
+            Return mAlternativeIcon
         End Get
     End Property
 
@@ -120,7 +120,7 @@ Public Class clsDgvGdbTextColumn
         Get
             ' Cells use this width both as extra left padding and as the clickable area for the
             ' alternatives icon.
-            Return mCards.Size.Width
+            Return mAlternativeIcon.Size.Width
         End Get
     End Property
 
@@ -136,7 +136,7 @@ Public Class clsDgvGdbTextColumn
         clone_Renamed.mLanguageIetfTag = mLanguageIetfTag
         clone_Renamed.mRow = mRow
         clone_Renamed.mFont = mFont
-        clone_Renamed.mCards = mCards
+        clone_Renamed.mAlternativeIcon = mAlternativeIcon
         Return clone_Renamed
     End Function
 End Class
