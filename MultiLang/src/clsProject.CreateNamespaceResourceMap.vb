@@ -76,9 +76,9 @@ Partial Friend Class clsProject
                 ' Adds names that the project info knows for this file but that are not in the
                 ' resx yet. The text comes from the original language. Names with no
                 ' original-language translation are left out.
-                Dim Layer2 As clsFile = Await mFacs.Files.FindByProjectItem(pit)
-                If Layer2 IsNot Nothing Then
-                    For Each cp As IControlProperty In mProjectInfo.PropertiesForComponent(Layer2.InternalName)
+                Dim ItemFile As clsFile = Await mFacs.Files.FindByProjectItem(pit)
+                If ItemFile IsNot Nothing Then
+                    For Each cp As IControlProperty In mProjectInfo.PropertiesForComponent(ItemFile.InternalName)
                         If Not Dic.ContainsKey(cp.ResourceName) Then
                             Dim X As ITranslation = mTranslationStore.TranslationForIDAndLang(cp.StringID, mOriginalIetfTag)
                             If X IsNot Nothing Then
