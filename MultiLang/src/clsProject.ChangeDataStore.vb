@@ -205,8 +205,8 @@ GotNewFile:
             For Each Translation As ITranslation In mTranslationStore.TranslationsForID(lStringId)
                 Dim Message As String = Nothing
                 Dim TranslationStatus As ITranslationStore.AddTranslationStatus
-                Dim UsefulnessStatus As ITranslation.enumTranslationStatus
-                mTranslationStore.AddTranslation(NewStringId, Translation.IetfTag, Translation.Text, Translation.Status, Message, TranslationStatus, UsefulnessStatus)
+                Dim OldTranslationStatus As ITranslation.enumTranslationStatus
+                mTranslationStore.AddTranslation(NewStringId, Translation.IetfTag, Translation.Text, Translation.Status, Message, TranslationStatus, OldTranslationStatus)
                 ' Each affected language is marked dirty so it gets saved again.
                 mLanguages.GetByIetfTag(Translation.IetfTag).Dirty = True
             Next
