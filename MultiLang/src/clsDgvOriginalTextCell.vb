@@ -43,7 +43,7 @@ Public Class clsDgvOriginalTextCell
                             l_readonly = False
                             If l_row.MLProject IsNot Nothing AndAlso (IsSourceCodeInclRazor(l_row.NodeType) OrElse Not l_row.MLProject.ManagedCode) Then
                                 If l_row.MLProject.ReallyShowEscapeSequences Then
-                                    l_ret = MultiLangCommon.EscapeUtil.Escape(l_ret, DirectCast(l_row.MLProject, MultiLangDteUtil.ProjectInfoBase).ProgrammingLanguage, l_row.IsVerbatim)
+                                    l_ret = MultiLangCommon.EscapeUtil.Escape(l_ret, l_row.MLProject.ProgrammingLanguage, l_row.IsVerbatim)
                                 End If
                             End If
                         End If
