@@ -1277,7 +1277,7 @@ Friend Class clsXamlParser
                     End If
                 End If
                 If mResSet Is Nothing Then
-                    Using rr As ResXResourceReader = New ResXResourceReader(ResFile, CType(mFoc.MLProject, ProjectInfoEx).TypeResolver)
+                    Using rr As ResXResourceReader = New ResXResourceReader(ResFile, mFoc.MLProject.TypeResolver)
                         If rr IsNot Nothing Then
                             rr.BasePath = ItemDir
                             Try
