@@ -10,9 +10,9 @@ Friend Class clsProjectAndComponent
                    ByVal ExistingComponents As ICollection(Of String))
 
         mMlProject = MLProject
-        ' The project name is read once, here. MLProject must not be Nothing and must be a
-        ' ProjectInfoBase, or this line throws.
-        mProjectName = CType(mMlProject, MultiLangDteUtil.ProjectInfoBase).ProjectName
+        ' The project name is read once, here. MLProject must not be Nothing, or this line
+        ' throws.
+        mProjectName = mMlProject.ProjectName
         mMissingComponent = Component
         ' The collection reference is stored, so later changes made by the caller stay visible
         ' through ExistingItems.
@@ -30,7 +30,7 @@ Friend Class clsProjectAndComponent
                    ByVal ExistingComponents As ICollection(Of String))
 
         mMlProject = MLProject
-        mProjectName = CType(mMlProject, MultiLangDteUtil.ProjectInfoBase).ProjectName
+        mProjectName = mMlProject.ProjectName
         mMissingComponent = Component
         mExistingItems = ExistingComponents
         mMissingControl = Control
