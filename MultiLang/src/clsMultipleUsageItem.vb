@@ -65,8 +65,7 @@ Public Class clsMultipleUsageItem
 
     Public ReadOnly Property ProjectName As String
         Get
-            ' Throws InvalidCastException if MLProject is not a ProjectInfoBase.
-            Return CType(mNode.MLProject, MultiLangDteUtil.ProjectInfoBase).ProjectName
+            Return mNode.MLProject.ProjectName
         End Get
     End Property
 
