@@ -16,8 +16,8 @@ Public Class clsDgvLanguageTextCell
     ''' <summary>
     ''' Both statuses start at the enum's zero value, whatever member that is.
     ''' </summary>
-    Private mEditStatus As ITranslation.enumTranslationStatus = CType(0, ITranslation.enumTranslationStatus)
-    Private mNewEditStatus As ITranslation.enumTranslationStatus = CType(0, ITranslation.enumTranslationStatus)
+    Private mEditStatus As ITranslation.enumTranslationStatus = ITranslation.enumTranslationStatus.tsUnknown
+    Private mNewEditStatus As ITranslation.enumTranslationStatus = ITranslation.enumTranslationStatus.tsUnknown
 
     Public Sub New()
     End Sub
