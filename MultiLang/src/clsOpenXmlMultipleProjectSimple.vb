@@ -371,8 +371,7 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
 
             Dim CurrentProjectName As String = CurrentProject.Key
 
-            Dim Temp As String = CurrentProjectName
-            Dim Temp2 As String = Temp.ToUpper()
+            Dim Temp2 As String = CurrentProjectName.ToUpper()
             ' The project match ignores case through ToUpper, so "Demo" and "DEMO" in the sheet
             ' both reach the same project.
             Dim MLP As MultiLangProject.ProjectInfoEx = ActiveProjects.Find(Function(Prj As MultiLangProject.ProjectInfoEx) Prj.ProjectName.ToUpper() = Temp2)
