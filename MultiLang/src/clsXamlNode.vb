@@ -213,13 +213,13 @@ Friend Class clsXamlNode
 
         ' This must follow AddTextNodeBase, which sets FullName.
         Dim PropertyEnt = MLProject.ProjectInfo.FindProperty(Me.ComponentName, Me.FullName)
-        Dim TranslationSTK = MLProject.TranslationStore.GetStringID(DetectedStringID)
+        Dim StoredStringID = MLProject.TranslationStore.GetStringID(DetectedStringID)
 
         If PropertyEnt IsNot Nothing Then
             ' A stored property only switches to the detected ID when that ID exists in the
             ' translation store; otherwise the row keeps the stored ID.
             If PropertyEnt.StringID <> DetectedStringID Then
-                If TranslationSTK IsNot Nothing Then
+                If StoredStringID IsNot Nothing Then
                     Await MLProject.ProjectInfo.SetSelectedAsync(PropertyEnt, True)
                     Await MLProject.ProjectInfo.SetHiddenAsync(PropertyEnt, False)
                     Await MLProject.ProjectInfo.SetStringIDAsync(PropertyEnt, DetectedStringID)
@@ -238,7 +238,7 @@ Friend Class clsXamlNode
         Else
             ' With no stored property, one is only added when the detected ID exists.
             ' Otherwise the row is disabled and has no string ID.
-            If TranslationSTK IsNot Nothing Then
+            If StoredStringID IsNot Nothing Then
                 Await Me.MLProject.ProjectInfo.AddPropertyAsync(Me.ComponentName, Me.FullName, DetectedStringID, True, Me.ResourceNameFromScan, False)
                 Me.NodeType = enumNodeType.ntSimpleProperty
                 Me.StringId = DetectedStringID
