@@ -487,15 +487,15 @@ Partial Public Class PdbSqlCompact
         Return Nothing
     End Function
 
-    '   Pirogue may have been modified by AddProperty. If so, dump the changes to the database.
-    Private Sub SaveProperty(ByVal pirogue As IControlProperty) Implements IProjectInfo.SaveProperty
+    '   ControlProperty may have been modified by AddProperty. If so, dump the changes to the database.
+    Private Sub SaveProperty(ByVal ControlProperty As IControlProperty) Implements IProjectInfo.SaveProperty
         If mPdbReadOnly Then
             Log("Not storing StringID for property in read only database")
             Return
         End If
 
         ' A property that is not a proxy from this store is ignored.
-        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(pirogue, PdbSqlCompact.PropertyProxy)
+        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(ControlProperty, PdbSqlCompact.PropertyProxy)
         If ppp IsNot Nothing Then
             mAdapterProperties.Update(ppp.PropertyRow)
         End If
@@ -702,8 +702,8 @@ Partial Public Class PdbSqlCompact
     End Function
 #End Region
 
-    Private Sub SetStringID(ByVal pirogue As IControlProperty, ByVal StringID As Integer) Implements IProjectInfo.SetStringID
-        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(pirogue, PdbSqlCompact.PropertyProxy)
+    Private Sub SetStringID(ByVal ControlProperty As IControlProperty, ByVal StringID As Integer) Implements IProjectInfo.SetStringID
+        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(ControlProperty, PdbSqlCompact.PropertyProxy)
         If ppp IsNot Nothing Then
             Dim ppR As PdbSqlCompact.PropertiesRow = ppp.PropertyRow
             ' -1 means no linked text and is stored as NULL.
@@ -716,8 +716,8 @@ Partial Public Class PdbSqlCompact
         End If
     End Sub
 
-    Private Sub SetSelected(ByVal pirogue As IControlProperty, ByVal Selected As Boolean) Implements IProjectInfo.SetSelected
-        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(pirogue, PdbSqlCompact.PropertyProxy)
+    Private Sub SetSelected(ByVal ControlProperty As IControlProperty, ByVal Selected As Boolean) Implements IProjectInfo.SetSelected
+        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(ControlProperty, PdbSqlCompact.PropertyProxy)
         If ppp IsNot Nothing Then
             Dim ppR As PdbSqlCompact.PropertiesRow = ppp.PropertyRow
             ppR.Selected = Selected
@@ -729,8 +729,8 @@ Partial Public Class PdbSqlCompact
         End If
     End Sub
 
-    Private Sub SetResourceName(ByVal pirogue As IControlProperty, ByVal ResourceName As String) Implements IProjectInfo.SetResourceName
-        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(pirogue, PdbSqlCompact.PropertyProxy)
+    Private Sub SetResourceName(ByVal ControlProperty As IControlProperty, ByVal ResourceName As String) Implements IProjectInfo.SetResourceName
+        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(ControlProperty, PdbSqlCompact.PropertyProxy)
         If ppp IsNot Nothing Then
             Dim ppR As PdbSqlCompact.PropertiesRow = ppp.PropertyRow
             If String.IsNullOrEmpty(ResourceName) Then
@@ -742,8 +742,8 @@ Partial Public Class PdbSqlCompact
         End If
     End Sub
 
-    Private Sub SetHidden(ByVal pirogue As IControlProperty, ByVal Hidden As Boolean) Implements IProjectInfo.SetHidden
-        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(pirogue, PdbSqlCompact.PropertyProxy)
+    Private Sub SetHidden(ByVal ControlProperty As IControlProperty, ByVal Hidden As Boolean) Implements IProjectInfo.SetHidden
+        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(ControlProperty, PdbSqlCompact.PropertyProxy)
         If ppp IsNot Nothing Then
             Dim ppR As PdbSqlCompact.PropertiesRow = ppp.PropertyRow
             ppR.Hidden = Hidden
@@ -762,8 +762,8 @@ Partial Public Class PdbSqlCompact
     ''' the old row's values are copied into a new one. If a row already exists, only the old row's
     ''' non-null columns overwrite it, so a null in the old row keeps the target's value.
     ''' </summary>
-    Private Sub SetName(ByVal pirogue As IControlProperty, ByVal Name As String) Implements IProjectInfo.SetName
-        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(pirogue, PdbSqlCompact.PropertyProxy)
+    Private Sub SetName(ByVal ControlProperty As IControlProperty, ByVal Name As String) Implements IProjectInfo.SetName
+        Dim ppp As PdbSqlCompact.PropertyProxy = TryCast(ControlProperty, PdbSqlCompact.PropertyProxy)
         If ppp IsNot Nothing Then
             '   Should not happen, but just in case check
             Dim ppR As PdbSqlCompact.PropertiesRow = ppp.PropertyRow
