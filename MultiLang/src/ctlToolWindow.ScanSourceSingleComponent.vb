@@ -82,7 +82,7 @@ Partial Public Class ctlToolWindow
 
             Dim r As clsSourceParser = Nothing
 
-            Dim spoonHouse As clsFileCodeInfo = Nothing
+            Dim CodeInfo As clsFileCodeInfo = Nothing
 
             If cf.RoslynLanguageName.HasContent Then
 
@@ -146,25 +146,25 @@ Partial Public Class ctlToolWindow
                 End If
 
                 If MLProject.ManagedCode Then
-                    spoonHouse = New clsFileCodeInfo()
+                    CodeInfo = New clsFileCodeInfo()
 
-                    Await spoonHouse.InitFromFileCodeModel(MLProject, cf.Pit)
+                    Await CodeInfo.InitFromFileCodeModel(MLProject, cf.Pit)
 
                 Else
                     Dim fn = Pit.FileNames(0).ToLower()
                     If MLProject.FuntionsInSourceFile().ContainsKey(fn) Then
-                        spoonHouse = MLProject.FuntionsInSourceFile()(fn)
+                        CodeInfo = MLProject.FuntionsInSourceFile()(fn)
                     End If
                 End If
                 r = New clsSourceParser(cf.ProgLang, MLProject.MlHideCommentString)
-                Dim cnt = r.Parse(MyCodeBuffer, MLProject, cf, True, attributesMap, spoonHouse)
+                Dim cnt = r.Parse(MyCodeBuffer, MLProject, cf, True, attributesMap, CodeInfo)
                 records = r.SubStrings
                 Log("NON Roslyn scan for {1} returns {0} scan results", cnt, InternalName)
-                If spoonHouse IsNot Nothing Then
+                If CodeInfo IsNot Nothing Then
                     For Each ssinfo In records
                         Dim cls As String = ""
                         Dim el As Integer = -1
-                        spoonHouse.GetFunction(ssinfo.InnerLine, el, cls)
+                        CodeInfo.GetFunction(ssinfo.InnerLine, el, cls)
                         If cls.HasContent Then
                             ssinfo.ContainingElement = cls
                             ssinfo.RelativeLine = ssinfo.InnerLine - el
@@ -332,11 +332,11 @@ Partial Public Class ctlToolWindow
                 Next
             End If
 
-            If spoonHouse IsNot Nothing Then
+            If CodeInfo IsNot Nothing Then
 
-                spoonHouse.Dispose()
+                CodeInfo.Dispose()
 
-                spoonHouse = Nothing
+                CodeInfo = Nothing
 
             End If
 
