@@ -11,7 +11,7 @@ Imports System.Resources
 Imports MultiLangOnline.OnlineApi
 Imports MultiLangDteUtil
 Imports MultiLangProject
-Imports Depra = Microsoft.VisualStudio.PlatformUI
+Imports PlatformUI = Microsoft.VisualStudio.PlatformUI
 Imports System.ComponentModel
 Imports System.Data.SqlServerCe
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
