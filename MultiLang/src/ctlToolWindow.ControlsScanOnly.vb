@@ -122,7 +122,7 @@ Partial Class ctlToolWindow
     End If
     ' Only global resource files (as in FormsAndControls.GlobalResources) have their global resource file rescanned.
     If foc.UiType = enumFormOrControl.GlobalResourceFile Then
-      Dim xcv As clsLanguageGridRow = Await ScanSingleAdditionalResourceFileGlobalAsync(MLProject, foc)
+      Dim lgrGlobal As clsLanguageGridRow = Await ScanSingleAdditionalResourceFileGlobalAsync(MLProject, foc)
     End If
 
     Dim newResourceRowList = Await CheckForModifiedTextsAsync(MLProject)
