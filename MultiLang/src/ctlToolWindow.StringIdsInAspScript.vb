@@ -86,16 +86,16 @@ Partial Public Class ctlToolWindow
                             If row.NodeType = enumNodeType.ntHtmlStringResource Then
                                 'for HTMLstring Named Resources
 
-                                Dim credi As HtmlStringInfo = row.AssociatedObject
+                                Dim htmlSi As HtmlStringInfo = row.AssociatedObject
                                 row.FullName = namedResourceName
 
                                 'Ensure that edit positions are correct and up to date
-                                credi.LoadEditPositions(DTE)
+                                htmlSi.LoadEditPositions(DTE)
 
-                                Await credi.InsertTextAsync(prefix, DTE)
+                                Await htmlSi.InsertTextAsync(prefix, DTE)
                                 ' Stores the positions as they are after the insertion, so they
                                 ' are current for the next edit in this file.
-                                credi.SaveEditPositions()
+                                htmlSi.SaveEditPositions()
 
 
                             ElseIf IsNamedResourceEnabled(row.NodeType) Then
