@@ -155,14 +155,14 @@ Partial Public Class ctlToolWindow
             End If
 
             For Each row In projectItems
-                Dim xcrow As clsHtmlNode = TryCast(row, clsHtmlNode)
+                Dim htmlRow As clsHtmlNode = TryCast(row, clsHtmlNode)
                 Dim xmlrow As clsXamlNode = TryCast(row, clsXamlNode)
                 Dim controlRow As clsControlsNode = TryCast(row, clsControlsNode)
 
-                If xcrow IsNot Nothing Then
+                If htmlRow IsNot Nothing Then
                     row.StringId = StringId
 
-                    Await row.MLProject.StoreStringIdForPropertyAsync(row.ComponentName, xcrow.DatabaseName, xcrow.ResourceName, StringId)
+                    Await row.MLProject.StoreStringIdForPropertyAsync(row.ComponentName, htmlRow.DatabaseName, htmlRow.ResourceName, StringId)
                 End If
                 If xmlrow IsNot Nothing Then
                     row.StringId = StringId
