@@ -125,11 +125,11 @@ Partial Public Class ctlToolWindow
 
             ' The old id is kept because the node's id is cleared to -1 before the store cleanup
             ' below.
-            Dim EditStringIdxx = EditStringId
+            Dim OldStringID = EditStringId
             EditStringId = -1
             Node.StringId = EditStringId
             If String.IsNullOrEmpty(Node.OriginalText) Then
-                Await RemoveStringIdIfUnusedAsync(Node.MLProject.TranslationStore, EditStringIdxx, True)
+                Await RemoveStringIdIfUnusedAsync(Node.MLProject.TranslationStore, OldStringID, True)
             End If
 
             If IsRazorHtml(Node.NodeType) Then
