@@ -188,11 +188,10 @@ Partial Public Class ctlToolWindow
                 ' This fallback name stays when the component has no Site.
                 strCompName = MLString.ml_string(834, "Unknown")
                 If TypeOf oCompObject Is IComponent Then
-                    Dim componentcast = DirectCast(oCompObject, IComponent)
-                    If componentcast Is Nothing Then
+                    Dim comp = DirectCast(oCompObject, IComponent)
+                    If comp Is Nothing Then
                         Log("(IComponent)CompObject Is Nothing")
                     Else
-                        Dim comp = componentcast
                         If comp.Site Is Nothing Then
                             Log("((IComponent)CompObject).Site Is Nothing")
                         Else
