@@ -31,7 +31,7 @@ Partial Public Class ctlToolWindow
     Private Async Function AddAspNodesFlatListAsync(hni As HtmlStringInfo, foc As clsFormOrControl, ComponentNode As clsLanguageGridRow, UnlicensedLimit As Ref(Of Boolean)) As Task
         ' Ref wrappers let GetStringIDForPropertyAsync report these flags back.
         Dim Required As New Ref(Of Boolean)(False)
-        Dim Admin As New Ref(Of Boolean)(False)
+        Dim InProjectDB As New Ref(Of Boolean)(False)
         Dim OuterNode As New Ref(Of Boolean)(False)
         Dim NodeType As enumNodeType = enumNodeType.ntUndefined
         Dim FormName As String = foc.InternalName
@@ -132,7 +132,7 @@ Partial Public Class ctlToolWindow
                 NewNode.OriginalText = hni.Text
                 If IsTranslatable(NodeType) Then
                     If hni.DatabaseNameValid Then
-                        StringId = Await GetStringIDForPropertyAsync(p, FormName, hni.DatabaseName, OuterNode, Required, Admin)
+                        StringId = Await GetStringIDForPropertyAsync(p, FormName, hni.DatabaseName, OuterNode, Required, InProjectDB)
                     Else
                         OuterNode.Value = False
                     End If
