@@ -32,7 +32,7 @@ Partial Public Class ctlToolWindow
         ' Ref wrappers let GetStringIDForPropertyAsync report these flags back.
         Dim Required As New Ref(Of Boolean)(False)
         Dim InProjectDB As New Ref(Of Boolean)(False)
-        Dim OuterNode As New Ref(Of Boolean)(False)
+        Dim Selected As New Ref(Of Boolean)(False)
         Dim NodeType As enumNodeType = enumNodeType.ntUndefined
         Dim FormName As String = foc.InternalName
         Dim p As MultiLangProject.ProjectInfoEx = foc.MLProject
@@ -48,7 +48,7 @@ Partial Public Class ctlToolWindow
             Case enumAspNodeType.Text
                 Text = MLString.ml_string(1057, "Static text")
                 NodeType = enumNodeType.ntHtmlStringDisabled
-                OuterNode.Value = False
+                Selected.Value = False
                 NewNode = New clsHtmlNode(NodeType, p, Text, FormName, foc.MainFile, hni)
                 ComponentNode.Nodes.Add(NewNode)
             Case enumAspNodeType.AspTag
@@ -90,7 +90,7 @@ Partial Public Class ctlToolWindow
 
                     NodeType = enumNodeType.ntHtmlStringResource
                     Text = MLString.ml_string(1057, "Static text")
-                    OuterNode.Value = True
+                    Selected.Value = True
                     NewNode = New clsHtmlNode(NodeType, p, Text, FormName, foc.MainFile, hni)
                     ComponentNode.Nodes.Add(NewNode)
                     DatabaseName = sni.Text
@@ -132,9 +132,9 @@ Partial Public Class ctlToolWindow
                 NewNode.OriginalText = hni.Text
                 If IsTranslatable(NodeType) Then
                     If hni.DatabaseNameValid Then
-                        StringId = Await GetStringIDForPropertyAsync(p, FormName, hni.DatabaseName, OuterNode, Required, InProjectDB)
+                        StringId = Await GetStringIDForPropertyAsync(p, FormName, hni.DatabaseName, Selected, Required, InProjectDB)
                     Else
-                        OuterNode.Value = False
+                        Selected.Value = False
                     End If
                     ' Keeps the ID found before the resource key lookup. -1 here means any ID
                     ' below was just created from the resource key, so its texts are written
@@ -210,9 +210,9 @@ Partial Public Class ctlToolWindow
                         End If
                     End If
 
-                    ' OuterNode decides translate versus hidden or basic. Required distinguishes
+                    ' Selected decides translate versus hidden or basic. Required distinguishes
                     ' hidden from basic.
-                    If OuterNode.Value Then
+                    If Selected.Value Then
                         SetEnabled(NodeType)
                         hni.StringType = enumHtmlStringType.Translate
                     Else
