@@ -30,7 +30,7 @@ Partial Public Class ctlToolWindow
     ''' </summary>
     Private Async Function AddAspNodesFlatListAsync(hni As HtmlStringInfo, foc As clsFormOrControl, ComponentNode As clsLanguageGridRow, UnlicensedLimit As Ref(Of Boolean)) As Task
         ' Ref wrappers let GetStringIDForPropertyAsync report these flags back.
-        Dim Required As New Ref(Of Boolean)(False)
+        Dim Hidden As New Ref(Of Boolean)(False)
         Dim InProjectDB As New Ref(Of Boolean)(False)
         Dim Selected As New Ref(Of Boolean)(False)
         Dim NodeType As enumNodeType = enumNodeType.ntUndefined
@@ -132,7 +132,7 @@ Partial Public Class ctlToolWindow
                 NewNode.OriginalText = hni.Text
                 If IsTranslatable(NodeType) Then
                     If hni.DatabaseNameValid Then
-                        StringId = Await GetStringIDForPropertyAsync(p, FormName, hni.DatabaseName, Selected, Required, InProjectDB)
+                        StringId = Await GetStringIDForPropertyAsync(p, FormName, hni.DatabaseName, Selected, Hidden, InProjectDB)
                     Else
                         Selected.Value = False
                     End If
@@ -210,14 +210,14 @@ Partial Public Class ctlToolWindow
                         End If
                     End If
 
-                    ' Selected decides translate versus hidden or basic. Required distinguishes
+                    ' Selected decides translate versus hidden or basic. Hidden distinguishes
                     ' hidden from basic.
                     If Selected.Value Then
                         SetEnabled(NodeType)
                         hni.StringType = enumHtmlStringType.Translate
                     Else
                         ClearEnabled(NodeType)
-                        If Required.Value Then
+                        If Hidden.Value Then
                             hni.StringType = enumHtmlStringType.Hidden
                         Else
                             hni.StringType = enumHtmlStringType.Basic
@@ -229,7 +229,7 @@ Partial Public Class ctlToolWindow
                 End If
                 NewNode.NodeType = NodeType
                 NewNode.StringId = StringId
-                NewNode.IsHidden = Required.Value
+                NewNode.IsHidden = Hidden.Value
             End If
 
             ' A disabled row with no text and no string ID would never be shown, so it is dropped
