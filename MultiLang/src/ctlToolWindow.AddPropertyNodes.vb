@@ -19,7 +19,7 @@ Partial Public Class ctlToolWindow
                                         Info As typeControlsScanInfo) As Task
 
         ' Die Erweiterung des gescannten Objektes
-        Dim oel As ProjectInfoEx = foc.MLProject
+        Dim MLProject As ProjectInfoEx = foc.MLProject
         ' Async methods cannot take ByRef parameters, so these holders carry the lookup results
         ' back from the database calls. They are shared by all properties of this object, not
         ' created per property.
@@ -73,13 +73,13 @@ Partial Public Class ctlToolWindow
                     ' from the stored original text, it replaces ShortName and is saved against
                     ' the property's string id.
                     If Info.ScanResourceNames Then
-                        Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(oel, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation, oControlResID)
-                        CurrentText = modDbUtil.GetLangTextForCtrl(oel.TranslationStore, oControlResID.Value, oel.OriginalIetfTag)
+                        Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation, oControlResID)
+                        CurrentText = modDbUtil.GetLangTextForCtrl(MLProject.TranslationStore, oControlResID.Value, MLProject.OriginalIetfTag)
                         Dim propVal As String = CType(pdc.GetValue(Ctrl), String)
                         If propVal IsNot Nothing AndAlso propVal.Length > 0 Then
                             If propVal <> CurrentText Then
                                 ShortName = propVal
-                                Await oel.ProjectInfo.SetResourceNameAsync(propid, ShortName)
+                                Await MLProject.ProjectInfo.SetResourceNameAsync(propid, ShortName)
                             End If
                         End If
                         ReadError = False
@@ -98,7 +98,7 @@ Partial Public Class ctlToolWindow
                             CurrentText = ml_string(247, "Error")
                             ReadError = True
                         End Try
-                        oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(oel, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
+                        oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
                     End If
                     ' A property with no stored id and no text gets no row. One that already has
                     ' an id keeps its row even when its text is empty.
@@ -142,10 +142,10 @@ Partial Public Class ctlToolWindow
                     Else
                         ' An id is fetched or created only when the property is not marked as not
                         ' for translation, an original language exists and the text is not empty.
-                        If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(oel) Then
+                        If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) Then
                             If Not String.IsNullOrEmpty(CurrentText) Then
-                                oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(oel, InternalName, FullName, ShortName, CurrentText)
-                                modDbUtil.MarkDirtyLanguages(oel, foc, oControlResID.Value)
+                                oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(MLProject, InternalName, FullName, ShortName, CurrentText)
+                                modDbUtil.MarkDirtyLanguages(MLProject, foc, oControlResID.Value)
                                 ' Case-insensitive prefix match on the control's type name.
                                 If ControlTypeName.StartsWith("Infragistics.", True, Nothing) OrElse ControlTypeName.StartsWith("Telerik.", True, Nothing) Then
                                     foc.RescanResourceNames = True
@@ -195,20 +195,20 @@ Partial Public Class ctlToolWindow
                             ShortName = ShortNameDot & PropArray
                             PropCompilerName = CompilerNameDot & PropArray
                             If Info.ScanResourceNames Then
-                                Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(oel, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation, oControlResID)
-                                CurrentText = modDbUtil.GetLangTextForCtrl(oel.TranslationStore, oControlResID.Value, oel.OriginalIetfTag)
+                                Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation, oControlResID)
+                                CurrentText = modDbUtil.GetLangTextForCtrl(MLProject.TranslationStore, oControlResID.Value, MLProject.OriginalIetfTag)
                                 Dim strValue = StrArray(nElem)
                                 If strValue IsNot Nothing AndAlso strValue.Length > 0 Then
                                     If strValue <> CurrentText Then
                                         ShortName = strValue
-                                        Await oel.ProjectInfo.SetResourceNameAsync(propid, ShortName)
+                                        Await MLProject.ProjectInfo.SetResourceNameAsync(propid, ShortName)
                                     End If
                                 End If
                             Else
                                 ' Array elements always take their text from the live array, never
                                 ' from Info.ResSet.
                                 CurrentText = StrArray(nElem)
-                                oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(oel, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
+                                oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
                             End If
 
 
@@ -227,10 +227,10 @@ Partial Public Class ctlToolWindow
                             nChild.CompilerName = PropCompilerName
                             nChild.ProgID = ControlTypeName
                             nChild.OriginalText = CurrentText
-                            If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(oel) AndAlso
+                            If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) AndAlso
                                 (Not String.IsNullOrEmpty(CurrentText)) Then
-                                oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(oel, InternalName, FullName, ShortName, CurrentText)
-                                modDbUtil.MarkDirtyLanguages(oel, foc, oControlResID.Value)
+                                oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(MLProject, InternalName, FullName, ShortName, CurrentText)
+                                modDbUtil.MarkDirtyLanguages(MLProject, foc, oControlResID.Value)
                                 OrigTextAlreadySet.Value = True
                             End If
                             nChild.StringId = oControlResID.Value
@@ -352,7 +352,7 @@ Partial Public Class ctlToolWindow
                             Else
                                 CurrentText = CType(oElem, String)
                             End If
-                            oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(oel, InternalName, ControlStringArrayElemName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
+                            oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, ControlStringArrayElemName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
                             ' Same rule as for single string properties: no id and no text means
                             ' no row.
                             If oControlResID.Value = -1 Then
@@ -371,9 +371,9 @@ Partial Public Class ctlToolWindow
                             nChild.CompilerName = PropCompilerName
                             nChild.ProgID = ControlTypeName
                             nChild.OriginalText = CurrentText
-                            If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(oel) AndAlso Not String.IsNullOrEmpty(CurrentText) Then
-                                oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(oel, InternalName, ControlStringArrayElemName, ShortName, CurrentText)
-                                modDbUtil.MarkDirtyLanguages(oel, foc, oControlResID.Value)
+                            If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) AndAlso Not String.IsNullOrEmpty(CurrentText) Then
+                                oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(MLProject, InternalName, ControlStringArrayElemName, ShortName, CurrentText)
+                                modDbUtil.MarkDirtyLanguages(MLProject, foc, oControlResID.Value)
                                 OrigTextAlreadySet.Value = True
                             End If
                             nChild.StringId = oControlResID.Value
