@@ -325,8 +325,7 @@ Partial Public Class ctlToolWindow
                         ' The wrapper is released even if an edit throws, so the text view is not
                         ' held open.
                         If tw IsNot Nothing Then
-                            Dim evm As IDisposable = tw
-                            evm.Dispose()
+                            tw.Dispose()
                         End If
                     End Try
 
