@@ -204,7 +204,7 @@ Partial Public Class ctlToolWindow
 
     ''' <summary>
     ''' Uses the new export to multilang.resx for web projects introduced in V6
-    ''' Fixes issues like #787, #909, #857 which all related to export caused by Microsoft
+    ''' Fixes export problems caused by Microsoft
     ''' bugs in .NET DLL function concerning resource modifications of designer files for 
     ''' Web projects.
     ''' </summary>

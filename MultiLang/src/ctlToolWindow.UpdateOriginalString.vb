@@ -58,7 +58,7 @@ Partial Public Class ctlToolWindow
     Inherits System.Windows.Forms.UserControl
 
     ''' <summary>
-    ''' CodePlex: #12111 - Rescan only the selected resource
+    ''' Rescan only the selected resource
     ''' </summary>
     Private Async Sub cmiRescanThisModule_Click(sender As Object, e As EventArgs) Handles cmiRescanThisModule.Click
         ' Await is not allowed inside a Catch block, so the exception is kept here and reported
