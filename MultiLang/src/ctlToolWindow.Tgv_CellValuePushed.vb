@@ -98,7 +98,7 @@ Partial Class ctlToolWindow
                     ' old name would count as a clash with itself.
                     If Not sHiddenItemName.EqualsNoCase(NewEditStatus) Then
                         ' Name changed
-                        Dim hs As HashSet(Of String) = pi.ProjectInfo.PropertiesForComponent(sComponentName).Select(Function(pirogue) pirogue.ResourceName).ToHashSet
+                        Dim hs As HashSet(Of String) = pi.ProjectInfo.PropertiesForComponent(sComponentName).Select(Function(prop) prop.ResourceName).ToHashSet
 
                         ' These are the resource names of properties of controls, if any
                         hs.UnionWith(dicResourcesWithoutUsage.Keys)
