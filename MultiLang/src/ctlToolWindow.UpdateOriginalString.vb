@@ -78,8 +78,7 @@ Partial Public Class ctlToolWindow
                 Dim row = Await ScanSingleAdditionalResourceFileAspCoreAsync(MyProject, foc.MainFile)
                 MarkRequiredResourcesAspNetCore2(MyProject, row)
             Else
-                Dim fileAspx = Await MyProject.FormsAndControls().Files.FindByInternalName(MouseClickNode.ComponentName)
-                Dim file = fileAspx
+                Dim file = Await MyProject.FormsAndControls().Files.FindByInternalName(MouseClickNode.ComponentName)
                 If file IsNot Nothing Then
                     Dim row = Await RescanSourceSingleComponentAsync(file)
                     ' Only a row that is shown is expanded and scrolled to.
