@@ -42,7 +42,7 @@ Partial Public Class ctlToolWindow
         Dim Text As String
         ' No row for a component itself. NewNode stays Nothing and only its children are
         ' processed.
-        Select Case CType(hni, HtmlStringInfo).AspNodeType
+        Select Case hni.AspNodeType
             Case enumAspNodeType.Component
 
             Case enumAspNodeType.Text
