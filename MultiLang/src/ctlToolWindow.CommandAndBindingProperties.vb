@@ -607,13 +607,13 @@ Partial Public Class ctlToolWindow
       _UITabIndex = value
       OnPropertyChanged("UITabIndex")
       Select Case _UITabIndex
-        Case 0
+        Case enumTabNumbers.tnControls
           ControlsGridEnabled = Enabled_UI
           tgvControlsGlobal.Focus()
-        Case 1
+        Case enumTabNumbers.tnSource
           SourceGridEnabled = Enabled_UI
           tgvSourceGlobal.Focus()
-        Case 2
+        Case enumTabNumbers.tnResources
           ResourcesGridEnabled = Enabled_UI
           tgvResourcesGlobal.Focus()
       End Select

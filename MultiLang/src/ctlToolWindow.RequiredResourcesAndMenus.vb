@@ -246,11 +246,11 @@ Partial Public Class ctlToolWindow : Inherits UserControl
         Dim SearchLocated As Boolean = False
         ' Any other tab index leaves no tree, so the search goes straight to SearchNextAsync.
         Select Case UITabIndex
-            Case 0 'ControlsTab
+            Case enumTabNumbers.tnControls
                 ActiveTreeView = tgvControlsGlobal
-            Case 1 'SourceTab
+            Case enumTabNumbers.tnSource
                 ActiveTreeView = tgvSourceGlobal
-            Case 2 'ResourcesTab
+            Case enumTabNumbers.tnResources
                 ActiveTreeView = tgvResourcesGlobal
         End Select
 

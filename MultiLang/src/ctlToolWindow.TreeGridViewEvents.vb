@@ -323,11 +323,11 @@ Partial Public Class ctlToolWindow
                     RaiseEvent StartIncrementalSearch(e.KeyChar)
                     'Send focus to treegridview.
                     Select Case UITabIndex
-                        Case 0
+                        Case enumTabNumbers.tnControls
                             tgvControlsGlobal.Focus()
-                        Case 1
+                        Case enumTabNumbers.tnSource
                             tgvSourceGlobal.Focus()
-                        Case 2
+                        Case enumTabNumbers.tnResources
                             tgvResourcesGlobal.Focus()
                         Case Else
                     End Select

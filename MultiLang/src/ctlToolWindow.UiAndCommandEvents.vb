@@ -219,13 +219,13 @@ Partial Public Class ctlToolWindow
             oDte.Solution.SolutionBuild.BuildState <> vsBuildState.vsBuildStateInProgress
 
         Select Case UITabIndex
-            Case 0
+            Case enumTabNumbers.tnControls
                 ControlsGridEnabled = Enabled_UI
                 RaiseEvent SetFocusControlsGrid()
-            Case 1
+            Case enumTabNumbers.tnSource
                 SourceGridEnabled = Enabled_UI
                 RaiseEvent SetFocusSourceGrid()
-            Case 2
+            Case enumTabNumbers.tnResources
                 ResourcesGridEnabled = Enabled_UI
                 RaiseEvent SetFocusResourcesGrid()
         End Select
