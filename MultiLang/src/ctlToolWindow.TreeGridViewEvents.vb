@@ -99,11 +99,11 @@ Partial Public Class ctlToolWindow
                                         Translation = db.TranslationForIDAndLang(ID, ietf_tag)
                                         If Translation Is Nothing Then
                                             ' No own translation, so the text comes from the
-                                            ' fallback language. EditStatus is set to 0 because
+                                            ' fallback language. EditStatus is set to tsUnknown because
                                             ' the shown text is not this language's stored
                                             ' translation.
                                             fallback = True
-                                            TranslationStatus = 0
+                                            TranslationStatus = MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsUnknown
                                             ' FallBackIetfTag may return an empty tag. In that
                                             ' case no lookup is made and the original text is
                                             ' shown.
