@@ -19,8 +19,8 @@ namespace MultiLangCodeParser
 
         public SyntaxToken LiteralStringToken ( string UnescapedText , bool IsVerbatim )
         {
-            string fred = EscapeUtil.Escape ( UnescapedText , enumProgrammingLanguage.clCSharp , IsVerbatim ) ;
-            string esc = IsVerbatim ? "@\"" + fred + "\"" : "\"" + fred + "\"" ;
+            string escapedText = EscapeUtil.Escape ( UnescapedText , enumProgrammingLanguage.clCSharp , IsVerbatim ) ;
+            string esc = IsVerbatim ? "@\"" + escapedText + "\"" : "\"" + escapedText + "\"" ;
             // Literal(text, value) keeps the quoted, escaped form as the token's source text and
             // UnescapedText as its value. Roslyn does not check that the two agree, so the
             // escaping and the quoting chosen here must match. For a verbatim string the escaped
@@ -82,8 +82,8 @@ namespace MultiLangCodeParser
         {
             // Dots become slashes, so "Page.Title" is looked up as ml.GetString("Page/Title").
             // Literal(string) handles the escaping.
-            string fred = ResourceName.Replace ( '.' , '/' ) ;
-            SyntaxToken esc = CSharp.SyntaxFactory.Literal ( fred ) ;
+            string resourceKey = ResourceName.Replace ( '.' , '/' ) ;
+            SyntaxToken esc = CSharp.SyntaxFactory.Literal ( resourceKey ) ;
             LiteralExpressionSyntax ees = CSharp.SyntaxFactory.LiteralExpression ( SyntaxKind.StringLiteralExpression , esc ) ;
             ArgumentSyntax agcs = CSharp.SyntaxFactory.Argument ( ees ) ;
             SeparatedSyntaxList<ArgumentSyntax> ssl = CSharp.SyntaxFactory.SeparatedList<ArgumentSyntax> ( ) ;
