@@ -14,7 +14,7 @@ Public Class clsDgvLanguageTextCell
     Private mInternalUpdate As Boolean = False
 
     ''' <summary>
-    ''' Both statuses start at the enum's zero value, whatever member that is.
+    ''' Both statuses start at tsUnknown, the enum's zero value.
     ''' </summary>
     Private mEditStatus As ITranslation.enumTranslationStatus = ITranslation.enumTranslationStatus.tsUnknown
     Private mNewEditStatus As ITranslation.enumTranslationStatus = ITranslation.enumTranslationStatus.tsUnknown
