@@ -276,8 +276,8 @@ Friend Class clsXamlParser
                     End If
                     ' Start node processing using the query axes
                     ProcessNamespaces(RootNode, xn)
-                    Dim _xl = Await ProcessNodeAsync(RootNode, "", Nothing, Nothing, Nothing, Nothing, Nothing, "", False, False, False)
-                    Await ExpandOnMainThreadAsync(_xl)
+                    Dim ComponentNode = Await ProcessNodeAsync(RootNode, "", Nothing, Nothing, Nothing, Nothing, Nothing, "", False, False, False)
+                    Await ExpandOnMainThreadAsync(ComponentNode)
                     ' Free resources
                     If mResSet IsNot Nothing Then
                         mResSet.Dispose()
