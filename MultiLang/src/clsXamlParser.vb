@@ -523,7 +523,7 @@ Friend Class clsXamlParser
                 XPathInXDocument(xpNode, xd, xn, elem, att, txt)
 
                 If elem IsNot Nothing Then
-                    DirectCast(row, clsLanguageGridRow).IsHidden = NewHiddenState
+                    row.IsHidden = NewHiddenState
                     Dim HideAttr As XAttribute = elem.Attribute(xm + "Hide.Option")
                     If NewHiddenState Then
                         If HideAttr Is Nothing Then
