@@ -472,13 +472,13 @@ Partial Friend Class clsRazorParser : Implements IDisposable
     OpenResourceSet()
 
     Dim ext As String = cf.DotExtension
-    Dim VBparameters As RazorEngineHost = Nothing
+    Dim EngineHost As RazorEngineHost = Nothing
     If String.Compare(ext, ".cshtml", True) = 0 Then
-      VBparameters = New RazorEngineHost(New CSharpRazorCodeLanguage())
+      EngineHost = New RazorEngineHost(New CSharpRazorCodeLanguage())
     ElseIf String.Compare(ext, ".vbhtml", True) = 0 Then
-      VBparameters = New RazorEngineHost(New VBRazorCodeLanguage())
+      EngineHost = New RazorEngineHost(New VBRazorCodeLanguage())
     End If
-    Dim templateEngine As New RazorTemplateEngine(VBparameters)
+    Dim templateEngine As New RazorTemplateEngine(EngineHost)
     Dim rr As ParserResults = Nothing
     Using sr As StreamReader = GetStreamReader(cf.FullPath)
       rr = templateEngine.ParseTemplate(sr)
