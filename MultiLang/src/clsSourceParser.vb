@@ -1447,9 +1447,7 @@ AllDone:
 						' resource in the project's named-resource namespace.
 						If cattr.Name.ToLower.StartsWith("ma_") Then
 							Dim NmSpace As String = mMLProject.NamespaceForNamedResources
-							Dim Txt As String = strText
-
-							Dim rs = mNamedRes.CheckForNamedResource(NmSpace, Txt)
+							Dim rs = mNamedRes.CheckForNamedResource(NmSpace, strText)
 							If rs IsNot Nothing Then
 								NewString.IsNamedResource = True
 								NewString.NamedResource = rs
