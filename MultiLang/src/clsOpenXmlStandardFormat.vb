@@ -92,17 +92,17 @@ Friend Class clsOpenXmlStandardFormat
         mUtil.CalculateDataTableSize(ExlWorksheet, NumColumns, NumRows)
 
         ' Is there a first row with language names (IETF tag expected here)
-        Dim Row2 = ExlSheetData?.Elements(Of Row)?.FirstOrDefault(Function(x) x.RowIndex.Value = 1)
+        Dim HeaderRow = ExlSheetData?.Elements(Of Row)?.FirstOrDefault(Function(x) x.RowIndex.Value = 1)
         ' Row index 1 is the header row with the IETF tags. Without it the sheet is rejected
         ' at once.
-        If Row2 Is Nothing Then
+        If HeaderRow Is Nothing Then
             Return False
         End If
 
         ' Language columns start at 5. Empty header cells are skipped, so a gap between
         ' language columns does not reject the sheet.
         For Column As Integer = 5 To NumColumns
-            LanguageString = mUtil.GetStringFromCell(Column, 1, ExlBookPart, Row2)
+            LanguageString = mUtil.GetStringFromCell(Column, 1, ExlBookPart, HeaderRow)
 
             If LanguageString.HasContent Then
                 Try
