@@ -371,10 +371,10 @@ Partial Friend Class clsOpenXmlMultipleProjectSimple
 
             Dim CurrentProjectName As String = CurrentProject.Key
 
-            Dim Temp2 As String = CurrentProjectName.ToUpper()
+            Dim UpperProjectName As String = CurrentProjectName.ToUpper()
             ' The project match ignores case through ToUpper, so "Demo" and "DEMO" in the sheet
             ' both reach the same project.
-            Dim MLP As MultiLangProject.ProjectInfoEx = ActiveProjects.Find(Function(Prj As MultiLangProject.ProjectInfoEx) Prj.ProjectName.ToUpper() = Temp2)
+            Dim MLP As MultiLangProject.ProjectInfoEx = ActiveProjects.Find(Function(Prj As MultiLangProject.ProjectInfoEx) Prj.ProjectName.ToUpper() = UpperProjectName)
 
             ' Unknown projects are reported and all their rows are skipped.
             If MLP Is Nothing Then
