@@ -511,8 +511,8 @@ Public Class clsFormsAndControls
                   If codeClass IsNot Nothing Then
                     Try
                       ' Get the class's file
-                      Dim classFilePit As CodeElement = Nothing
-                      Dim classFileDesignerPit As CodeElement = Nothing
+                      Dim classFilePart As CodeElement = Nothing
+                      Dim classFileDesignerPart As CodeElement = Nothing
 
                       ' Search through CodeParts, looking for the main file and the designer file
                       For Each part As CodeElement In codeClass.Parts
@@ -523,34 +523,34 @@ Public Class clsFormsAndControls
                         ' always becomes the main file. An unrecognised part only fills the slot
                         ' while it is still empty.
                         If String.Compare(partFileNameWithoutExtn, ce.Name, True) = 0 Then
-                          classFilePit = part
+                          classFilePart = part
                         ElseIf partFileNameWithoutExtn.ToLower.EndsWith(".designer") Then
-                          classFileDesignerPit = part
+                          classFileDesignerPart = part
                         ElseIf partFileNameWithoutExtn.ToLower.EndsWith(".xaml") Then
-                          classFileDesignerPit = part
+                          classFileDesignerPart = part
                         Else
                           ' What *is* this file?
-                          If classFilePit Is Nothing Then
-                            classFilePit = part
+                          If classFilePart Is Nothing Then
+                            classFilePart = part
                           End If
                         End If
                       Next
                       ' A class found only in a designer or .xaml file uses that file as its
                       ' main file, with no separate designer.
-                      If classFilePit Is Nothing Then
-                        classFilePit = classFileDesignerPit
-                        classFileDesignerPit = Nothing
+                      If classFilePart Is Nothing Then
+                        classFilePart = classFileDesignerPart
+                        classFileDesignerPart = Nothing
                       End If
-                      If classFilePit IsNot Nothing Then
-                        Dim classFile As clsFile = mFiles.AddProjectItem(mProject, classFilePit.ProjectItem)
+                      If classFilePart IsNot Nothing Then
+                        Dim classFile As clsFile = mFiles.AddProjectItem(mProject, classFilePart.ProjectItem)
                         Dim classFileDesigner As clsFile
 
-                        If classFileDesignerPit Is Nothing Then
-                          classFileDesignerPit = classFilePit
+                        If classFileDesignerPart Is Nothing Then
+                          classFileDesignerPart = classFilePart
                           classFileDesigner = classFile
                         Else
                           ' Add the .Designer file
-                          classFileDesigner = mFiles.AddProjectItem(mProject, classFileDesignerPit.ProjectItem)
+                          classFileDesigner = mFiles.AddProjectItem(mProject, classFileDesignerPart.ProjectItem)
                         End If
 
                         If FindByRelativePath(classFile.RelativePath) Is Nothing Then
@@ -562,7 +562,7 @@ Public Class clsFormsAndControls
 
                       ' Now add any additional class files
                       For Each part As CodeElement In codeClass.Parts
-                        If part IsNot classFilePit AndAlso part IsNot classFileDesignerPit Then
+                        If part IsNot classFilePart AndAlso part IsNot classFileDesignerPart Then
                           Dim classPartFile As clsFile = mFiles.AddProjectItem(mProject, part.ProjectItem)
                           If FindByRelativePath(classPartFile.RelativePath) Is Nothing Then
                             Dim foc As New clsFormOrControl(classPartFile, classPartFile, enumFormOrControl.NoneOfThem, mProject, False, False, "")
