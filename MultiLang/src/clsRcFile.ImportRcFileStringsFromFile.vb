@@ -463,13 +463,13 @@ Partial Public Class clsRcFile
                                 ' Confirmed.
                                 If ReadLIneLanguage Is ProjectOriginalLanguage Then
 
-                                    Dim ExistingTranslation = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.tsOriginalText)
+                                    Dim Result = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.tsOriginalText)
 
                                 ElseIf Not ConfirmedTranslationFound Then
 
-                                    Dim ExistingTranslation = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.tsImportedLocalization)
+                                    Dim Result = Await mMLProject.StoreTextAsync(ID, ReadLIneLanguage, DefaultStringText, ITranslation.enumTranslationStatus.tsImportedLocalization)
 
-                                    If ExistingTranslation = ITranslationStore.AddTranslationStatus.IdenticalText Then
+                                    If Result = ITranslationStore.AddTranslationStatus.IdenticalText Then
                                         ConfirmedTranslationFound = True
                                     End If
 
