@@ -378,7 +378,7 @@ Public Class clsMetaData
             Dim outputPath As String = CStr(Prj.ConfigurationManager.ActiveConfiguration.Properties.Item("OutputPath").Value)
             Dim fullOutputPath As String = IO.Path.Combine(
                 CStr(Prj.Properties.Item("FullPath").Value), outputPath)
-            Dim assemblyName As String = CStr(Prj.Properties.Item("AssemblyName").Value.ToString)
+            Dim assemblyName As String = Prj.Properties.Item("AssemblyName").Value.ToString
             Dim outputType As prjOutputType = CType(Prj.Properties.Item("OutputType").Value, prjOutputType)
             If outputType = prjOutputType.prjOutputTypeWinExe OrElse _
                 outputType = prjOutputType.prjOutputTypeExe Then
