@@ -175,8 +175,8 @@ namespace MultiLangCodeParser
 
         public async System.Threading.Tasks.Task<NamespaceUpdateStatus> CheckForUsingNamespaceAsync ( string namespaceName , Microsoft.CodeAnalysis.Document RoslynDoc , DocumentEditor RoslynEditor )
         {
-            SyntaxTree root = await RoslynDoc.GetSyntaxTreeAsync ( ) ;
-            SyntaxNode Root = root.GetRoot ( ) ;
+            SyntaxTree tree = await RoslynDoc.GetSyntaxTreeAsync ( ) ;
+            SyntaxNode Root = tree.GetRoot ( ) ;
             SemanticModel semanticModel = await RoslynDoc.GetSemanticModelAsync ( ) ;
             bool found = false ;
 
