@@ -431,12 +431,12 @@ namespace MultiLangCodeParser
                                                                   );
 
             // Arguments come out as Name first, then ResourceType.
-            var      mlPosition = SyntaxFactory.SeparatedList<ArgumentSyntax>();
+            var ArgumentListBuilder = SyntaxFactory.SeparatedList<ArgumentSyntax>();
             
-            mlPosition = mlPosition.Add(FuncCallNameArg1);
+            ArgumentListBuilder = ArgumentListBuilder.Add(FuncCallNameArg1);
             
             var FuncCallNameArg3 =
-                SyntaxFactory.ArgumentList(mlPosition.Add(FuncCallNameArg2));
+                SyntaxFactory.ArgumentList(ArgumentListBuilder.Add(FuncCallNameArg2));
             
             NewMLNode = StrLiteralNode;
             
