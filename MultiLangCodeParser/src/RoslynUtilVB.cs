@@ -672,17 +672,17 @@ namespace MultiLangCodeParser
             var NewAttributeNode = NewAttribute as AttributeSyntax;
             var AttributeBuilder = SyntaxFactory.SeparatedList<AttributeSyntax>();
                            
-            foreach (var oValue in OriginalList.Attributes)
+            foreach (var oAttribute in OriginalList.Attributes)
             {
                 // Matches by node reference, so OldAttribute has to come from this same list
                 // instance or nothing is replaced.
-                if (oValue == OldAttributeNode)
+                if (oAttribute == OldAttributeNode)
                 {
                     AttributeBuilder = AttributeBuilder.Add(NewAttributeNode);               
                 }
                 else
                 {
-                    AttributeBuilder = AttributeBuilder.Add(oValue);    
+                    AttributeBuilder = AttributeBuilder.Add(oAttribute);    
                 }
             }
             
