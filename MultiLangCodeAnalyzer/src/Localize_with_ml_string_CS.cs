@@ -240,12 +240,12 @@ namespace MultiLangCodeAnalyzer
             if (!found)
             {
                 var QualifiedNameUsingStatementSyntax = UsingStatement("MultiLang");
-                CompilationUnitSyntax csOldRoot = newRoot as CompilationUnitSyntax;
+                CompilationUnitSyntax csNewRoot = newRoot as CompilationUnitSyntax;
                 UsingDirectiveSyntax[] uStatements = { QualifiedNameUsingStatementSyntax };
 
                 // The using is added to the compilation unit; the cast would yield null if the
                 // root were not a compilation unit.
-                newRoot = csOldRoot.AddUsings(uStatements);
+                newRoot = csNewRoot.AddUsings(uStatements);
             }
 
             return document.WithSyntaxRoot(newRoot);
