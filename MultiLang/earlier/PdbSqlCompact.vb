@@ -581,12 +581,12 @@ Partial Public Class PdbSqlCompact
             DestinationStore.NewStringID(id.ID, id.Comment, id.ResourceName)
         Next
         For Each trans As ITranslation In ProjectTranslations
-            ' The warning and status outputs are fresh for each translation and are not read
+            ' The old text and status outputs are fresh for each translation and are not read
             ' afterwards. A copy does not report per-translation results.
-            Dim outWarning As String = Nothing
-            Dim outVersions As ITranslationStore.AddTranslationStatus
-            Dim outCurrent As ITranslation.enumTranslationStatus
-            DestinationStore.AddTranslation(trans.ID, trans.IetfTag, trans.Text, trans.Status, outWarning, outVersions, outCurrent)
+            Dim OldText As String = Nothing
+            Dim Status As ITranslationStore.AddTranslationStatus
+            Dim OldStatus As ITranslation.enumTranslationStatus
+            DestinationStore.AddTranslation(trans.ID, trans.IetfTag, trans.Text, trans.Status, OldText, Status, OldStatus)
         Next
 
         DestinationStore.BulkUpdate = False
