@@ -25,7 +25,7 @@ Partial Public Class ctlToolWindow
         ' created per property.
         Dim oControlResID As New Ref(Of Integer)(-1)
         Dim oIsHidden As New Ref(Of Boolean)(False)
-        Dim oNoTranslation As New Ref(Of Boolean)(False)
+        Dim oInProjectDB As New Ref(Of Boolean)(False)
         Dim OrigTextAlreadySet As New Ref(Of Boolean)(False)
         Dim InternalName As String = foc.InternalName
 
@@ -73,7 +73,7 @@ Partial Public Class ctlToolWindow
                     ' from the stored original text, it replaces ShortName and is saved against
                     ' the property's string id.
                     If Info.ScanResourceNames Then
-                        Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation, oControlResID)
+                        Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oInProjectDB, oControlResID)
                         CurrentText = modDbUtil.GetLangTextForCtrl(MLProject.TranslationStore, oControlResID.Value, MLProject.OriginalIetfTag)
                         Dim propVal As String = CType(pdc.GetValue(Ctrl), String)
                         If propVal IsNot Nothing AndAlso propVal.Length > 0 Then
@@ -98,7 +98,7 @@ Partial Public Class ctlToolWindow
                             CurrentText = ml_string(247, "Error")
                             ReadError = True
                         End Try
-                        oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
+                        oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oInProjectDB)
                     End If
                     ' A property with no stored id and no text gets no row. One that already has
                     ' an id keeps its row even when its text is empty.
@@ -140,9 +140,9 @@ Partial Public Class ctlToolWindow
                     If ReadError Then
                         OrigTextAlreadySet.Value = False
                     Else
-                        ' An id is fetched or created only when the property is not marked as not
-                        ' for translation, an original language exists and the text is not empty.
-                        If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) Then
+                        ' An id is fetched or created only when the property is not yet in the
+                        ' project database, an original language exists and the text is not empty.
+                        If Not oInProjectDB.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) Then
                             If Not String.IsNullOrEmpty(CurrentText) Then
                                 oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(MLProject, InternalName, FullName, ShortName, CurrentText)
                                 modDbUtil.MarkDirtyLanguages(MLProject, foc, oControlResID.Value)
@@ -195,7 +195,7 @@ Partial Public Class ctlToolWindow
                             ShortName = ShortNameDot & PropArray
                             PropCompilerName = CompilerNameDot & PropArray
                             If Info.ScanResourceNames Then
-                                Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation, oControlResID)
+                                Dim propid = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oInProjectDB, oControlResID)
                                 CurrentText = modDbUtil.GetLangTextForCtrl(MLProject.TranslationStore, oControlResID.Value, MLProject.OriginalIetfTag)
                                 Dim strValue = StrArray(nElem)
                                 If strValue IsNot Nothing AndAlso strValue.Length > 0 Then
@@ -208,7 +208,7 @@ Partial Public Class ctlToolWindow
                                 ' Array elements always take their text from the live array, never
                                 ' from Info.ResSet.
                                 CurrentText = StrArray(nElem)
-                                oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
+                                oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, FullName, OrigTextAlreadySet, oIsHidden, oInProjectDB)
                             End If
 
 
@@ -227,7 +227,7 @@ Partial Public Class ctlToolWindow
                             nChild.CompilerName = PropCompilerName
                             nChild.ProgID = ControlTypeName
                             nChild.OriginalText = CurrentText
-                            If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) AndAlso
+                            If Not oInProjectDB.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) AndAlso
                                 (Not String.IsNullOrEmpty(CurrentText)) Then
                                 oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(MLProject, InternalName, FullName, ShortName, CurrentText)
                                 modDbUtil.MarkDirtyLanguages(MLProject, foc, oControlResID.Value)
@@ -352,7 +352,7 @@ Partial Public Class ctlToolWindow
                             Else
                                 CurrentText = CType(oElem, String)
                             End If
-                            oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, ControlStringArrayElemName, OrigTextAlreadySet, oIsHidden, oNoTranslation)
+                            oControlResID.Value = Await modDbUtil.GetStringIDForPropertyAsync(MLProject, InternalName, ControlStringArrayElemName, OrigTextAlreadySet, oIsHidden, oInProjectDB)
                             ' Same rule as for single string properties: no id and no text means
                             ' no row.
                             If oControlResID.Value = -1 Then
@@ -371,7 +371,7 @@ Partial Public Class ctlToolWindow
                             nChild.CompilerName = PropCompilerName
                             nChild.ProgID = ControlTypeName
                             nChild.OriginalText = CurrentText
-                            If Not oNoTranslation.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) AndAlso Not String.IsNullOrEmpty(CurrentText) Then
+                            If Not oInProjectDB.Value AndAlso ProjectInfoExtensions.OriginalLanguageDefined(MLProject) AndAlso Not String.IsNullOrEmpty(CurrentText) Then
                                 oControlResID.Value = Await modDbUtil.GetOrCreateStringIdForPropertyAsync(MLProject, InternalName, ControlStringArrayElemName, ShortName, CurrentText)
                                 modDbUtil.MarkDirtyLanguages(MLProject, foc, oControlResID.Value)
                                 OrigTextAlreadySet.Value = True
