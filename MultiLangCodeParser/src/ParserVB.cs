@@ -230,7 +230,7 @@ namespace MultiLangCodeParser
                                 // trimmed to the text inside the quotes. For "ab" at 0-based
                                 // column 0, the span is 0..4 (end exclusive), giving a start of 2
                                 // (the 'a') and an end of 4 (the closing quote).
-                                var _stringInfo = new SourceStringInfo(theToken.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                var _stringInfo = new SourceStringInfo(theToken.ValueText, false, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
 
                                 _stringInfo.StringID = curStringID;
                                 _stringInfo.IsVerbatim = false;
@@ -375,7 +375,7 @@ namespace MultiLangCodeParser
                                     {
                                         string curStringDefault = theToken.ValueText;
 
-                                        curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                        curStringInfo = new SourceStringInfo(curStringDefault, false, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
 
                                         curStringInfo.IsAttribute = true;
                                         curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
@@ -405,7 +405,7 @@ namespace MultiLangCodeParser
                                         string curStringDefault = theToken.ValueText;
                                         char curCtrlChar = curStringDefault[0];
 
-                                        curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                        curStringInfo = new SourceStringInfo(curStringDefault, false, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
 
                                         curStringInfo.IsAttribute = true;
                                         curStringInfo.AttribPosLine = curParentStatementSpan2.StartLinePosition.Line + 1;
@@ -451,7 +451,7 @@ namespace MultiLangCodeParser
                                                     // When the token text starts with '@', one more
                                                     // character is skipped at the start, on top of the
                                                     // opening quote.
-                                                    curStringInfo = new SourceStringInfo(curStringDefault, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                                    curStringInfo = new SourceStringInfo(curStringDefault, false, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
 
                                                     curStringInfo.StringID = -1;
                                                     curStringInfo.IsVerbatim = isVerbatim;
@@ -506,7 +506,7 @@ namespace MultiLangCodeParser
                                                 char curCtrlChar = theToken.Text[0];
                                                 bool isVerbatim = curCtrlChar == '@';
 
-                                                curStringInfo = new SourceStringInfo(curStr, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                                curStringInfo = new SourceStringInfo(curStr, false, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
                                                 curStringInfo.StringID = -1;
                                                 curStringInfo.IsVerbatim = isVerbatim;
                                                 curStringInfo.IsValidationAttribute = true;
@@ -564,7 +564,7 @@ namespace MultiLangCodeParser
                                             char curCtrlChar = curStr[0];
                                             bool isVerbatim = curCtrlChar == '@';
                                             
-                                            curStringInfo = new SourceStringInfo(theToken.ValueText, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                            curStringInfo = new SourceStringInfo(theToken.ValueText, false, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
 
                                             curStringInfo.StringID = -1;
                                             curStringInfo.IsVerbatim = isVerbatim;
@@ -731,7 +731,7 @@ namespace MultiLangCodeParser
                                                 // There is no literal to point into, so start and
                                                 // end are both set to the start of the expression;
                                                 // the text comes from the resource entry.
-                                                var curStringInfo = new SourceStringInfo(resourceStr.Text, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, enumProgrammingLanguage.clVisualBasic, '\"');
+                                                var curStringInfo = new SourceStringInfo(resourceStr.Text, false, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
 
                                                 curStringInfo.SetOuterPosStartEnd2(curStringPosition.StartLinePosition.Line + 1, curStringPosition.StartLinePosition.Character + 1, curStringPosition.EndLinePosition.Line + 1, curStringPosition.EndLinePosition.Character + 1, curMemberAccess.ToString());
 
@@ -828,7 +828,7 @@ namespace MultiLangCodeParser
             var curStr = theToken.ValueText;
             bool isVerbatim = theToken.Text[0] == '@';
 
-            var _stringInfo = new SourceStringInfo(curStr, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, '\"');
+            var _stringInfo = new SourceStringInfo(curStr, false, lp.StartLinePosition.Line + 1, lp.StartLinePosition.Character + 1 + (isVerbatim ? 1 + 1 : 1), lp.EndLinePosition.Line + 1, lp.EndLinePosition.Character + 1 - 1, enumProgrammingLanguage.clVisualBasic, false, '\"');
 
             _stringInfo.StringID = -1;
             _stringInfo.IsVerbatim = isVerbatim;

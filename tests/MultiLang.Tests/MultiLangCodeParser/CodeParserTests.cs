@@ -89,6 +89,16 @@ End Class
             Assert.Equal(new[] { "Hello world", "Letters only", "Order name" }, parser.StringInfos.Select(x => x.Text).OrderBy(x => x));
         }
 
+        [Fact]
+        public async Task ParseAsync_KeepsDoubledQuotesOfAVisualBasicString()
+        {
+            var parser = new Parser();
+            await parser.ParseAsync(MakeDocument(LanguageNames.VisualBasic, "Class A\n    Dim a = \"Type \"\"\"\" for none\"\nEnd Class\n"), LanguageNames.VisualBasic,
+                                    new Dictionary<string, Dictionary<string, ResourceString>>(), "", "MLHIDE", new List<string>());
+
+            Assert.Equal("Type \"\" for none", parser.StringInfos.Single().Text);
+        }
+
         private static SyntaxTree Parse(string language, string code)
         {
             return language == "C#" ? Microsoft.CodeAnalysis.CSharp.CSharpSyntaxTree.ParseText(code)
