@@ -547,7 +547,7 @@ Partial Public Class MdbTranslationStore
       While lRdr.Read
         lStrID = CInt(lRdr.Item("StringID"))
         lLangId = CInt(lRdr.Item("LanguageID"))
-        lCmd = New System.Data.OleDb.OleDbCommand("SELECT DISTINCT LanguageText " &
+        lCmd = New System.Data.OleDb.OleDbCommand("SELECT * " &
           "  FROM GeneralTexts " &
           " WHERE StringID = " & lStrID &
           "   AND LanguageID = " & lLangId &
@@ -559,6 +559,12 @@ Partial Public Class MdbTranslationStore
         For lIdx = lTbl2.Rows.Count - 1 To 1 Step -1
           lTbl2.Rows.RemoveAt(lIdx)
         Next
+        ' No key tells the rows of a pair apart, so all of them are deleted and the one left in
+        ' lTbl2 is inserted again.
+        lCmd = New System.Data.OleDb.OleDbCommand("DELETE FROM GeneralTexts WHERE StringID = " & lStrID & " AND LanguageID = " & lLangId, Me.mPdbAdoNetConnection)
+        lCmd.ExecuteNonQuery()
+        lTbl2.Rows(0).SetAdded()
+        lAdap.InsertCommand = (New System.Data.OleDb.OleDbCommandBuilder(lAdap) With {.QuotePrefix = "[", .QuoteSuffix = "]"}).GetInsertCommand()
         lAdap.Update(lTbl2)
       End While
       lRdr.Close()
