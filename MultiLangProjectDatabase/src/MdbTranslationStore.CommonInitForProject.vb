@@ -163,7 +163,9 @@ Partial Public Class MdbTranslationStore
 
                 mInitialised = True
 
-                CheckDatabaseVersion()
+                If Not mPdbReadOnly Then
+                    CheckDatabaseVersion()
+                End If
             Else
 
                 '
