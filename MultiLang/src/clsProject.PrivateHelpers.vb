@@ -383,20 +383,22 @@ Partial Friend Class clsProject
         DoAdd = True
       End If
 
-      ' An empty or missing template path is reported and sets the result to Cancel. The copy
-      ' overwrites any existing file.
+      ' An empty or missing template path is reported and sets the result to Cancel; a file
+      ' already in the folder is still added. The copy overwrites any existing file.
       If DoCopy Then
         If MlTemplate.Length = 0 Then
           clsMessage.ShowMessage(MLString.ml_string(235, "No template file is defined for the MlString module for this type of project.") + vbCrLf +
                                  MLString.ml_string(232, "The path to this file can be configured in the setup dialog."), _
                                  MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
           Result = DialogResult.Cancel
+          DoAdd = File.Exists(MlFullName)
         ElseIf Not File.Exists(MlTemplate) Then
           clsMessage.ShowMessage(MLString.ml_string(236, "The template file for the MlString module") + vbCrLf + MlTemplate + vbCrLf +
                                  MLString.ml_string(231, "does not exist.") + vbCrLf +
                                  MLString.ml_string(232, "The path to this file can be configured in the setup dialog."), _
                                  MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
           Result = DialogResult.Cancel
+          DoAdd = File.Exists(MlFullName)
         Else
           File.Copy(MlTemplate, MlFullName, True)
         End If
