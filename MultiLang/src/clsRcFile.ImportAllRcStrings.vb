@@ -197,7 +197,7 @@ Partial Public Class clsRcFile
           Continue While
 
         Case "CAPTION"
-          If Not bInDialog Then
+          If Not bInDialog OrElse Not bLanguageApplied Then
             Continue While
           End If
 
@@ -210,7 +210,7 @@ Partial Public Class clsRcFile
         Case "AUTO3STATE", "AUTOCHECKBOX", "AUTORADIOBUTTON", "CHECKBOX", "CONTROL", "CTEXT", "DEFPUSHBUTTON",
            "GROUPBOX", "LTEXT", "PUSHBOX", "PUSHBUTTON", "RADIOBUTTON", "RTEXT", "STATE3"
           If Not bInDialog _
-          OrElse Not HandleDialogControl(matches, nBoxNum, sLine, srInputFile) Then
+          OrElse Not HandleDialogControl(matches, nBoxNum, sLine, srInputFile) OrElse Not bLanguageApplied Then
             Continue While
           End If
 
@@ -227,7 +227,7 @@ Partial Public Class clsRcFile
           End If
 
         Case "MENUITEM"
-          If Not bInMenu OrElse matches.Count < 3 Then
+          If Not bInMenu OrElse matches.Count < 3 OrElse Not bLanguageApplied Then
             Continue While
           End If
 
@@ -260,7 +260,7 @@ Partial Public Class clsRcFile
 
           sToken = "Popup" & sToken
 
-          Await StoreQuotedTextAsync(sParentStringID, sToken, sPathLanguageIetfTag, sPathLanguageParentIetfTag, sOriginalIetfTag, oPathLanguageCulture, matches.Item(1).Value, StringsImported, UnlicensedLimit)
+          If bLanguageApplied Then Await StoreQuotedTextAsync(sParentStringID, sToken, sPathLanguageIetfTag, sPathLanguageParentIetfTag, sOriginalIetfTag, oPathLanguageCulture, matches.Item(1).Value, StringsImported, UnlicensedLimit)
 
         Case Else           ' PATH or dialog/menu?
           If bInStringTable OrElse matches.Count < 2 Then
@@ -269,9 +269,9 @@ Partial Public Class clsRcFile
 
           Select Case matches.Item(1).Value()
             Case "DIALOG", "DIALOGEX"
-              ' Resource headers count only at the top level and only while the current language
-              ' exists in the project.
-              If iBlockLevel <> 0 OrElse Not bLanguageApplied Then
+              ' Resource headers count only at the top level. Their texts are stored only while the
+              ' language, which the resource's own LANGUAGE statement may change, is in the project.
+              If iBlockLevel <> 0 Then
                 Continue While
               End If
 
@@ -282,7 +282,7 @@ Partial Public Class clsRcFile
               Continue While
 
             Case "MENU", "MENUEX"
-              If iBlockLevel <> 0 OrElse Not bLanguageApplied Then
+              If iBlockLevel <> 0 Then
                 Continue While
               End If
 

@@ -105,6 +105,30 @@ Public Class CppJobTests
             End Sub)
     End Sub
 
+    ' Import resources on CppApp with German added, after CppApp.rc got a French section (French is not in the project)
+    ' whose first IDD_MAIN has a German LANGUAGE statement of its own, then a German section whose first IDD_MAIN has a
+    ' French one: each statement holds for its dialog only, so the German texts are imported and the French ones are not.
+    <Fact>
+    Public Sub ImportingResourcesKeepsADialogsOwnLanguageToThatDialog()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "de", "Goodbye", "Auf Wiedersehen")
+                Dim rc = Path.Combine(h.Folder, "CppApp", "CppApp.rc")
+                File.WriteAllText(rc, File.ReadAllText(rc) & String.Join(vbCrLf,
+                    "LANGUAGE LANG_FRENCH, SUBLANG_FRENCH", "IDD_MAIN DIALOGEX 0, 0, 200, 60", "LANGUAGE LANG_GERMAN, SUBLANG_NEUTRAL",
+                    "CAPTION ""Beispieldialog""", "BEGIN", "END", "IDD_MAIN DIALOGEX 0, 0, 200, 60", "CAPTION ""Boîte""", "BEGIN", "END",
+                    "LANGUAGE LANG_GERMAN, SUBLANG_NEUTRAL", "IDD_MAIN DIALOGEX 0, 0, 200, 60", "LANGUAGE LANG_FRENCH, SUBLANG_FRENCH",
+                    "CAPTION ""Boîte""", "BEGIN", "END", "IDD_MAIN DIALOGEX 0, 0, 200, 60", "BEGIN",
+                    "    PUSHBUTTON      ""Grüßen"",IDC_GREET,7,7,50,14", "END", ""), Text.Encoding.Unicode)
+                h.Execute(h.Window.Command_import_resources)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim store = h.ReadFile("CppApp/CppApp_ml.xml")
+                Assert.Contains("Beispieldialog", store)
+                Assert.Contains("Grüßen", store)
+                Assert.DoesNotContain("Boîte", store)
+            End Sub)
+    End Sub
+
     ' Tools > Update supported cultures (its notice answered OK) on CppApp whose MlString.cpp lost its SupportedCultures: the
     ' definition goes back in at the end of namespace MultiLang, with the hiding comment.
     <Fact>
