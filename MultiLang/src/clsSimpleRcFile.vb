@@ -159,7 +159,9 @@ Public Class clsSimpleRcFile
                                                     End If
                                                 End If
 
-                                                If Success Then 'the id of this string is now valid
+                                                ' An entry with no LANGUAGE statement in force has no language to be
+                                                ' stored under, so it is skipped.
+                                                If Success AndAlso LastValidCulture IsNot Nothing Then 'the id of this string is now valid
 
                                                     Dim r As MultiLangCommon.RcStringResource = Nothing
                                                     If StringTable.ContainsKey(id) Then

@@ -140,6 +140,27 @@ Public Class ProjectJobTests
             End Sub)
     End Sub
 
+    ' Import from another project, an .rc file whose first string table comes before any LANGUAGE statement, then an
+    ' English and a German one translating "Greet" as "Hallo": the rest of the file is read and the German text imported.
+    <Fact>
+    Public Sub ImportingFromAnRcFileWithAStringTableBeforeAnyLanguageStoresItsTranslations()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp")
+                AddGerman(h, p, "Greet", "Grüßen")
+                Dim rc = Path.Combine(Directory.CreateDirectory(Path.Combine(h.Folder, "Other")).FullName, "Strings.rc")
+                File.WriteAllLines(rc, {"STRINGTABLE", "BEGIN", "    1 ""Unknown""", "END",
+                                        "LANGUAGE LANG_ENGLISH, SUBLANG_ENGLISH_US", "STRINGTABLE", "BEGIN", "    2 ""Greet""", "END",
+                                        "LANGUAGE LANG_GERMAN, SUBLANG_GERMAN", "STRINGTABLE", "BEGIN", "    2 ""Hallo""", "END"})
+                Dim vm As New vmImportFromAnotherProject(p) With {.MatchingOption = ImportFromAnotherProjectMatch.OriginalText, .TranslationsOption = ImportFromAnotherProjectTranslations.AllTranslations, .AutomaticRefresh = True}
+                vm.ResourceFile = rc
+                h.Pump(CType(vm.ImportCommand, IAsyncRelayCommand).ExecuteAsync(Nothing))
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim id = p.TranslationStore.TranslationsForLang("en-US", ITranslationStore.SortTranslations.stNone).First(Function(t) t.Text = "Greet").ID
+                Assert.Equal("Hallo", p.TranslationStore.TranslationForIDAndLang(id, "de").Text)
+            End Sub)
+    End Sub
+
     ' Tools > Project properties, storage "XML files at project and solution level" chosen: the translations move to
     ' the solution's Sample_mlt.xml, the settings to VbWinApp_mlp.xml; VbWinApp_ml.xml leaves the project.
     <Fact>
