@@ -274,9 +274,9 @@ Public Class clsResH
             '# https://docs.microsoft.com/en-us/dotnet/standard/garbage-collection/implementing-dispose
             '# code to dispose the managed state (managed objects) can be added here 
             If mDirty Then
-                ' Dispose does not wait for this task. mFullText is cleared only after the save
-                ' has finished.
-                Task.Run(Async Function()
+                ' Dispose waits for the save, so the file is written and any error is thrown before
+                ' it returns. mFullText is cleared only after the save has finished.
+                Microsoft.VisualStudio.Shell.ThreadHelper.JoinableTaskFactory.Run(Async Function()
                              '# Note: await this in case Disposed() gets called in a situation that needs sequential processing
                              Await SaveAsync()
                              mFullText = Nothing
