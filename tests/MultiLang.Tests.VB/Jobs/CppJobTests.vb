@@ -61,6 +61,21 @@ Public Class CppJobTests
             End Sub)
     End Sub
 
+    ' Original language on the added Portuguese (Brazil) before any store, CppApp.rc holding only the English block: that
+    ' block becomes the Portuguese (Brazil) one.
+    <Fact>
+    Public Sub MakingAnAddedLanguageTheOriginalBeforeAStoreRelabelsTheRcBlock()
+        ToolWindowHarness.Run(
+            Sub(h)
+                SourceAndResourceJobTests.AddLanguage(SourceAndResourceJobTests.Open(h, "CppApp"), "CppApp", "pt-BR", "Goodbye", "Adeus")
+                NavigationJobTests.SetField(h.Window, "MouseClickIetfTag", "pt-BR")
+                ToolWindowHarness.Invoke(h.Window, "cmiLanguageOriginal_Click", Nothing, EventArgs.Empty)
+                ToolWindowHarness.PumpUntil(h, Function() h.Project("CppApp").OriginalIetfTag = "pt-BR")
+                Assert.Empty(h.UnexpectedDialogs)
+                Assert.Contains("LANGUAGE LANG_PORTUGUESE, SUBLANG_PORTUGUESE_BRAZILIAN", h.ReadFile("CppApp/CppApp.rc"))
+            End Sub)
+    End Sub
+
     ' Opening CppApp, whose CppApp.cpp uses the precompiled header stdafx.h (found by evaluating the project file): project
     ' init adds the MlString module and includes MlString.h in the precompiled header.
     <Fact>
