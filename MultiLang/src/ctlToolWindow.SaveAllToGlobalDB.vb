@@ -107,10 +107,7 @@ Partial Public Class ctlToolWindow
                         End If
                         ' A translation is stored only when none exists or its text differs.
                         If Translation Is Nothing OrElse Text <> Translation.Text Then
-                            Dim AddTranslationStatus = Await MLProject.StoreTextAsync(StringId, CI, Text, ITranslation.enumTranslationStatus.tsEdited)
-                            If AddTranslationStatus = MultiLangProjectDatabase.ITranslationStore.AddTranslationStatus.NewTranslation Then
-                                Exit For
-                            End If
+                            Await MLProject.StoreTextAsync(StringId, CI, Text, ITranslation.enumTranslationStatus.tsEdited)
                         End If
                     End If
 

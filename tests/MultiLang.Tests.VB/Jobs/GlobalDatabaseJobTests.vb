@@ -56,6 +56,29 @@ Public Class GlobalDatabaseJobTests
             End Sub)
     End Sub
 
+    ' Translation Memory option "always look in the global database" on, German and French in the project: Space on the
+    ' source string "Goodbye", which the global database knows in both languages, gives it both translations.
+    <Fact>
+    Public Sub LocalizingAStringTakesEveryLanguageFromTheGlobalDatabase()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                h.Pump(p.Languages.AddToPdbAsync(New MyCultureInfo(New CultureInfo("fr-FR")), p.TranslationStore))
+                Dim g As IGlobalDatabase = New GdbSqlite()
+                g.Open("Data Source=" & GdbFile() & "; Version=3;")
+                Dim sid = -1, t1 = -1, t2 = -1, t3 = -1
+                g.SaveString(sid, t1, g.AddCultureInfoToGlobalDb(New CultureInfo("en-US")), "Goodbye")
+                g.SaveString(sid, t2, g.AddCultureInfoToGlobalDb(New CultureInfo("de-DE")), "Auf Wiedersehen")
+                g.SaveString(sid, t3, g.AddCultureInfoToGlobalDb(New CultureInfo("fr-FR")), "Au revoir")
+                g.Close()
+                SettingsService.TranslationMemorySettings.GlobalDBAlwaysScan = True
+                SourceAndResourceJobTests.Press(h, h.Source, "Goodbye", System.Windows.Forms.Keys.Space, Function() h.Window.Enabled_UI AndAlso h.ReadFile("VbWinApp/Messages.vb").Contains("ml_string("))
+                Assert.Empty(Unexpected(h))
+                Assert.Equal("Auf Wiedersehen", p.TranslationStore.TranslationForIDAndLang(IdOf(p, "Goodbye"), "de-DE")?.Text)
+                Assert.Equal("Au revoir", p.TranslationStore.TranslationForIDAndLang(IdOf(p, "Goodbye"), "fr-FR")?.Text)
+            End Sub)
+    End Sub
+
     ''' <summary>Scans VbWinApp (original language en-US, the wizard's answer) with German added; makes it the commands' project.</summary>
     Friend Shared Function Open(h As ToolWindowHarness) As MultiLangProject.ProjectInfoEx
         Dim p = h.Project("VbWinApp")
