@@ -93,8 +93,11 @@ Partial Public Class ctlToolWindow
 
                             ElseIf IsAspScript(gridrow.NodeType) Then
                                 ' Script strings are changed through the text view, not through
-                                ' the ASPDocument string.
+                                ' the ASPDocument string, so the view gets the replacements made so
+                                ' far and ASPDocument takes the view's text back.
+                                Await txv.SetFullTextAsync(ASPDocument)
                                 Await QuickUpdateStringAsync(DirectCast(gridrow.AssociatedObject, SourceStringInfo), gridrow.TextForUpdate, txv, foc.MLProject.ProgrammingLanguage)
+                                ASPDocument = txv.GetFullText()
                             End If
                         Next
 
