@@ -422,6 +422,8 @@ Partial Public Class ctlToolWindow
                             ResourceName = ParserInfo.Text
                             SourceNode.FullName = ResourceName
                             Dim QuoteString As String = Nothing
+                            ' The class's own IStringLocalizer field, as the scan found it, reads the string.
+                            MethodName = CodeInfo.GetClass(ParserInfo.OuterLine).Localizers.FirstOrDefault()
                             ' VB calls the localizer with parentheses and C# indexes it with
                             ' brackets. For any other language QuoteString stays Nothing and the
                             ' source is left unchanged.
