@@ -128,7 +128,7 @@ Partial Public Class MdbTranslationStore
             mGeneralTextsTable = Me.GeneralTexts
             mLanguagesTable = Me.Languages
 
-            ' In DbaseAccess mode there is no version handling here. Other modes write version 1
+            ' In AccessDatabase mode there is no version handling here. Other modes write version 1
             ' for a new store or check the version of an existing one.
             If mStorageMode = enumStorageMode.AccessDatabase Then
             ElseIf CreateNewStore Then
