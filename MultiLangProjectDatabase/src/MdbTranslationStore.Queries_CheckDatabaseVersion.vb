@@ -561,7 +561,9 @@ Partial Public Class MdbTranslationStore
         Next
         ' No key tells the rows of a pair apart, so all of them are deleted and the one left in
         ' lTbl2 is inserted again.
-        lCmd = New System.Data.OleDb.OleDbCommand("DELETE FROM GeneralTexts WHERE StringID = " & lStrID & " AND LanguageID = " & lLangId, Me.mPdbAdoNetConnection)
+        lCmd = New System.Data.OleDb.OleDbCommand("DELETE FROM GeneralTexts WHERE StringID = ? AND LanguageID = ?", Me.mPdbAdoNetConnection)
+        lCmd.Parameters.AddWithValue("@StringID", lStrID)
+        lCmd.Parameters.AddWithValue("@LanguageID", lLangId)
         lCmd.ExecuteNonQuery()
         lTbl2.Rows(0).SetAdded()
         lAdap.InsertCommand = (New System.Data.OleDb.OleDbCommandBuilder(lAdap) With {.QuotePrefix = "[", .QuoteSuffix = "]"}).GetInsertCommand()
