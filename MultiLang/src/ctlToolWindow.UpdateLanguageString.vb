@@ -127,6 +127,7 @@ Partial Public Class ctlToolWindow
       If modGlobal.IsEnabled(MyRow.NodeType) Then
          Dim MyProject As ProjectInfoEx = MyRow.MLProject
          Dim wRow As Ref(Of clsLanguageGridRow) = New Ref(Of clsLanguageGridRow)(MyRow)
+         Dim wStringId As Ref(Of Integer) = New Ref(Of Integer)(MyRow.StringId)
 
          dirtyNodes.AddRange(Await GetNodesForStringIdWithLineCheckAsync(MyProject.TranslationStore, MyRow.StringId, wRow))
          MyRow = wRow.Value ' evtl.  hat sich autom. Trimmen verändert
@@ -138,7 +139,6 @@ Partial Public Class ctlToolWindow
 
          ' Asking only makes sense when more than one row shares the string id.
          If Cancelled.Value = False AndAlso dirtyNodes.Count > 1 Then
-            Dim wStringId As Ref(Of Integer) = New Ref(Of Integer)(MyRow.StringId)
             Dim NewNodes As List(Of clsLanguageGridRow) = Await CheckForMultipleUse2Async(MyRow, dirtyNodes, MLString.ml_string(1382, "Copy to all languages"), NewText, AllowPersitant, False, wStringId, Cancelled)
             ' Clear also drops any rows the caller had already put into dirtyNodes, so only the
             ' rows returned by the check get refreshed.
@@ -151,7 +151,7 @@ Partial Public Class ctlToolWindow
             ' zunächst für alle Sprachen
             For Each mci In MyProject.Languages
                ' The same text and status are stored for every language of the project.
-               Dim mstatus = Await MyProject.StoreTextAsync(MyRow.StringId, mci, NewText, TranslationStatus)
+               Dim mstatus = Await MyProject.StoreTextAsync(wStringId.Value, mci, NewText, TranslationStatus)
                If mstatus = ITranslationStore.AddTranslationStatus.Cancelled Then
                   Cancelled.Value = True
                   Exit For
