@@ -129,7 +129,8 @@ Partial Public Class ctlToolWindow
          Dim wRow As Ref(Of clsLanguageGridRow) = New Ref(Of clsLanguageGridRow)(MyRow)
          Dim wStringId As Ref(Of Integer) = New Ref(Of Integer)(MyRow.StringId)
 
-         dirtyNodes.AddRange(Await GetNodesForStringIdWithLineCheckAsync(MyProject.TranslationStore, MyRow.StringId, wRow))
+         Dim SameIdNodes As List(Of clsLanguageGridRow) = Await GetNodesForStringIdWithLineCheckAsync(MyProject.TranslationStore, MyRow.StringId, wRow)
+         dirtyNodes.AddRange(SameIdNodes)
          MyRow = wRow.Value ' evtl.  hat sich autom. Trimmen verändert
 
          If MyRow Is Nothing Then
@@ -138,8 +139,8 @@ Partial Public Class ctlToolWindow
          End If
 
          ' Asking only makes sense when more than one row shares the string id.
-         If Cancelled.Value = False AndAlso dirtyNodes.Count > 1 Then
-            Dim NewNodes As List(Of clsLanguageGridRow) = Await CheckForMultipleUse2Async(MyRow, dirtyNodes, MLString.ml_string(1382, "Copy to all languages"), NewText, AllowPersitant, False, wStringId, Cancelled)
+         If Cancelled.Value = False AndAlso SameIdNodes.Count > 1 Then
+            Dim NewNodes As List(Of clsLanguageGridRow) = Await CheckForMultipleUse2Async(MyRow, SameIdNodes, MLString.ml_string(1382, "Copy to all languages"), NewText, AllowPersitant, False, wStringId, Cancelled)
             ' Clear also drops any rows the caller had already put into dirtyNodes, so only the
             ' rows returned by the check get refreshed.
             dirtyNodes.Clear()

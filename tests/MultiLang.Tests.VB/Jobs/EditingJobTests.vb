@@ -171,6 +171,25 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
+    ' The same to all languages: each text is used once, so no multiple-use check runs, and German gets them all.
+    <Fact>
+    Public Sub AdvancedCopyToAllLanguagesOverTheWholeProject()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h, "VbWinApp", "frmCopy", Sub(f As Form)
+                                                           Find(Of RadioButton)(f, "rbFromCurrent").Checked = True
+                                                           Find(Of RadioButton)(f, "rbToAll").Checked = True
+                                                           Find(Of RadioButton)(f, "rbScopeProject").Checked = True
+                                                           Find(Of RadioButton)(f, "rbAll").Checked = True
+                                                           Find(Of Button)(f, "btCopy").PerformClick()
+                                                       End Sub)
+                AddGerman(h)
+                Menu(h, "cmiAdvancedCopy")
+                Dim german = Function() p.TranslationStore.TranslationsForLang("de-DE", ITranslationStore.SortTranslations.stNone).Select(Function(t) t.Text).ToList()
+                PumpUntil(h, Function() german().Contains("Welcome to the sample") AndAlso german().Contains("Greet"))
+            End Sub)
+    End Sub
+
     ' Controls grid, btnGreet's Text: Select a different String ID picks the ID of "Welcome to the sample": the property
     ' takes that ID in the project store and its text in Form1.resx. Then Ignore component: the store lists Form1.vb as ignored.
     <Fact>
