@@ -198,7 +198,7 @@ Friend Class frmGlobalSyncString
                 lAlternativeRow.GlobalText = lParent.ProjectText
                 lAlternativeRow.GlobalLangID = lParent.GlobalLangID
                 lAlternativeRow.IetfTag = lParent.IetfTag
-                lAlternativeRow.GlobalTextID = lParent.GlobalTextID
+                lAlternativeRow.GlobalTextID = -1
                 lAlternativeRow.ProjectAccelPos = -1
                 lAlternativeRow.GlobalAccelPos = lParent.ProjectAccelPos
                 lAlternativeRow.Action = clsGlobalSyncGridRow.enumAction.actionNewAlternative

@@ -56,6 +56,33 @@ Public Class GlobalDatabaseSyncJobTests
             End Sub)
     End Sub
 
+    ' The global database holds "Willkommen" for "Welcome to the sample", the project "Hallo": in the sync dialog the user
+    ' right-clicks the German row, picks Add as alternative translation, then Copy Now: "Willkommen" stays, "Hallo" is added.
+    <Fact>
+    Public Sub AddingTheProjectTextAsAnAlternativeKeepsTheGlobalText()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                SettingsService.TranslationMemorySettings.GlobalDBStoreAll = False
+                AddToGdb("Welcome to the sample", "Willkommen")
+                h.Pump(p.StoreTextAsync(GlobalDatabaseJobTests.IdOf(p, "Welcome to the sample"), p.Languages.GetByIetfTag("de-DE"), "Hallo", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                Answer(h, New Dictionary(Of String, Action(Of Form)) From {
+                    {"frmGlobalSyncString", Sub(f) Steps(h, f, Function()
+                                                                  Dim row = CType(f.Controls.Find("tgvAlternatives", True)(0), TreeGridView).Nodes.Cast(Of TreeGridNode)().
+                                                                      FirstOrDefault(Function(n) CStr(n.GetType().GetField("GlobalText").GetValue(n)) = "Willkommen")
+                                                                  If row Is Nothing Then Return False
+                                                                  f.GetType().GetField("MouseClickRow", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, row)
+                                                                  Invoke(f, "cmiAddAsAlternativeTranslation_Click", Nothing, EventArgs.Empty)
+                                                                  Return Click(f, "cmdSynchronize")
+                                                              End Function,
+                                                         Function() GdbGermans("Welcome to the sample") <> "Willkommen" AndAlso Click(f, "cmdClose"))}})
+                RightClick(h, "Welcome to the sample", "de-DE")
+                Invoke(h.Window, "cmiSyncWithGlobalDatabase_Click", Nothing, EventArgs.Empty)
+                PumpUntil(h, Function() Shown.Count = 1 AndAlso Application.OpenForms.Count = 0)
+                Assert.Equal("Hallo,Willkommen", GdbGermans("Welcome to the sample"))
+            End Sub)
+    End Sub
+
     ' Context menu > Translation Memory on the German cell of "Welcome to the sample": the word index finds the
     ' global "Welcome to the sample"; the user double-clicks its translation and presses OK: it is stored.
     <Fact>
@@ -135,6 +162,23 @@ Public Class GlobalDatabaseSyncJobTests
                                        "JOIN Languages l ON l.LanguageID = d.LanguageID WHERE e.LanguageText = @e AND l.IetfLanguageTag LIKE 'de%'", c)
             q.Parameters.AddWithValue("@e", english)
             Return q.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>The de-DE texts of the global string with that English text, sorted and joined by commas.</summary>
+    Private Shared Function GdbGermans(english As String) As String
+        Using c As New SQLiteConnection("Data Source=" & GlobalDatabaseJobTests.GdbFile() & "; Version=3;")
+            c.Open()
+            Dim q As New SQLiteCommand("SELECT d.LanguageText FROM GeneralTexts d JOIN Languages l ON l.LanguageID = d.LanguageID WHERE l.IetfLanguageTag = 'de-DE' " &
+                                       "AND d.StringID IN (SELECT StringID FROM GeneralTexts WHERE LanguageText = @e) ORDER BY d.LanguageText", c)
+            q.Parameters.AddWithValue("@e", english)
+            Dim texts As New List(Of String)
+            Using r = q.ExecuteReader()
+                While r.Read()
+                    texts.Add(r.GetString(0))
+                End While
+            End Using
+            Return String.Join(",", texts)
         End Using
     End Function
 
