@@ -170,7 +170,7 @@ Partial Public Module ProjectInfoExtensions
                                             ' dropped. The preferred flag carries over.
                                             If rows2.Count > 0 Then
                                                 'remove old text entry
-                                                If rows.Count > 0 AndAlso rows(0).StringID <> rows2(0).StringID Then
+                                                If rows.Count > 0 AndAlso rows(0).TextID <> rows2(0).TextID Then
                                                     Log("Removing old text from GDB")
                                                     If rows(0).PreferredTranslation Then PreferredTranslation = True
                                                     rows(0).DeleteMe()

@@ -615,12 +615,12 @@ Partial Friend Class clsProject
                                         Next i
                                     End If
                                     ' If the new text already exists, the old row is removed only
-                                    ' when it belongs to another global string. If only the old
+                                    ' when it is another row than the new text's. If only the old
                                     ' text exists, it is rewritten in place. If neither exists,
                                     ' nCount is forced to 0 so that a new row is inserted below.
                                     If NewGDT.Count > 0 Then
                                         If OrigGDT.Count > 0 Then
-                                            If OrigGDT(0).StringID <> NewGDT(0).StringID Then
+                                            If OrigGDT(0).TextID <> NewGDT(0).TextID Then
                                                 Log("Removing old text from GDB")
                                                 If OrigGDT(0).PreferredTranslation Then OriginalPreferredTranslation = True
                                                 OrigGDT(0).DeleteMe()

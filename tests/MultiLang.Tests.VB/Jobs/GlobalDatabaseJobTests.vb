@@ -79,6 +79,25 @@ Public Class GlobalDatabaseJobTests
             End Sub)
     End Sub
 
+    ' The German "Greet" is changed from "Hallo" to "Servus", which the global database already holds as an alternative
+    ' German text of that string: the old "Hallo" leaves the global database, and "Servus" takes over its preferred flag.
+    <Fact>
+    Public Sub ChangingATranslationToAGlobalAlternativeReplacesTheOldText()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                Dim de = p.Languages.GetByIetfTag("de-DE")
+                SettingsService.TranslationMemorySettings.GlobalDBStoreAll = True
+                h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), de, "Hallo", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                Dim g = GlobalDatabaseSyncJobTests.Gdb()
+                Dim sid = CInt(Query("SELECT StringID FROM GeneralTexts WHERE LanguageText = 'Greet'")), tid = -1
+                g.SaveString(sid, tid, g.AddCultureInfoToGlobalDb(New CultureInfo("de-DE")), "Servus")
+                h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), de, "Servus", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                Assert.Empty(Unexpected(h))
+                Assert.Equal("Servus*", Query(GermanOfGreet.Replace("SELECT d.LanguageText", "SELECT group_concat(d.LanguageText || CASE WHEN d.PreferredTranslation <> 0 THEN '*' ELSE '' END)")))
+            End Sub)
+    End Sub
+
     ''' <summary>Scans VbWinApp (original language en-US, the wizard's answer) with German added; makes it the commands' project.</summary>
     Friend Shared Function Open(h As ToolWindowHarness) As MultiLangProject.ProjectInfoEx
         Dim p = h.Project("VbWinApp")
