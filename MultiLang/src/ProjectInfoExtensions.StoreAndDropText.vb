@@ -175,6 +175,7 @@ Partial Public Module ProjectInfoExtensions
                                                     If rows(0).PreferredTranslation Then PreferredTranslation = True
                                                     rows(0).DeleteMe()
                                                 End If
+                                                If rows2(0).PreferredTranslation Then PreferredTranslation = True
                                                 rows2(0).PreferredTranslation = PreferredTranslation
                                                 GlobalTextId = rows2(0).TextID
                                             ElseIf rows.Count > 0 Then
@@ -185,6 +186,7 @@ Partial Public Module ProjectInfoExtensions
                                                 Else
                                                     rows(0).AcceleratorPosition = AcceleratorPos
                                                 End If
+                                                If rows(0).PreferredTranslation Then PreferredTranslation = True
                                                 rows(0).PreferredTranslation = PreferredTranslation
                                                 GlobalTextId = rows(0).TextID
                                             Else

@@ -626,6 +626,7 @@ Partial Friend Class clsProject
                                                 OrigGDT(0).DeleteMe()
                                             End If
                                         End If
+                                        If NewGDT(0).PreferredTranslation Then OriginalPreferredTranslation = True
                                         NewGDT(0).PreferredTranslation = OriginalPreferredTranslation
                                         iRow = NewGDT(0).TextID
                                     ElseIf OrigGDT.Count > 0 Then
@@ -636,6 +637,7 @@ Partial Friend Class clsProject
                                         Else
                                             OrigGDT(0).AcceleratorPosition = iAmp
                                         End If
+                                        If OrigGDT(0).PreferredTranslation Then OriginalPreferredTranslation = True
                                         OrigGDT(0).PreferredTranslation = OriginalPreferredTranslation
                                         iRow = OrigGDT(0).TextID
                                     Else

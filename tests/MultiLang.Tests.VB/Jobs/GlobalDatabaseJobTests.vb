@@ -98,6 +98,28 @@ Public Class GlobalDatabaseJobTests
             End Sub)
     End Sub
 
+    ' The global database holds "Hallo" as the (preferred) German "Greet"; the project's German "Greet" is set to "Hallo", then
+    ' changed to "Servus": the global German text stays the preferred one each time, so look-ups keep finding it.
+    <Fact>
+    Public Sub StoringATranslationKeepsTheGlobalTextPreferred()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Dim p = Open(h)
+                Dim de = p.Languages.GetByIetfTag("de-DE")
+                SettingsService.TranslationMemorySettings.GlobalDBStoreAll = True
+                Dim g = GlobalDatabaseSyncJobTests.Gdb()
+                Dim sid = -1, t1 = -1, t2 = -1
+                g.SaveString(sid, t1, g.AddCultureInfoToGlobalDb(New CultureInfo("en-US")), "Greet")
+                g.SaveString(sid, t2, g.AddCultureInfoToGlobalDb(New CultureInfo("de-DE")), "Hallo")
+                Dim germans = GermanOfGreet.Replace("SELECT d.LanguageText", "SELECT group_concat(d.LanguageText || CASE WHEN d.PreferredTranslation <> 0 THEN '*' ELSE '' END)")
+                h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), de, "Hallo", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                Assert.Equal("Hallo*", Query(germans))
+                h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), de, "Servus", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
+                Assert.Equal("Servus*", Query(germans))
+                Assert.Empty(Unexpected(h))
+            End Sub)
+    End Sub
+
     ''' <summary>Scans VbWinApp (original language en-US, the wizard's answer) with German added; makes it the commands' project.</summary>
     Friend Shared Function Open(h As ToolWindowHarness) As MultiLangProject.ProjectInfoEx
         Dim p = h.Project("VbWinApp")
