@@ -120,11 +120,10 @@ Partial Module modCodeModel
         Dim proj = foc.MLProject
         Dim UpdateControlsMode = foc.EffectiveUpdateControlsMode
         Dim NamespaceImportStatus As MultiLangCodeParser.NamespaceUpdateStatus = Nothing
-        ' The Roslyn path runs only for C# with the update mode ImplicitLocal and source code support None.
-        ' Any other combination leaves the file unchanged.
+        ' Only C# files of projects with ml_string() support need "using MultiLang;" (ml_UpdateControls
+        ' calls ml.ml_string there), as in the text document path. Any other file is left unchanged.
         If CodeModule.RoslynLanguageName = "C#" AndAlso
-           UpdateControlsMode = MultiLangServices.enumUpdateControlsMode.ImplicitLocal AndAlso
-           proj.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.None Then
+           proj.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString Then
             ' Try using Roslyn
             Dim solution = proj.RoslynProject
             Dim doc = solution.Documents.FirstOrDefault(Function(x) x.FilePath.Equals(CodeModule.FullPath, StringComparison.InvariantCultureIgnoreCase))

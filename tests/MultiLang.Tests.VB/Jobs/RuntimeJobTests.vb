@@ -25,6 +25,22 @@ Public Class RuntimeJobTests
             End Sub)
     End Sub
 
+    ' The same on CsLib (ml_string() support): StatusControl.cs gets ml_UpdateControls with ml.ml_string calls,
+    ' and the "using MultiLang;" they need.
+    <Fact>
+    Public Sub RuntimeLanguageSwitchingOnAnMlStringCsProjectAddsUsingMultiLang()
+        ToolWindowHarness.Run(
+            Sub(h)
+                Answer(h, "frmLanguageSwitching", Sub(f) Press(f, "btAdd", Function() Field(f, "mActionList") IsNot Nothing, Function() f.Cursor Is Cursors.Default))
+                ProjectJobTests.Open(h, "CsLib")
+                h.Execute(h.Window.Command_runtime_language_switching)
+                Assert.Empty(h.UnexpectedDialogs)
+                Dim control = h.ReadFile("CsLib/StatusControl.cs")
+                Assert.Contains("ml.ml_string", control)
+                Assert.Contains("using MultiLang;", control)
+            End Sub)
+    End Sub
+
     ' Runtime Support > Add language selection form, "Add Now": SelectLanguage.vb from the template and a Sub Main
     ' that shows it join VbWinApp; the form lists the project's languages.
     <Fact>
