@@ -392,7 +392,7 @@ namespace MultiLangCommon
         /// character, including 0x01 to 0x06, is copied unchanged. For example, a"b followed by a
         /// newline becomes a\"b\n.
         /// </summary>
-        private static string EscapeCS(string InputString)
+        private static string EscapeCS(string InputString, string NullEscape = "\\0")
         {
             // Escape special C# characters
             StringBuilder sb = new StringBuilder();
@@ -428,7 +428,7 @@ namespace MultiLangCommon
                         sb.Append("\\v");
                         break;
                     case '\0': // Null char
-                        sb.Append("\\0");
+                        sb.Append(NullEscape);
                         break;
                     case '\x0001':
                     case '\x0002':
@@ -449,11 +449,12 @@ namespace MultiLangCommon
 
         /// <summary>
         /// C++ string literals accept the same escapes that EscapeCS writes, so the C# routine is
-        /// reused.
+        /// reused, except that a null is written \000: C++ reads up to three octal digits, so \0
+        /// before a digit would take the digit in.
         /// </summary>
         private static string EscapeCPP(string InputString)
         {
-            return EscapeCS(InputString);
+            return EscapeCS(InputString, "\\000");
         }
 
         /// <summary>
@@ -501,8 +502,8 @@ namespace MultiLangCommon
                     case '\v': // vertical tab
                         sb.Append("\\v");
                         break;
-                    case '\0': // Null char
-                        sb.Append("\\0");
+                    case '\0': // Null char, as three octal digits so a following digit is not read into it
+                        sb.Append("\\000");
                         break;
                     case '\x0001':
                     case '\x0002':
@@ -558,8 +559,8 @@ namespace MultiLangCommon
                     case '\v': // vertical tab
                         sb.Append("\\v");
                         break;
-                    case '\0': // Null char
-                        sb.Append("\\0");
+                    case '\0': // Null char, as three octal digits so a following digit is not read into it
+                        sb.Append("\\000");
                         break;
                     case '\x0001':
                     case '\x0002':

@@ -49,6 +49,17 @@ namespace MultiLang.Tests.MultiLangCommon
             Assert.Equal(text, EscapeUtil.UnEscape(EscapeUtil.Escape(text, lang, verbatim), lang, verbatim));
         }
 
+        // C++ reads up to three octal digits after a backslash, so a null before a digit must not take the digit in.
+        [Theory]
+        [InlineData(L.clCpp)]
+        [InlineData(L.clRCFile)]
+        [InlineData(L.clExcelExport)]
+        public void ANullBeforeADigitComesBack(L lang)
+        {
+            const string text = "a\0" + "12";
+            Assert.Equal(text, EscapeUtil.UnEscape(EscapeUtil.Escape(text, lang), lang));
+        }
+
         [Fact]
         public void NullAndEmptyPassThrough()
         {
