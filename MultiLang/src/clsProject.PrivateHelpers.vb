@@ -267,10 +267,11 @@ Partial Friend Class clsProject
             ' the 2 covers the backslash on each side of it. Base "C:\P", file
             ' "C:\P\Props\Res.resx" and item "Res.resx" give 19 - 4 - 8 - 2 = 5, so the class
             ' becomes RootNamespace.Props.Res. A file directly in the base directory gives -1 and
-            ' uses RootNamespace alone. The item name must equal the file name.
+            ' uses RootNamespace alone. Nested folders "A\B" become A.B. The item name must equal
+            ' the file name.
             Dim lfl As Integer = resxFileName.Length - mBaseDirectory.Length - Pit.Name.Length - 2
             If lfl > 0 Then
-              resourceClassName = String.Concat(RootNamespace, ".", resxFileName.Substring(mBaseDirectory.Length + 1, lfl))
+              resourceClassName = String.Concat(RootNamespace, ".", resxFileName.Substring(mBaseDirectory.Length + 1, lfl).Replace("\"c, "."c))
             Else
               resourceClassName = RootNamespace
             End If
