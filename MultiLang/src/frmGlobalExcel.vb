@@ -492,11 +492,8 @@ Friend Class frmGlobalExcel
                                         ' TextID, and False when Lang already holds a different
                                         ' text for it. That value is passed to AddGeneralTextsRow.
                                         If gdb.GeneralTexts.Count = 0 Then
-                                            ' The only way to determine whether this is an existing ID or a new ID 
-                                            ' is to look up the string ID in all languages. If the string ID exists
-                                            ' in any language, then it was an existing string and we should set the NotTranslated
-                                            ' status to false. Otherwise, this is a new string, and NotTranslated should be set
-                                            ' to true.
+                                            ' The string ID is looked up in Lang alone: the new text becomes the preferred
+                                            ' translation only when Lang has no text yet for it, as when a translation is stored.
                                             gdb.GeneralTexts_FillByStringIDAndLanguageID(TextID, Lang.LanguageID)
                                             If gdb.GeneralTexts.Count = 0 Then
                                                 AlreadyExisted = True
