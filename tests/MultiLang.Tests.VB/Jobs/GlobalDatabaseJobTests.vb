@@ -94,7 +94,7 @@ Public Class GlobalDatabaseJobTests
                 g.SaveString(sid, tid, g.AddCultureInfoToGlobalDb(New CultureInfo("de-DE")), "Servus")
                 h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), de, "Servus", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
                 Assert.Empty(Unexpected(h))
-                Assert.Equal("Servus*", Query(GermanOfGreet.Replace("SELECT d.LanguageText", "SELECT group_concat(d.LanguageText || CASE WHEN d.PreferredTranslation <> 0 THEN '*' ELSE '' END)")))
+                Assert.Equal("Servus*", Query(GermansOfGreet))
             End Sub)
     End Sub
 
@@ -111,11 +111,10 @@ Public Class GlobalDatabaseJobTests
                 Dim sid = -1, t1 = -1, t2 = -1
                 g.SaveString(sid, t1, g.AddCultureInfoToGlobalDb(New CultureInfo("en-US")), "Greet")
                 g.SaveString(sid, t2, g.AddCultureInfoToGlobalDb(New CultureInfo("de-DE")), "Hallo")
-                Dim germans = GermanOfGreet.Replace("SELECT d.LanguageText", "SELECT group_concat(d.LanguageText || CASE WHEN d.PreferredTranslation <> 0 THEN '*' ELSE '' END)")
                 h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), de, "Hallo", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
-                Assert.Equal("Hallo*", Query(germans))
+                Assert.Equal("Hallo*", Query(GermansOfGreet))
                 h.Pump(p.StoreTextAsync(IdOf(p, "Greet"), de, "Servus", MultiLangProjectDatabase.ITranslation.enumTranslationStatus.tsEdited))
-                Assert.Equal("Servus*", Query(germans))
+                Assert.Equal("Servus*", Query(GermansOfGreet))
                 Assert.Empty(Unexpected(h))
             End Sub)
     End Sub
@@ -148,6 +147,8 @@ Public Class GlobalDatabaseJobTests
 
     Private Const GermanOfGreet = "SELECT d.LanguageText FROM GeneralTexts e JOIN GeneralTexts d ON d.StringID = e.StringID " &
                                   "JOIN Languages l ON l.LanguageID = d.LanguageID WHERE e.LanguageText = 'Greet' AND l.IetfLanguageTag = 'de-DE'"
+    ' The German texts of "Greet", each preferred one marked with *.
+    Private Shared ReadOnly GermansOfGreet As String = GermanOfGreet.Replace("SELECT d.LanguageText", "SELECT group_concat(d.LanguageText || CASE WHEN d.PreferredTranslation <> 0 THEN '*' ELSE '' END)")
 
     ''' <summary>The answer from the global database file: the SQLite one, or the given one (an .sdf is an SQLite file here).</summary>
     Private Shared Function Query(sql As String, Optional file As String = Nothing) As Object
