@@ -149,36 +149,19 @@ Public Class EditingJobTests
             End Sub)
     End Sub
 
-    ' Advanced copy on "Welcome to the sample": from the current text to German, the whole project: every resource and
-    ' control text gets its German copy.
-    <Fact>
-    Public Sub AdvancedCopyOverTheWholeProject()
+    ' Advanced copy on "Welcome to the sample": from the current text to German (or to all languages), the whole
+    ' project: every resource and control text gets its German copy. Each text is used once, so no multiple-use check runs.
+    <Theory>
+    <InlineData("rbToSelected")>
+    <InlineData("rbToAll")>
+    Public Sub AdvancedCopyOverTheWholeProject(target As String)
         ToolWindowHarness.Run(
             Sub(h)
                 Dim p = Open(h, "VbWinApp", "frmCopy", Sub(f As Form)
                                                            Find(Of RadioButton)(f, "rbFromCurrent").Checked = True
-                                                           Find(Of RadioButton)(f, "rbToSelected").Checked = True
+                                                           Find(Of RadioButton)(f, target).Checked = True
                                                            Dim cb = Find(Of ComboBox)(f, "cbToLanguage")
                                                            cb.SelectedItem = cb.Items.OfType(Of MyCultureInfo)().Single(Function(l) l.CultureInfo.Name = "de-DE")
-                                                           Find(Of RadioButton)(f, "rbScopeProject").Checked = True
-                                                           Find(Of RadioButton)(f, "rbAll").Checked = True
-                                                           Find(Of Button)(f, "btCopy").PerformClick()
-                                                       End Sub)
-                AddGerman(h)
-                Menu(h, "cmiAdvancedCopy")
-                Dim german = Function() p.TranslationStore.TranslationsForLang("de-DE", ITranslationStore.SortTranslations.stNone).Select(Function(t) t.Text).ToList()
-                PumpUntil(h, Function() german().Contains("Welcome to the sample") AndAlso german().Contains("Greet"))
-            End Sub)
-    End Sub
-
-    ' The same to all languages: each text is used once, so no multiple-use check runs, and German gets them all.
-    <Fact>
-    Public Sub AdvancedCopyToAllLanguagesOverTheWholeProject()
-        ToolWindowHarness.Run(
-            Sub(h)
-                Dim p = Open(h, "VbWinApp", "frmCopy", Sub(f As Form)
-                                                           Find(Of RadioButton)(f, "rbFromCurrent").Checked = True
-                                                           Find(Of RadioButton)(f, "rbToAll").Checked = True
                                                            Find(Of RadioButton)(f, "rbScopeProject").Checked = True
                                                            Find(Of RadioButton)(f, "rbAll").Checked = True
                                                            Find(Of Button)(f, "btCopy").PerformClick()
