@@ -691,7 +691,7 @@ Partial Public Class PdbSqlCompact
     ''' <summary>
     ''' Reads the in-memory table, so in bulk mode it includes changes not yet written.
     ''' </summary>
-    Public Function IgnoredModules() As System.Collections.Generic.ICollection(Of String) Implements IProjectInfo.IgnoredModules
+    Public Function IgnoredModuleNames() As System.Collections.Generic.ICollection(Of String) Implements IProjectInfo.IgnoredModules
         Dim moduleNames As New Wintellect.PowerCollections.Set(Of String)
 
         For Each ignoredRow As PdbSqlCompact.IgnoredModulesRow In Me.IgnoredModules
