@@ -56,7 +56,7 @@ Partial Public Module ProjectInfoExtensions
         Dim t As ITranslation
         t = Await p.TranslationStore.AddTranslationAsync(StringID, mci.IetfTag, Text, TranslationStatus, PreviousTranslation, AddStatus, OldTransStatus)
         If TranslationStatus = ITranslation.enumTranslationStatus.tsExcelImport AndAlso AddInSettings.ImportSetStatusOfAllTexts AndAlso mci IsNot ExtensionData(p).OriginalCulture Then
-            'if text was imported from file and import set status flag, set to exported
+            'if text was imported from file and import set status flag, set to spreadsheet import even when unchanged
             Await p.TranslationStore.SetTranslationStatusAsync(t, ITranslation.enumTranslationStatus.tsExcelImport)
         End If
         ' For managed code the culture is marked dirty as well. Otherwise, texts that are only
