@@ -59,4 +59,26 @@ Public Class ProjectInfoTests
         Assert.False(back.IsIgnoredModule("Module2.vb"))
     End Function
 
+    ' A rename by letter case only, and a name set to the one the property has, keep every property.
+    <Theory>
+    <InlineData("Mdb", "P_ml.xml")>
+    <InlineData("PdbXml", "P_mlp.xml")>
+    <InlineData("Sdf", "P_ml.sdf")>
+    Public Async Function RenamingToTheSameNameKeepsTheProperties(kind As String, name As String) As Task
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), name)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Dim pi = Await OpenAsync(kind, file)
+        Await pi.AddPropertyAsync("Form1", "Button1.Text", -1, True, "Button1_Text", False)
+        Await pi.AddPropertyAsync("Form1", "Greet", -1, True, "Greet", False)
+        Await pi.RenameControlAsync("Form1", "Button1", "BUTTON1")
+        Dim greet = pi.FindProperty("Form1", "Greet")
+        Await pi.SetNameAsync(greet, "Greet")
+        Await pi.SavePropertiesAsync()
+
+        Dim back = Await OpenAsync(kind, file)
+        Assert.Equal("Button1_Text", back.FindProperty("Form1", "BUTTON1.Text").ResourceName)
+        Assert.Equal("Greet", back.FindProperty("Form1", "Greet").ResourceName)
+        Assert.Equal(2, back.PropertiesForComponent("Form1").Count)
+    End Function
+
 End Class
