@@ -576,11 +576,13 @@ namespace MultiLangCodeParser
             SyntaxTree Tree = await RoslyinDocEditor.OriginalDocument.GetSyntaxTreeAsync ( ) ;
             SyntaxNode root = Tree.GetRoot ( ) ;
 
-            // Uses the first namespace declaration only. The new node goes after its last child,
-            // which is the last member, or the namespace name when the namespace is empty.
-            Microsoft.CodeAnalysis.CSharp.Syntax.NamespaceDeclarationSyntax nds = root.DescendantNodes ( ) . OfType<Microsoft.CodeAnalysis.CSharp.Syntax.NamespaceDeclarationSyntax> ( ) . FirstOrDefault ( ) ;
+            // Uses the first namespace declaration only, block or file-scoped. The new node goes
+            // after its last child, which is the last member, or the namespace name when the
+            // namespace is empty. A file with no namespace gets it after its last top-level node,
+            // as in Visual Basic.
+            Microsoft.CodeAnalysis.CSharp.Syntax.BaseNamespaceDeclarationSyntax nds = root.DescendantNodes ( ) . OfType<Microsoft.CodeAnalysis.CSharp.Syntax.BaseNamespaceDeclarationSyntax> ( ) . FirstOrDefault ( ) ;
 
-            RoslyinDocEditor.InsertAfter ( nds.ChildNodes ( ) . Last ( ) , NewNode ) ;
+            RoslyinDocEditor.InsertAfter ( ( nds ?? root ) . ChildNodes ( ) . Last ( ) , NewNode ) ;
         }
 
         public async System.Threading.Tasks.Task<SyntaxNode> ParseAndGetRootAsync ( string Code , bool asScript = false )

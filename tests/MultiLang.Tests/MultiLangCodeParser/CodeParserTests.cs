@@ -206,6 +206,21 @@ End Class
             Assert.Single(System.Text.RegularExpressions.Regex.Matches(text, "(using|Imports) MultiLang"));
         }
 
+        // A missing ml_ attribute class goes into the C# string module's namespace, block or file-scoped; a module with
+        // no namespace gets it after its last type.
+        [Theory]
+        [InlineData("namespace MultiLang\n{\n    public class ml { }\n}\n", "MultiLang")]
+        [InlineData("namespace MultiLang;\npublic class ml { }\n", "MultiLang")]
+        [InlineData("public class ml { }\n", null)]
+        public async Task AddAttributeClass_MLString_PutsTheClassInTheModulesNamespace(string code, string ns)
+        {
+            var editor = await Microsoft.CodeAnalysis.Editing.DocumentEditor.CreateAsync(MakeDocument(LanguageNames.CSharp, code));
+            await new RoslynUtil().AddAttributeClass_MLStringAsync("C#", editor, "ml_TextAttribute", "TextAttribute");
+            var added = editor.GetChangedRoot().DescendantNodes().OfType<Microsoft.CodeAnalysis.CSharp.Syntax.ClassDeclarationSyntax>()
+                              .Single(x => x.Identifier.Text == "ml_TextAttribute");
+            Assert.Equal(ns, (added.Parent as Microsoft.CodeAnalysis.CSharp.Syntax.BaseNamespaceDeclarationSyntax)?.Name.ToString());
+        }
+
         [Theory]
         [InlineData("C#", CsClass)]
         [InlineData("Visual Basic", VbClass)]
