@@ -126,7 +126,16 @@ Partial Module modCodeModel
            proj.SourceCodeSupport = MultiLangCommon.enumSourceCodeSupport.MLString Then
             ' Try using Roslyn
             Dim solution = proj.RoslynProject
-            Dim doc = solution.Documents.FirstOrDefault(Function(x) x.FilePath.Equals(CodeModule.FullPath, StringComparison.InvariantCultureIgnoreCase))
+            ' As in GetAllClassesInFile, with no Roslyn project the document is looked up by its path
+            ' in the whole solution. A document that can't be found is only logged, and the file is
+            ' left unchanged.
+            Dim doc = If(solution IsNot Nothing,
+                solution.Documents.FirstOrDefault(Function(x) x.FilePath.Equals(CodeModule.FullPath, StringComparison.InvariantCultureIgnoreCase)),
+                VSWorkspace.CurrentSolution.GetDocument(VSWorkspace.CurrentSolution.GetDocumentIdsWithFilePath(CodeModule.FullPath).FirstOrDefault()))
+            If doc Is Nothing Then
+                Log($"Failed to get Roslyn document for {CodeModule.InternalName}")
+                Return
+            End If
             Dim RoslynDocEditor = Await Microsoft.CodeAnalysis.Editing.DocumentEditor.CreateAsync(doc)
             Dim JustParse = New MultiLangCodeParser.RoslynUtil
             NamespaceImportStatus = Await JustParse.CheckForUsingNamespaceAsync("MultiLang", doc, RoslynDocEditor)
