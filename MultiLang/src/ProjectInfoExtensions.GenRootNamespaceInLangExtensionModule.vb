@@ -49,7 +49,7 @@ Partial Public Module ProjectInfoExtensions
                 Dim LangExtension = Pit.FileNames(0)
 
                 Dim Util As New RoslynUtil
-                Dim LangExtDoc = RoslynProject(p).Documents.FirstOrDefault(Function(x) x.FilePath.Equals(LangExtension, StringComparison.InvariantCultureIgnoreCase))
+                Dim LangExtDoc = RoslynProject(p)?.Documents.FirstOrDefault(Function(x) x.FilePath.Equals(LangExtension, StringComparison.InvariantCultureIgnoreCase))
                 If LangExtDoc Is Nothing Then Return
 
                 Dim Ed = Await DocumentEditor.CreateAsync(LangExtDoc)
