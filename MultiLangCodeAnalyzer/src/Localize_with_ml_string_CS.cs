@@ -44,7 +44,9 @@ namespace MultiLangCodeAnalyzer
 
         public sealed override FixAllProvider GetFixAllProvider()
         {
-            return WellKnownFixAllProviders.BatchFixer;
+            // No Fix All: each fix's ID is new only until its own action stores it, and the batch fixer
+            // keeps no action's store work, so all new strings would share one unstored ID.
+            return null;
         }
 
         public sealed override async Task RegisterCodeFixesAsync(CodeFixContext context)

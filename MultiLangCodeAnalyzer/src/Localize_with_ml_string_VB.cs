@@ -39,7 +39,9 @@ namespace MultiLangCodeAnalyzer
         public sealed override FixAllProvider GetFixAllProvider()
         {
             // See https://github.com/dotnet/roslyn/blob/master/docs/analyzers/FixAllProvider.md for more information on Fix All Providers
-            return WellKnownFixAllProviders.BatchFixer;
+            // No Fix All: each fix's ID is new only until its own action stores it, and the batch fixer
+            // keeps no action's store work, so all new strings would share one unstored ID.
+            return null;
         }
 
         public sealed async override Task RegisterCodeFixesAsync(CodeFixContext context)
