@@ -43,7 +43,9 @@ namespace MultiLangCodeAnalyzer
         public sealed override FixAllProvider GetFixAllProvider()
         {
             // See https://github.com/dotnet/roslyn/blob/master/docs/analyzers/FixAllProvider.md for more information on Fix All Providers
-            return WellKnownFixAllProviders.BatchFixer;
+            // No Fix All: each fix's resource is written to the resx only by its own action, and the batch
+            // fixer keeps no action's store work, so the code would name resources the resx lacks.
+            return null;
         }
 
         public sealed override async Task RegisterCodeFixesAsync(CodeFixContext context)

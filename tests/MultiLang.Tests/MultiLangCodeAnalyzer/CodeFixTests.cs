@@ -223,12 +223,14 @@ namespace MultiLang.Tests.MultiLangCodeAnalyzer
             Assert.Equal("Save file", await StoredTextAsync(info, id));
         });
 
-        // Fix All would give each new string the ID the first one found, and store none (the batch fixer keeps only
-        // each fix's edit; here it fails on it): the ml_string fix offers none.
+        // Fix All would give each new string the ID the first one found, and store no ID or resource (the batch fixer
+        // keeps only each fix's edit; here it fails on it): the ml_string and resource fixes offer none.
         [Theory]
         [InlineData("Localize_with_ml_string_CS")]
         [InlineData("Localize_with_ml_string_VB")]
-        public void MlStringFixOffersNoFixAll(string provider) => OnSample(async dir =>
+        [InlineData("Localize_with_Resource_CS")]
+        [InlineData("Localize_with_Resource_VB")]
+        public void MlStringAndResourceFixesOfferNoFixAll(string provider) => OnSample(async dir =>
             Assert.Null(_providers.Single(p => p.GetType().Name == provider).GetFixAllProvider()));
 
         // An interpolated string's hole holding a call with two arguments is one placeholder of the stored text.
